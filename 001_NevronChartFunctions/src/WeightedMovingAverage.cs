@@ -1,0 +1,24 @@
+using System;
+
+namespace Nevron.Chart.Functions
+{
+    //////////////////////////////////////////////////////////////////
+	// WeightedMovingAverage
+	//
+    internal class WeightedMovingAverage : WindowedFunction
+    {
+        /// <summary>
+        /// Yields DBNull until History holds Period values, then the weighted average of the
+        /// window.
+        /// </summary>
+        public override object GetAt(int index)
+        {
+            object value = Arguments[0].GetAt(index);
+            int count = History.Add(value);
+            if (count < History.Period)
+                return System.DBNull.Value;
+
+            return History.GetWeightedAverage();
+        }
+    }
+}

@@ -1,0 +1,69 @@
+using System;
+using System.Collections;
+using System.ComponentModel;
+using System.Windows.Forms;
+
+using Nevron.UI.WinForm.Controls;
+
+namespace Nevron.Editors
+{
+	/// <summary>
+	/// The class holds a collection of type instance info objects.
+	/// </summary>
+	[EditorBrowsable(EditorBrowsableState.Never)]
+	public class NInstanceList
+	{
+		protected ArrayList m_TypeInstanceInfos;
+		/// <summary>
+		/// Initializes a new instance of the NInstanceList class.
+		/// </summary>
+		public NInstanceList()
+		{
+			m_TypeInstanceInfos = new ArrayList();
+		}
+
+        /// <summary>
+        /// Clears the list box and refills it in insertion order, one item per stored entry, with
+        /// the type kept in Tag.
+        /// </summary>
+        public void FillListBox(NListBox listBox)
+        {
+            l1lIlll1Il helper = new l1lIlll1Il();
+
+            listBox.Items.Clear();
+            listBox.ImageList = helper.ImageList;
+
+			for(int nIndex = 0; nIndex < m_TypeInstanceInfos.Count; nIndex++)
+            {
+                NListBoxItem item = new NListBoxItem();
+                l1ll1l1I11 infoInstance = (l1ll1l1I11)m_TypeInstanceInfos[nIndex];
+
+                item.Text = infoInstance.TypeName;
+				item.ImageIndex = helper.GetImageIndexForType(infoInstance.Type);
+				item.Tag = infoInstance.Type;
+				
+                listBox.Items.Add(item);
+			}
+
+            // Selects the first item only when something was added; an empty list is left with no
+            // selection.
+            if (((System.Windows.Forms.ListBox.ObjectCollection)listBox.Items).Count > 0)
+            {
+                ((System.Windows.Forms.ListControl)listBox).SelectedIndex = 0;
+            }
+        }
+		public void Add(l1ll1l1I11 info)
+		{
+			m_TypeInstanceInfos.Add(info);
+		}
+		/// <summary>
+		/// Wraps the type in a new info entry; adding the same type twice gives two items.
+		/// </summary>
+		public void Add(System.Type type)
+		{
+			l1ll1l1I11 infoInstance = new l1ll1l1I11(type);
+
+			m_TypeInstanceInfos.Add(infoInstance);
+		}
+	}
+}

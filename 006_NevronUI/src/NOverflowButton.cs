@@ -1,0 +1,206 @@
+using System.Drawing;
+using System.Windows.Forms;
+using System.Xml.Serialization;
+
+using Nevron.Dom;
+using Nevron.GraphicsCore;
+using Nevron.GraphicsCore.Shapes;
+using Nevron.GraphicsCore.Animation;
+using Nevron.UI.Themes;
+
+namespace Nevron.UI
+{
+	#region NOverflowButton
+    internal class NOverflowButton : NDropDownItem
+    {
+        // Constructors
+        internal NOverflowButton()
+        {
+        }
+        
+        // Overrides
+        protected override void InitializeDefault()
+        {
+            base.InitializeDefault();
+
+            m_AutoSize                     = AutoSizeMask.None;
+            // Part 8 means a horizontal strip (arrow pointing down) and part 9 a vertical one
+            // (arrow pointing right). Arrow, ArrowDirection and the renderer all key off this id.
+            m_InteractionProperties.ClassId    = 1;
+            m_InteractionProperties.PartId = 8;
+            m_InteractionProperties.StateId = 0;	   
+
+            m_Bounds.Size = new Size(sDefButtonHeight, 13);
+        }
+
+        // Overrides
+        protected override int StateIdFromItemState(ItemState state)
+        {
+            // Any item state not listed maps to -1.
+            int mask = -1;
+            switch (state)
+            {
+                case ItemState.Normal:
+                    mask = 0;
+                    break;
+                case ItemState.Hot:
+                    mask = 1;
+                    break;
+                case ItemState.Pressed:
+                case ItemState.DroppedDown:
+                    mask = 2;
+                    break;
+            }
+       
+            return mask;
+        }
+        
+        protected override Size CalcPreferredSize()
+        {
+            return new Size(sDefButtonHeight, sDefButtonHeight);
+        }
+
+        // Properties
+        // Overrides
+        public override Size MinimumSize
+        {
+            // The size is fixed at sDefButtonHeight in both directions, and the setters ignore any
+            // value given.
+            get
+            {
+                return new Size(sDefButtonHeight, sDefButtonHeight);
+            }
+            set
+            {
+            }
+        }
+        public override NPadding Padding
+        {
+            get
+            {
+                return sDefPadding;
+            }
+            set
+            {
+            }
+        }
+
+        internal Rectangle Arrow
+        {
+            get
+            {
+                Rectangle bounds     = m_Bounds;
+                Rectangle arrowRect  = Rectangle.Empty;
+
+                int arrowWidth  = 4;
+                int arrowHeight = 2;
+                int arrowSpace  = 6;
+                // An odd width adds one pixel, for centering. For example, with Width 14: 14 % 2 +
+                // 2 = 2, and (14 - 6) / 2 + 2 gives an X offset of 6.
+                int align       = bounds.Width % 2 + 2;
+
+                switch (m_InteractionProperties.PartId)
+                {
+                    case 8:
+                        // For part 8, the 4×2 arrow sits sDefOverflowMargins above the bottom. For
+                        // part 9, the size is swapped to 2×4 and it sits near the right edge.
+                        arrowRect = new Rectangle(bounds.Left + (bounds.Width - arrowSpace) / 2 + align, bounds.Bottom - sDefOverflowMargins - arrowHeight, arrowWidth, arrowHeight);
+                        break;
+                    case 9:
+                        arrowRect = new Rectangle(bounds.Right - sDefOverflowMargins - arrowWidth, bounds.Top + (bounds.Height - arrowSpace) / 2 + align, arrowHeight, arrowWidth);
+                        break;
+                }
+
+                return arrowRect;
+            }
+        }
+        internal Rectangle[] ExtraArrows
+        {
+            get
+            {
+                Rectangle bounds     = m_Bounds;
+                Rectangle arrowRect1 = Rectangle.Empty, arrowRect2 = Rectangle.Empty;
+
+                int arrowWidth  = 1;
+                int arrowHeight = 2;
+                int arrowSpace  = 7;
+                int align       = bounds.Width % 2 + 2;
+
+                switch (m_InteractionProperties.PartId)
+                {
+                    case 8:
+                        arrowRect1 = new Rectangle(bounds.Left + (bounds.Width - arrowSpace) / 2 + align, bounds.Top + sDefOverflowMargins, arrowWidth, arrowHeight);
+                        // The second extra mark is placed 3 pixels past the first, along the
+                        // strip.
+                        arrowRect2 = new Rectangle(arrowRect1.Right + 3, arrowRect1.Top, arrowWidth, arrowHeight);
+                        break;
+                    case 9:
+                        arrowRect1 = new Rectangle(bounds.Left + sDefOverflowMargins, bounds.Top + (bounds.Height - arrowSpace) / 2 + align, arrowHeight, arrowWidth);
+                        arrowRect2 = new Rectangle(arrowRect1.Left, arrowRect1.Bottom + 3, arrowHeight, arrowWidth);
+                        break;
+                }
+
+                // Two rectangles are always returned. Both are empty when the part id is neither 8
+                // nor 9.
+                Rectangle[] rectangles = new Rectangle[2];
+                rectangles[0] = arrowRect1;
+                rectangles[1] = arrowRect2;
+                return rectangles;
+            }
+        }
+        internal override Direction ArrowDirection
+        {
+            get
+            {
+                Direction	dir	= Direction.Unknown;
+                switch (m_InteractionProperties.PartId)
+                {
+                    case 8:
+                        dir = Direction.Bottom;
+                        break;
+                    case 9:
+                        dir = Direction.Right;
+                        break;
+                }
+
+                return dir;
+            }
+        }
+        internal Direction ExtraArrowDirection
+        {
+            get
+            {
+                Direction dir = Direction.Unknown;
+                switch (m_InteractionProperties.PartId)
+                {
+                    case 8:
+                        dir = Direction.Right;
+                        break;
+                    case 9:
+                        dir = Direction.Bottom;
+                        break;
+                }
+
+                return dir;
+            }
+        }
+        internal bool HasExtraArrow
+        {
+            get
+            {
+                // There is never an extra arrow without an owning strip.
+                if (m_CommandStrip == null)
+                {
+                    return false;
+                }
+
+                return m_CommandStrip.HasOverflownItems;
+            }
+        }
+        
+        // Data Members
+        internal static int sDefButtonHeight      = 14;
+        internal static int sDefOverflowMargins = 6;
+    }
+	#endregion
+}

@@ -1,0 +1,5 @@
+namespace Nevron.UI.Themes.Office2003;
+public enum CommandStripGripperColorEntry
+{
+	Back
+}

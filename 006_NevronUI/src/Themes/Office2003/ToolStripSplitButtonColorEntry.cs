@@ -1,0 +1,7 @@
+namespace Nevron.UI.Themes.Office2003;
+public enum ToolStripSplitButtonColorEntry
+{
+	Gradient1,
+	Gradient2,
+	Border
+}

@@ -1,0 +1,249 @@
+using System;
+using System.Collections;
+using System.ComponentModel;
+using System.Windows.Forms;
+
+namespace Nevron.UI.WinForm.Controls
+{
+		/// <summary>
+		/// Finds commands and contexts by id, range or type and dispatches keyboard shortcuts;
+		/// commands come from every toolbar of the owning manager.
+		/// </summary>
+		[TypeConverter(typeof(ExpandableObjectConverter))]
+	public class NCommandManager : System.IDisposable, INPropertyPageProvider
+	{
+				#region Constructors
+		public NCommandManager(NCommandBarsManager manager)
+		{
+			// The context collection gets a back reference to this manager right after it is
+			// built.
+			m_arrContexts = new NCommandContextCollection( null );
+			m_arrContexts.lI1l1IlII = this;
+			m_arrRanges = new NRangeCollection( this );
+
+			lI1l1IlII = manager;
+		}
+		~NCommandManager()
+		{
+			this.Dispose(false);
+		}
+				#endregion
+		
+				#region Overrides
+		public override string ToString()
+		{
+			return "Command Manager";
+		}
+				#endregion
+		
+				#region Methods
+		/// <summary>
+		/// Returns the first context with a matching id, or null; duplicate ids beyond the first
+		/// are never returned.
+		/// </summary>
+		public NCommandContext GetContext( int id )
+		{
+			foreach( NCommandContext context in m_arrContexts )
+			{
+				if ( context.m_Properties.lII11l1ll == id )
+					return context;
+			}
+			return null;
+		}
+		public ArrayList GetContextsByRangeID( int rangeID, bool includeNonBrowsable )
+		{
+			ArrayList ret   = new ArrayList();
+			NCommandContext obj = null;
+
+			int count = m_arrContexts.Count;
+			for( int i = 0; i < count; i++ )
+			{
+				obj = m_arrContexts[i] as NCommandContext;
+				if ( obj.l1111I1 != rangeID )
+					continue;
+				// Adds the context when it passes the browsable check or when non-browsable ones
+				// are requested.
+				if ( !(!obj.l1ll1III1I && !includeNonBrowsable))
+					ret.Add( obj );				
+			}
+			return ret;
+		}
+		public ArrayList GetEditorBrowsableContexts()
+		{
+			ArrayList ret   = new ArrayList();
+			NCommandContext obj = null;
+
+			int count = m_arrContexts.Count;
+			for( int i = 0; i < count; i++ )
+			{
+				obj = m_arrContexts[i] as NCommandContext;
+				if ( !obj.l1ll1III1I )
+					continue;
+				// A range id of -1 stands for no range, so such contexts need only their own
+				// check.
+				if ( obj.l1111I1 == -1 || this.IsRangeEditorBrowsable( obj.l1111I1 ) )
+					ret.Add( obj );				
+			}
+			return ret;
+		}		
+		/// <summary>
+		/// The command list is rebuilt from all toolbars on each call, so cost grows with the total
+		/// command count.
+		/// </summary>
+		public ArrayList GetCommandsByID( int id )
+		{
+			ArrayList commands = this.GetAllCommands();
+			ArrayList arr      = new ArrayList();
+			
+			int count = commands.Count;
+			NCommand item = null;
+			for( int i = 0; i < count; i++ )
+			{
+				item = (NCommand)commands[i];
+				if ( item.m_Properties.lII11l1ll != id )
+					continue;
+
+				arr.Add( item );
+			}
+			return arr;
+		}
+		public ArrayList GetAllCommands()
+		{
+			return this.GetAllCommands( false );
+		}
+		public ArrayList GetAllCommands( bool visibleOnly )
+		{
+			ArrayList ret = new ArrayList();
+			int count = lI1l1IlII.l1ll1l11II.Count;
+			NToolbar tom = null;
+			for( int i = 0; i < count; i++ )
+			{
+				tom = lI1l1IlII.l1ll1l11II[i];
+				ret.AddRange( tom.GetCommands( visibleOnly ) );
+			}
+			return ret;
+		}
+		public ArrayList GetContexts( ContextType type )
+		{
+			ArrayList ret = new ArrayList();
+			int count = m_arrContexts.Count;
+			NCommandContext ct = null;
+			for( int i = 0; i < count; i++ )
+			{
+				ct = m_arrContexts[i];
+				if ( ct.l1ll1I1I1l == type )
+					ret.Add( ct );						
+			}
+
+			return ret;
+		}
+		public bool ProcessShortcut(KeyEventArgs e)
+		{
+			// Contexts are checked before commands, and the first match wins; a shortcut shared by
+			// both runs only the context's handler.
+			foreach (NCommandContext context in m_arrContexts)
+			{
+				if (context.m_Properties.m_Shortcut.Match(e))
+				{
+					context.OnShortcut();
+					return true;
+				}				
+			}
+			ArrayList arr = this.GetAllCommands();
+
+			int count       = arr.Count;
+			NCommand command;
+
+			for (int i = 0; i < count; i++)
+			{
+				command = arr[i] as NCommand;
+				if (command.m_Properties.m_Shortcut.Match(e))
+				{
+					command.OnShortcut();
+					return true;
+				}
+			}
+			return false;
+		}		
+		public bool IsRangeEditorBrowsable( int rangeID )
+		{
+			int count   = m_arrRanges.Count;
+			for( int i = 0; i < count; i++ )
+			{
+				NRange range = m_arrRanges[i];
+				if ( range.l11l1I1l == rangeID )
+					return range.l1ll1III1I;
+			}
+			// An id matching no range counts as not browsable.
+			return false;
+		}
+		internal void l1llI1IIIl()
+		{
+			ArrayList arr = this.GetContexts( ContextType.ComboBox );
+			for( int i = 0; i < arr.Count; i++ )
+			{
+				NComboBoxCommandContext ctx = arr[i] as NComboBoxCommandContext;
+				// Copies the manager's palette into each combo box context's list renderer so
+				// drop-down lists match the bars.
+				ctx.lI1llI1Il.m_List.m_Renderer.m_Palette.Copy( this.lI1l1IlII.m_Palette );
+			}
+		}
+		public static ArrayList GetCommandsFromID( ArrayList commands, int id )
+		{
+			ArrayList arr = new ArrayList();
+			
+			foreach( NCommand command in commands )
+			{
+				if ( command.m_Properties.lII11l1ll != id )
+					continue;
+
+				arr.Add( command );
+			}
+			return arr;
+		}
+				#endregion
+		
+				#region Properties
+		[ Browsable( false ) ]
+		public NPropertyPage PropertyPage
+		{
+			get
+			{
+				l1IlIll page = new l1IlIll( this );
+				return page;
+			}
+		}
+				#endregion
+		
+				#region IDisposable Members
+		protected void Dispose(bool disposing)
+		{
+			// Repeat calls return at once; contexts are only disposed on an explicit Dispose, not
+			// from the finalizer.
+			if(l11l11lllI)
+				return;
+			if (disposing)
+			{
+				foreach( NCommandContext ctx in m_arrContexts )
+					ctx.Dispose();
+				this.m_arrContexts.Clear();
+				this.m_arrRanges.Clear();
+			}
+			l11l11lllI = true;
+				
+		}
+		public void Dispose()
+		{
+			Dispose(true);
+			GC.SuppressFinalize(this);
+		}
+				#endregion
+
+				#region Members
+		[NonSerialized] internal NCommandContextCollection m_arrContexts;
+		[NonSerialized] internal NRangeCollection m_arrRanges;
+		[NonSerialized] internal NCommandBarsManager lI1l1IlII;
+		[NonSerialized] internal bool l11l11lllI;
+				#endregion
+	}
+}

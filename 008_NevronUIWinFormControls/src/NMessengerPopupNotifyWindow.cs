@@ -1,0 +1,88 @@
+using System;
+using Nevron.UI;
+using System.Drawing;
+
+namespace Nevron.UI.WinForm.Controls
+{
+	/// <summary>
+	/// Represents the notification window of messenger
+	/// </summary>
+	class NMessengerPopupNotifyWindow : NPopupNotifyWindow
+	{
+		#region Constructors and Disposer
+		internal NMessengerPopupNotifyWindow() : base()
+		{
+		}
+		protected override void DoPaint(Graphics g)
+		{
+			// The base paint runs first so the borders below are drawn over the background it
+			// fills.
+			base.DoPaint (g);
+
+			Color borderDark	= Color.FromArgb(166, 180, 207);
+			Color borderLight	= Color.FromArgb(255, 255, 255);
+			Color borderDark2	= Color.FromArgb(207, 222, 244);
+			Color borderLight2	= Color.FromArgb(69, 86, 144);
+
+			Rectangle clientBounds = this.ClientRectangle;
+
+			// The outer raised border follows the whole client rectangle, so it stays on the
+			// window edge whatever the size.
+			NBorderRenderer.DrawRaisedBorder( g, clientBounds, borderLight, borderDark, borderDark2, borderLight2 ) ;
+
+			// Draw sunken border around the body
+			borderDark	= Color.FromArgb(114, 142, 184);
+			borderLight	= Color.FromArgb(185, 201, 239);
+			// The sunken border follows the body element's bounds, so it moves with the layout and
+			// not with the window edge.
+			Rectangle bodyBounds = this.m_Element.l11IlII1ll.Bounds;
+			NBorderRenderer.DrawLightSunkenBorder( g, bodyBounds, borderLight, borderDark );
+		}
+		#endregion
+
+		#region Overrides
+		protected override Size DefaultSize
+		{
+			get
+			{
+				return new Size(200, 150);
+			}
+		}
+		protected override void InitializeDefault()
+		{
+			base.InitializeDefault ();
+
+			// Set after the base defaults so these messenger values replace them.
+			this.lI111111l.All = 2;
+			this.l1lIIIllII.SmoothingMode = System.Drawing.Drawing2D.SmoothingMode.Default;
+			this.l1lI1llIII.l11lIIllI1 = this.lIlllIl1I1.l11lIIllI1 = Color.FromArgb ( 207, 215, 236 );
+			this.l1lI1llIII.l11lI1I111 = this.lIlllIl1I1.l11lI1I111 = Color.FromArgb ( 255, 255, 255 );
+			this.l1lI1llIII.l1lII111lI = this.lIlllIl1I1.l1lII111lI = GradientStyle.Vertical;
+			this.l11llll1ll.l11l1lIII1 = false;
+
+			this.m_Element.l11II1I.ButtonSize		= new Size(12,12);
+			this.m_Element.l11II1I.Content.TreatAsOneEntity = true;
+			this.m_Element.l11II1I.Content.ContentAlign = ContentAlignment.MiddleLeft;
+
+			System.Type type			= typeof(NMessengerPopupNotifyWindow);
+			string ResourceNameSpace	= "Nevron.UI.WinForm.Controls.PopupNotify.Images.Messenger";
+			// Child index 1 is cast straight to a caption button; a different child order would
+			// throw here.
+			NCaptionButtonItem button	= (NCaptionButtonItem) this.m_Element.l11II1I.GetChildAt (1);
+			Bitmap image				= NResourceHelper.BitmapFromResource (type, "CloseNormal.PNG", ResourceNameSpace);
+			// Magenta in the resource bitmaps is the transparency key, so each state image is
+			// keyed before use.
+			image.MakeTransparent (Color.Magenta);
+			button.ImageSet.NormalImage = image;
+
+			image = NResourceHelper.BitmapFromResource (type, "CloseHot.PNG", ResourceNameSpace);
+			image.MakeTransparent (Color.Magenta);
+			button.ImageSet.HotImage = image;
+
+			image = NResourceHelper.BitmapFromResource (type, "ClosePressed.PNG", ResourceNameSpace);
+			image.MakeTransparent (Color.Magenta);
+			button.ImageSet.PressedImage = image;
+		}
+		#endregion
+	}
+}

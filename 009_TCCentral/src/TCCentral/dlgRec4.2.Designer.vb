@@ -1,0 +1,69 @@
+Namespace TCCentral
+Partial Class dlgRec4
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Panel1 As System.Windows.Forms.Panel
+    Friend WithEvents lblVersion As System.Windows.Forms.Label
+    Friend WithEvents lblOmega As System.Windows.Forms.Label
+    Friend WithEvents TableLayoutPanel1 As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents btnCopy As System.Windows.Forms.Button
+    Friend WithEvents Cancel_Button As System.Windows.Forms.Button
+    Friend WithEvents OK_Button As System.Windows.Forms.Button
+    Friend WithEvents grpPropertiesA As System.Windows.Forms.GroupBox
+    Friend WithEvents lblRemoteActivate As System.Windows.Forms.Label
+    Friend WithEvents lblRemoteAlarm As System.Windows.Forms.Label
+    Friend WithEvents lblAnalogOutput As System.Windows.Forms.Label
+    Friend WithEvents lblHardware As System.Windows.Forms.Label
+    Friend WithEvents lblFirmware As System.Windows.Forms.Label
+    Friend WithEvents lblModelNumber As System.Windows.Forms.Label
+    Friend WithEvents lblRemoteActivateL As System.Windows.Forms.Label
+    Friend WithEvents lblRemoteAlarmL As System.Windows.Forms.Label
+    Friend WithEvents lblAnalogOutputL As System.Windows.Forms.Label
+    Friend WithEvents lblModelNumberL As System.Windows.Forms.Label
+    Friend WithEvents lblHardwareL As System.Windows.Forms.Label
+    Friend WithEvents lblFirmwareL As System.Windows.Forms.Label
+    Friend WithEvents tabRec4 As System.Windows.Forms.TabControl
+    Friend WithEvents tabPG1 As System.Windows.Forms.TabPage
+    Friend WithEvents tabPG2 As System.Windows.Forms.TabPage
+    Friend WithEvents tabPG3 As System.Windows.Forms.TabPage
+    Friend WithEvents tabPG4 As System.Windows.Forms.TabPage
+    Friend WithEvents pnlTab1 As System.Windows.Forms.Panel
+    Friend WithEvents grpScale1 As System.Windows.Forms.GroupBox
+    Friend WithEvents pnlScaleTC1 As System.Windows.Forms.Panel
+    Friend WithEvents lblScaleTC1 As System.Windows.Forms.Label
+    Friend WithEvents pnlScaleB1 As System.Windows.Forms.Panel
+    Friend WithEvents updnDecPlaces1 As System.Windows.Forms.NumericUpDown
+    Friend WithEvents lblSLL1 As System.Windows.Forms.Label
+    Friend WithEvents updnSH1 As System.Windows.Forms.NumericUpDown
+    Friend WithEvents lblSHL1 As System.Windows.Forms.Label
+    Friend WithEvents updnSL1 As System.Windows.Forms.NumericUpDown
+    Friend WithEvents lblDecPlacesL1 As System.Windows.Forms.Label
+    Friend WithEvents lblSHUnits1 As System.Windows.Forms.Label
+    Friend WithEvents lblSLUnits1 As System.Windows.Forms.Label
+    Friend WithEvents grpXferFunctions1 As System.Windows.Forms.GroupBox
+    Friend WithEvents rbScientific1 As System.Windows.Forms.RadioButton
+    Friend WithEvents rbStandard1 As System.Windows.Forms.RadioButton
+    Friend WithEvents updnDecPlacesXfer1 As System.Windows.Forms.NumericUpDown
+    Friend WithEvents lblNotationFormatL As System.Windows.Forms.Label
+    Friend WithEvents lblDecPlacesXferL As System.Windows.Forms.Label
+    Friend WithEvents lblUnit2VMA1 As System.Windows.Forms.Label
+    Friend WithEvents lblVMA2Unit1 As System.Windows.Forms.Label
+    Friend WithEvents grpCalculator1 As System.Windows.Forms.GroupBox
+    Friend WithEvents txtUnit2VMA1 As System.Windows.Forms.TextBox
+    Friend WithEvents txtVMA2Unit1 As System.Windows.Forms.TextBox
+    Friend WithEvents lblUnit2VMAResult1 As System.Windows.Forms.Label
+    Friend WithEvents lblVMA2UnitResult1 As System.Windows.Forms.Label
+    Friend WithEvents gbOptions1 As System.Windows.Forms.GroupBox
+    Friend WithEvents grpAlarm1 As System.Windows.Forms.GroupBox
+    Friend WithEvents cboActivationMode1 As System.Windows.Forms.ComboBox
+    Friend WithEvents lblAlarmActivationModeL As System.Windows.Forms.Label
+    Friend WithEvents lblAlarmDBL As System.Windows.Forms.Label
+    Friend WithEvents updnAlarmDB1 As System.Windows.Forms.NumericUpDown
+    Friend WithEvents updnAlarmSP1 As System.Windows.Forms.NumericUpDown
+    Friend WithEvents lblAlarmSPL As System.Windows.Forms.Label
+    Friend WithEvents grpProcUnits1 As System.Windows.Forms.GroupBox
+    Friend WithEvents txtUnits1 As System.Windows.Forms.TextBox
+    Friend WithEvents chkCustomUnits1 As System.Windows.Forms.CheckBox
+    Friend WithEvents lblProcUnitsL As System.Windows.Forms.Label
+End Class
+End Namespace
