@@ -14,9 +14,9 @@ namespace Nevron.Chart.Functions
         public override object GetAt(int index)
         {
             object value = Arguments[0].GetAt(index);
-            int count = History.Add(value);
+            int count = History.Append(value);
             // Yields DBNull until the window is full.
-            if (count < History.Period)
+            if (count < History.WindowSize)
                 return System.DBNull.Value;
             
             object first = History[0];

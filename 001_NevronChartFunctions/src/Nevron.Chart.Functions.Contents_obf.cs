@@ -349,12 +349,12 @@ namespace Nevron.Chart.Functions
 			{
 				this.StartIndex = this.Count;
 				this.CurrentValue = DBNull.Value;
+				this.RunningSum = 0.0;
 				this.Count++;
 				return DBNull.Value;
 			}
 			// StartIndex marks the last empty input, so after a gap Period fresh values are summed
-			// before output resumes. RunningSum is not cleared at the gap, so sums from before the
-			// gap carry into the next seed.
+			// before output resumes.
 			if (this.Count < this.Period + this.StartIndex)
 			{
 				this.RunningSum += (double)obj;
@@ -365,9 +365,11 @@ namespace Nevron.Chart.Functions
 			{
 				this.RunningSum += (double)obj;
 				this.CurrentValue = this.RunningSum / (double)this.Period;
+				this.Count++;
+				return this.CurrentValue;
 			}
-			// On the seeding bar this blends the simple average with the same value, which leaves
-			// it unchanged; later bars apply Wilder or EMA weighting to the previous result.
+			// The seeding bar returns the simple average as it is; later bars apply Wilder or EMA
+			// weighting to the previous result.
 			this.CurrentValue = (double)obj * this.Multiplier + (double)this.CurrentValue * (1.0 - this.Multiplier);
 			this.Count++;
 			return this.CurrentValue;
@@ -901,7 +903,7 @@ namespace Nevron.Chart.Functions
 			double mean = sum / (double)count;
 			// The argument is read twice, so it is reset between passes; streaming functions keep
 			// state in GetAt.
-			node.Reset();
+			FunctionTreeBuilder.Reset(node);
 			sum = 0.0;
 			count = 0;
 			for (int i = 0; i < resultSize; i++)

@@ -45,11 +45,11 @@ namespace Nevron.Chart.Functions
 			// The smoother is fed even when the difference is empty, so it sees every point in
 			// order.
 			object result = Smoother.AddValue(val);
-			History.Append(result);
+			int count = History.Append(result);
 
 			object final = DBNull.Value;
 			object prevCrossingValue = History[0];
-			if (result != DBNull.Value && prevCrossingValue != DBNull.Value)
+			if (count == History.WindowSize && result != DBNull.Value && prevCrossingValue != DBNull.Value)
 			{
 				double t = (double)prevCrossingValue;
 				// A zero base value would divide by zero, so the result stays empty. For a base of

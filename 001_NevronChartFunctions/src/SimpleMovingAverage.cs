@@ -13,11 +13,11 @@ namespace Nevron.Chart.Functions
         public override object GetAt(int index)
         {
             object value = Arguments[0].GetAt(index);
-            int count = History.Add(value);
-            if (count < History.Period)
+            int count = History.Append(value);
+            if (count < History.WindowSize)
                 return System.DBNull.Value;
 
-            return History.GetAverage();
+            return History.Average();
         }
     }
 }

@@ -5,7 +5,7 @@ namespace Nevron.Chart
 {
 	public enum DataSeriesType { Undefined }
 
-	public class NDataSeries
+	public partial class NDataSeries
 	{
 		readonly ArrayList m_Values = new ArrayList();
 
@@ -26,5 +26,13 @@ namespace Nevron.Chart
 
 		public object GetValueForIndex(int index) { return m_Values[index]; }
 		public void Add(object value) { m_Values.Add(value); }
+		public void RemoveAt(int index) { m_Values.RemoveAt(index); }
+		public void Clear() { m_Values.Clear(); }
+
+		/// <summary>The value as a number; an empty cell, DBNull or text that is no number gives false.</summary>
+		internal static bool TryGetDouble(object value, out double result)
+		{
+			return double.TryParse(System.Convert.ToString(value), out result);
+		}
 	}
 }

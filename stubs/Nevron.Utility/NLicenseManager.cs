@@ -6,12 +6,12 @@ namespace Nevron.Utility
 
 	public enum EditionType { Trial, Designer, Standard, Professional, Enterprise, Premium }
 
-	public class NPermission
+	public partial class NPermission
 	{
 		public EditionType EditionType { get { return EditionType.Trial; } }
 	}
 
-	public class NProduct
+	public partial class NProduct
 	{
 		readonly NPermission[] m_Permissions = { new NPermission() };
 
@@ -26,7 +26,7 @@ namespace Nevron.Utility
 		}
 	}
 
-	public class NLicenseManager
+	public partial class NLicenseManager
 	{
 		public static readonly NLicenseManager Instance = new NLicenseManager();
 
