@@ -16,8 +16,8 @@ namespace Nevron.Dom
 			if (attribute != null)
 			{
 				INAttributeContainer containing_container = attribute.AttributeContainer;
-				// The full dotted name is passed, not just the last segment.
-				NReflector.ReplacePropertyValue(containing_container, attributeName, attributeValue);
+				// The containing container holds the attribute under the last segment of the name.
+				NReflector.ReplacePropertyValue(containing_container, attributeName.Substring(attributeName.LastIndexOf('.') + 1), attributeValue);
 			}
 		}
 		/// <summary>

@@ -1,11 +1,7 @@
 using System;
 using System.Collections;
 
-using Nevron.Runtime;
-using Nevron.Utility.Runtime.Serialization;
 using Nevron.Utility;
-using Nevron.Runtime.Serialization;
-using Nevron.Utility.Runtime;
 using Nevron.Dom;
 
 namespace Nevron.Dom

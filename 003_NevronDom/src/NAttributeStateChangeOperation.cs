@@ -1,4 +1,5 @@
 using System;
+using System.Reflection;
 using Nevron.Utility;
 
 namespace Nevron.Dom

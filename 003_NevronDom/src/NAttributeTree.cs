@@ -1,5 +1,6 @@
 using System;
 using System.ComponentModel;
+using Nevron.Utility;
 
 namespace Nevron.Dom
 {

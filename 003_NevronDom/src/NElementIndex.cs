@@ -1,10 +1,7 @@
 using System;
 using System.Collections;
 
-using Nevron.Utility.Runtime.Serialization;
 using Nevron.Utility;
-using Nevron.Runtime.Serialization;
-using Nevron.Utility.Runtime;
 
 namespace Nevron.Dom
 {

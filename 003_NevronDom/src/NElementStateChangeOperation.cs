@@ -1,4 +1,5 @@
 using System;
+using System.Reflection;
 using Nevron.Dom;
 using Nevron.Utility;
 
@@ -95,8 +96,8 @@ namespace Nevron.Dom
 				object tempBackup = element.Clone();
 
 				//force a deep copy to restore all references to the cloned backup
-				NReflector.DeepCopyFields(m_ElementState, element, null, BindingFlags.PublicOrInstance,
-										  BindingFlags.NonPublic);
+				NReflector.DeepCopyFields(m_ElementState, element, null, FieldAttributes.Public | FieldAttributes.Private,
+										  FieldAttributes.Static | FieldAttributes.NotSerialized);
 
 				// The pre-restore clone becomes the new backup, so the next Execute swaps back.
 				// This makes undo and redo one method.

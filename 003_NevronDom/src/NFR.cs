@@ -1,8 +1,6 @@
 using System.Resources;
 
-using Nevron.Runtime.Serialization;
 using Nevron.Utility;
-using Nevron.Utility.Runtime;
 
 
 namespace Nevron.Dom

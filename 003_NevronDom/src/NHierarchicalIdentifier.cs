@@ -20,8 +20,8 @@ namespace Nevron.Dom
 		}
 		public NHierarchicalIdentifier(string indices)
 		{
-			// The first token is skipped because ToString always writes a leading 0 for the root.
-			// For example, tokens "0", "2", "5" give {2, 5}, and a lone "0" gives an empty path.
+			// The first token is skipped because ToString always writes the identifier type first.
+			// For example, tokens "3", "2", "5" give {2, 5}, and a lone "3" gives an empty path.
 			string[] tokens = indices.Split(NIdentifier.Delimiter);
 			
 			if (tokens.Length > 1) 
@@ -148,9 +148,8 @@ namespace Nevron.Dom
 			
 			int	nLen = m_Indices.Length;
 
-			// The root is always written as 0, which the string constructor relies on when
-			// skipping the first token.
-			sb.Append(0);
+			// The type comes first, as in the other identifiers; the string constructor skips it.
+			sb.Append((int)IdentifierType.Hierarchical);
 
 			if(nLen > 0) 
 			{

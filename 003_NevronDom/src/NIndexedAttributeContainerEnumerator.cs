@@ -95,7 +95,7 @@ namespace Nevron.Dom
 				Nevron.Dom.INAttribute attribute = m_Attributes[m_AttributeIndex];
 				
 				//if it passes the custom filter, AND depends on the attribute type
-				if (m_AttributeFilter.Filter(attribute))
+				if (m_AttributeFilter == null || m_AttributeFilter.Filter(attribute))
 				{
 					INAttributeContainer attributeContainer = attribute as Nevron.Dom.INAttributeContainer;
 					

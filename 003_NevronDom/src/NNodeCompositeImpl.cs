@@ -144,6 +144,10 @@ namespace Nevron.Dom
 		// InsertChild(index, node)
 		public void InsertChild(int index, INNode node)
 		{
+			// -1 or an index past the end appends, as INNodeComposite.InsertChild documents
+			if (index == -1 || index > base.Count)
+				index = base.Count;
+
 			// check if the container can insert a child at the specified position
 			INNodeComposite nodeComposite = OwnerNode as INNodeComposite;
 			// The owner's CanInsertChild takes precedence; this list's own check is used only when

@@ -250,7 +250,7 @@ namespace Nevron.Dom
 		/// </summary>
 		public virtual bool FireNodePropertyChanging(INNode node, string propertyName, object newValue)
 		{
-			if (this.Status != Nevron.Utility.ENServiceStatus.Started)
+			if (this.Status != ServiceStatus.Started)
 				return true;
 
 			if (this.m_NodeFilter != null && !this.m_NodeFilter.Filter(node))
@@ -282,7 +282,7 @@ namespace Nevron.Dom
 		/// </summary>
 		public virtual void FireNodePropertyChanged(INNode node, string propertyName)
 		{
-			if (this.Status != Nevron.Utility.ENServiceStatus.Started)
+			if (this.Status != ServiceStatus.Started)
 				return;
 
 			if (this.m_NodeFilter != null && !this.m_NodeFilter.Filter(node))
@@ -308,7 +308,7 @@ namespace Nevron.Dom
 		/// </summary>
 		public virtual void FireNodeInserted(INNode parent, INNode child)
 		{
-			if (this.Status != Nevron.Utility.ENServiceStatus.Started)
+			if (this.Status != ServiceStatus.Started)
 				return;
 
 			if (this.m_NodeFilter != null && !this.m_NodeFilter.Filter(parent))
@@ -329,7 +329,7 @@ namespace Nevron.Dom
 
 		public virtual void FireNodeRemoved(INNode parent, INNode child)
 		{
-			if (this.Status != Nevron.Utility.ENServiceStatus.Started)
+			if (this.Status != ServiceStatus.Started)
 				return;
 
 			if (this.m_NodeFilter != null && !this.m_NodeFilter.Filter(parent))
@@ -350,7 +350,7 @@ namespace Nevron.Dom
 
 		public virtual void FireNodeIndexChanged(INNode parent, INNode child)
 		{
-			if (this.Status != Nevron.Utility.ENServiceStatus.Started)
+			if (this.Status != ServiceStatus.Started)
 				return;
 
 			if (this.m_NodeFilter != null && !this.m_NodeFilter.Filter(parent))
@@ -375,7 +375,7 @@ namespace Nevron.Dom
 		/// </summary>
 		public virtual bool FireNodeAttributePropertyChanging(INNode node, string attributeName, string propertyName, object newValue)
 		{
-			if (this.Status != Nevron.Utility.ENServiceStatus.Started)
+			if (this.Status != ServiceStatus.Started)
 				return true;
 
 			if (this.m_NodeFilter != null && !this.m_NodeFilter.Filter(node))
@@ -398,7 +398,7 @@ namespace Nevron.Dom
 
 		public virtual void FireNodeAttributePropertyChanged(INNode node, string attributeName, string propertyName)
 		{
-			if (this.Status != Nevron.Utility.ENServiceStatus.Started)
+			if (this.Status != ServiceStatus.Started)
 				return;
 
 			if (this.m_NodeFilter != null && !this.m_NodeFilter.Filter(node))
@@ -419,7 +419,7 @@ namespace Nevron.Dom
 
 		public virtual void FireNodeAttributeChanged(INNode node, string attributeName)
 		{
-			if (this.Status != Nevron.Utility.ENServiceStatus.Started)
+			if (this.Status != ServiceStatus.Started)
 				return;
 
 			if (this.m_NodeFilter != null && !this.m_NodeFilter.Filter(node))

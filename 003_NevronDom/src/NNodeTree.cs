@@ -395,13 +395,11 @@ namespace Nevron.Dom
 					return node;
 				}
 
-				//the node has no more prev nodes -> process at an upper level
-				node = parent;
+				//a first child comes right after its parent
+				return parent;
 			}
 
-			// This is reached only when the climb passes first children all the way up. The first
-			// child's parent is then returned instead, because node = parent comes before the
-			// check on the next pass.
+			// Reached only from the root, which is first in pre-order.
 			return null;
 		}
 
