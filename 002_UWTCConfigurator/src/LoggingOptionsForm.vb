@@ -23,7 +23,7 @@ Partial Public Class LoggingOptionsForm
         _uxDelimiterComboBox.SelectedIndex = 0
 
         _uxActivationModeComboBox.Items.AddRange(New Object() {MWTCD.ActivationMode.StartOnButton, MWTCD.ActivationMode.StartOnDateTime})
-        _uxActivationModeComboBox.SelectedItem = 0
+        _uxActivationModeComboBox.SelectedIndex = 0
 
         _uxActivationDate.MinDate = DateTime.Now
         _uxActivationDate.CustomFormat = Globalization.CultureInfo.CurrentCulture.DateTimeFormat.FullDateTimePattern

@@ -201,7 +201,11 @@ Public Class dlgCWiz
             .ReadBufferSize = 4096
             .RtsEnable = False
             .DtrEnable = False
-            .DiscardNull = False
+            Try
+                .DiscardNull = False
+            Catch ex As NotImplementedException
+                ' Mono's SerialPort has no DiscardNull; it keeps null bytes, as False asks.
+            End Try
             .Handshake = IO.Ports.Handshake.None
             .BaudRate = 9600
             ' ISO-8859-1 maps every byte from 0 to 255 to one character, so ReadExisting passes
@@ -246,7 +250,16 @@ Public Class dlgCWiz
         device_searcher = _
             New ManagementObjectSearcher( _
                 "Select * from Win32_USBControllerDevice")
-        devices = device_searcher.Get()
+        Try
+            devices = device_searcher.Get()
+        Catch ex As NotImplementedException
+            ' No WMI (Mono): every serial port the framework names is a candidate. Ports named
+            ' on the command line are still skipped by EstablishLink.
+            For Each comPort As String In System.IO.Ports.SerialPort.GetPortNames()
+                USBSerialPorts.Add(comPort)
+            Next
+            Exit Sub
+        End Try
         For Each device In devices
             ' Dependent holds a WMI object path ending in DeviceID="..."; the quotes are stripped
             ' and the text after the first '=' is the device ID. Its backslashes stay doubled, as
@@ -2461,7 +2474,7 @@ Public Class dlgCWiz
         End If
 
         If Success Then
-            ProgressBar1.Value = inc
+            ProgressBar1.Value += inc
             Success = modem_command_set(sp, "ATWR", "", RecError)
         End If
 
@@ -2514,7 +2527,7 @@ Public Class dlgCWiz
         End If
 
         If Success Then
-            ProgressBar1.Value = inc
+            ProgressBar1.Value += inc
             Success = modem_command_set(sp, "ATWR", "", RecError)
         End If
 

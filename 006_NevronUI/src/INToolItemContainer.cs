@@ -67,6 +67,11 @@ namespace Nevron.UI
         /// Gets or sets the item size for all items. If the item larger than
         /// the container if is invalid.
         /// </summary>
+        DropDownDirection DefaultDropDownDirection
+        {
+            get;
+            set;
+        }
         Size ItemSize
         {
             get;

@@ -77,7 +77,7 @@ namespace Nevron.UI
 			{
 				// Overflown items report themselves as hidden no matter what visibility was stored
 				// for them.
-				if (m_ItemStates[ItemStates.Overflown])
+				if (m_State[NElementStateMasks.m_iStateOverflown])
 					return false;
 
 				return base.Visible;
@@ -97,18 +97,18 @@ namespace Nevron.UI
 			get
 			{
 				bool found = false;
-				object value = m_Properties.GetValue(ElementProperties.ItemStyle, out found);
+				object value = m_Properties.GetValue(PropertyConstants.ItemStyle, out found);
 
 				if (found)
 					return (ItemStyle)value;
 
-				if (m_BindingSource != null)
+				if (m_PropertySource != null)
 				{
-					value = m_BindingSource.GetProperty(ElementProperties.ItemStyle);
+					value = m_PropertySource.GetProperty(PropertyConstants.ItemStyle);
 					if (value is ItemStyle)
 					{
 						ItemStyle bindingStyle = (ItemStyle)value;
-						if (bindingStyle != ItemStyle.Inherited)
+						if (bindingStyle != ItemStyle.Default)
 							return bindingStyle;
 					}
 				}
@@ -137,13 +137,13 @@ namespace Nevron.UI
 
 				// Inherited is never stored. It removes the local value so the lookup goes back to
 				// the bound source or the container.
-				if (value == ItemStyle.Inherited)
-					m_Properties.Remove(ElementProperties.ItemStyle);
+				if (value == ItemStyle.Default)
+					m_Properties.Remove(PropertyConstants.ItemStyle);
 				else
-					this.m_Properties.SetValue(ElementProperties.ItemStyle, value);
+					this.m_Properties.SetValue(PropertyConstants.ItemStyle, value);
 
 				this.OnItemStyleChanged(EventArgs.Empty);
-				this.OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropItemStyle, ElementProperties.ItemStyle));
+				this.OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropItemStyle, PropertyConstants.ItemStyle));
 			}
 		}
 
@@ -179,7 +179,7 @@ namespace Nevron.UI
 			bool enabled = m_Command.CanExecute();
 			// Changes the item state only when the command's CanExecute result and the current
 			// disabled state disagree. This avoids redundant SetItemState calls.
-			bool hasState = m_ItemState != ItemState.Disabled;
+			bool hasState = _ItemState != ItemState.Disabled;
 
 			if (enabled == hasState)
 				return;
@@ -196,7 +196,7 @@ namespace Nevron.UI
 		{
 			get
 			{
-				return m_ItemStates[ItemStates.Overflown];
+				return m_State[NElementStateMasks.m_iStateOverflown];
 			}
 		}
 
@@ -256,7 +256,7 @@ namespace Nevron.UI
 
 		protected virtual void SetOverflownCore(bool overflown)
 		{
-			m_ItemStates[ItemStates.Overflown] = overflown;
+			m_State[NElementStateMasks.m_iStateOverflown] = overflown;
 		}
 		protected virtual bool CanAssignCommand(INCommand comm)
 		{
@@ -269,7 +269,7 @@ namespace Nevron.UI
 		protected virtual void OnCommandAssignedCore(INCommand comm)
 		{
 			this.m_Command = comm;
-			this.m_BindingSource = comm;
+			this.m_PropertySource = comm;
 			this.UpdateFromCommand();
 		}
 
@@ -282,7 +282,7 @@ namespace Nevron.UI
 			base.InitializeDefault();
 
 			this.m_AutoSizeMask = AutoSizeMask.Both;
-			this.m_ItemStates[ItemStates.Overflown] = false;
+			this.m_State[NElementStateMasks.m_iStateOverflown] = false;
 		}
 
 		#endregion
@@ -321,13 +321,13 @@ namespace Nevron.UI
 			{
 				// A padding set on the item itself takes precedence over the padding the strip
 				// supplies.
-				if (this.m_Padding.IsModified)
-					return this.m_Padding;
+				if (this._Padding.IsModified)
+					return this._Padding;
 
 				if (this.m_Strip != null)
 					return this.m_Strip.GetItemPadding(this);
 
-				return this.m_Padding;
+				return this._Padding;
 			}
 			set
 			{
@@ -340,15 +340,15 @@ namespace Nevron.UI
 			get
 			{
 				bool found = false;
-				object value = m_Properties.GetValue(ElementProperties.ImageList, out found);
+				object value = m_Properties.GetValue(PropertyConstants.ImageList, out found);
 				
 				if (found)
 					return (ImageList)value;
 
 				// When a binding source exists, its ImageList is returned even if it is null, so
 				// the strip's ImageList is never consulted in that case.
-				if (this.m_BindingSource != null)
-					return this.m_BindingSource.GetProperty(ElementProperties.ImageList) as ImageList;
+				if (this.m_PropertySource != null)
+					return this.m_PropertySource.GetProperty(PropertyConstants.ImageList) as ImageList;
 
 				if (this.m_Strip != null)
 					return this.m_Strip.ImageList as ImageList;
@@ -369,11 +369,11 @@ namespace Nevron.UI
 				// Assigning null removes the local value, so the bound source or the strip
 				// supplies the image list again.
 				if (e.NewValue == null)
-					m_Properties.Remove(ElementProperties.ImageList);
+					m_Properties.Remove(PropertyConstants.ImageList);
 				else
-					this.m_Properties.SetValue(ElementProperties.ImageList, (ImageList)e.NewValue);
+					this.m_Properties.SetValue(PropertyConstants.ImageList, (ImageList)e.NewValue);
 
-				this.OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropImageList, ElementProperties.ImageList));
+				this.OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropImageList, PropertyConstants.ImageList));
 			}
 		}
 
@@ -382,18 +382,18 @@ namespace Nevron.UI
 			get
 			{
 				bool found = false;
-				object value = m_Properties.GetValue(ElementProperties.TextOrientation, out found);
+				object value = m_Properties.GetValue(PropertyConstants.TextOrientation, out found);
 
 				if (found)
 					return (TextOrientation)value;
 
-				if (this.m_BindingSource != null)
+				if (this.m_PropertySource != null)
 				{
-					value = m_BindingSource.GetProperty(ElementProperties.TextOrientation);
+					value = m_PropertySource.GetProperty(PropertyConstants.TextOrientation);
 					if (value is TextOrientation)
 					{
 						TextOrientation bindingOrient = (TextOrientation)value;
-						if (bindingOrient != TextOrientation.Inherited)
+						if (bindingOrient != TextOrientation.Automatic)
 							return bindingOrient;
 					}
 				}
@@ -422,12 +422,12 @@ namespace Nevron.UI
 					return;
 
 				TextOrientation to = (TextOrientation)e.NewValue;
-				if (to == TextOrientation.Inherited)
-					this.m_Properties.Remove(ElementProperties.TextOrientation);
+				if (to == TextOrientation.Automatic)
+					this.m_Properties.Remove(PropertyConstants.TextOrientation);
 				else
-					this.m_Properties.SetValue(ElementProperties.TextOrientation, to);
+					this.m_Properties.SetValue(PropertyConstants.TextOrientation, to);
 
-				this.OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropTextOrientation, ElementProperties.TextOrientation));
+				this.OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropTextOrientation, PropertyConstants.TextOrientation));
 			}
 		}
 
@@ -436,14 +436,14 @@ namespace Nevron.UI
 			get
 			{
 				bool found = false;
-				object value = m_Properties.GetValue(ElementProperties.ImageTextRelation, out found);
+				object value = m_Properties.GetValue(PropertyConstants.ImageTextRelation, out found);
 
 				if (found)
 					return (ImageTextRelation)value;
 
-				if (this.m_BindingSource != null)
+				if (this.m_PropertySource != null)
 				{
-					value = m_BindingSource.GetProperty(ElementProperties.ImageTextRelation);
+					value = m_PropertySource.GetProperty(PropertyConstants.ImageTextRelation);
 					if (value is ImageTextRelation)
 					{
 						ImageTextRelation bindingRelation = (ImageTextRelation)value;
@@ -478,14 +478,14 @@ namespace Nevron.UI
             get
             {
                 bool found = false;
-                object value = m_Properties.GetValue(ElementProperties.OverflowVisibility, out found);
+                object value = m_Properties.GetValue(PropertyConstants.OverflowVisibility, out found);
 
                 if (found)
                     return (OverflowVisibility)value;
 
-                if (this.m_BindingSource != null)
+                if (this.m_PropertySource != null)
                 {
-                    value = m_BindingSource.GetProperty(ElementProperties.OverflowVisibility);
+                    value = m_PropertySource.GetProperty(PropertyConstants.OverflowVisibility);
                     // Unlike the other properties, any value from the bound source is returned,
                     // with no inherited value to skip.
                     if (value is OverflowVisibility)
@@ -509,11 +509,11 @@ namespace Nevron.UI
                 // AsNeeded is the default and is never stored. Setting it clears the local value,
                 // which matches the check in ShouldSerializeOverflowVisibility.
                 if (val == OverflowVisibility.AsNeeded)
-                    this.m_Properties.Remove(ElementProperties.OverflowVisibility);
+                    this.m_Properties.Remove(PropertyConstants.OverflowVisibility);
                 else
-                    this.m_Properties.SetValue(ElementProperties.OverflowVisibility, val);
+                    this.m_Properties.SetValue(PropertyConstants.OverflowVisibility, val);
 
-                this.OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropOverflowVisibility, ElementProperties.OverflowVisibility));
+                this.OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropOverflowVisibility, PropertyConstants.OverflowVisibility));
             }
         }
 		#endregion
@@ -564,9 +564,9 @@ namespace Nevron.UI
                 // when no such command is bound.
                 NButtonCommand bc = this.m_Command as NButtonCommand;
                 if (bc != null)
-                    return bc.m_Checked;
+                    return bc.m_bChecked;
 
-                return m_ItemStates[ItemStates.Checked]; 
+                return m_State[NElementStateMasks.m_iStateChecked]; 
             }
             set
             {
@@ -582,9 +582,9 @@ namespace Nevron.UI
                     return;
                 }
 
-                m_ItemStates[ItemStates.Checked] = value;
+                m_State[NElementStateMasks.m_iStateChecked] = value;
                 // Recomputes the themed state id so checked and unchecked render differently.
-                this.SetState(this.StateIdFromItemState(this.m_ItemState));
+                this.SetState(this.StateIdFromItemState(this._ItemState));
             }
         }
         public virtual bool AutoCheck
@@ -593,13 +593,13 @@ namespace Nevron.UI
             { 
                 NButtonCommand bc = this.m_Command as NButtonCommand;
                 if (bc != null)
-                    return bc.m_AutoCheck;
+                    return bc.m_bAutoCheck;
 
-                return m_ItemStates[ItemStates.AutoCheck]; 
+                return m_State[NElementStateMasks.m_iStateAutoCheck]; 
             }
             set 
             {
-                if (m_ItemStates[ItemStates.AutoCheck] == value)
+                if (m_State[NElementStateMasks.m_iStateAutoCheck] == value)
                     return;
 
                 // Once a button command is bound, AutoCheck cannot be set on the item. The getter
@@ -608,7 +608,7 @@ namespace Nevron.UI
                 if (bc != null)
                     return;
 
-                m_ItemStates[ItemStates.AutoCheck] = value; 
+                m_State[NElementStateMasks.m_iStateAutoCheck] = value; 
             }
         }
 
@@ -620,12 +620,12 @@ namespace Nevron.UI
 		{
 			base.InitializeDefault();
 
-			m_ItemStates[ItemStates.AutoCheck] = false;
-            m_ItemStates[ItemStates.Checked] = false;
+			m_State[NElementStateMasks.m_iStateAutoCheck] = false;
+            m_State[NElementStateMasks.m_iStateChecked] = false;
 
             this.m_PartStateInfo.ClassId = (int)ClassId.Button;
 			this.m_PartStateInfo.PartId  = (int)ButtonParts.Normal;
-			this.m_PartStateInfo.StateId = (int)NormalStates.Normal;
+			this.m_PartStateInfo.StateId = (int)ButtonStateId.Normal;
 		}
         protected override void ProcessMouseUp(NMouseEventArgs e)
         {

@@ -70,9 +70,9 @@ namespace Nevron.UI
 			// The theme class, part and state select how the separator is drawn when theming is
 			// used; the state stays at zero because a disabled separator has no hover or pressed
 			// states.
-			m_ThemePart.ClassId	= 1;
-			m_ThemePart.PartId		= 7;
-			m_ThemePart.StateId	= 0;
+			m_PartStateInfo.ClassId	= 1;
+			m_PartStateInfo.PartId		= 7;
+			m_PartStateInfo.StateId	= 0;
 		}
 		// ------------------------------------------------------------------
 		/// <summary>
@@ -82,7 +82,7 @@ namespace Nevron.UI
 		protected override Size		CalcPreferredSize()
 		{
 			// sanity check
-			if(RenderEngine == null)
+			if(Renderer == null)
 				return Size.Empty;
 
 			// The separator height follows the container, so it must be measured again whenever
@@ -93,7 +93,7 @@ namespace Nevron.UI
 			int width = 0, height = 0;
 
 			// get the padding
-			Padding padding = m_Container.Padding;
+			NPadding padding = m_Container.Padding;
 			// Only a horizontal orientation produces a size; for any other orientation both width
 			// and height stay zero.
 			if(Orientation == Orientation.Horizontal)
@@ -562,7 +562,7 @@ namespace Nevron.UI
 						availableTextBounds, 
 						m_sText, 
 						m_Font, 
-						m_GdiTextFormat.Flags);
+						m_GdiTextFormat.FormatMask);
 					break;
 				case TextRenderMode.GdiPlus:
 					m_GdiPlusTextFormat = m_Item.GdiPlusTextFormat;

@@ -67,7 +67,7 @@ namespace Nevron.UI
 			set
 			{
 				m_ProposedBounds = value;
-				m_Dirty[Layer.m_iStatePrefferedSizeDirty] = true;
+				m_State[NElementStateMasks.m_iStatePrefferedSizeDirty] = true;
 			}
 		}
 
@@ -102,7 +102,7 @@ namespace Nevron.UI
 				// because of clamping and autosizing.
 				this.SetBoundsCore(value.Left, value.Top, value.Width, value.Height);
 
-				this.OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropBounds, ChangeCategory.Bounds));
+				this.OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropBounds, PropertyConstants.Bounds));
 			}
 		}
 
@@ -137,7 +137,7 @@ namespace Nevron.UI
 					m_Bounds.Width,
 					m_Bounds.Height);
 
-				this.OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropLocation, ChangeCategory.Location));
+				this.OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropLocation, PropertyConstants.Location));
 			}
 		}
 
@@ -172,7 +172,7 @@ namespace Nevron.UI
 					value.Width, 
 					value.Height);
 
-				this.OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropSize, ChangeCategory.Size));
+				this.OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropSize, PropertyConstants.Size));
 			}
 		}
 
@@ -213,7 +213,7 @@ namespace Nevron.UI
 				m_MinimumSize = (Size)changing.NewValue;
 				this.OnMinimumSizeChanged();
 
-				this.OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropMinimumSize, ChangeCategory.MinimumSize));
+				this.OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropMinimumSize, PropertyConstants.MinimumSize));
 			}
 		}
 
@@ -249,7 +249,7 @@ namespace Nevron.UI
 				m_MaximumSize = (Size)changing.NewValue;
 				this.OnMaximumSizeChanged();
 
-				this.OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropMaximumSize, ChangeCategory.MaximumSize));
+				this.OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropMaximumSize, PropertyConstants.MaximumSize));
 			}
 		}
 
@@ -264,10 +264,10 @@ namespace Nevron.UI
 			{
 				// The preferred size is cached and only recalculated when the dirty flag is set.
 				// Setting ProposedBounds sets that flag.
-				if(m_Dirty[Layer.m_iStatePrefferedSizeDirty])
+				if(m_State[NElementStateMasks.m_iStatePrefferedSizeDirty])
 				{
 					m_PrefferedSize = this.CalcPreferredSize();
-					m_Dirty[Layer.m_iStatePrefferedSizeDirty] = false;
+					m_State[NElementStateMasks.m_iStatePrefferedSizeDirty] = false;
 				}
 				return m_PrefferedSize;
 			}
@@ -317,7 +317,7 @@ namespace Nevron.UI
 					m_Bounds.Width, 
 					m_Bounds.Height);
 
-				this.OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropLeft, ChangeCategory.Left));
+				this.OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropLeft, PropertyConstants.Left));
 			}
 		}
 
@@ -352,7 +352,7 @@ namespace Nevron.UI
 					m_Bounds.Width, 
 					m_Bounds.Height);
 
-				this.OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropTop, ChangeCategory.Top));
+				this.OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropTop, PropertyConstants.Top));
 			}
 		}
 
@@ -483,7 +483,7 @@ namespace Nevron.UI
 
 				this.OnAutoSizeMaskChanged(EventArgs.Empty);
 
-				this.OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropAutoSizeMask, ChangeCategory.AutoSizeMask));
+				this.OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropAutoSizeMask, PropertyConstants.AutoSizeMask));
 			}
 		}
 

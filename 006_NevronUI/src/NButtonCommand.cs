@@ -20,7 +20,7 @@ namespace Nevron.UI {
 		/// </summary>
 		protected internal virtual void OnItemClick(NToolItem sender, System.EventArgs e) {
 			
-			System.EventHandler eh = listEventHandlers[EVENT_ITEM_CLICK] as System.EventHandler;
+			System.EventHandler eh = Events[EVENT_ITEM_CLICK] as System.EventHandler;
 
 			if (eh != null) 
 			{
@@ -33,7 +33,7 @@ namespace Nevron.UI {
 			// items already showing the new state.
 			this.UpdateCommandsState();
 
-			System.EventHandler eh = listEventHandlers[EVENT_ITEM_CHECKEDCHANGED] as System.EventHandler;
+			System.EventHandler eh = Events[EVENT_ITEM_CHECKEDCHANGED] as System.EventHandler;
 
 			if (eh != null) 
 			{
@@ -73,18 +73,18 @@ namespace Nevron.UI {
 		static private readonly object EVENT_ITEM_CHECKEDCHANGED = new object();
 		public event System.EventHandler ItemClick {
 			add {
-				listEventHandlers.AddHandler(EVENT_ITEM_CLICK, value);
+				Events.AddHandler(EVENT_ITEM_CLICK, value);
 			}
 			remove {
-				listEventHandlers.RemoveHandler(EVENT_ITEM_CLICK, value);
+				Events.RemoveHandler(EVENT_ITEM_CLICK, value);
 			}
 		}
 		public event System.EventHandler CheckedChanged {
 			add {
-				listEventHandlers.AddHandler(EVENT_ITEM_CHECKEDCHANGED, value);
+				Events.AddHandler(EVENT_ITEM_CHECKEDCHANGED, value);
 			}
 			remove {
-				listEventHandlers.RemoveHandler(EVENT_ITEM_CHECKEDCHANGED, value);
+				Events.RemoveHandler(EVENT_ITEM_CHECKEDCHANGED, value);
 			}
 		}
 

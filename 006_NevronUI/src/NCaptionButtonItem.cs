@@ -35,7 +35,7 @@ namespace Nevron.UI
 			base.UpdateReferences(provider);
 
 			//update system menu bar element
-			m_CaptionBarElement = (ParentSkinElement as NCaptionElement);
+			m_CaptionBarElement = (ParentNode as NCaptionElement);
 		}
 		
 		#endregion
@@ -47,13 +47,13 @@ namespace Nevron.UI
 			base.InitializeDefault();
 
 			//class id
-			m_SkinPart.ClassId = 2;
+			m_PartStateInfo.ClassId = 2;
 
 			//part id
-			m_SkinPart.PartId  = 2;
+			m_PartStateInfo.PartId  = 2;
 
 			//state id
-			m_SkinPart.StateId  = 0;
+			m_PartStateInfo.StateId  = 0;
 
 			//initialize the glyph array
 			m_ImageSet = new NUIItemImageSet();
@@ -91,7 +91,7 @@ namespace Nevron.UI
 			if (m_CaptionBarElement == null)
 				return Size.Empty;
 			else
-				return m_CaptionBarElement.PreferredIconSize;
+				return m_CaptionBarElement.m_ButtonSize;
 		}
 		
 		protected override void PerformDispose()

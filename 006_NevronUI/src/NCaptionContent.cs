@@ -44,14 +44,14 @@ namespace Nevron.UI
 			base.InitializeDefault();
 
 			// disable user input
-			m_States[StyleProperties.m_iStateKeyboardInputEnabled] = false;
+			m_State[NElementStateMasks.m_iStateKeyboardInputEnabled] = false;
 			// Caption content does not take keyboard or mouse input; the caption itself handles
 			// it.
-			m_States[StyleProperties.m_iStateMouseInputEnabled] = false;
+			m_State[NElementStateMasks.m_iStateMouseInputEnabled] = false;
 
 			// Caption text is drawn on one line and shortened with an ellipsis when it does not
 			// fit.
-			NGdiTextFormat format = new NGdiTextFormat(StringAlignment.Near);
+			NGdiTextFormat format = new NGdiTextFormat((int)StringAlignment.Near);
 			format.EndEllipsis = true;
 			format.SingleLine = true;
 			format.WordBreak = false;
@@ -60,9 +60,9 @@ namespace Nevron.UI
 
 
 			// theme information
-			m_ThemePart.ClassId = (int)ThemeClassId.Window;
-			m_ThemePart.PartId = (int)ThemeWindowPart.Caption;
-			m_ThemePart.StateId = (int)ThemeStateId.Normal;
+			m_PartStateInfo.ClassId = (int)ClassId.Caption;
+			m_PartStateInfo.PartId = (int)CaptionPartId.Caption;
+			m_PartStateInfo.StateId = 0;
 
 			m_AutoSizeMask = AutoSizeMask.None;
 		}

@@ -61,8 +61,8 @@ namespace Nevron.UI
 				int width = Math.Max(size.Width, mSize.Width);
 				int height = Math.Max(size.Height, mSize.Height);
 
-				width += this.m_Insets.Left + this.m_Insets.Right;
-				height += this.m_Insets.Top + this.m_Insets.Bottom;
+				width += this._Padding.Left + this._Padding.Right;
+				height += this._Padding.Top + this._Padding.Bottom;
 
 				return new Size(width, height);
 			}
@@ -385,12 +385,12 @@ namespace Nevron.UI
 			this.m_ButtonsMargins.UpdateReferences(this);
 
 			this.m_CaptionStyle = CaptionStyle.Standard;
-			this.LookAndFeelSchema.ClassId = 2;
-			this.LookAndFeelSchema.PartId = 0;
-			this.LookAndFeelSchema.StateId = 0;
+			this.m_PartStateInfo.ClassId = 2;
+			this.m_PartStateInfo.PartId = 0;
+			this.m_PartStateInfo.StateId = 0;
 			this.m_ButtonsAlign = ContentAlignment.MiddleRight;
 			// This default of 4 on every side also feeds MinimumSize and CalcPreferredSize.
-			this.m_Insets.All = 4;
+			this._Padding.All = 4;
 			this.m_Content = new NCaptionContent();
 			// AddChild raises OnInserted, which runs layout before the button size and orientation
 			// below are assigned, so that first pass uses their default values.
@@ -442,14 +442,14 @@ namespace Nevron.UI
 			{
 					case Orientation.Horizontal:
 					{
-						width  = contentSize.Width + buttonsSize.Width + this.m_Insets.Left + this.m_Insets.Right;
-						height = Math.Max(contentSize.Height, buttonsSize.Height) + this.m_Insets.Top + this.m_Insets.Bottom;
+						width  = contentSize.Width + buttonsSize.Width + this._Padding.Left + this._Padding.Right;
+						height = Math.Max(contentSize.Height, buttonsSize.Height) + this._Padding.Top + this._Padding.Bottom;
 						break;
 					}
 					case Orientation.Vertical:
 					{
-						width  = Math.Max(contentSize.Width, buttonsSize.Width) + this.m_Insets.Left + this.m_Insets.Right;
-						height = contentSize.Height + buttonsSize.Height + this.m_Insets.Top + this.m_Insets.Bottom;
+						width  = Math.Max(contentSize.Width, buttonsSize.Width) + this._Padding.Left + this._Padding.Right;
+						height = contentSize.Height + buttonsSize.Height + this._Padding.Top + this._Padding.Bottom;
 						break;
 					}
 			}

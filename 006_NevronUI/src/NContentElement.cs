@@ -38,7 +38,7 @@ namespace Nevron.UI
 		/// <seealso cref="Nevron.Dom.INAttribute"/>
 		public override string GetAttributeName(INAttribute attribute)
 		{
-			if(attribute == m_Padding)
+			if(attribute == _Padding)
 				return "Padding";
 			else
 				return base.GetAttributeName(attribute);
@@ -116,10 +116,10 @@ namespace Nevron.UI
 		{
 			base.InitializeDefault ();
 
-			m_Padding = new NPadding();
+			_Padding = new NPadding();
 			// Binds the new padding to this element; InitializeDefault in the derived container
 			// then works from this state.
-			m_Padding.UpdateReferences(this);
+			_Padding.UpdateReferences(this);
 
 			m_ContentAlignment = ContentAlignment.MiddleCenter;
 		}

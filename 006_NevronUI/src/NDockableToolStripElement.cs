@@ -71,7 +71,7 @@ namespace Nevron.UI
 				Size szMinSize = base.MinimumSize;
 
 				int iWidth = 0, iHeight = 0;			
-				Size szSizeIn = m_szMinSize;
+				Size szSizeIn = m_MinimumSize;
 
 				switch (this.Orientation)
 				{				
@@ -111,7 +111,7 @@ namespace Nevron.UI
 				{
 					INToolItem elemPart = m_arrChildren[i] as INToolItem;
 
-					if (elemPart != null && elemPart.GetState(NUIElement.m_iStateVisible) && elemPart != (INToolItem)m_SeparatorElement && elemPart != (INToolItem)m_GripperElement)
+					if (elemPart != null && elemPart.GetState(NElementStateMasks.m_iStateVisible) && elemPart != (INToolItem)m_SeparatorElement && elemPart != (INToolItem)m_GripperElement)
 						targets.Add(elemPart);
 				}
 
@@ -136,20 +136,20 @@ namespace Nevron.UI
 					case ItemLayout.HorizontalStack: 
 						// Items start 2 pixels past the gripper's width when the gripper is
 						// visible.
-						iLeft = (m_GripperElement.m_SkinState[NUIElement.m_iStateVisible]) ? rectLayoutArea.Left + m_GripperElement.Bounds.Width + 2 : rectLayoutArea.Left;
+						iLeft = (m_GripperElement.m_State[NElementStateMasks.m_iStateVisible]) ? rectLayoutArea.Left + m_GripperElement.Bounds.Width + 2 : rectLayoutArea.Left;
 						iTop = rectLayoutArea.Top;
 						iBottom	 = rectLayoutArea.Bottom;
 						// The separator width is subtracted and then 2 is added, so this edge can
 						// reach 2 pixels past the separator's left side.
-						iRight = (m_SeparatorElement.m_SkinState[NUIElement.m_iStateVisible]) ? rectLayoutArea.Right - m_SeparatorElement.Bounds.Width + 2 : rectLayoutArea.Right;
+						iRight = (m_SeparatorElement.m_State[NElementStateMasks.m_iStateVisible]) ? rectLayoutArea.Right - m_SeparatorElement.Bounds.Width + 2 : rectLayoutArea.Right;
 						break;
 
 					case ItemLayout.VerticalStack: 
 						iLeft = rectLayoutArea.Left;
 						// In vertical layout the gripper's and separator's actual edges are used
 						// instead of their sizes.
-						iTop = (m_GripperElement.m_SkinState[NUIElement.m_iStateVisible]) ? m_GripperElement.Bounds.Bottom : rectLayoutArea.Top;
-						iBottom	 = (m_SeparatorElement.m_SkinState[NUIElement.m_iStateVisible]) ? m_SeparatorElement.Bounds.Top : rectLayoutArea.Bottom;
+						iTop = (m_GripperElement.m_State[NElementStateMasks.m_iStateVisible]) ? m_GripperElement.Bounds.Bottom : rectLayoutArea.Top;
+						iBottom	 = (m_SeparatorElement.m_State[NElementStateMasks.m_iStateVisible]) ? m_SeparatorElement.Bounds.Top : rectLayoutArea.Bottom;
 						iRight = rectLayoutArea.Right;
 						break;
 				}
@@ -204,7 +204,7 @@ namespace Nevron.UI
 				part = (INToolItem)m_arrChildren[i];
 				
 				//ensure item is visible and not separator or gripper
-				if (part != (INToolItem)m_GripperElement && part != (INToolItem)m_SeparatorElement && part.GetState(NUIElement.m_iStateVisible))
+				if (part != (INToolItem)m_GripperElement && part != (INToolItem)m_SeparatorElement && part.GetState(NElementStateMasks.m_iStateVisible))
 				{
 					Rectangle rectEntireBounds = ((INBoundableElement)part).Bounds;
 					
@@ -238,22 +238,22 @@ namespace Nevron.UI
 			Padding.All = 2;
 
 			//default minimum size
-			m_szMinSize = new Size(22, 22);
+			m_MinimumSize = new Size(22, 22);
 
 			// The default size is 22 by 22 and the bar sizes itself in both directions.
-			AutoSize = AutoSizeMask.Both;
+			m_AutoSizeMask = AutoSizeMask.Both;
 
 			//part style class id is 1
-			m_SkinPart.ClassId = 1;
+			m_PartStateInfo.ClassId = 1;
 
 			//default overall element part id is 0 - stack items horizontally
-			m_SkinPart.PartId = 0;
+			m_PartStateInfo.PartId = 0;
 
-			m_SkinPart.StateId = 0;
+			m_PartStateInfo.StateId = 0;
 				
 			//instantiate child elements
-			m_GripperElement = new NBarGripperElement();
-			m_SeparatorElement = new NBarSeparatorElement();
+			m_GripperElement = new NGripperElement();
+			m_SeparatorElement = new NSeparatorItem();
 
 			// The gripper and separator are added as ordinary children, so every loop over the
 			// children has to skip them.
@@ -272,11 +272,11 @@ namespace Nevron.UI
 				case ItemLayout.HorizontalFlow: 
 					// Horizontal flow uses the same skin part as horizontal stack. The gripper and
 					// separator skins change only for the two stack layouts.
-					m_SkinPart.PartId = 0;
+					m_PartStateInfo.PartId = 0;
 					break;
 				
 				case ItemLayout.VerticalStack:  
-					m_SkinPart.PartId = 1;  	
+					m_PartStateInfo.PartId = 1;  	
 					break;			
 			}
 
@@ -286,13 +286,13 @@ namespace Nevron.UI
 				switch (ItemLayout)
 				{
 					case ItemLayout.HorizontalStack:  
-						m_GripperElement.m_SkinPart.PartId = 10;
-						m_SeparatorElement.m_SkinPart.PartId = 8;
+						m_GripperElement.m_PartStateInfo.PartId = 10;
+						m_SeparatorElement.m_PartStateInfo.PartId = 8;
 						break;
 				
 					case ItemLayout.VerticalStack:  
-						m_GripperElement.m_SkinPart.PartId = 11;
-						m_SeparatorElement.m_SkinPart.PartId = 9;
+						m_GripperElement.m_PartStateInfo.PartId = 11;
+						m_SeparatorElement.m_PartStateInfo.PartId = 9;
 						break;			
 				}
 			}
@@ -326,7 +326,7 @@ namespace Nevron.UI
 		protected virtual void OnItemStyleChanged(EventArgs e)
 		{
 			//ignore if update viewport is open
-			if (m_iUpdateViewportCount > 0)
+			if (m_SuspendCount > 0)
 				return;
 
 			this.PerformLayout();
@@ -370,13 +370,13 @@ namespace Nevron.UI
 		internal virtual void PerformGripperLayout()
 		{
 			//if there is no gripper or it is not visible return
-			if (m_GripperElement == null || !m_GripperElement.m_SkinState[NUIElement.m_iStateVisible])
+			if (m_GripperElement == null || !m_GripperElement.m_State[NElementStateMasks.m_iStateVisible])
 				return;
 
 			//get elements rectangle
 			Rectangle rectLayoutArea = this.Bounds;
 
-			int iSize = NBarGripperElement.m_iSize;
+			int iSize = NGripperElement.s_Size;
 
 			//decide what rectangle is to be returned 
 			switch (ItemLayout)
@@ -396,13 +396,13 @@ namespace Nevron.UI
 		internal virtual void PerformSeparatorLayout()
 		{
 			//if there is no separator or it is not visible return
-			if (m_SeparatorElement == null || !m_SeparatorElement.m_SkinState[NUIElement.m_iStateVisible])
+			if (m_SeparatorElement == null || !m_SeparatorElement.m_State[NElementStateMasks.m_iStateVisible])
 				return;
 
 			//get elements rectangle
 			Rectangle rectLayoutArea = this.Bounds;
 
-			int iSize = NBarSeparatorElement.m_iSize;
+			int iSize = NSeparatorItem.SeparatorWidth;
 
 			//decide what rectangle is to be returned 
 			switch (ItemLayout)
@@ -423,8 +423,8 @@ namespace Nevron.UI
 		#region Fields		
 		internal Point	m_ptPrefferedLocation;
 	
-		internal NBarGripperElement m_GripperElement;
-		internal NBarSeparatorElement m_SeparatorElement;
+		internal NGripperElement m_GripperElement;
+		internal NSeparatorItem m_SeparatorElement;
 
 		private static int m_iPadding;
 

@@ -184,7 +184,7 @@ namespace Nevron.UI
 			if(m_Container == null)
 				return;
 
-			m_Container.OnBeforeItemDropDown(this);
+			(m_Container as INToolStrip)?.OnBeforeItemDropDown(this);
 		}
 		/// <summary>
 		/// Event raised after the item is dropped down
@@ -240,7 +240,7 @@ namespace Nevron.UI
 			if(m_DropDownStrip != null)
 				return m_DropDownStrip;
 
-			NDropDownCommand cmd = m_CommandObject as NDropDownCommand;
+			NDropDownCommand cmd = m_Command as NDropDownCommand;
 			if(cmd != null)
 				return cmd.m_DropDownStrip;
 
@@ -255,7 +255,7 @@ namespace Nevron.UI
 			if(host == null)
 				return Point.Empty;
 
-			Rectangle rect = host.RectangleToScreen(m_Rect);
+			Rectangle rect = host.RectangleToScreen(m_Bounds);
 
 			// Only BelowLeft yields a location; every other direction returns Point.Empty, as does
 			// a missing host.
@@ -296,12 +296,12 @@ namespace Nevron.UI
 			base.InitializeDefault();
 
 			// Hover opening waits for the timer by default.
-			m_States[StyleProperties.m_iStateDelayBeforeDropDown] = true;
+			m_State[NElementStateMasks.m_iStateDelayBeforeDropDown] = true;
 
 			// theme information
-			m_ThemePart.ClassId = (int)ThemeClassId.ToolBar;
-			m_ThemePart.PartId = (int)ThemeToolbarPart.DropDownButton;
-			m_ThemePart.StateId = (int)ThemeToolbarState.Normal;
+			m_PartStateInfo.ClassId = (int)ClassId.ToolStrip;
+			m_PartStateInfo.PartId = (int)ToolStripPartId.DropDown;
+			m_PartStateInfo.StateId = (int)ToolStripDropDownStateId.Normal;
 		}
 		/// <summary>
 		/// Response to a request to set the item state
@@ -311,7 +311,7 @@ namespace Nevron.UI
 		{
 			// Repeating the current state does nothing, so no extra timer is started and the drop
 			// down is not shown twice.
-			if(state == m_State)
+			if(state == _ItemState)
 				return;
 
 			if(state == ItemState.BeforeDrop)
@@ -324,8 +324,8 @@ namespace Nevron.UI
 			{
 				ShowDropDown();
 			}
-			else if(m_State == ItemState.DroppedDown || 
-				m_State == ItemState.BeforeDrop)
+			else if(_ItemState == ItemState.DroppedDown || 
+				_ItemState == ItemState.BeforeDrop)
 			{
 				// Leaving DroppedDown or BeforeDrop for any other state hides the drop down and
 				// stops the pending timer.
@@ -388,7 +388,7 @@ namespace Nevron.UI
 		protected override void ProcessMouseEnter(EventArgs e)
 		{
 			// do nothing if the item is droppedDown
-			if(m_State == ItemState.DroppedDown)
+			if(_ItemState == ItemState.DroppedDown)
 				return;
 
 			// only drop down on mouse hover if allowed
@@ -404,7 +404,7 @@ namespace Nevron.UI
 			ItemState state;
 			// Without the delay, hovering opens at once; with it, the item waits in BeforeDrop for
 			// the timer.
-			if(!m_States[StyleProperties.m_iStateDelayBeforeDropDown])
+			if(!m_State[NElementStateMasks.m_iStateDelayBeforeDropDown])
 				state = ItemState.DroppedDown;
 			else
 				state = ItemState.BeforeDrop;
@@ -418,11 +418,11 @@ namespace Nevron.UI
 		protected override void ProcessMouseLeave(EventArgs e)
 		{
 			// do nothing if the item is droppedDown
-			if(m_State == ItemState.DroppedDown)
+			if(_ItemState == ItemState.DroppedDown)
 				return;
 
 			// stop the timer if any
-			if(m_State == ItemState.BeforeDrop)
+			if(_ItemState == ItemState.BeforeDrop)
 				NTimerManager.Instance.StopAll(this);
 			
 			// call base
@@ -437,10 +437,10 @@ namespace Nevron.UI
 		{
 			// Hot tracking is skipped while captured, while open, or while waiting for the delay,
 			// so the state is not reset under these.
-			if(m_States[StyleProperties.m_iStateCapture] || m_OpenedByArrowClick)
+			if(m_State[NElementStateMasks.m_iStateCapture] || m_OpenedByArrowClick)
 				return;
 
-			if(m_State == ItemState.BeforeDrop)
+			if(_ItemState == ItemState.BeforeDrop)
 				return;
 
 			Point pt = new Point(e.NativeArgs.X, e.NativeArgs.Y);
@@ -458,24 +458,24 @@ namespace Nevron.UI
 			switch(state)
 			{
 				case ItemState.Disabled :
-					stateId = (int)ThemeToolbarState.Disabled;
+					stateId = (int)ToolStripDropDownStateId.Disabled;
 					break;
 
 				case ItemState.Normal :
-					stateId = (int)ThemeToolbarState.Normal;
+					stateId = (int)ToolStripDropDownStateId.Normal;
 					break;
 
 				case ItemState.Hot :
-					stateId = (int)ThemeToolbarState.Hot;
+					stateId = (int)ToolStripDropDownStateId.Hot;
 					break;
 
 				// The waiting state is drawn as pressed.
 				case ItemState.BeforeDrop :
-					stateId = (int)ThemeToolbarState.Pressed;
+					stateId = (int)ToolStripDropDownStateId.HotBeforeDrop;
 					break;
 
 				case ItemState.DroppedDown :
-					stateId = (int)ThemeToolbarState.DroppedDown;
+					stateId = (int)ToolStripDropDownStateId.Dropped;
 					break;
 			}
 
@@ -521,7 +521,7 @@ namespace Nevron.UI
 		{
 			get
 			{
-				Rectangle contentRect = m_Rect;
+				Rectangle contentRect = m_Bounds;
 
 				int width = 0;
 				int	height = 0;
@@ -600,19 +600,19 @@ namespace Nevron.UI
 				if(hasLocalValue)
 					return (DropDownDirection)val;
 
-				if(m_StyleDefinition != null)
+				if(m_PropertySource != null)
 				{
-					val = m_StyleDefinition.GetProperty(25);
+					val = m_PropertySource.GetProperty(25);
 					if(val is DropDownDirection)
 					{
 						DropDownDirection ddd = (DropDownDirection)val;
-						if(ddd != DropDownDirection.None)
+						if(ddd != DropDownDirection.Automatic)
 							return ddd;
 					}
 				}
 
-				if(this.Container != null)
-					return this.Container.DefaultDropDownDirection;
+				if(m_Container != null)
+					return m_Container.DefaultDropDownDirection;
 
 				return DropDownDirection.BelowLeft;
 			}
@@ -633,7 +633,7 @@ namespace Nevron.UI
 				value = (DropDownDirection)args1.NewValue;
 
 				// None removes the local value, so the style or container default applies again.
-				if(value == DropDownDirection.None)
+				if(value == DropDownDirection.Automatic)
 					m_Properties.Remove(25);
 				else
 					m_Properties.SetValue(25, value);
@@ -662,9 +662,9 @@ namespace Nevron.UI
 				if(hasLocalValue)
 					return (bool)val;
 
-				if(m_StyleDefinition != null)
+				if(m_PropertySource != null)
 				{
-					val = m_StyleDefinition.GetProperty(26);
+					val = m_PropertySource.GetProperty(26);
 					if(val is bool) 
 						return (bool)val;
 				}
@@ -713,9 +713,9 @@ namespace Nevron.UI
 				if(hasLocalValue)
 					return (int)val;
 				
-				if(m_StyleDefinition != null)
+				if(m_PropertySource != null)
 				{
-					val = m_StyleDefinition.GetProperty(27);
+					val = m_PropertySource.GetProperty(27);
 					if(val is int) return (int)val;
 				}
 			
@@ -763,9 +763,9 @@ namespace Nevron.UI
 				if(hasLocalValue)
 					return (int)val;
 				
-				if(m_StyleDefinition != null)
+				if(m_PropertySource != null)
 				{
-					val = m_StyleDefinition.GetProperty(28);
+					val = m_PropertySource.GetProperty(28);
 					if(val is int) return (int)val;
 				}
 			
@@ -806,11 +806,11 @@ namespace Nevron.UI
 		{
 			get
 			{
-				return m_States[StyleProperties.m_iStateDelayBeforeDropDown];
+				return m_State[NElementStateMasks.m_iStateDelayBeforeDropDown];
 			}
 			set
 			{
-				m_States[StyleProperties.m_iStateDelayBeforeDropDown] = value;
+				m_State[NElementStateMasks.m_iStateDelayBeforeDropDown] = value;
 			}
 		}
 

@@ -9,7 +9,6 @@ using Nevron.Utility;
 using Nevron;
 
 //avoids name collision with the Messages class
-using WinMessages = Nevron.Native.Messages;
 namespace Nevron.UI
 {
 	#region NElementStateMasks

@@ -102,7 +102,11 @@ namespace Nevron.UI
 		/// <summary>
 		/// The image is tiled in its actual size and flipped vertically.
 		/// </summary>
-		TileFlipY = 5
+		TileFlipY = 5,
+		/// <summary>
+		/// The size mode is not set locally and is taken from the property source.
+		/// </summary>
+		Automatic = 6
 	}
 	#endregion
 

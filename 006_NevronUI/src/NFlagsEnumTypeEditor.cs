@@ -47,7 +47,7 @@ namespace Nevron.UI
 			m_EditorService = null;
 			
 		    // transfer the settings from the ctrl into the value.
-		    int newEnumFlags = ctrl.GetEnumValue();
+		    int newEnumFlags = ctrl.GetNewMask();
 
 			ctrl.Dispose();
 			

@@ -550,7 +550,7 @@ namespace Nevron.UI
 			// style.
 			Font font = Control.DefaultFont;
 
-			NTextLayoutStyle style = NGdiTextFormat.Default.TextLayoutStyle;
+			NTextLayoutStyle style = (NTextLayoutStyle)NGdiTextFormat.Default.FormatMask;
 			style |= NTextLayoutStyle.SingleLine |
 				NTextLayoutStyle.MiddleJustify | NTextLayoutStyle.CenterJustify;  
 

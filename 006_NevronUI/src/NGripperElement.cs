@@ -51,12 +51,12 @@ namespace Nevron.UI
 			m_GripperStyle = GripperStyle.DotsSunken;
 			// Starts at s_Size wide and 10 tall; auto sizing is off, so the container decides any
 			// other size.
-			m_Rect.Size = new Size(s_Size, 10);
+			m_Bounds.Size = new Size(s_Size, 10);
 
 			// theme information
-			m_ThemePart.ClassId = (int)ThemeClassId.ToolBar;
-			m_ThemePart.PartId = (int)ThemeToolbarPart.Gripper;
-			m_ThemePart.StateId = (int)ThemeGripperState.Normal;
+			m_PartStateInfo.ClassId = (int)ClassId.ToolStrip;
+			m_PartStateInfo.PartId = (int)ToolStripPartId.Gripper;
+			m_PartStateInfo.StateId = (int)ToolStripGripperStateId.Normal;
 		}
 		/// <summary>
 		/// Called when the mouse is moved while over this item
@@ -65,7 +65,7 @@ namespace Nevron.UI
 		{
 			// While captured, moves are forwarded as drags to a dockable strip and get no hot
 			// tracking.
-			if(m_States[StyleProperties.m_iStateCapture])
+			if(m_State[NElementStateMasks.m_iStateCapture])
 			{
 				NDockableToolStripElement dockableElement = 
 					m_Container as NDockableToolStripElement;
@@ -85,7 +85,7 @@ namespace Nevron.UI
 		protected override int StateIdFromItemState(ItemState state)
 		{
 			// The gripper is drawn the same way in every item state.
-			return (int)ThemeGripperState.Normal;
+			return (int)ToolStripGripperStateId.Normal;
 		}
 
 		/// <summary>
@@ -118,6 +118,7 @@ namespace Nevron.UI
 		internal GripperStyle m_GripperStyle;
 
 		internal static int s_Size = 5;
+		internal static NPadding s_Padding = new NPadding();
 
 		#endregion
 	}

@@ -41,9 +41,9 @@ namespace Nevron.UI
 		/// <param name="orientation">Orientation of the gripper</param>
 		public static void DrawGripper(Graphics g, Rectangle bounds, Color back, GripperStyle style, Orientation orientation)
 		{
-			// Unspecified is drawn as DotsSunken. Triangle and diagonal styles are not handled by
+			// Automatic is drawn as DotsSunken. Triangle and diagonal styles are not handled by
 			// this switch, so those styles draw nothing.
-			if(style == GripperStyle.Unspecified)
+			if(style == GripperStyle.Automatic)
 				style = GripperStyle.DotsSunken;
 
 			switch(style)

@@ -59,8 +59,8 @@ namespace Nevron.UI
 				// pixels, or the base minimum if that is larger.
 				int width = 2 * ButtonWidth;
 
-				if(m_ThumbShape.Visible)
-					width += m_MinThumbLength;
+				if(m_ThumbElement.Visible)
+					width += m_MinThumbSize;
 
 				Size size = new Size(width, 4);
 
@@ -97,8 +97,8 @@ namespace Nevron.UI
 		{
 			base.InitializeDefault();
 			m_Orientation = Orientation.Horizontal;
-			m_LeftButton.m_Direction  = Direction.Left;
-			m_RightButton.m_Direction = Direction.Right;
+			m_FirstButtonElement.m_Direction  = Direction.Left;
+			m_SecondButtonElement.m_Direction = Direction.Right;
 		}
 		/// <summary>
 		/// Gets the size of a single button.
@@ -115,8 +115,8 @@ namespace Nevron.UI
 		{
 			Size buttonSize  = ButtonSize;
 
-			m_LeftButton.m_Bounds	= new Rectangle(m_Bounds.Left, m_Bounds.Top, buttonSize.Width, buttonSize.Height);
-			m_RightButton.m_Bounds	= new Rectangle(m_Bounds.Right - buttonSize.Width, m_Bounds.Top, buttonSize.Width, m_Bounds.Height);
+			m_FirstButtonElement.m_Bounds	= new Rectangle(m_Bounds.Left, m_Bounds.Top, buttonSize.Width, buttonSize.Height);
+			m_SecondButtonElement.m_Bounds	= new Rectangle(m_Bounds.Right - buttonSize.Width, m_Bounds.Top, buttonSize.Width, m_Bounds.Height);
 		}
 		/// <summary>
 		/// Gets the thumb location.
@@ -128,14 +128,14 @@ namespace Nevron.UI
 			float shaftWidth	  = shaftBounds.Width;
 			// The scrollable range leaves out the line skip length. The step is the pixels per
 			// logical unit, so a zero range divides by zero.
-			float totalLength	  = this.m_LogicalLength - this.m_LogicalLineSkipLength;
-			float scrollPos		  = this.m_LogicalPosition;
+			float totalLength	  = this.m_Maximum - this.m_Minimum;
+			float scrollPos		  = this.m_Value;
 			float step			  = shaftWidth / totalLength;
 
 			// In right-to-left mode the position is mirrored, so position 0 puts the thumb at the
 			// right end of the shaft.
 			if(RightToLeft == RightToLeft.Yes)
-				scrollPos = totalLength - scrollPos - this.m_LogicalPageLength;
+				scrollPos = totalLength - scrollPos - this.m_LargeChange;
 
 			// For example, with shaft Left 17 and Width 66, a range of 100 and position 50, the
 			// step is 0.66, so the thumb is at 17 + 33 = 50.
@@ -155,16 +155,16 @@ namespace Nevron.UI
 
             // This is the inverse of GetThumbLocation. The shaft start and the image indent X are
             // subtracted before dividing by the step.
-            devicePos -= shaftBounds.Left + ImageIndent.X;
+            devicePos -= shaftBounds.Left + m_ThumbMouseOffset.X;
 
             float shaftWidth	  = floatShaft.Width;
-            float totalLength	  = this.m_LogicalLength - this.m_LogicalLineSkipLength;
+            float totalLength	  = this.m_Maximum - this.m_Minimum;
             float step			  = shaftWidth / totalLength;
 
             float scrollPos       = devicePos / step;
 
             if(RightToLeft == RightToLeft.Yes)
-                scrollPos = totalLength - scrollPos - this.m_LogicalPageLength;
+                scrollPos = totalLength - scrollPos - this.m_LargeChange;
 
             return scrollPos;
         }
@@ -175,9 +175,9 @@ namespace Nevron.UI
 		{
 			Rectangle shaftBounds = this.GetShaftBounds();
 			float shaftWidth = shaftBounds.Width;
-			float length   = this.m_LogicalLength;
-			float logicalPageLength   = this.m_LogicalPageLength;
-			float slideLength		 = this.m_LogicalLength  - this.m_LogicalLineSkipLength;
+			float length   = this.m_Maximum;
+			float logicalPageLength   = this.m_LargeChange;
+			float slideLength		 = this.m_Maximum  - this.m_Minimum;
 			// The thumb covers the page's share of the range. For example, a range of 100, a page
 			// of 25 and a shaft of 66 give 66 / 4 = 16.5, rounded to 16 or 17.
 			float step = slideLength / logicalPageLength;
@@ -186,7 +186,7 @@ namespace Nevron.UI
 			// the minimum thumb length.
 			m_ThumbWidthValue = width;
 			width = (int)Math.Min(Math.Round(shaftWidth), width);
-			width = (int)Math.Max(m_MinThumbLength, width);
+			width = (int)Math.Max(m_MinThumbSize, width);
 
 			return new Size(width, this.m_Bounds.Height);
 		}

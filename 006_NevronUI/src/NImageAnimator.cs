@@ -37,14 +37,14 @@ namespace Nevron.UI
 			RemoveSurface(surface);
 			try
 			{
-				NAnimationContext context = new NAnimationContext();
+				NImageAnimationRunner context = new NImageAnimationRunner();
 				context.Initialize(surface, this);
 				NAnimationTimer timer = new NAnimationTimer();
 				// The surface is the hashtable key, so it must stay usable as a key (stable hash
 				// and equality) while it is animating.
 				surfaces.Add(surface, timer);
 				timer.Context = context;
-				timer.Interval = context.frameDelay;
+				timer.Interval = context.m_Interval;
 				timer.Tick += m_TimerTickEH;
 				timer.Start();
 			}
@@ -73,8 +73,8 @@ namespace Nevron.UI
 		internal void OnTimerTick(object sender, EventArgs e)
 		{
 				NAnimationTimer timer = (NAnimationTimer) sender;
-				NAnimationContext context = timer.Context;
-				context.OnFrameTimerTick();
+				NImageAnimationRunner context = timer.Context;
+				context.Step();
 		}
 
 		internal void RemoveSurface(INImageAnimationSurface surface)

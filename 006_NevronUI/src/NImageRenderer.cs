@@ -51,11 +51,11 @@ namespace Nevron.UI
 
 			// Gray-scale runs after alpha and ToGrayScale reads the alpha byte, so a lowered alpha
 			// also darkens the gray result.
-			if(options.m_GrayScale)
-				ToGrayScale(bmp, options.m_Intensity);
+			if(options.m_Grayscale)
+				ToGrayScale(bmp, options.m_GrayScaleIntensity);
 
 			// draw the image
-			TextureBrush tb = new TextureBrush(bmp, options.m_WrapMode);
+			TextureBrush tb = new TextureBrush(bmp, options.m_Wrapmode);
 			// The texture brush is anchored at the destination's top-left corner. Without the
 			// translation the tiles would line up with the device origin and appear shifted.
 			Matrix m = new Matrix();
@@ -146,7 +146,7 @@ namespace Nevron.UI
 			ApplyAlpha(bmp, 0.5f);
 
 			// draw the image
-			TextureBrush tb = new TextureBrush(bmp, options.m_WrapMode);
+			TextureBrush tb = new TextureBrush(bmp, options.m_Wrapmode);
 			Matrix m = new Matrix();
 			m.Translate(dest.X, dest.Y);
 			tb.Transform = m;

@@ -47,7 +47,7 @@ namespace Nevron.UI
 						return false;
 				}
 
-				INInputElement pInput = GetParent() as INInputElement;
+				INInputElement pInput = ParentNode as INInputElement;
 				return pInput == null || pInput.Enabled;
 			}
 			set
@@ -92,7 +92,7 @@ namespace Nevron.UI
 		{
 			get
 			{
-				if (this[StateFocused])
+				if (m_State[NElementStateMasks.m_iStateFocused])
 					return true;
 
 				return GetContainsFocus();
@@ -106,7 +106,7 @@ namespace Nevron.UI
 		{
 			get
 			{
-				if (this[StateCapture])
+				if (m_State[NElementStateMasks.m_iStateCapture])
 					return true;
 
 				return GetContainsCapture();
@@ -142,14 +142,14 @@ namespace Nevron.UI
 		}
 		protected virtual bool GetContainsFocus()
 		{
-			if (this[StateFocused])
+			if (m_State[NElementStateMasks.m_iStateFocused])
 				return true;
 
 			return false;
 		}
 		protected virtual bool GetContainsCapture()
 		{
-			return this[StateCapture];
+			return m_State[NElementStateMasks.m_iStateCapture];
 		}
 		#endregion
 
@@ -172,13 +172,13 @@ namespace Nevron.UI
 		}
 		protected override bool CanInterceptKeyboardInput()
 		{
-			return this[StateKeyboardInputEnabled] && Enabled;
+			return m_State[NElementStateMasks.m_iStateKeyboardInputEnabled] && Enabled;
 		}
 		protected override bool CanInterceptMouseInput()
 		{
 			// Mouse input needs both the per-element switch and the effective Enabled, which
 			// includes every ancestor.
-			return this[StateMouseInputEnabled] && Enabled;
+			return m_State[NElementStateMasks.m_iStateMouseInputEnabled] && Enabled;
 		}
 		/// <summary>
 		/// Sent to an attribute container when a INNode property has changed on the parent of the container.
@@ -190,7 +190,7 @@ namespace Nevron.UI
 			base.OnParentPropertyChanged (sender, e);
 
 			// enabled proeprty changed
-			string propName = e.PropertyName.ToLower();
+			string propName = e.PropName.ToLower();
 			switch (propName)
 			{
 				case "enabled":

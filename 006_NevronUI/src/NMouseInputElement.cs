@@ -52,7 +52,7 @@ namespace Nevron.UI
 			if (!CanInterceptMouseInput())
 				return;
 			
-			this[StateMouseEntered] = true;
+			m_State[NElementStateMasks.m_iStateMouseEntered] = true;
 			ProcessMouseEnter(e);
 		}
 		void INMouseInputElement.OnMouseLeave(EventArgs e)
@@ -60,7 +60,7 @@ namespace Nevron.UI
 			if (!CanInterceptMouseInput())
 				return;
 			
-			this[StateMouseEntered] = false;
+			m_State[NElementStateMasks.m_iStateMouseEntered] = false;
 			ProcessMouseLeave(e);
 		}
 		void INMouseInputElement.OnMouseDown(NMouseEventArgs e)
@@ -224,7 +224,7 @@ namespace Nevron.UI
 				if (propSet)
 					return (MouseButtons)val;
 
-				INMouseInputElement pInput = GetParent() as INMouseInputElement;
+				INMouseInputElement pInput = ParentNode as INMouseInputElement;
 				if (pInput != null)
 					return pInput.ActionButton;
 				
@@ -256,11 +256,11 @@ namespace Nevron.UI
 		/// </summary>
 		public virtual void ReleaseCapture()
 		{
-			this[StateCapture] = false;		
+			m_State[NElementStateMasks.m_iStateCapture] = false;		
 			// Clears the global capture slot only if this element owns it, so releasing a
 			// non-owner leaves another element's capture intact.
-			if (NElementManager.ElementWithCapture == this)
-				NElementManager.ElementWithCapture = null;
+			if (NElementManager.CaptureElement == this)
+				NElementManager.m_CaptureElement = null;
 		}
 		/// <summary>
 		/// Gets a value indicating whether the current element captures mouse input.
@@ -268,7 +268,7 @@ namespace Nevron.UI
 		[Browsable(false), DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)]
 		public virtual bool IsMouseCaptured
 		{
-			get{ return this[StateCapture]; }
+			get{ return m_State[NElementStateMasks.m_iStateCapture]; }
 		}
 		/// <summary>
 		/// Gets or sets a value indicating whether the element can capture the mouse.
@@ -278,14 +278,14 @@ namespace Nevron.UI
 		{
 			get
 			{
-				return this[StateAllowCapture];
+				return m_State[NElementStateMasks.m_iStateAllowCapture];
 			}
 			set
 			{
-				if (this[StateAllowCapture] == value)
+				if (m_State[NElementStateMasks.m_iStateAllowCapture] == value)
 					return;
 				
-				this[StateAllowCapture] = value;
+				m_State[NElementStateMasks.m_iStateAllowCapture] = value;
 			}
 		}
 		/// <summary>
@@ -310,11 +310,11 @@ namespace Nevron.UI
 		{
 			get
 			{
-				return this[StateMouseInputEnabled];
+				return m_State[NElementStateMasks.m_iStateMouseInputEnabled];
 			}
 			set
 			{
-				this[StateMouseInputEnabled] = value;
+				m_State[NElementStateMasks.m_iStateMouseInputEnabled] = value;
 			}
 		}
 		/// <summary>
@@ -344,7 +344,7 @@ namespace Nevron.UI
 		{		
 			// Clears the flag again because this hook can be called directly, not only through
 			// OnMouseLeave.
-			this[StateMouseEntered] = false;
+			m_State[NElementStateMasks.m_iStateMouseEntered] = false;
 		}
 		/// <summary>
 		/// Processes the mouse down event.
@@ -384,7 +384,7 @@ namespace Nevron.UI
 			if (e.Handled)
 				return;
 
-			INUINodeContainer parentContainer = GetParent() as INUINodeContainer;
+			INUINodeContainer parentContainer = ParentNode as INUINodeContainer;
 			if (parentContainer == null)
 				return;
 
@@ -397,11 +397,11 @@ namespace Nevron.UI
 		{	
 			// Only one element can hold capture at a time; the previous owner is released first so
 			// its StateCapture flag does not stay set.
-			if (NElementManager.ElementWithCapture != null && NElementManager.ElementWithCapture != this)
-				NElementManager.ElementWithCapture.ReleaseCapture();
+			if (NElementManager.CaptureElement != null && NElementManager.CaptureElement != this)
+				NElementManager.CaptureElement.ReleaseCapture();
 
-			this[StateCapture] = true;
-			NElementManager.ElementWithCapture = this;
+			m_State[NElementStateMasks.m_iStateCapture] = true;
+			NElementManager.m_CaptureElement = this;
 		}
 		#endregion
 		
@@ -420,15 +420,15 @@ namespace Nevron.UI
 		
 		protected virtual bool CanInterceptMouseInput()
 		{
-			return this[StateMouseInputEnabled];
+			return m_State[NElementStateMasks.m_iStateMouseInputEnabled];
 		}
 		protected override void InitializeDefault()
 		{
 			base.InitializeDefault();
 
-			this[StateAllowCapture] = true;
-			this[StateMouseInputEnabled] = true;
-			this[StateCapture] = false;
+			m_State[NElementStateMasks.m_iStateAllowCapture] = true;
+			m_State[NElementStateMasks.m_iStateMouseInputEnabled] = true;
+			m_State[NElementStateMasks.m_iStateCapture] = false;
 		}
 		protected override void OnVisibleChanged(EventArgs e)
 		{
@@ -445,7 +445,7 @@ namespace Nevron.UI
 		protected virtual bool ShouldSerializeAllowCapture()
 		{
 			// Capture is allowed by default, so only a false value is written out.
-			return !this[StateAllowCapture];
+			return !m_State[NElementStateMasks.m_iStateAllowCapture];
 		}
 		protected virtual bool ShouldSerializeActionButton()
 		{
@@ -453,7 +453,7 @@ namespace Nevron.UI
 		}
 		protected virtual bool ShouldSerializeMouseInputEnabled()
 		{
-			return !this[StateMouseInputEnabled];
+			return !m_State[NElementStateMasks.m_iStateMouseInputEnabled];
 		}
 		protected virtual bool ShouldSerializeCursor()
 		{

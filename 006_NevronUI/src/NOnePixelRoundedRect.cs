@@ -14,7 +14,7 @@ namespace Nevron.UI
 			m_RoundedRectPoints = new NPointF[12];
 		}
 		
-		public override void Paint(I2DDevice device, NRectangleF rect)
+		public override void Paint(NGraphicsDevice device, NRectangleF rect)
 		{
 			if(device.StrokeStyle != null)
 			{

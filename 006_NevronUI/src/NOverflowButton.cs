@@ -5,7 +5,6 @@ using System.Xml.Serialization;
 using Nevron.Dom;
 using Nevron.GraphicsCore;
 using Nevron.GraphicsCore.Shapes;
-using Nevron.GraphicsCore.Animation;
 using Nevron.UI.Themes;
 
 namespace Nevron.UI
@@ -23,12 +22,12 @@ namespace Nevron.UI
         {
             base.InitializeDefault();
 
-            m_AutoSize                     = AutoSizeMask.None;
+            m_AutoSizeMask                 = AutoSizeMask.None;
             // Part 8 means a horizontal strip (arrow pointing down) and part 9 a vertical one
             // (arrow pointing right). Arrow, ArrowDirection and the renderer all key off this id.
-            m_InteractionProperties.ClassId    = 1;
-            m_InteractionProperties.PartId = 8;
-            m_InteractionProperties.StateId = 0;	   
+            m_PartStateInfo.ClassId    = 1;
+            m_PartStateInfo.PartId = 8;
+            m_PartStateInfo.StateId = 0;	   
 
             m_Bounds.Size = new Size(sDefButtonHeight, 13);
         }
@@ -99,7 +98,7 @@ namespace Nevron.UI
                 // 2 = 2, and (14 - 6) / 2 + 2 gives an X offset of 6.
                 int align       = bounds.Width % 2 + 2;
 
-                switch (m_InteractionProperties.PartId)
+                switch (m_PartStateInfo.PartId)
                 {
                     case 8:
                         // For part 8, the 4×2 arrow sits sDefOverflowMargins above the bottom. For
@@ -126,7 +125,7 @@ namespace Nevron.UI
                 int arrowSpace  = 7;
                 int align       = bounds.Width % 2 + 2;
 
-                switch (m_InteractionProperties.PartId)
+                switch (m_PartStateInfo.PartId)
                 {
                     case 8:
                         arrowRect1 = new Rectangle(bounds.Left + (bounds.Width - arrowSpace) / 2 + align, bounds.Top + sDefOverflowMargins, arrowWidth, arrowHeight);
@@ -153,7 +152,7 @@ namespace Nevron.UI
             get
             {
                 Direction	dir	= Direction.Unknown;
-                switch (m_InteractionProperties.PartId)
+                switch (m_PartStateInfo.PartId)
                 {
                     case 8:
                         dir = Direction.Bottom;
@@ -171,7 +170,7 @@ namespace Nevron.UI
             get
             {
                 Direction dir = Direction.Unknown;
-                switch (m_InteractionProperties.PartId)
+                switch (m_PartStateInfo.PartId)
                 {
                     case 8:
                         dir = Direction.Right;
@@ -189,18 +188,20 @@ namespace Nevron.UI
             get
             {
                 // There is never an extra arrow without an owning strip.
-                if (m_CommandStrip == null)
+                INToolStrip strip = m_Container as INToolStrip;
+                if (strip == null)
                 {
                     return false;
                 }
 
-                return m_CommandStrip.HasOverflownItems;
+                return strip.HasOverflownItems;
             }
         }
         
         // Data Members
         internal static int sDefButtonHeight      = 14;
         internal static int sDefOverflowMargins = 6;
+        internal static NPadding sDefPadding = new NPadding();
     }
 	#endregion
 }

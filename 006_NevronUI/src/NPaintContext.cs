@@ -29,7 +29,7 @@ namespace Nevron.UI
 		/// <summary>
 		/// Painting encapsulation object
 		/// </summary>
-		public l11lIlIIll Device;
+		public NGraphicsDevice Device;
 
 		/// <summary>
 		/// Indicates whether to paint background

@@ -4,7 +4,6 @@ using System.Xml.Serialization;
 using Nevron.Dom;
 using Nevron.GraphicsCore;
 using Nevron.GraphicsCore.Shapes;
-using Nevron.GraphicsCore.Animation;
 using Nevron.UI.Themes;
 
 namespace Nevron.UI

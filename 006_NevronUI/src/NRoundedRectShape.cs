@@ -21,7 +21,7 @@ namespace Nevron.UI
 
 		#region Overrides
 
-		public override void Paint(l11lIlIIll device, NRectangleF rect)
+		public override void Paint(NGraphicsDevice device, NRectangleF rect)
 		{
 			// The path is shared by the device and may hold a previous figure, so it is reset
 			// before use.

@@ -96,11 +96,11 @@ namespace Nevron.UI
 
 		#region Protected Methods
 
-		public override void Paint(I2DDevice device, NRectangleF rect)
+		public override void Paint(NGraphicsDevice device, NRectangleF rect)
 		{
 			// Coordinates are truncated, not rounded; 10.7 becomes 10.
 			Rectangle r = new Rectangle((int)rect.X, (int)rect.Y, (int)rect.Width, (int)rect.Height);
-			Paint(((N2DDevice)device).Graphics, r);
+			Paint(((NGdiDevice)device).Graphics, r);
 		}
 
 		/// <summary>
@@ -218,10 +218,10 @@ namespace Nevron.UI
 			if(bottom < 0)
 				bottom = 0;
 
-			m_Margins.m_Left	= left;
-			m_Margins.m_Right	= right;
-			m_Margins.m_Top		= top;
-			m_Margins.m_Bottom	= bottom;
+			m_Margins.m_LeftPadding	= left;
+			m_Margins.m_RightPadding	= right;
+			m_Margins.m_TopPadding		= top;
+			m_Margins.m_BottomPadding	= bottom;
 			// Clearing the all-sides value keeps it from overriding the individual sides just set.
 			m_Margins.m_All		= 0;
 
@@ -249,58 +249,58 @@ namespace Nevron.UI
 			seg.SourceRect = new Rectangle(0, m_Margins.Top, m_Margins.Left, s.Height - h);
 
 			// update the image part
-			seg.SetImagePart(NImageRenderer.GetImagePart(m_Image, seg.SourceRect));
+			seg.CreateImagePart(NImageRenderer.GetImagePart(m_Image, seg.SourceRect));
 
 			// top left
 			seg = m_Segments[1];
 			seg.SourceRect = new Rectangle(0, 0, m_Margins.Left, m_Margins.Top);
 
-			seg.SetImagePart(NImageRenderer.GetImagePart(m_Image, seg.SourceRect));
+			seg.CreateImagePart(NImageRenderer.GetImagePart(m_Image, seg.SourceRect));
 
 			// top
 			seg = m_Segments[2];
 			seg.SourceRect = new Rectangle(m_Margins.Left, 0, s.Width - w, m_Margins.Top);
 
-			seg.SetImagePart(NImageRenderer.GetImagePart(m_Image, seg.SourceRect));
+			seg.CreateImagePart(NImageRenderer.GetImagePart(m_Image, seg.SourceRect));
 
 			// right top
 			seg	= m_Segments[3];
 
 			seg.SourceRect = new Rectangle(s.Width - m_Margins.Right, 0, m_Margins.Right, m_Margins.Top);
 
-			seg.SetImagePart(NImageRenderer.GetImagePart(m_Image, seg.SourceRect));
+			seg.CreateImagePart(NImageRenderer.GetImagePart(m_Image, seg.SourceRect));
 
 			// right
 			seg = m_Segments[4];
 			seg.SourceRect = new Rectangle(s.Width - m_Margins.Right, m_Margins.Top, m_Margins.Right, s.Height - h);
 
-			seg.SetImagePart(NImageRenderer.GetImagePart(m_Image, seg.SourceRect));
+			seg.CreateImagePart(NImageRenderer.GetImagePart(m_Image, seg.SourceRect));
 
 			// right bottom
 			seg = m_Segments[5];
 
 			seg.SourceRect = new Rectangle(s.Width - m_Margins.Right, s.Height - m_Margins.Bottom, m_Margins.Right, m_Margins.Bottom);
 			
-			seg.SetImagePart(NImageRenderer.GetImagePart(m_Image, seg.SourceRect));
+			seg.CreateImagePart(NImageRenderer.GetImagePart(m_Image, seg.SourceRect));
 
 			// bottom
 			seg = m_Segments[6];
 
 			seg.SourceRect = new Rectangle(m_Margins.Left, s.Height - m_Margins.Bottom, s.Width - w, m_Margins.Bottom);
 
-			seg.SetImagePart(NImageRenderer.GetImagePart(m_Image, seg.SourceRect));
+			seg.CreateImagePart(NImageRenderer.GetImagePart(m_Image, seg.SourceRect));
 
 			// bottom left
 			seg = m_Segments[7];
 			seg.SourceRect = new Rectangle(0, s.Height - m_Margins.Bottom, m_Margins.Left, m_Margins.Bottom);
 
-			seg.SetImagePart(NImageRenderer.GetImagePart(m_Image, seg.SourceRect));
+			seg.CreateImagePart(NImageRenderer.GetImagePart(m_Image, seg.SourceRect));
 
 			// center
 			seg	= m_Segments[8];
 			seg.SourceRect = new Rectangle(m_Margins.Left, m_Margins.Top, s.Width - w, s.Height - h);
 
-			seg.SetImagePart(NImageRenderer.GetImagePart(m_Image, seg.SourceRect));
+			seg.CreateImagePart(NImageRenderer.GetImagePart(m_Image, seg.SourceRect));
 		}
 
 		protected virtual void NotifyPropertyChange(string propName)

@@ -2,6 +2,7 @@ using System;
 using System.Drawing;
 using System.Drawing.Design;
 using System.ComponentModel;
+using System.Windows.Forms;
 
 using Nevron.Utility;
 
@@ -36,7 +37,7 @@ using Nevron.Utility;
 			base.InitializeDefault();
 
 			// NOTE: we don't want default padding for the group
-			m_Padding.All = 0;
+			_Padding.All = 0;
 			
 			// crate the child items
 			m_Button = new SplitButtonButtonItem();
@@ -78,18 +79,18 @@ using Nevron.Utility;
 		protected override void ProcessMouseEnter(EventArgs e)
 		{
 			// While the menu is open, hover changes must not disturb the dropped state.
-			if (m_DropDown.m_ItemState == ItemState.DroppedDown)
+			if (m_DropDown._ItemState == ItemState.DroppedDown)
 				return;
 
-			m_Button.m_PartState[NToolItem.m_iStateMouseEntered] = true;
-			m_DropDown.m_PartState[NToolItem.m_iStateMouseEntered] = true;
+			m_Button.m_State[NElementStateMasks.m_iStateMouseEntered] = true;
+			m_DropDown.m_State[NElementStateMasks.m_iStateMouseEntered] = true;
 
 			m_Button.ItemState = ItemState.Hot;
 
 			// An arrow that opens on hover goes straight to BeforeDrop or DroppedDown, depending
 			// on whether a delay is set.
 			bool shouldDropDown = m_DropDown.ShouldDropDownOnMouseHover();
-			bool delayBeforeText = m_DropDown.m_PartState[NToolItem.m_iStateDelayBeforeDropDown];
+			bool delayBeforeText = m_DropDown.m_State[NElementStateMasks.m_iStateDelayBeforeDropDown];
 			if (!shouldDropDown)
 				m_DropDown.ItemState = ItemState.Hot;
 			else
@@ -100,11 +101,11 @@ using Nevron.Utility;
 
 		protected override void ProcessMouseLeave(EventArgs e)
 		{
-			if (m_DropDown.m_ItemState == ItemState.DroppedDown)
+			if (m_DropDown._ItemState == ItemState.DroppedDown)
 				return;
 
-			m_Button.m_PartState[NToolItem.m_iStateMouseEntered] = false;
-			m_DropDown.m_PartState[NToolItem.m_iStateMouseEntered] = false;
+			m_Button.m_State[NElementStateMasks.m_iStateMouseEntered] = false;
+			m_DropDown.m_State[NElementStateMasks.m_iStateMouseEntered] = false;
 
 			m_Button.ItemState = ItemState.Normal;
 			m_DropDown.ItemState = ItemState.Normal;
@@ -168,7 +169,7 @@ using Nevron.Utility;
 
 			// The arrow starts at the button's right edge; zero sizes leave each part to find its
 			// own size.
-			Rectangle dropDownRect = new Rectangle(m_Button.m_Rect.Right, rect.Top, 0, 0);
+			Rectangle dropDownRect = new Rectangle(m_Button.m_Bounds.Right, rect.Top, 0, 0);
 			m_DropDown.SetBounds(dropDownRect);
 		}
 		/// <summary>
@@ -186,16 +187,16 @@ using Nevron.Utility;
 				case ItemState.Disabled:
 					// Writes the field directly instead of the ItemState setter, so the button
 					// does not call back into the arrow.
-					m_Button.m_ItemState = state;
+					m_Button._ItemState = state;
 					break;
 
 				case ItemState.BeforeDrop:
-					m_Button.m_ItemState = ItemState.Hot;
+					m_Button._ItemState = ItemState.Hot;
 					break;
 
 				case ItemState.DroppedDown:
 					m_Button.m_IsDroppedDown = true;
-					m_Button.m_ItemState = ItemState.Hot;
+					m_Button._ItemState = ItemState.Hot;
 					break;
 			}
 
@@ -257,9 +258,9 @@ using Nevron.Utility;
 				base.InitializeDefault();
 
 				m_IsDroppedDown = false;
-				m_PartInfo.ClassId = (int)PrimitiveClassId.Button;
-				m_PartInfo.PartId = (int)PrimitivePartId.ButtonSplitLeft;
-				m_PartInfo.StateId = 0;
+				m_PartStateInfo.ClassId = (int)ClassId.ToolStrip;
+				m_PartStateInfo.PartId = (int)ToolStripPartId.SplitButton;
+				m_PartStateInfo.StateId = 0;
 			}
 			#endregion
 
@@ -268,7 +269,7 @@ using Nevron.Utility;
 			public override void UpdateReferences(INReferenceProvider provider)
 			{
 				base.UpdateReferences (provider);
-				m_Owner = this.Parent as NSplitButtonItem;
+				m_Owner = this.ParentNode as NSplitButtonItem;
 			}
 
 			protected override bool CanAssignCommand(INCommand comm)
@@ -282,7 +283,7 @@ using Nevron.Utility;
 			{
 				// The early return for an unchanged state stops the two parts from updating each
 				// other in a loop.
-				if (state == m_ItemState)
+				if (state == _ItemState)
 					return;
 
 				// m_Owner is set only by UpdateReferences, so this needs the part to be inside a
@@ -297,7 +298,7 @@ using Nevron.Utility;
 				// While the arrow is open, the button is drawn pushed down instead of hot.
 				if (state == ItemState.Hot && m_IsDroppedDown)
 				{
-					return (int)ButtonPartState.PushedDown;
+					return (int)ToolStripSplitButtonStateId.Pressed;
 				}
 
 				return base.StateIdFromItemState(state);
@@ -350,12 +351,12 @@ using Nevron.Utility;
 			{
 				base.InitializeDefault();
 
-				m_PartInfo.ClassId = (int)PrimitiveClassId.Button;
-				m_PartInfo.PartId = (int)PrimitivePartId.ButtonSplitRight;
-				m_PartInfo.StateId = 0;
+				m_PartStateInfo.ClassId = (int)ClassId.ToolStrip;
+				m_PartStateInfo.PartId = (int)ToolStripPartId.SplitButtonDropDown;
+				m_PartStateInfo.StateId = 0;
 
-				m_Padding.All = 2;
-				m_Padding.Right = 3;
+				_Padding.All = 2;
+				_Padding.Right = 3;
 			}
 			#endregion
 
@@ -368,12 +369,12 @@ using Nevron.Utility;
 			public override void UpdateReferences(INReferenceProvider provider)
 			{
 				base.UpdateReferences (provider);
-				m_Owner = this.Parent as NSplitButtonItem;
+				m_Owner = this.ParentNode as NSplitButtonItem;
 			}
 
 			protected override void SetItemState(ItemState state)
 			{
-				if (state == m_ItemState)
+				if (state == _ItemState)
 					return;
 
 				m_Owner.UpdateButtonItemState(state);

@@ -26,7 +26,7 @@ namespace Nevron.UI
 		/// <summary>
 		/// Adds the key or overwrites its existing entry.
 		/// </summary>
-		internal void SetState(int key, NUIState state)
+		internal void SetState(int key, NStateEntry state)
 		{
 			if(m_States.ContainsKey(key))
 				m_States[key] = state;
@@ -39,8 +39,6 @@ namespace Nevron.UI
 			if(!m_States.ContainsKey(key))
 				return null;
 
-			// Values are stored as NUIState by SetState, yet read back here as NStateEntry, so the
-			// cast only succeeds if the stored object is an NStateEntry.
 			return (NStateEntry)m_States[key];
 		}
 		#endregion

@@ -138,15 +138,15 @@ namespace Nevron.UI
         /// <param name="text">The text to measure</param>
         /// <param name="style">The style which to use for text drawing</param>
         /// <returns>Drawn text size</returns>
-        public static Size MeasureRichText(l11lIlIIll device, Rectangle r, string text, Nevron.GraphicsCore.Text.NStyle style)
+        public static Size MeasureRichText(NGraphicsDevice device, Rectangle r, string text, Nevron.GraphicsCore.Text.NStyle style)
         {
             // Lays out the text in a view the size of r and returns the longest line's width by
             // the layout height, each rounded up by 1.
-            l1lI1Il1I view = new l1lI1Il1I(new NMarginsF(0, 0, 0, 0));
+            DocumentFrameView view = new DocumentFrameView(new NMarginsF(0, 0, 0, 0));
             view.ViewSize = new NSizeF(r.Width, r.Height);
             
             //create the view context
-            l1lI1l1l1l viewContext = new l1lI1l1l1l(device);
+            TextRenderingContext viewContext = new TextRenderingContext(device);
             viewContext.DisplayNonVisibleAtoms = false;
 
             //parse the text
@@ -157,7 +157,7 @@ namespace Nevron.UI
             view.InsertRange(0, textDocument.CreateFrames(device, false));
             view.RecalcLayout(viewContext);
             NRectangleF bounds = view.GetBounds();
-            float longestLineWidth = view.l11lllII11().GetLength();
+            float longestLineWidth = view.GetLongestLine().GetLength();
             // The view's children and the document's view state are cleared so nothing from this
             // measurement stays attached.
             view.RemoveAllChildren();
@@ -359,7 +359,7 @@ namespace Nevron.UI
 		public static void DrawRichText(Graphics g, Rectangle r, string text, Nevron.GraphicsCore.Text.NStyle style, TextOrientation to)
 		{
             //get the native device
-            l11lIlIIll device = NGdiCache.Device;
+            NGraphicsDevice device = NGdiCache.Device;
 
             Rectangle rect = r;
 
@@ -393,11 +393,11 @@ namespace Nevron.UI
             device.Attach(g);
 
             //create the view
-            l1lI1Il1I view = new l1lI1Il1I(new NMarginsF(0, 0, 0, 0));
+            DocumentFrameView view = new DocumentFrameView(new NMarginsF(0, 0, 0, 0));
             view.ViewSize = new NSizeF(rect.Size);
             
             //create the view context
-            l1lI1l1l1l viewContext = new l1lI1l1l1l(device);
+            TextRenderingContext viewContext = new TextRenderingContext(device);
             viewContext.DisplayNonVisibleAtoms = false;
 
             //parse the text

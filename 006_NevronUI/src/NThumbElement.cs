@@ -31,12 +31,12 @@ namespace Nevron.UI
 		/// </summary>
 		public virtual Rectangle GetGripperRect()
 		{
-			NTrackElement track = m_Container as NTrackElement;
+			NTrackElement track = m_Parent as NTrackElement;
 
 			if(track == null)
 				return Rectangle.Empty;
 
-			Rectangle rect = m_Rect;
+			Rectangle rect = m_Bounds;
 			int size = 0;
 
 			switch(track.m_Orientation)
@@ -76,7 +76,7 @@ namespace Nevron.UI
 		{
 			base.ProcessMouseMove (e);
 
-			NTrackElement track = m_Container as NTrackElement;
+			NTrackElement track = m_Parent as NTrackElement;
 
 			if(track == null)
 				return;

@@ -22,6 +22,7 @@ namespace Nevron.UI
 		internal ItemLayout m_ItemLayout;
 		internal Size m_ItemSize;
 		internal ItemStyle m_DefaultItemStyle;
+		internal DropDownDirection m_DefaultDropDownDirection = DropDownDirection.BelowLeft;
 		protected internal NPadding m_ItemPadding;
 		/// <summary>
 		/// Key for this container's handler in the Events list; it is made once for the type so
@@ -153,11 +154,11 @@ namespace Nevron.UI
 			// While updates or layout are suspended this returns at once: nothing is marked dirty,
 			// laid out or invalidated, and ItemUpdate is not raised. The caller has to update
 			// again after resuming.
-			if(m_UpdateSuspendCount > 0 || m_RendersoftLayoutSuspendCount > 0)
+			if(m_SuspendCount > 0 || m_iLayoutSuspended > 0)
 				return;
 
 			// mark size as dirty
-			m_States[NUIStateFlags.m_iStatePrefferedSizeDirty] = true;
+			m_State[NElementStateMasks.m_iStatePrefferedSizeDirty] = true;
 
 			// measure
 			if(measure)
@@ -303,10 +304,10 @@ namespace Nevron.UI
 		{
 			get
 			{
-				// An Unspecifed style is reported as ImageAndText. Because the setter compares
-				// with this getter, setting Unspecifed is skipped while the reported style is
+				// A Default style is reported as ImageAndText. Because the setter compares
+				// with this getter, setting Default is skipped while the reported style is
 				// ImageAndText.
-				return (m_DefaultItemStyle == ItemStyle.Unspecifed) ? ItemStyle.ImageAndText : m_DefaultItemStyle;
+				return (m_DefaultItemStyle == ItemStyle.Default) ? ItemStyle.ImageAndText : m_DefaultItemStyle;
 			}
 			set
 			{
@@ -327,6 +328,14 @@ namespace Nevron.UI
 				// dispatch state changed
 				this.OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropDefaultItemStyle, PropertyConstants.DefaultItemStyle));
 			}
+		}
+		/// <summary>
+		/// Gets or sets the direction in which items of this container drop down unless they set their own.
+		/// </summary>
+		public virtual DropDownDirection DefaultDropDownDirection
+		{
+			get { return m_DefaultDropDownDirection; }
+			set { m_DefaultDropDownDirection = value; }
 		}
 
 		#endregion

@@ -85,7 +85,7 @@ namespace Nevron.UI
 			// In vertical mode the page area lies between the shaft end and the thumb on the side
 			// that was clicked.
 			Rectangle availableRect  = this.GetShaftBounds();
-			Rectangle rectThumb      = this.m_wndThumb.LayoutRectangle;
+			Rectangle rectThumb      = this.m_ThumbElement.Bounds;
 			Rectangle ret = Rectangle.Empty;
 
 			switch (this.m_MouseHitCode)
@@ -119,10 +119,10 @@ namespace Nevron.UI
 
 			// These defaults have to agree with the ShouldSerialize methods below, which skip
 			// values equal to them; changing one means changing the other.
-			m_Padding.All = 4;
+			_Padding.All = 4;
 			this.m_AutoSizeMask = AutoSizeMask.Both;
 
-			this.m_iThumbHeightMin = 2;
+			this.m_MinThumbSize = 2;
 			this.m_TrackThumbSize = new Size(11, 22);
 
 			this.m_Minimum = 0;
@@ -167,7 +167,7 @@ namespace Nevron.UI
 						fValue = fMaximum - fValue;
 					}
 
-					left = (int)Utilities.Round(availableRect.Left + fValue*fThumbSize);
+					left = (int)NMath.Round(availableRect.Left + fValue*fThumbSize);
 
 					// With ticks above or on both sides, the thumb is pushed down past the tick
 					// band and a second gap.
@@ -192,7 +192,7 @@ namespace Nevron.UI
 					// inverted.
 					fValue = fMaximum - fValue;
 					
-					top = (int)Utilities.Round(availableRect.Top + fValue*fThumbSize);
+					top = (int)NMath.Round(availableRect.Top + fValue*fThumbSize);
 					
 					switch (this.m_TickStyle)
 					{
@@ -259,8 +259,8 @@ namespace Nevron.UI
 					break;
 			}
 
-			size.Width  += m_Padding.Left + m_Padding.Right;
-			size.Height += m_Padding.Top  + m_Padding.Bottom;
+			size.Width  += _Padding.Left + _Padding.Right;
+			size.Height += _Padding.Top  + _Padding.Bottom;
 
 			return size;
 		}
@@ -285,7 +285,7 @@ namespace Nevron.UI
 		/// <param name="context">Render context.</param>
 		protected override void PaintThumb(NPaintContext context)
 		{
-			Rectangle rectThumb = m_wndThumb.LayoutRectangle;
+			Rectangle rectThumb = m_ThumbElement.Bounds;
 
 			context.Graphics.FillRectangle(Brushes.Black, rectThumb);
 		}
@@ -318,12 +318,12 @@ namespace Nevron.UI
 				case Orientation.Horizontal:
 					// The thumb's centre is kept within the shaft. For example, a 22-pixel-long
 					// thumb may start 11 pixels before the shaft.
-					halfSizeW = (int)Utilities.Round(final.Width/2f);
+					halfSizeW = (int)NMath.Round(final.Width/2f);
 					proposed.X = Math.Max(rect.X - halfSizeW, proposed.X);
 					proposed.X = Math.Min(rect.Right - halfSizeW, proposed.X);
 					break;
 				case Orientation.Vertical:
-					halfSizeH = (int)Utilities.Round(final.Height/2f);
+					halfSizeH = (int)NMath.Round(final.Height/2f);
 					proposed.Y = Math.Max(rect.Y - halfSizeH, proposed.Y);
 					proposed.Y = Math.Min(rect.Bottom - halfSizeH, proposed.Y);
 					break;
@@ -337,7 +337,7 @@ namespace Nevron.UI
 		/// <param name="context">Render context.</param>
 		protected override void PaintBackground(NPaintContext context)
 		{
-			context.Graphics.FillRectangle(Brushes.SlateBlue, this.m_LayoutRectangle);
+			context.Graphics.FillRectangle(Brushes.SlateBlue, this.m_Bounds);
 		}
 		#endregion
 		#endregion
@@ -353,7 +353,7 @@ namespace Nevron.UI
 
 			Point ptMouse = new Point(e.NativeArgs.X, e.NativeArgs.Y);
 
-			if (this.m_wndThumb.HitTest(ptMouse, NHitTestContext.Default))
+			if (this.m_ThumbElement.HitTest(ptMouse, NHitTestContext.Default))
 				return TrackElementMouseHitCode.Thumb;
 			
 			Rectangle rectShaft = this.GetShaftBounds();
@@ -361,7 +361,7 @@ namespace Nevron.UI
 			if (rectShaft.Contains(ptMouse) == false)
 				return TrackElementMouseHitCode.Nowhere;
 			
-			Rectangle rectThumb = m_wndThumb.LayoutRectangle;
+			Rectangle rectThumb = m_ThumbElement.Bounds;
 			
 			// Above the thumb counts as ShaftAfterThumb because vertical values rise upward;
 			// GetThumbTrackRect depends on this mapping.
@@ -384,8 +384,8 @@ namespace Nevron.UI
 			base.OnPropertyChanged (e);
 			switch (e.PropId)
 			{
-				case PropertyId.TickStyle:
-				case PropertyId.TickHeight:
+				case PropertyConstants.TickStyle:
+				case PropertyConstants.TickHeight:
 					//re-calculate the part layout
 					this.PerformLayout();
 					break;
@@ -488,8 +488,8 @@ namespace Nevron.UI
 			int iXShaft = 0;
 			int iYShaft = 0;		
 
-			Rectangle available = this.CurrentLayoutRectangle;
-			available = NLayoutHelper.ApplyPadding(available, this.m_Padding);
+			Rectangle available = this.m_Bounds;
+			available = NLayoutHelper.ApplyPadding(available, this._Padding);
 
 			switch (m_Orientation)
 			{
@@ -552,10 +552,10 @@ namespace Nevron.UI
 			}
 			set
 			{
-				// Both sides are raised to at least m_iThumbHeightMin, which is 2 by default,
+				// Both sides are raised to at least m_MinThumbSize, which is 2 by default,
 				// before the equality check.
-				value.Width  = Math.Max(value.Width,  this.m_iThumbHeightMin);
-				value.Height = Math.Max(value.Height, this.m_iThumbHeightMin);
+				value.Width  = Math.Max(value.Width,  this.m_MinThumbSize);
+				value.Height = Math.Max(value.Height, this.m_MinThumbSize);
 
 				//check if value differs
 				if (this.m_TrackThumbSize == value)
@@ -573,7 +573,7 @@ namespace Nevron.UI
 				
 				//fire the changed event
 				this.OnPropertyChanged(new NPropertyChangedEventArgs(
-					PropertyNames.PropThumbSize, PropertyId.ThumbSize));
+					PropertyNames.PropThumbSize, PropertyConstants.ThumbSize));
 			}
 		}
 		#endregion
@@ -605,7 +605,7 @@ namespace Nevron.UI
 					
 				//fire the changed event
 				this.OnPropertyChanged(new NPropertyChangedEventArgs(
-					PropertyNames.PropTickStyle, PropertyId.TickStyle));
+					PropertyNames.PropTickStyle, PropertyConstants.TickStyle));
 			}
 		}
 		#endregion
@@ -637,7 +637,7 @@ namespace Nevron.UI
 					
 				//fire the changed event
 				this.OnPropertyChanged(new NPropertyChangedEventArgs(
-					PropertyNames.PropThumbStyle, PropertyId.ThumbStyle));
+					PropertyNames.PropThumbStyle, PropertyConstants.ThumbStyle));
 			}
 		}
 		#endregion
@@ -669,7 +669,7 @@ namespace Nevron.UI
 					
 				//fire the changed event
 				this.OnPropertyChanged(new NPropertyChangedEventArgs(
-					PropertyNames.PropShaftStyle, PropertyId.ShaftStyle));
+					PropertyNames.PropShaftStyle, PropertyConstants.ShaftStyle));
 			}
 		}
 		#endregion
@@ -705,7 +705,7 @@ namespace Nevron.UI
 				
 				//fire the changed event
 				this.OnPropertyChanged(new NPropertyChangedEventArgs(
-					PropertyNames.PropTickHeight, PropertyId.TickHeight));
+					PropertyNames.PropTickHeight, PropertyConstants.TickHeight));
 			}
 		}
 		#endregion
@@ -740,7 +740,7 @@ namespace Nevron.UI
 				
 				//fire the changed event
 				this.OnPropertyChanged(new NPropertyChangedEventArgs(
-					PropertyNames.PropTickFrequency, PropertyId.TickFrequency));
+					PropertyNames.PropTickFrequency, PropertyConstants.TickFrequency));
 			}
 		}
 		#endregion
@@ -781,7 +781,7 @@ namespace Nevron.UI
 		{
 			// Padding of 4 on every side is the default set in InitializeDefault and is not
 			// serialized.
-			if (this.m_Padding.All == 4)
+			if (this._Padding.All == 4)
 				return false;
 			
 			return base.ShouldSerializePadding ();

@@ -29,7 +29,7 @@ using Nevron.Dom;
 			path.AddLines(NPointFList.ToPointFArray(m_Points));
 			return path;
 		}
-		public override void Paint(NGraphics device, NRectangleF rect)
+		public override void Paint(NGraphicsDevice device, NRectangleF rect)
 		{
 			// With a stroke the rectangle shrinks by one pixel so the right and bottom edges stay
 			// inside the bounds.

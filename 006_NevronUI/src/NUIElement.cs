@@ -8,7 +8,7 @@ using Nevron.Utility;
 namespace Nevron.UI
 {
 	[Serializable]
-	public class NUIElement : UI.NInputElement, UI.INUIElement
+	public class NUIElement : UI.NInputElement, UI.INUIElement, INLayoutableElement
 	{
 		#region Constructors
 		public NUIElement()
@@ -80,14 +80,14 @@ namespace Nevron.UI
 		{
 			// Layout requests are dropped entirely while a batch update is open or any parent is
 			// suspended; nothing is queued for later.
-			if (BatchUpdate > 0)
+			if (m_SuspendCount > 0)
 				return;
 
 			if (GetAnyParentSuspended())
 				return;
 
 			// if we have a layout container send it a message
-			INLayoutContainer parentContainer = GetParent() as INLayoutContainer;
+			INLayoutContainer parentContainer = ParentNode as INLayoutContainer;
 			// A layout container parent takes precedence; the host is told only for elements with
 			// no such parent.
 			if (parentContainer != null)
@@ -163,10 +163,10 @@ namespace Nevron.UI
 			{
 				// Walks up through layoutable parents until one is a layout container; null if the
 				// chain ends first.
-				if (GetParent() is INLayoutContainer)
-					return (INLayoutContainer)this.GetParent();
+				if (ParentNode is INLayoutContainer)
+					return (INLayoutContainer)this.ParentNode;
 
-				INLayoutableElement pParentLayoutable = GetParent() as INLayoutableElement;
+				INLayoutableElement pParentLayoutable = ParentNode as INLayoutableElement;
 				if (pParentLayoutable == null)
 					return null;
 
@@ -211,7 +211,7 @@ namespace Nevron.UI
 				if (_Host != null)
 					return _Host;
 
-				INUIElement pParentElement = GetParent() as INUIElement;
+				INUIElement pParentElement = ParentNode as INUIElement;
 				if (pParentElement != null)
 					return pParentElement.Host;
 				
@@ -233,7 +233,7 @@ namespace Nevron.UI
 
 				// Inherits from the parent element first; the host's DisplayFocusCues is only
 				// consulted at the top of the tree.
-				NUIElement pUIElement = GetParent() as NUIElement;
+				NUIElement pUIElement = ParentNode as NUIElement;
 				if (pUIElement != null)
 					return pUIElement.FocusCues;
 
@@ -279,7 +279,7 @@ namespace Nevron.UI
 
 				// Only an NContentElement parent passes its setting down; other parents are
 				// skipped in favour of the host.
-				NContentElement pParentCont = GetParent() as NContentElement;
+				NContentElement pParentCont = ParentNode as NContentElement;
 				if (pParentCont != null)
 					return pParentCont.RightToLeft;
 				
@@ -379,8 +379,8 @@ namespace Nevron.UI
 			base.InitializeDefault();
 			
 			// Both caches start dirty so that size and rendering are computed on first use.
-			this[StatePrefferedSizeDirty] = true; // we will invalidate on the most early opportunity
-			this[StateRenderCacheDirty] = true;
+			m_State[NElementStateMasks.m_iStatePrefferedSizeDirty] = true; // we will invalidate on the most early opportunity
+			m_State[NElementStateMasks.m_iStateRenderCacheDirty] = true;
 			
 			m_Margins = new UI.NPadding();
 			_Padding = new UI.NPadding();
@@ -434,7 +434,7 @@ namespace Nevron.UI
 			base.OnPropertyChanged (e);
 
 			// perform relayout if needed
-			if (this.IsLayoutProperty(e.PropertyID))
+			if (this.IsLayoutProperty(e.PropId))
 				RequestLayout();
 		}
 		protected override void PerformDispose()
@@ -449,7 +449,7 @@ namespace Nevron.UI
 			base.InvalidateCore (bounds);
 			// Invalidation during painting or while hidden is not passed to the host, which avoids
 			// repaint loops and needless repaints.
-			if (this[StatePainting] == true || this.Visible == false)
+			if (m_State[NElementStateMasks.m_iStatePainting] == true || this.Visible == false)
 				return;
 
 			INUIElementHost pHost = Host;

@@ -26,6 +26,11 @@ namespace Nevron.UI
 		{
 		}
 
+		/// <summary>
+		/// Pixels by which a child's bounds are inflated before the clip test in painting.
+		/// </summary>
+		internal const int InflateValue = 1;
+
 		#endregion
 
 		#region Public Methods
@@ -39,7 +44,7 @@ namespace Nevron.UI
 			// constructed, or while SuspendLayout calls are outstanding. No work is queued, so
 			// after resuming, callers that want layout must ask for it again, for example with
 			// ResumeLayout(true).
-			if(m_iSuspendCount > 0 || Constructing || m_iLayoutSuspended > 0) 
+			if(m_SuspendCount > 0 || m_State[NElementStateMasks.m_iStateConstructing] || m_iLayoutSuspended > 0) 
 				return;
 
 			// Suspend raises the layout counter, so PerformLayout calls made during
@@ -110,7 +115,7 @@ namespace Nevron.UI
 
 			// Only the outermost resume may lay out. With two nested SuspendLayout calls, the
 			// first ResumeLayout(true) leaves the counter at 1 and returns.
-			if(m_iLayoutSuspended > 0 || m_iSuspendCount > 0) return;
+			if(m_iLayoutSuspended > 0 || m_SuspendCount > 0) return;
 
 			if(performLayout) 
 				this.PerformLayout();
@@ -424,7 +429,7 @@ namespace Nevron.UI
 		{
 			// Any property change of a child marks this container's preferred size dirty, so it is
 			// measured again.
-			this.SetState(NUINodeStates.m_iStatePrefferedSizeDirty, true);
+			this.SetNodeState(NElementStateMasks.m_iStatePrefferedSizeDirty, true);
 		}
 		/// <summary>
 		/// Called when the child's context menu was requested.
@@ -740,7 +745,7 @@ namespace Nevron.UI
 		{
 			// This container sizes itself first, then its children, and only then arranges them.
 			// Placement therefore uses the final sizes.
-			if(this.AutoSizeMode != NAutoSizeMode.None) 
+			if(this.AutoSizeMask != AutoSizeMask.None) 
 				this.PerformAutoSize();
 			
 			//commit the children autosize
@@ -774,7 +779,7 @@ namespace Nevron.UI
 		/// <param name="node">The inserted node.</param>
         protected virtual void OnInserted(int index, INNode node)
 		{
-			this.SetState(NUINodeStates.m_iStatePrefferedSizeDirty, true);
+			this.SetNodeState(NElementStateMasks.m_iStatePrefferedSizeDirty, true);
 
 			//notify the event sink service if any
 			if(m_EventSinkService != null) 
@@ -814,7 +819,7 @@ namespace Nevron.UI
 		/// <param name="node">the node that was removed.</param>
         protected virtual void OnRemoved(INNode node)
 		{
-			this.SetState(NUINodeStates.m_iStatePrefferedSizeDirty, true);
+			this.SetNodeState(NElementStateMasks.m_iStatePrefferedSizeDirty, true);
 
 			//notify the event sink service if anyd
 			if(m_EventSinkService != null) 
@@ -1045,19 +1050,19 @@ namespace Nevron.UI
 			// Default states are clipping off, changing-notifications not tunnelled and
 			// changed-notifications tunnelled. The ShouldSerialize methods below rely on these
 			// defaults.
-			this.SetState(NUINodeStates.m_iStateClipChildren, false);
-			this.SetState(NUINodeStates.m_iStateShouldTunnelPropertyChanging, false);
-			this.SetState(NUINodeStates.m_iStateShouldTunnelPropertyChanged, true);
+			this.SetNodeState(NElementStateMasks.m_iStateClipChildren, false);
+			this.SetNodeState(NElementStateMasks.m_iStateShouldTunnelPropertyChanging, false);
+			this.SetNodeState(NElementStateMasks.m_iStateShouldTunnelPropertyChanged, true);
 
 			m_arrChildren = new ArrayList();
 
-			m_Padding = new NPadding();
+			_Padding = new NPadding();
 
 			//UpdateReferences
-			m_Padding.UpdateReferences(this);
+			_Padding.UpdateReferences(this);
 
 			//reset the suspend count
-			m_iSuspendCount = 0;
+			m_SuspendCount = 0;
 		}
 		/// <summary>
 		/// This method is used to check whether one of the children has capture
@@ -1088,7 +1093,7 @@ namespace Nevron.UI
 			base.OnPropertyChanging (e);
 						
 			//tunnel the property changing action if necessary
-			if(this.GetState(NUINodeStates.m_iStateShouldTunnelPropertyChanging))
+			if(this.GetState(NElementStateMasks.m_iStateShouldTunnelPropertyChanging))
 				this.TunelPropertyChanging(this, e);
 		}
 		/// <summary>
@@ -1100,7 +1105,7 @@ namespace Nevron.UI
 			base.OnPropertyChanged (e);
 			
 			//tunnel the property changed action if necessary
-			if(this.GetState(NUINodeStates.m_iStateShouldTunnelPropertyChanged))
+			if(this.GetState(NElementStateMasks.m_iStateShouldTunnelPropertyChanged))
 				this.TunelPropertyChanged(this, e);
 		}
 		/// <summary>
@@ -1113,7 +1118,7 @@ namespace Nevron.UI
 			base.OnParentPropertyChanging(sender, e);
 
 			//the parent node has changed and the result must be reflected on this node
-			if(this.GetState(NUINodeStates.m_iStateShouldTunnelPropertyChanging))
+			if(this.GetState(NElementStateMasks.m_iStateShouldTunnelPropertyChanging))
 				this.TunelPropertyChanging(sender, e);
 		}
 		/// <summary>
@@ -1126,7 +1131,7 @@ namespace Nevron.UI
 			base.OnParentPropertyChanged(sender, e);
 
 			//the parent node has changed and the result must be reflected on this node
-			if(this.GetState(NUINodeStates.m_iStateShouldTunnelPropertyChanged))
+			if(this.GetState(NElementStateMasks.m_iStateShouldTunnelPropertyChanged))
                 this.TunelPropertyChanged(sender, e);
 		}
 		/// <summary>
@@ -1181,13 +1186,13 @@ namespace Nevron.UI
 			// The base handles mouse up only when this container holds capture. Mouse up is then
 			// always forwarded to the captured element, even when the pointer is over another
 			// child.
-			if(NElementManager.CapturedElement == this)
+			if(NElementManager.CaptureElement == this)
 			{
 				base.ProcessMouseUp (e);
 			}
 
 			Point pt = new Point(e.NativeArgs.X, e.NativeArgs.Y);
-			INUIElement capture = NElementManager.CapturedElement as INUIElement;
+			INUIElement capture = NElementManager.CaptureElement as INUIElement;
 			if(capture == null)
 				return;
 
@@ -1214,7 +1219,7 @@ namespace Nevron.UI
             // is frozen. m_LatestMouseChild is set only if nothing was tracked yet.
             if (e.NativeArgs.Button != MouseButtons.None)
             {
-                INUIElement capture = NElementManager.CapturedElement as INUIElement;
+                INUIElement capture = NElementManager.CaptureElement as INUIElement;
                 // forward the mouse event
                 if (GetContainsCapture() && capture != null && capture != this)
                 {
@@ -1237,7 +1242,7 @@ namespace Nevron.UI
 
 			// The child's own mouse-entered flag decides between enter and move. A child that
 			// missed its enter, for example after a capture, therefore still gets one.
-			bool bMouseEntered = ((INUINode)child).GetState(NUINodeStates.m_iStateMouseEntered);
+			bool bMouseEntered = ((INUINode)child).GetState(NElementStateMasks.m_iStateMouseEntered);
 
 			if(child == m_LatestMouseChild)
 			{
@@ -1280,7 +1285,7 @@ namespace Nevron.UI
 			if(m_LatestMouseChild == null)
 			{
 				// With no tracked child, a leave is passed on only to a captured descendant.
-				INMouseInputElement captured = NElementManager.CapturedElement;
+				INMouseInputElement captured = NElementManager.CaptureElement;
 				if (captured == null || captured == this)
 					return;
 				// if the captured element is a child of ours - call the mouse leave event
@@ -1438,11 +1443,11 @@ namespace Nevron.UI
 		{
 			get
 			{
-				return this.GetState(NUINodeStates.m_iStateShouldTunnelPropertyChanging);
+				return this.GetState(NElementStateMasks.m_iStateShouldTunnelPropertyChanging);
 			}
 			set
 			{
-				this.SetState(NUINodeStates.m_iStateShouldTunnelPropertyChanging, value);
+				this.SetNodeState(NElementStateMasks.m_iStateShouldTunnelPropertyChanging, value);
 			}
 		}
 		/// <summary>
@@ -1455,11 +1460,11 @@ namespace Nevron.UI
 		{
 			get
 			{
-				return this.GetState(NUINodeStates.m_iStateShouldTunnelPropertyChanged);
+				return this.GetState(NElementStateMasks.m_iStateShouldTunnelPropertyChanged);
 			}
 			set
 			{
-				this.SetState(NUINodeStates.m_iStateShouldTunnelPropertyChanged, value);
+				this.SetNodeState(NElementStateMasks.m_iStateShouldTunnelPropertyChanged, value);
 			}
 		}
 		/// <summary>
@@ -1470,13 +1475,13 @@ namespace Nevron.UI
 		{
 			get
 			{
-				return this.GetState(NUINodeStates.m_iStateClipChildren);
+				return this.GetState(NElementStateMasks.m_iStateClipChildren);
 			}
 			set
 			{
-				if(this.GetState(NUINodeStates.m_iStateClipChildren) == value) 
+				if(this.GetState(NElementStateMasks.m_iStateClipChildren) == value) 
 					return;
-				this.SetState(NUINodeStates.m_iStateClipChildren, value);
+				this.SetNodeState(NElementStateMasks.m_iStateClipChildren, value);
 				Invalidate();
 			}
 		}
@@ -1489,11 +1494,11 @@ namespace Nevron.UI
 		{
 			get 
 			{
-				return this.GetState(NUINodeStates.m_iStateAutoLayout);
+				return this.GetState(NElementStateMasks.m_iStateAutoLayout);
 			}
 			set 
 			{
-				this.SetState(NUINodeStates.m_iStateAutoLayout, value);
+				this.SetNodeState(NElementStateMasks.m_iStateAutoLayout, value);
 			}
 		}
 		/// <summary>
@@ -1504,7 +1509,7 @@ namespace Nevron.UI
 		{
 			get
 			{
-				return m_iSuspendCount > 0 || m_iLayoutSuspended > 0;
+				return m_SuspendCount > 0 || m_iLayoutSuspended > 0;
 			}
 		}
 		/// <summary>
@@ -1583,7 +1588,7 @@ namespace Nevron.UI
 		/// </summary>
 		protected virtual bool ShouldSerializeShouldTunnelPropertyChanging()
 		{
-			return this.GetState(NUINodeStates.m_iStateShouldTunnelPropertyChanging);
+			return this.GetState(NElementStateMasks.m_iStateShouldTunnelPropertyChanging);
 		}
 		/// <summary>
 		/// Called to determine if the ShouldTunnelPropertyChanged should be serialized.
@@ -1591,7 +1596,7 @@ namespace Nevron.UI
 		protected virtual bool ShouldSerializeShouldTunnelPropertyChanged()
 		{
 			// Serialized only when it differs from the default of true.
-			return !this.GetState(NUINodeStates.m_iStateShouldTunnelPropertyChanged);
+			return !this.GetState(NElementStateMasks.m_iStateShouldTunnelPropertyChanged);
 		}
 		/// <summary>
 		/// Called to determine if the ClipChildren should be serialized.
@@ -1599,7 +1604,7 @@ namespace Nevron.UI
 		/// <returns></returns>
 		protected virtual bool ShouldSerializeClipChildren()
 		{
-			return this.GetState(NUINodeStates.m_iStateClipChildren);
+			return this.GetState(NElementStateMasks.m_iStateClipChildren);
 		}
 		/// <summary>
 		/// Called to determine if the AutoLayout should be serialized.
@@ -1607,7 +1612,7 @@ namespace Nevron.UI
 		/// <returns></returns>
 		protected virtual bool ShouldSerializeAutoLayout()
 		{
-			return this.GetState(NUINodeStates.m_iStateAutoLayout);
+			return this.GetState(NElementStateMasks.m_iStateAutoLayout);
 		}
 
 		#endregion

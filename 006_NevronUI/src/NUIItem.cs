@@ -14,9 +14,9 @@ namespace Nevron.UI
 		{
 			// Layout is requested only when the dirty state really changes, so repeated calls with
 			// the same value do nothing.
-			if (m_States[StateBits.m_iStatePrefferedSizeDirty] != value)
+			if (m_State[NElementStateMasks.m_iStatePrefferedSizeDirty] != value)
 			{
-				m_States[StateBits.m_iStatePrefferedSizeDirty] = value;
+				m_State[NElementStateMasks.m_iStatePrefferedSizeDirty] = value;
 
 				RequestLayout();
 			}
@@ -36,7 +36,7 @@ namespace Nevron.UI
 			get
 			{
 				bool bHasValue = false;
-				object value = m_Properties.GetValue(PropertyIds.PropItemStyle, out bHasValue);
+				object value = m_Properties.GetValue(PropertyConstants.ItemStyle, out bHasValue);
 				if (bHasValue)
 				{
 					return (ItemStyle)value;
@@ -44,7 +44,7 @@ namespace Nevron.UI
 
 				if (m_PropertySource != null)
 				{
-					object obj = m_PropertySource.GetProperty(PropertyIds.PropItemStyle);
+					object obj = m_PropertySource.GetProperty(PropertyConstants.ItemStyle);
 
 					if (obj is ItemStyle)
 					{
@@ -79,13 +79,13 @@ namespace Nevron.UI
 				// Default values are removed rather than stored, so the store holds only overrides
 				// and the value is inherited again from the source.
 				if (value == ItemStyle.Default || value == ItemStyle.ImageAndText)
-					m_Properties.Remove(PropertyIds.PropItemStyle);
+					m_Properties.Remove(PropertyConstants.ItemStyle);
 				else
-					m_Properties.SetValue(PropertyIds.PropItemStyle, value);
+					m_Properties.SetValue(PropertyConstants.ItemStyle, value);
 
 				OnItemStyleChanged(EventArgs.Empty);
 
-				OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropItemStyle, PropertyIds.PropItemStyle));
+				OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropItemStyle, PropertyConstants.ItemStyle));
 			}
 		}
 
@@ -101,7 +101,7 @@ namespace Nevron.UI
 			get
 			{
 				bool bHasValue = false;
-				object value = m_Properties.GetValue(PropertyIds.PropAlpha, out bHasValue);
+				object value = m_Properties.GetValue(PropertyConstants.ImageAlpha, out bHasValue);
 				if (bHasValue)
 				{
 					return (float)value;
@@ -109,7 +109,7 @@ namespace Nevron.UI
 
 				if (m_PropertySource != null)
 				{
-					value = m_PropertySource.GetProperty(PropertyIds.PropAlpha);
+					value = m_PropertySource.GetProperty(PropertyConstants.ImageAlpha);
 
 					if (value is float)
 					{
@@ -135,11 +135,11 @@ namespace Nevron.UI
 				// Storing 1 removes the local value. The item then falls back to the source's
 				// alpha, which may not be 1.
 				if (fValue == 1f)
-					m_Properties.Remove(PropertyIds.PropAlpha);
+					m_Properties.Remove(PropertyConstants.ImageAlpha);
 				else
-					m_Properties.SetValue(PropertyIds.PropAlpha, fValue);
+					m_Properties.SetValue(PropertyConstants.ImageAlpha, fValue);
 
-				OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropAlpha, PropertyIds.PropAlpha));
+				OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropAlpha, PropertyConstants.ImageAlpha));
 			}
 		}
 
@@ -151,7 +151,7 @@ namespace Nevron.UI
 			get
 			{
 				bool bHasValue = false;
-				object value = m_Properties.GetValue(PropertyIds.PropGrayScale, out bHasValue);
+				object value = m_Properties.GetValue(PropertyConstants.ImageGrayScale, out bHasValue);
 				if (bHasValue)
 				{
 					return (bool)value;
@@ -159,7 +159,7 @@ namespace Nevron.UI
 
 				if (m_PropertySource != null)
 				{
-					value = m_PropertySource.GetProperty(PropertyIds.PropGrayScale);
+					value = m_PropertySource.GetProperty(PropertyConstants.ImageGrayScale);
 
 					if (value is bool)
 					{
@@ -183,11 +183,11 @@ namespace Nevron.UI
 
 				bool bValue = (bool)e.NewValue;
 				if (!bValue)
-					m_Properties.Remove(PropertyIds.PropGrayScale);
+					m_Properties.Remove(PropertyConstants.ImageGrayScale);
 				else
-					m_Properties.SetValue(PropertyIds.PropGrayScale, bValue);
+					m_Properties.SetValue(PropertyConstants.ImageGrayScale, bValue);
 
-				OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropGrayScale, PropertyIds.PropGrayScale));
+				OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropGrayScale, PropertyConstants.ImageGrayScale));
 			}
 		}
 
@@ -199,7 +199,7 @@ namespace Nevron.UI
 			get
 			{
 				bool bHasValue = false;
-				object value = m_Properties.GetValue(PropertyIds.PropTreatAsOneEntity, out bHasValue);
+				object value = m_Properties.GetValue(PropertyConstants.TreatAsOneEntity, out bHasValue);
 				if (bHasValue)
 				{
 					return (bool)value;
@@ -207,7 +207,7 @@ namespace Nevron.UI
 
 				if (m_PropertySource != null)
 				{
-					value = m_PropertySource.GetProperty(PropertyIds.PropTreatAsOneEntity);
+					value = m_PropertySource.GetProperty(PropertyConstants.TreatAsOneEntity);
 
 					if (value is bool)
 					{
@@ -233,11 +233,11 @@ namespace Nevron.UI
 				// Setting true clears the local value, so a source value of false takes effect
 				// again.
 				if (bValue)
-					m_Properties.Remove(PropertyIds.PropTreatAsOneEntity);
+					m_Properties.Remove(PropertyConstants.TreatAsOneEntity);
 				else
-					m_Properties.SetValue(PropertyIds.PropTreatAsOneEntity, bValue);
+					m_Properties.SetValue(PropertyConstants.TreatAsOneEntity, bValue);
 
-				OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropTreatAsOneEntity, PropertyIds.PropTreatAsOneEntity));
+				OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropTreatAsOneEntity, PropertyConstants.TreatAsOneEntity));
 			}
 		}
 
@@ -249,7 +249,7 @@ namespace Nevron.UI
 			get
 			{
 				bool bHasValue = false;
-				object value = m_Properties.GetValue(PropertyIds.PropAutoPaintImage, out bHasValue);
+				object value = m_Properties.GetValue(PropertyConstants.AutoPaintImage, out bHasValue);
 				if (bHasValue)
 				{
 					return (bool)value;
@@ -257,7 +257,7 @@ namespace Nevron.UI
 
 				if (m_PropertySource != null)
 				{
-					value = m_PropertySource.GetProperty(PropertyIds.PropAutoPaintImage);
+					value = m_PropertySource.GetProperty(PropertyConstants.AutoPaintImage);
 
 					if (value is bool)
 					{
@@ -281,11 +281,11 @@ namespace Nevron.UI
 
 				bool bValue = (bool)e.NewValue;
 				if (bValue)
-					m_Properties.Remove(PropertyIds.PropAutoPaintImage);
+					m_Properties.Remove(PropertyConstants.AutoPaintImage);
 				else
-					m_Properties.SetValue(PropertyIds.PropAutoPaintImage, bValue);
+					m_Properties.SetValue(PropertyConstants.AutoPaintImage, bValue);
 
-				OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropAutoPaintImage, PropertyIds.PropAutoPaintImage));
+				OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropAutoPaintImage, PropertyConstants.AutoPaintImage));
 			}
 		}
 
@@ -298,7 +298,7 @@ namespace Nevron.UI
 			get
 			{
 				bool bHasValue = false;
-				object value = m_Properties.GetValue(PropertyIds.PropAutoPaintText, out bHasValue);
+				object value = m_Properties.GetValue(PropertyConstants.AutoPaintText, out bHasValue);
 				if (bHasValue)
 				{
 					return (bool)value;
@@ -306,7 +306,7 @@ namespace Nevron.UI
 
 				if (m_PropertySource != null)
 				{
-					value = m_PropertySource.GetProperty(PropertyIds.PropAutoPaintText);
+					value = m_PropertySource.GetProperty(PropertyConstants.AutoPaintText);
 
 					if (value is bool)
 					{
@@ -330,11 +330,11 @@ namespace Nevron.UI
 
 				bool bValue = (bool)e.NewValue;
 				if (bValue)
-					m_Properties.Remove(PropertyIds.PropAutoPaintText);
+					m_Properties.Remove(PropertyConstants.AutoPaintText);
 				else
-					m_Properties.SetValue(PropertyIds.PropAutoPaintText, bValue);
+					m_Properties.SetValue(PropertyConstants.AutoPaintText, bValue);
 
-				OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropAutoPaintText, PropertyIds.PropAutoPaintText));
+				OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropAutoPaintText, PropertyConstants.AutoPaintText));
 			}
 		}
 
@@ -346,7 +346,7 @@ namespace Nevron.UI
 			get
 			{
 				bool bHasValue = false;
-				object value = m_Properties.GetValue(PropertyIds.PropImageAlign, out bHasValue);
+				object value = m_Properties.GetValue(PropertyConstants.ImageAlign, out bHasValue);
 				if (bHasValue)
 				{
 					return (ContentAlignment)value;
@@ -354,7 +354,7 @@ namespace Nevron.UI
 
 				if (m_PropertySource != null)
 				{
-					value = m_PropertySource.GetProperty(PropertyIds.PropImageAlign);
+					value = m_PropertySource.GetProperty(PropertyConstants.ImageAlign);
 
 					if (value is ContentAlignment)
 					{
@@ -378,11 +378,11 @@ namespace Nevron.UI
 
 				ContentAlignment eValue = (ContentAlignment)e.NewValue;
 				if (eValue == ContentAlignment.MiddleCenter)
-					m_Properties.Remove(PropertyIds.PropImageAlign);
+					m_Properties.Remove(PropertyConstants.ImageAlign);
 				else
-					m_Properties.SetValue(PropertyIds.PropImageAlign, eValue);
+					m_Properties.SetValue(PropertyConstants.ImageAlign, eValue);
 
-				OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropImageAlign, PropertyIds.PropImageAlign));
+				OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropImageAlign, PropertyConstants.ImageAlign));
 			}
 		}
 
@@ -394,7 +394,7 @@ namespace Nevron.UI
 			get
 			{
 				bool bHasValue = false;
-				object value = m_Properties.GetValue(PropertyIds.PropTextOrientation, out bHasValue);
+				object value = m_Properties.GetValue(PropertyConstants.TextOrientation, out bHasValue);
 				if (bHasValue)
 				{
 					return (TextOrientation)value;
@@ -402,12 +402,12 @@ namespace Nevron.UI
 
 				if (m_PropertySource != null)
 				{
-					value = m_PropertySource.GetProperty(PropertyIds.PropTextOrientation);
+					value = m_PropertySource.GetProperty(PropertyConstants.TextOrientation);
 
 					if (value is TextOrientation)
 					{
 						TextOrientation eValue = (TextOrientation)value;
-						if (eValue != TextOrientation.Default)
+						if (eValue != TextOrientation.Automatic)
 						{
 							return eValue;
 						}
@@ -432,12 +432,12 @@ namespace Nevron.UI
 
 				// Both Default and Horizontal clear the local value, so the getter can return
 				// Default only if a source supplies it.
-				if(eValue == TextOrientation.Default || eValue == TextOrientation.Horizontal)
-					m_Properties.Remove(PropertyIds.PropTextOrientation);
+				if(eValue == TextOrientation.Automatic || eValue == TextOrientation.Horizontal)
+					m_Properties.Remove(PropertyConstants.TextOrientation);
 				else
-					m_Properties.SetValue(PropertyIds.PropTextOrientation, eValue);
+					m_Properties.SetValue(PropertyConstants.TextOrientation, eValue);
 
-				OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropTextOrientation, PropertyIds.PropTextOrientation));
+				OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropTextOrientation, PropertyConstants.TextOrientation));
 			}
 		}
 
@@ -449,7 +449,7 @@ namespace Nevron.UI
 			get
 			{
 				bool bHasValue = false;
-				object value = m_Properties.GetValue(PropertyIds.PropText, out bHasValue);
+				object value = m_Properties.GetValue(PropertyConstants.Text, out bHasValue);
 				if (bHasValue)
 				{
 					return (string)value;
@@ -457,7 +457,7 @@ namespace Nevron.UI
 
 				if (m_PropertySource != null)
 				{
-					return m_PropertySource.GetProperty(PropertyIds.PropText) as string;
+					return m_PropertySource.GetProperty(PropertyConstants.Text) as string;
 				}
 
 				return null;
@@ -475,11 +475,11 @@ namespace Nevron.UI
 					return;
 
 				if (e.NewValue == null)
-					m_Properties.Remove(PropertyIds.PropText);
+					m_Properties.Remove(PropertyConstants.Text);
 				else
-					m_Properties.SetValue(PropertyIds.PropText, (string)e.NewValue);
+					m_Properties.SetValue(PropertyConstants.Text, (string)e.NewValue);
 
-				OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropText, PropertyIds.PropText));
+				OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropText, PropertyConstants.Text));
 			}
 		}
 
@@ -491,7 +491,7 @@ namespace Nevron.UI
 			get
 			{
 				bool bHasValue = false;
-				object value = m_Properties.GetValue(PropertyIds.PropTooltipText, out bHasValue);
+				object value = m_Properties.GetValue(PropertyConstants.TooltipText, out bHasValue);
 				if (bHasValue)
 				{
 					return (string)value;
@@ -499,7 +499,7 @@ namespace Nevron.UI
 
 				if (m_PropertySource != null)
 				{
-					return m_PropertySource.GetProperty(PropertyIds.PropTooltipText) as string;
+					return m_PropertySource.GetProperty(PropertyConstants.TooltipText) as string;
 				}
 
 				return null;
@@ -517,11 +517,11 @@ namespace Nevron.UI
 					return;
 
 				if (e.NewValue == null)
-					m_Properties.Remove(PropertyIds.PropTooltipText);
+					m_Properties.Remove(PropertyConstants.TooltipText);
 				else
-					m_Properties.SetValue(PropertyIds.PropTooltipText, (string)e.NewValue);
+					m_Properties.SetValue(PropertyConstants.TooltipText, (string)e.NewValue);
 
-				OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropTooltipText, PropertyIds.PropTooltipText));
+				OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropTooltipText, PropertyConstants.TooltipText));
 			}
 		}
 
@@ -533,7 +533,7 @@ namespace Nevron.UI
 			get
 			{
 				bool bHasValue = false;
-				object value = m_Properties.GetValue(PropertyIds.PropTextAlign, out bHasValue);
+				object value = m_Properties.GetValue(PropertyConstants.TextAlign, out bHasValue);
 				if (bHasValue)
 				{
 					return (ContentAlignment)value;
@@ -541,7 +541,7 @@ namespace Nevron.UI
 
 				if (m_PropertySource != null)
 				{
-					value = m_PropertySource.GetProperty(PropertyIds.PropTextAlign);
+					value = m_PropertySource.GetProperty(PropertyConstants.TextAlign);
 
 					if (value is ContentAlignment)
 					{
@@ -565,11 +565,11 @@ namespace Nevron.UI
 
 				ContentAlignment eValue = (ContentAlignment)e.NewValue;
 				if (eValue == ContentAlignment.MiddleCenter)
-					m_Properties.Remove(PropertyIds.PropTextAlign);
+					m_Properties.Remove(PropertyConstants.TextAlign);
 				else
-					m_Properties.SetValue(PropertyIds.PropTextAlign, eValue);
+					m_Properties.SetValue(PropertyConstants.TextAlign, eValue);
 
-				OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropTextAlign, PropertyIds.PropTextAlign));
+				OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropTextAlign, PropertyConstants.TextAlign));
 			}
 		}
 
@@ -581,7 +581,7 @@ namespace Nevron.UI
 			get
 			{
 				bool bHasValue = false;
-				object value = m_Properties.GetValue(PropertyIds.PropContentAlign, out bHasValue);
+				object value = m_Properties.GetValue(PropertyConstants.ContentAlign, out bHasValue);
 				if (bHasValue)
 				{
 					return (ContentAlignment)value;
@@ -589,7 +589,7 @@ namespace Nevron.UI
 
 				if (m_PropertySource != null)
 				{
-					value = m_PropertySource.GetProperty(PropertyIds.PropContentAlign);
+					value = m_PropertySource.GetProperty(PropertyConstants.ContentAlign);
 
 					if (value is ContentAlignment)
 					{
@@ -613,11 +613,11 @@ namespace Nevron.UI
 
 				ContentAlignment eValue = (ContentAlignment)e.NewValue;
 				if (eValue == ContentAlignment.MiddleLeft)
-					m_Properties.Remove(PropertyIds.PropContentAlign);
+					m_Properties.Remove(PropertyConstants.ContentAlign);
 				else
-					m_Properties.SetValue(PropertyIds.PropContentAlign, eValue);
+					m_Properties.SetValue(PropertyConstants.ContentAlign, eValue);
 
-				OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropContentAlign, PropertyIds.PropContentAlign));
+				OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropContentAlign, PropertyConstants.ContentAlign));
 			}
 		}
 
@@ -629,7 +629,7 @@ namespace Nevron.UI
 			get
 			{
 				bool bHasValue = false;
-				object value = m_Properties.GetValue(PropertyIds.PropImageTextRelation, out bHasValue);
+				object value = m_Properties.GetValue(PropertyConstants.ImageTextRelation, out bHasValue);
 				if (bHasValue)
 				{
 					return (ImageTextRelation)value;
@@ -637,7 +637,7 @@ namespace Nevron.UI
 
 				if (m_PropertySource != null)
 				{
-					value = m_PropertySource.GetProperty(PropertyIds.PropImageTextRelation);
+					value = m_PropertySource.GetProperty(PropertyConstants.ImageTextRelation);
 
 					if (value is ImageTextRelation)
 					{
@@ -668,11 +668,11 @@ namespace Nevron.UI
 				// Automatic clears the local value, and the getter never returns Automatic; with
 				// no override it gives ImageBeforeText.
 				if (eValue == ImageTextRelation.Automatic)
-					m_Properties.Remove(PropertyIds.PropImageTextRelation);
+					m_Properties.Remove(PropertyConstants.ImageTextRelation);
 				else
-					m_Properties.SetValue(PropertyIds.PropImageTextRelation, eValue);
+					m_Properties.SetValue(PropertyConstants.ImageTextRelation, eValue);
 
-				OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropImageTextRelation, PropertyIds.PropImageTextRelation));
+				OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropImageTextRelation, PropertyConstants.ImageTextRelation));
 			}
 		}
 
@@ -684,7 +684,7 @@ namespace Nevron.UI
 			get
 			{
 				bool bHasValue = false;
-				object value = m_Properties.GetValue(PropertyIds.PropFont, out bHasValue);
+				object value = m_Properties.GetValue(PropertyConstants.Font, out bHasValue);
 				if (bHasValue)
 				{
 					return (Font)value;
@@ -694,7 +694,7 @@ namespace Nevron.UI
 
 				if (m_PropertySource != null)
 				{
-					font = m_PropertySource.GetProperty(PropertyIds.PropFont) as Font;
+					font = m_PropertySource.GetProperty(PropertyConstants.Font) as Font;
 					if (font != null)
 					{
 						return font;
@@ -725,11 +725,11 @@ namespace Nevron.UI
 
 				Font fontValue = (Font)e.NewValue;
 				if (fontValue == null)
-					m_Properties.Remove(PropertyIds.PropFont);
+					m_Properties.Remove(PropertyConstants.Font);
 				else
-					m_Properties.SetValue(PropertyIds.PropFont, fontValue);
+					m_Properties.SetValue(PropertyConstants.Font, fontValue);
 
-				OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropFont, PropertyIds.PropFont));
+				OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropFont, PropertyConstants.Font));
 			}
 		}
 
@@ -741,7 +741,7 @@ namespace Nevron.UI
 			get
 			{
 				bool bHasValue = false;
-				object value = m_Properties.GetValue(PropertyIds.PropForeColor, out bHasValue);
+				object value = m_Properties.GetValue(PropertyConstants.ForeColor, out bHasValue);
 				if (bHasValue)
 				{
 					return (Color)value;
@@ -749,7 +749,7 @@ namespace Nevron.UI
 
 				if (m_PropertySource != null)
 				{
-					value = m_PropertySource.GetProperty(PropertyIds.PropForeColor);
+					value = m_PropertySource.GetProperty(PropertyConstants.ForeColor);
 
 					if (value is Color)
 					{
@@ -783,11 +783,11 @@ namespace Nevron.UI
 				// Color.Empty clears the override so the colour comes from the source or host
 				// again.
 				if (valueColor == Color.Empty)
-					m_Properties.Remove(PropertyIds.PropForeColor);
+					m_Properties.Remove(PropertyConstants.ForeColor);
 				else
-					m_Properties.SetValue(PropertyIds.PropForeColor, valueColor);
+					m_Properties.SetValue(PropertyConstants.ForeColor, valueColor);
 
-				OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropForeColor, PropertyIds.PropForeColor));
+				OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropForeColor, PropertyConstants.ForeColor));
 			}
 		}
 
@@ -799,7 +799,7 @@ namespace Nevron.UI
 			get
 			{
 				bool bHasValue = false;
-				object value = m_Properties.GetValue(PropertyIds.PropBackColor, out bHasValue);
+				object value = m_Properties.GetValue(PropertyConstants.BackColor, out bHasValue);
 				if (bHasValue)
 				{
 					return (Color)value;
@@ -807,7 +807,7 @@ namespace Nevron.UI
 
 				if (m_PropertySource != null)
 				{
-					value = m_PropertySource.GetProperty(PropertyIds.PropBackColor);
+					value = m_PropertySource.GetProperty(PropertyConstants.BackColor);
 
 					if (value is Color)
 					{
@@ -837,11 +837,11 @@ namespace Nevron.UI
 
 				Color valueColor = (Color)e.NewValue;
 				if (valueColor == Color.Empty)
-					m_Properties.Remove(PropertyIds.PropBackColor);
+					m_Properties.Remove(PropertyConstants.BackColor);
 				else
-					m_Properties.SetValue(PropertyIds.PropBackColor, valueColor);
+					m_Properties.SetValue(PropertyConstants.BackColor, valueColor);
 
-				OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropBackColor, PropertyIds.PropBackColor));
+				OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropBackColor, PropertyConstants.BackColor));
 			}
 		}
 
@@ -853,7 +853,7 @@ namespace Nevron.UI
 			get
 			{
 				bool bHasValue = false;
-				object value = m_Properties.GetValue(PropertyIds.PropTextRenderMode, out bHasValue);
+				object value = m_Properties.GetValue(PropertyConstants.TextRenderMode, out bHasValue);
 				if (bHasValue)
 				{
 					return (TextRenderMode)value;
@@ -861,7 +861,7 @@ namespace Nevron.UI
 
 				if (m_PropertySource != null)
 				{
-					value = m_PropertySource.GetProperty(PropertyIds.PropTextRenderMode);
+					value = m_PropertySource.GetProperty(PropertyConstants.TextRenderMode);
 
 					if (value is TextRenderMode)
 					{
@@ -885,12 +885,12 @@ namespace Nevron.UI
 
 				TextRenderMode eValue = (TextRenderMode)e.NewValue;
 
-				if(eValue == TextRenderMode.Default)
-					m_Properties.Remove(PropertyIds.PropTextRenderMode);
+				if(eValue == TextRenderMode.Gdi)
+					m_Properties.Remove(PropertyConstants.TextRenderMode);
 				else
-					m_Properties.SetValue(PropertyIds.PropTextRenderMode, eValue);
+					m_Properties.SetValue(PropertyConstants.TextRenderMode, eValue);
 
-				OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropTextRenderMode, PropertyIds.PropTextRenderMode));
+				OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropTextRenderMode, PropertyConstants.TextRenderMode));
 			}
 		}
 
@@ -903,7 +903,7 @@ namespace Nevron.UI
 			get
 			{
 				bool bHasValue = false;
-				object value = m_Properties.GetValue(PropertyIds.PropTextRenderingHint, out bHasValue);
+				object value = m_Properties.GetValue(PropertyConstants.TextRenderingHint, out bHasValue);
 				if (bHasValue)
 				{
 					return (TextRenderingHint)value;
@@ -911,7 +911,7 @@ namespace Nevron.UI
 
 				if (m_PropertySource != null)
 				{
-					value = m_PropertySource.GetProperty(PropertyIds.PropTextRenderingHint);
+					value = m_PropertySource.GetProperty(PropertyConstants.TextRenderingHint);
 
 					if (value is TextRenderingHint)
 					{
@@ -936,11 +936,11 @@ namespace Nevron.UI
 				TextRenderingHint eValue = (TextRenderingHint)e.NewValue;
 
 				if (eValue == TextRenderingHint.SystemDefault)
-					m_Properties.Remove(PropertyIds.PropTextRenderingHint);
+					m_Properties.Remove(PropertyConstants.TextRenderingHint);
 				else
-					m_Properties.SetValue(PropertyIds.PropTextRenderingHint, eValue);
+					m_Properties.SetValue(PropertyConstants.TextRenderingHint, eValue);
 
-				OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropTextRenderingHint, PropertyIds.PropTextRenderingHint));
+				OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropTextRenderingHint, PropertyConstants.TextRenderingHint));
 			}
 		}
 		
@@ -957,7 +957,7 @@ namespace Nevron.UI
 			get
 			{
 				bool bHasValue = false;
-				object value = m_Properties.GetValue(PropertyIds.PropImage, out bHasValue);
+				object value = m_Properties.GetValue(PropertyConstants.Image, out bHasValue);
 				if (bHasValue)
 				{
 					return (Image)value;
@@ -965,7 +965,7 @@ namespace Nevron.UI
 
 				if (m_PropertySource != null)
 				{
-					return m_PropertySource.GetProperty(PropertyIds.PropImage) as Image;
+					return m_PropertySource.GetProperty(PropertyConstants.Image) as Image;
 				}
 
 				return null;
@@ -983,11 +983,11 @@ namespace Nevron.UI
 					return;
 
 				if (e.NewValue == null)
-					m_Properties.Remove(PropertyIds.PropImage);
+					m_Properties.Remove(PropertyConstants.Image);
 				else
-					m_Properties.SetValue(PropertyIds.PropImage, (Image)e.NewValue);
+					m_Properties.SetValue(PropertyConstants.Image, (Image)e.NewValue);
 
-				OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropImage, PropertyIds.PropImage));
+				OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropImage, PropertyConstants.Image));
 			}
 		}
 
@@ -1000,7 +1000,7 @@ namespace Nevron.UI
 			get
 			{
 				bool bHasValue = false;
-				object value = m_Properties.GetValue(PropertyIds.PropImageIndex, out bHasValue);
+				object value = m_Properties.GetValue(PropertyConstants.ImageIndex, out bHasValue);
 				if (bHasValue)
 				{
 					return (int)value;
@@ -1008,7 +1008,7 @@ namespace Nevron.UI
 
 				if (m_PropertySource != null)
 				{
-					value = m_PropertySource.GetProperty(PropertyIds.PropImageIndex);
+					value = m_PropertySource.GetProperty(PropertyConstants.ImageIndex);
 
 					if (value is int)
 					{
@@ -1032,11 +1032,11 @@ namespace Nevron.UI
 
 				int nValue = (int)e.NewValue;
 				if (nValue == -1)
-					m_Properties.Remove(PropertyIds.PropImageIndex);
+					m_Properties.Remove(PropertyConstants.ImageIndex);
 				else
-					m_Properties.SetValue(PropertyIds.PropImageIndex, nValue);
+					m_Properties.SetValue(PropertyConstants.ImageIndex, nValue);
 
-				OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropImageIndex, PropertyIds.PropImageIndex));
+				OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropImageIndex, PropertyConstants.ImageIndex));
 			}
 		}
 
@@ -1050,7 +1050,7 @@ namespace Nevron.UI
 			get
 			{
 				bool bHasValue = false;
-				object value = m_Properties.GetValue(PropertyIds.PropImageTextSpacing, out bHasValue);
+				object value = m_Properties.GetValue(PropertyConstants.ImageTextSpacing, out bHasValue);
 				if (bHasValue)
 				{
 					return (int)value;
@@ -1058,7 +1058,7 @@ namespace Nevron.UI
 
 				if (m_PropertySource != null)
 				{
-					value = m_PropertySource.GetProperty(PropertyIds.PropImageTextSpacing);
+					value = m_PropertySource.GetProperty(PropertyConstants.ImageTextSpacing);
 
 					if (value is int)
 					{
@@ -1083,11 +1083,11 @@ namespace Nevron.UI
 				// stored.
 				int nValue = Math.Max(0, (int)e.NewValue);
 				if (nValue == 4)
-					m_Properties.Remove(PropertyIds.PropImageTextSpacing);
+					m_Properties.Remove(PropertyConstants.ImageTextSpacing);
 				else
-					m_Properties.SetValue(PropertyIds.PropImageTextSpacing, nValue);
+					m_Properties.SetValue(PropertyConstants.ImageTextSpacing, nValue);
 
-				OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropImageTextSpacing, PropertyIds.PropImageTextSpacing));
+				OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropImageTextSpacing, PropertyConstants.ImageTextSpacing));
 			}
 		}
 
@@ -1100,7 +1100,7 @@ namespace Nevron.UI
 			get
 			{
 				bool bHasValue = false;
-				object value = m_Properties.GetValue(PropertyIds.PropImageList, out bHasValue);
+				object value = m_Properties.GetValue(PropertyConstants.ImageList, out bHasValue);
 				if (bHasValue)
 				{
 					return (ImageList)value;
@@ -1108,7 +1108,7 @@ namespace Nevron.UI
 
 				if (m_PropertySource != null)
 				{
-					return m_PropertySource.GetProperty(PropertyIds.PropImageList) as ImageList;
+					return m_PropertySource.GetProperty(PropertyConstants.ImageList) as ImageList;
 				}
 
 				return null;
@@ -1126,11 +1126,11 @@ namespace Nevron.UI
 					return;
 
 				if (e.NewValue == null)
-					m_Properties.Remove(PropertyIds.PropImageList);
+					m_Properties.Remove(PropertyConstants.ImageList);
 				else
-					m_Properties.SetValue(PropertyIds.PropImageList, (ImageList)e.NewValue);
+					m_Properties.SetValue(PropertyConstants.ImageList, (ImageList)e.NewValue);
 
-				OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropImageList, PropertyIds.PropImageList));
+				OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropImageList, PropertyConstants.ImageList));
 			}
 		}
 
@@ -1143,7 +1143,7 @@ namespace Nevron.UI
 			get
 			{
 				bool bHasValue = false;
-				object value = m_Properties.GetValue(PropertyIds.PropImageSize, out bHasValue);
+				object value = m_Properties.GetValue(PropertyConstants.ImageSize, out bHasValue);
 				if (bHasValue)
 				{
 					return (Size)value;
@@ -1151,7 +1151,7 @@ namespace Nevron.UI
 
 				if (m_PropertySource != null)
 				{
-					value = m_PropertySource.GetProperty(PropertyIds.PropImageSize);
+					value = m_PropertySource.GetProperty(PropertyConstants.ImageSize);
 
 					if (value is Size)
 					{
@@ -1175,11 +1175,11 @@ namespace Nevron.UI
 
 				Size valueSize = (Size)e.NewValue;
 				if (valueSize == DefaultImageSize)
-					m_Properties.Remove(PropertyIds.PropImageSize);
+					m_Properties.Remove(PropertyConstants.ImageSize);
 				else
-					m_Properties.SetValue(PropertyIds.PropImageSize, valueSize);
+					m_Properties.SetValue(PropertyConstants.ImageSize, valueSize);
 
-				OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropImageSize, PropertyIds.PropImageSize));
+				OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropImageSize, PropertyConstants.ImageSize));
 			}
 		}
 
@@ -1192,7 +1192,7 @@ namespace Nevron.UI
 			get
 			{
 				bool bHasValue = false;
-				object value = m_Properties.GetValue(PropertyIds.PropImageSizeMode, out bHasValue);
+				object value = m_Properties.GetValue(PropertyConstants.ImageSizeMode, out bHasValue);
 				if (bHasValue)
 				{
 					return (ImageSizeMode)value;
@@ -1200,7 +1200,7 @@ namespace Nevron.UI
 
 				if (m_PropertySource != null)
 				{
-					value = m_PropertySource.GetProperty(PropertyIds.PropImageSizeMode);
+					value = m_PropertySource.GetProperty(PropertyConstants.ImageSizeMode);
 					if (value is ImageSizeMode)
 					{
 						return (ImageSizeMode)value;
@@ -1226,11 +1226,11 @@ namespace Nevron.UI
 				// Automatic clears the local value, and with no override the getter returns None,
 				// so the two are not the same.
 				if (eValue == ImageSizeMode.Automatic)
-					m_Properties.Remove(PropertyIds.PropImageSizeMode);
+					m_Properties.Remove(PropertyConstants.ImageSizeMode);
 				else
-					m_Properties.SetValue(PropertyIds.PropImageSizeMode, eValue);
+					m_Properties.SetValue(PropertyConstants.ImageSizeMode, eValue);
 
-				OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropImageSizeMode, PropertyIds.PropImageSizeMode));
+				OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropImageSizeMode, PropertyConstants.ImageSizeMode));
 			}
 		}
 		
@@ -1244,7 +1244,7 @@ namespace Nevron.UI
 			get
 			{
 				bool bHasValue = false;
-				object value = m_Properties.GetValue(PropertyIds.PropMinimumTextSize, out bHasValue);
+				object value = m_Properties.GetValue(PropertyConstants.MinimumTextSize, out bHasValue);
 				if (bHasValue)
 				{
 					return (Size)value;
@@ -1252,7 +1252,7 @@ namespace Nevron.UI
 
 				if (m_PropertySource != null)
 				{
-					value = m_PropertySource.GetProperty(PropertyIds.PropMinimumTextSize);
+					value = m_PropertySource.GetProperty(PropertyConstants.MinimumTextSize);
 
 					if (value is Size)
 					{
@@ -1276,11 +1276,11 @@ namespace Nevron.UI
 
 				Size valueSize = (Size)e.NewValue;
 				if (valueSize == Size.Empty)
-					m_Properties.Remove(PropertyIds.PropMinimumTextSize);
+					m_Properties.Remove(PropertyConstants.MinimumTextSize);
 				else
-					m_Properties.SetValue(PropertyIds.PropMinimumTextSize, valueSize);
+					m_Properties.SetValue(PropertyConstants.MinimumTextSize, valueSize);
 
-				OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropMinimumTextSize, PropertyIds.PropMinimumTextSize));
+				OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropMinimumTextSize, PropertyConstants.MinimumTextSize));
 			}
 		}
 
@@ -1292,7 +1292,7 @@ namespace Nevron.UI
 			get
 			{
 				bool bHasValue = false;
-				object value = m_Properties.GetValue(PropertyIds.PropSourceRect, out bHasValue);
+				object value = m_Properties.GetValue(PropertyConstants.ImageSourceRect, out bHasValue);
 				if (bHasValue)
 				{
 					return (Rectangle)value;
@@ -1300,7 +1300,7 @@ namespace Nevron.UI
 
 				if (m_PropertySource != null)
 				{
-					value = m_PropertySource.GetProperty(PropertyIds.PropSourceRect);
+					value = m_PropertySource.GetProperty(PropertyConstants.ImageSourceRect);
 
 					if (value is Rectangle)
 					{
@@ -1324,11 +1324,11 @@ namespace Nevron.UI
 
 				Rectangle valueRect = (Rectangle)e.NewValue;
 				if (valueRect == Rectangle.Empty)
-					m_Properties.Remove(PropertyIds.PropSourceRect);
+					m_Properties.Remove(PropertyConstants.ImageSourceRect);
 				else
-					m_Properties.SetValue(PropertyIds.PropSourceRect, valueRect);
+					m_Properties.SetValue(PropertyConstants.ImageSourceRect, valueRect);
 
-				OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropSourceRect, PropertyIds.PropSourceRect));
+				OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropSourceRect, PropertyConstants.ImageSourceRect));
 			}
 		}
 
@@ -1347,7 +1347,7 @@ namespace Nevron.UI
 			get
 			{
 				bool bHasValue = false;
-				object value = m_Properties.GetValue(PropertyIds.PropGdiTextFormat, out bHasValue);
+				object value = m_Properties.GetValue(PropertyConstants.GdiTextFormat, out bHasValue);
 				if (bHasValue)
 				{
 					return (NGdiTextFormat)value;
@@ -1355,7 +1355,7 @@ namespace Nevron.UI
 
 				if (m_PropertySource != null)
 				{
-					value = m_PropertySource.GetProperty(PropertyIds.PropGdiTextFormat);
+					value = m_PropertySource.GetProperty(PropertyConstants.GdiTextFormat);
 
 					if (value is NGdiTextFormat)
 					{
@@ -1379,11 +1379,11 @@ namespace Nevron.UI
 
 				NGdiTextFormat format = (NGdiTextFormat)e.NewValue;
 				if (format == NGdiTextFormat.Default)
-					m_Properties.Remove(PropertyIds.PropGdiTextFormat);
+					m_Properties.Remove(PropertyConstants.GdiTextFormat);
 				else
-					m_Properties.SetValue(PropertyIds.PropGdiTextFormat, format);
+					m_Properties.SetValue(PropertyConstants.GdiTextFormat, format);
 
-				OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropGdiTextFormat, PropertyIds.PropGdiTextFormat));
+				OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropGdiTextFormat, PropertyConstants.GdiTextFormat));
 			}
 		}
 
@@ -1397,7 +1397,7 @@ namespace Nevron.UI
 			get
 			{
 				bool bHasValue = false;
-				object value = m_Properties.GetValue(PropertyIds.PropGdiPlusTextFormat, out bHasValue);
+				object value = m_Properties.GetValue(PropertyConstants.GdiPlusTextFormat, out bHasValue);
 				if (bHasValue)
 				{
 					return (NGdiPlusTextFormat)value;
@@ -1405,7 +1405,7 @@ namespace Nevron.UI
 
 				if (m_PropertySource != null)
 				{
-					value = m_PropertySource.GetProperty(PropertyIds.PropGdiPlusTextFormat);
+					value = m_PropertySource.GetProperty(PropertyConstants.GdiPlusTextFormat);
 
 					if (value is NGdiPlusTextFormat)
 					{
@@ -1429,11 +1429,11 @@ namespace Nevron.UI
 
 				NGdiPlusTextFormat format = (NGdiPlusTextFormat)e.NewValue;
 				if (format == NGdiPlusTextFormat.Empty)
-					m_Properties.Remove(PropertyIds.PropGdiPlusTextFormat);
+					m_Properties.Remove(PropertyConstants.GdiPlusTextFormat);
 				else
-					m_Properties.SetValue(PropertyIds.PropGdiPlusTextFormat, format);
+					m_Properties.SetValue(PropertyConstants.GdiPlusTextFormat, format);
 
-				OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropGdiPlusTextFormat, PropertyIds.PropGdiPlusTextFormat));
+				OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropGdiPlusTextFormat, PropertyConstants.GdiPlusTextFormat));
 			}
 		}
 		#endregion
@@ -1489,7 +1489,7 @@ namespace Nevron.UI
 			get
 			{
 				bool bHasValue = false;
-				object value = m_Properties.GetValue(PropertyIds.PropParagraphAlign, out bHasValue);
+				object value = m_Properties.GetValue(PropertyConstants.ParagraphAlign, out bHasValue);
 				if (bHasValue)
 				{
 					return (Nevron.GraphicsCore.ParagraphAlignment)value;
@@ -1497,7 +1497,7 @@ namespace Nevron.UI
 
 				if (m_PropertySource != null)
 				{
-					value = m_PropertySource.GetProperty(PropertyIds.PropParagraphAlign);
+					value = m_PropertySource.GetProperty(PropertyConstants.ParagraphAlign);
 					if (value is Nevron.GraphicsCore.ParagraphAlignment)
 					{
 						return (Nevron.GraphicsCore.ParagraphAlignment)value;
@@ -1521,11 +1521,11 @@ namespace Nevron.UI
 				Nevron.GraphicsCore.ParagraphAlignment eValue = (Nevron.GraphicsCore.ParagraphAlignment)e.NewValue;
 
 				if (eValue == Nevron.GraphicsCore.ParagraphAlignment.Center)
-					m_Properties.Remove(PropertyIds.PropParagraphAlign);
+					m_Properties.Remove(PropertyConstants.ParagraphAlign);
 				else
-					m_Properties.SetValue(PropertyIds.PropParagraphAlign, eValue);
+					m_Properties.SetValue(PropertyConstants.ParagraphAlign, eValue);
 
-				OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropParagraphAlign, PropertyIds.PropParagraphAlign));
+				OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropParagraphAlign, PropertyConstants.ParagraphAlign));
 			}
 		}
 		#endregion
@@ -1580,7 +1580,7 @@ namespace Nevron.UI
 		{
 			// This rebuilds the cache from the shared measurement graphics when it is dirty, so
 			// the image bounds can be read before the item has painted.
-			if (m_States[StateBits.m_iStateRenderCacheDirty])
+			if (m_State[NElementStateMasks.m_iStateRenderCacheDirty])
 			{
 				m_RenderCache = GetRenderCache(NGdiCache.MeasurementGraphics);
 			}
@@ -1606,7 +1606,7 @@ namespace Nevron.UI
 		public virtual NUIItemRenderCache GetRenderCache(System.Drawing.Graphics g)
 		{
 			// check for cache dirty and recalc if necessary
-			if (m_States[StateBits.m_iStateRenderCacheDirty])
+			if (m_State[NElementStateMasks.m_iStateRenderCacheDirty])
 			{
 				// When no layout object has been assigned, the shared default layout computes the
 				// cache, so assigning LayoutHelper is optional.
@@ -1615,7 +1615,7 @@ namespace Nevron.UI
 
 				// The dirty flag is cleared only after the layout has filled the cache, so a call
 				// made before then recomputes it.
-				m_States[StateBits.m_iStateRenderCacheDirty] = false;
+				m_State[NElementStateMasks.m_iStateRenderCacheDirty] = false;
 			}
 
 			//updates the image if it has an active animation
@@ -1695,7 +1695,7 @@ namespace Nevron.UI
 			{
 				case TextRenderMode.Gdi:
 				{
-					int dwTextFormatFlags = m_RenderCache.GdiTextFormat.Flags;
+					int dwTextFormatFlags = m_RenderCache.GdiTextFormat.FormatMask;
 					NTextRenderer.DrawText(g, font, textBounds, text, foreColor, dwTextFormatFlags, eTextOrientation);
 					return;
 				}
@@ -1809,7 +1809,7 @@ namespace Nevron.UI
 		{
 			// The animating flag lets repeated calls with the same value return at once, so the
 			// handler is never registered twice with ImageAnimator.
-			if (animate == m_States[StateBits.m_iStateAnimating])
+			if (animate == m_State[NElementStateMasks.m_iStateAnimating])
 			{
 				return;
 			}
@@ -1835,7 +1835,7 @@ namespace Nevron.UI
 			}
 			// The flag is left unchanged when there is no cached image, so a later call can still
 			// start animation once an image appears.
-			m_States[StateBits.m_iStateAnimating] = animate;
+			m_State[NElementStateMasks.m_iStateAnimating] = animate;
 
 		}
 
@@ -1882,7 +1882,7 @@ namespace Nevron.UI
 			{
 				case TextRenderMode.Gdi:
 				{
-					retSize = Nevron.UI.NTextRenderer.MeasureText(g, bounds, strText, Font, GdiTextFormat.Flags);
+					retSize = Nevron.UI.NTextRenderer.MeasureText(g, bounds, strText, Font, GdiTextFormat.FormatMask);
 					break;
 				}
 				case TextRenderMode.GdiPlus:
@@ -1935,7 +1935,7 @@ namespace Nevron.UI
 
 		public override void UpdatePartStateInfo()
 		{
-			m_PartStateInfo.StateId = StateIdFromItemState(m_ItemState);
+			m_PartStateInfo.StateId = StateIdFromItemState(_ItemState);
 
 			base.UpdatePartStateInfo();
 		}
@@ -1957,7 +1957,7 @@ namespace Nevron.UI
 			m_TextMargins.UpdateReferences(this);
 
 			// Auto layout is switched off for this item.
-			m_States[StateBits.m_iStateAutoLayout] = false;
+			m_State[NElementStateMasks.m_iStateAutoLayout] = false;
 			m_CachedSize = Size.Empty;
 
 			// The handler is created once and kept, so StopAnimate can remove the same delegate
@@ -1973,11 +1973,11 @@ namespace Nevron.UI
 			{
 				// Changes to these properties are reported as refresh properties; all others go to
 				// the base class.
-				case PropertyIds.PropImage:
-				case PropertyIds.PropImageList:
-				case PropertyIds.PropImageIndex:
-				case PropertyIds.PropAlpha:
-				case PropertyIds.PropText:
+				case PropertyConstants.Image:
+				case PropertyConstants.ImageList:
+				case PropertyConstants.ImageIndex:
+				case PropertyConstants.ImageAlpha:
+				case PropertyConstants.Text:
 					return true;
 			}
 
@@ -2026,7 +2026,7 @@ namespace Nevron.UI
 		internal void Animate()
 		{
 			// Animation runs only while the item is enabled, visible and has a cached image.
-			bool lAnimate = this.Enabled && this.m_States[StateBits.m_iStateVisible] && m_RenderCache.Image != null;
+			bool lAnimate = this.Enabled && this.m_State[NElementStateMasks.m_iStateVisible] && m_RenderCache.Image != null;
 			Animate(lAnimate);
 		}
 
@@ -2060,138 +2060,138 @@ namespace Nevron.UI
 
 		protected virtual bool ShouldSerializeImage()
 		{
-			return m_Properties.Contains(PropertyIds.PropImage);
+			return m_Properties.Contains(PropertyConstants.Image);
 		}
 
 		protected virtual bool ShouldSerializeAutoPaintImage()
 		{
-			return m_Properties.Contains(PropertyIds.PropAutoPaintImage);
+			return m_Properties.Contains(PropertyConstants.AutoPaintImage);
 		}
 
 		protected virtual bool ShouldSerializeAutoPaintText()
 		{
-			return m_Properties.Contains(PropertyIds.PropAutoPaintText);
+			return m_Properties.Contains(PropertyConstants.AutoPaintText);
 		}
 
 		protected virtual bool ShouldSerializeImageList()
 		{
-			return m_Properties.Contains(PropertyIds.PropImageList);
+			return m_Properties.Contains(PropertyConstants.ImageList);
 		}
 
 		protected virtual bool ShouldSerializeImageSize()
 		{
-			return m_Properties.Contains(PropertyIds.PropImageSize);
+			return m_Properties.Contains(PropertyConstants.ImageSize);
 		}
 
 		protected virtual bool ShouldSerializeImageSizeMode()
 		{
-			return m_Properties.Contains(PropertyIds.PropImageSizeMode);
+			return m_Properties.Contains(PropertyConstants.ImageSizeMode);
 		}
 
 		protected virtual bool ShouldSerializeMinimumTextSize()
 		{
-			return this.m_Properties.Contains(PropertyIds.PropMinimumTextSize);
+			return this.m_Properties.Contains(PropertyConstants.MinimumTextSize);
 		}
 
 		protected virtual bool ShouldSerializeImageSourceRect()
 		{
-			return this.m_Properties.Contains(PropertyIds.PropSourceRect);
+			return this.m_Properties.Contains(PropertyConstants.ImageSourceRect);
 		}
 
 		protected virtual bool ShouldSerializeGdiTextFormat()
 		{
 			// This compares flags rather than checking the store, so a format held in the store
 			// with default flags is not serialized.
-			return this.GdiTextFormat.Flags != NGdiTextFormat.Default.Flags;
+			return this.GdiTextFormat.FormatMask != NGdiTextFormat.Default.FormatMask;
 		}
 
 		protected virtual bool ShouldSerializeImageGrayScale()
 		{
-			return m_Properties.Contains(PropertyIds.PropGrayScale);
+			return m_Properties.Contains(PropertyConstants.ImageGrayScale);
 		}
 
 		protected virtual bool ShouldSerializeTreatAsOneEntity()
 		{
-			return m_Properties.Contains(PropertyIds.PropTreatAsOneEntity);
+			return m_Properties.Contains(PropertyConstants.TreatAsOneEntity);
 		}
 
 		protected virtual bool ShouldSerializeImageWrapMode()
 		{
-			return m_Properties.Contains(PropertyIds.PropWrapMode);
+			return m_Properties.Contains(PropertyConstants.ImageWrapMode);
 		}
 
 		protected virtual bool ShouldSerializeImageAlign()
 		{
-			return m_Properties.Contains(PropertyIds.PropImageAlign);
+			return m_Properties.Contains(PropertyConstants.ImageAlign);
 		}
 
 		protected virtual bool ShouldSerializeTextOrientation()
 		{
-			return m_Properties.Contains(PropertyIds.PropTextOrientation);
+			return m_Properties.Contains(PropertyConstants.TextOrientation);
 		}
 
 		protected virtual bool ShouldSerializeText()
 		{
-			return m_Properties.Contains(PropertyIds.PropText);
+			return m_Properties.Contains(PropertyConstants.Text);
 		}
 
 		protected virtual bool ShouldSerializeTooltipText()
 		{
-			return m_Properties.Contains(PropertyIds.PropTooltipText);
+			return m_Properties.Contains(PropertyConstants.TooltipText);
 		}
 
 		protected virtual bool ShouldSerializeTextAlign()
 		{
-			return m_Properties.Contains(PropertyIds.PropTextAlign);
+			return m_Properties.Contains(PropertyConstants.TextAlign);
 		}
 
 		protected virtual bool ShouldSerializeContentAlign()
 		{
-			return m_Properties.Contains(PropertyIds.PropContentAlign);
+			return m_Properties.Contains(PropertyConstants.ContentAlign);
 		}
 
 		protected virtual bool ShouldSerializeFont()
 		{
-			return m_Properties.Contains(PropertyIds.PropFont);
+			return m_Properties.Contains(PropertyConstants.Font);
 		}
 
 		protected virtual bool ShouldSerializeForeColor()
 		{
-			return m_Properties.Contains(PropertyIds.PropForeColor);
+			return m_Properties.Contains(PropertyConstants.ForeColor);
 		}
 
 		protected virtual bool ShouldSerializeBackColor()
 		{
-			return m_Properties.Contains(PropertyIds.PropBackColor);
+			return m_Properties.Contains(PropertyConstants.BackColor);
 		}
 
 		protected virtual bool ShouldSerializeItemStyle()
 		{
-			return m_Properties.Contains(PropertyIds.PropItemStyle);
+			return m_Properties.Contains(PropertyConstants.ItemStyle);
 		}
 
 		protected virtual bool ShouldSerializeTextRenderMode()
 		{
-			return m_Properties.Contains(PropertyIds.PropTextRenderMode);
+			return m_Properties.Contains(PropertyConstants.TextRenderMode);
 		}
 
 		protected virtual bool ShouldSerializeImageIndex()
 		{
-			return m_Properties.Contains(PropertyIds.PropImageIndex);
+			return m_Properties.Contains(PropertyConstants.ImageIndex);
 		}
 		protected virtual bool ShouldSerializeImageTextSpacing()
 		{
-			return m_Properties.Contains(PropertyIds.PropImageTextSpacing);
+			return m_Properties.Contains(PropertyConstants.ImageTextSpacing);
 		}
 
 		protected virtual bool ShouldSerializeImageTextRelation()
 		{
-			return m_Properties.Contains(PropertyIds.PropImageTextRelation);
+			return m_Properties.Contains(PropertyConstants.ImageTextRelation);
 		}
 
 		protected virtual bool ShouldSerializeImageAlpha()
 		{
-			return m_Properties.Contains(PropertyIds.PropAlpha);
+			return m_Properties.Contains(PropertyConstants.ImageAlpha);
 		}
 
 		protected virtual bool ShouldSerializeTextMargins()
@@ -2200,12 +2200,12 @@ namespace Nevron.UI
 		}
 		protected virtual bool ShouldSerializeParagraphAlign()
 		{
-			return m_Properties.Contains(PropertyIds.PropParagraphAlign);
+			return m_Properties.Contains(PropertyConstants.ParagraphAlign);
 		}
 
 		protected virtual bool ShouldSerializeTextRenderingHint()
 		{
-			return m_Properties.Contains(PropertyIds.PropTextRenderingHint);
+			return m_Properties.Contains(PropertyConstants.TextRenderingHint);
 		}
 
 		#endregion
@@ -2216,6 +2216,7 @@ namespace Nevron.UI
 		#region Fields
         internal ItemStyle m_ItemStyle = ItemStyle.Default;
 		internal NUIItemLayout m_Layout = null;
+		internal INPropertyMaster m_PropertySource;
 		internal EventHandler m_ImageFrameChangedEH;
 		internal NUIItemRenderCache m_RenderCache;
 		internal NPadding m_TextMargins = null;

@@ -38,7 +38,7 @@ namespace Nevron.UI
 			_ItemState = state;
 
 			// update state info
-			StateInfo.StateId = StateIdFromItemState(state);
+			m_PartStateInfo.StateId = StateIdFromItemState(state);
 			Invalidate();
 		}
 		/// <summary>
@@ -166,8 +166,8 @@ namespace Nevron.UI
 		{
 			// Marked dirty before the base call so handlers raised by the base already see stale
 			// caches flagged.
-			this[StatePrefferedSizeDirty] = true;
-			this[StateRenderCacheDirty] = true;
+			m_State[NElementStateMasks.m_iStatePrefferedSizeDirty] = true;
+			m_State[NElementStateMasks.m_iStateRenderCacheDirty] = true;
 
 			base.OnBoundsChanged (e, mask);
 		}

@@ -19,6 +19,7 @@ namespace Nevron.UI
 		/// </summary>
 		public NUINode()
 		{
+			m_State[NElementStateMasks.m_iStateConstructing] = false;
 		}
 
 		/// <summary>
@@ -287,7 +288,9 @@ namespace Nevron.UI
 			m_State = new BitVector32();
 
 			//set default state
-			m_State[NUIStateConstants.m_iStateShouldBubblePropertyChanged] = true;
+			m_State[NElementStateMasks.m_iStateShouldBubblePropertyChanged] = true;
+			// The node counts as constructing until the constructor has run all InitializeDefault overrides.
+			m_State[NElementStateMasks.m_iStateConstructing] = true;
 			
 			m_Properties = new NSequentialPropertyStorage();
 		}
@@ -320,7 +323,7 @@ namespace Nevron.UI
 		{
 			// Bubbling of the changing notification is opt-in. InitializeDefault leaves this flag
 			// cleared, which matches the DefaultValue(false) on ShouldBubblePropertyChanging.
-			if (m_State[NUIStateConstants.m_iStateShouldBubblePropertyChanging])
+			if (m_State[NElementStateMasks.m_iStateShouldBubblePropertyChanging])
 			{
 				BubblePropertyChanging(this, e);
 			}
@@ -328,7 +331,7 @@ namespace Nevron.UI
 			// The handler of the parent chain can mark the event as handled. This node's own
 			// PropertyChanging subscribers are then skipped, so bubbling always happens before
 			// local notification.
-			if (e.IsHandled == true)
+			if (e.Cancel == true)
 				return;
 
 			NPropertyChangingEventHandler eventHandler = Events[EVENT_ON_PROPERTY_CHANGING] as NPropertyChangingEventHandler;
@@ -342,22 +345,20 @@ namespace Nevron.UI
 		protected virtual void OnPropertyChanged(NPropertyChangedEventArgs e)
 		{
 			//set dirtiness
-			m_State[NUIStateConstants.m_iStatePrefferedSizeDirty] = true;
+			m_State[NElementStateMasks.m_iStatePrefferedSizeDirty] = true;
 			// Every property change marks the preferred size and the render cache dirty. This
 			// happens before any handler runs, so handlers that measure or render see the node as
 			// dirty.
-			m_State[NUIStateConstants.m_iStateRenderCacheDirty] = true;
+			m_State[NElementStateMasks.m_iStateRenderCacheDirty] = true;
 
 			// This flag is set to true in InitializeDefault, so changed notifications bubble to
 			// the parent container by default.
-			if (m_State[NUIStateConstants.m_iStateShouldBubblePropertyChanged])
+			if (m_State[NElementStateMasks.m_iStateShouldBubblePropertyChanged])
 			{
 				BubblePropertyChanged(this, e);
 			}
 
-			// This reads m_Events while OnPropertyChanging reads Events. Both look up handlers by
-			// the same static key object.
-			NPropertyChangedEventHandler eventHandler = m_Events[EVENT_ON_PROPERTY_CHANGED] as NPropertyChangedEventHandler;
+			NPropertyChangedEventHandler eventHandler = Events[EVENT_ON_PROPERTY_CHANGED] as NPropertyChangedEventHandler;
 			if (eventHandler != null)
 				eventHandler(this, e);
 		}
@@ -395,11 +396,11 @@ namespace Nevron.UI
 		{
 			get
 			{ 
-				return m_State[NUIStateConstants.m_iStateShouldBubblePropertyChanging]; 
+				return m_State[NElementStateMasks.m_iStateShouldBubblePropertyChanging]; 
 			}
 			set
 			{ 
-				m_State[NUIStateConstants.m_iStateShouldBubblePropertyChanging] = value;
+				m_State[NElementStateMasks.m_iStateShouldBubblePropertyChanging] = value;
 			}
 		}
 
@@ -412,11 +413,11 @@ namespace Nevron.UI
 		{
 			get
 			{
-				return m_State[NUIStateConstants.m_iStateShouldBubblePropertyChanged]; 
+				return m_State[NElementStateMasks.m_iStateShouldBubblePropertyChanged]; 
 			}
 			set
 			{ 
-				m_State[NUIStateConstants.m_iStateShouldBubblePropertyChanged] = value;
+				m_State[NElementStateMasks.m_iStateShouldBubblePropertyChanged] = value;
 			}
 		}
 		#endregion
@@ -440,6 +441,22 @@ namespace Nevron.UI
 		/// </summary>
 		[NonSerialized]
 		internal int m_SuspendCount;
+
+		/// <summary>
+		/// The node's event handlers, created on first use
+		/// </summary>
+		protected EventHandlerList Events
+		{
+			get
+			{
+				if (m_EventHandlers == null)
+					m_EventHandlers = new EventHandlerList();
+				return m_EventHandlers;
+			}
+		}
+
+		[NonSerialized]
+		private EventHandlerList m_EventHandlers;
 
 		/// <summary>
 		/// A reference to this node's parent
@@ -674,10 +691,10 @@ namespace Nevron.UI
 		public virtual void OnAttributePropertyChanged(string attributeFullName, string propertyName)
 		{
 			//mark the element dirty
-			m_State[NUIStateConstants.m_iStatePrefferedSizeDirty] = true;
+			m_State[NElementStateMasks.m_iStatePrefferedSizeDirty] = true;
 			// An attribute change dirties layout and rendering like a property change does. It is
 			// reported only to the direct parent and does not raise PropertyChanged.
-			m_State[NUIStateConstants.m_iStateRenderCacheDirty] = true;
+			m_State[NElementStateMasks.m_iStateRenderCacheDirty] = true;
 
 			//propagate the event
 			NUIElementBase uiNodeParent = m_Parent as NUIElementBase;

@@ -36,7 +36,7 @@ namespace Nevron.UI
 		/// <summary>
 		/// Paints the element
 		/// </summary>
-		public override void Paint(l11lIlIIll device, NRectangleF rect)
+		public override void Paint(NGraphicsDevice device, NRectangleF rect)
 		{
 			// get the input stroke style
 			NStrokeStyle strokeStyle = device.StrokeStyle;
@@ -72,7 +72,7 @@ namespace Nevron.UI
 			// draw stroke
 			device.StrokeStyle = strokeStyle;
 
-			l111IlIl1I painter = device.Painter;
+			NPainter painter = device.Painter;
 
 			float left = rect.X;
 			float top = rect.Y;

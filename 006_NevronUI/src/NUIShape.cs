@@ -1,6 +1,5 @@
 using System.Drawing.Drawing2D;
 using Nevron.Dom;
-using Nevron.GraphicsCore.Styles;
 using Nevron.GraphicsCore.Shapes;
 using Nevron.GraphicsCore;
 

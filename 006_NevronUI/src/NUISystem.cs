@@ -216,7 +216,7 @@ namespace Nevron.UI
 
 		public static Point GetCenterScreenLocation(Size size)
 		{
-			Rectangle r = NThemeManager.Instance.ScreenRect;
+			Rectangle r = NThemeManager.Instance.VirtualScreen;
 
 			// Centred inside the screen rectangle's size only; its left and top are not added.
 			int x = (r.Width - size.Width) / 2;

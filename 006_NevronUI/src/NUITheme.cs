@@ -118,7 +118,7 @@ namespace Nevron.UI
 		/// device unchanged.
 		/// </summary>
 		public static void UpdateDevice(
-			NGraphics device,
+			NGraphicsDevice device,
 			NUIStyle style)
 		{
 			if (device == null || style == null)
@@ -139,7 +139,7 @@ namespace Nevron.UI
 		protected internal System.Drawing.Graphics m_CurrGraphics;
 		protected internal NUIStyle m_CurrStyle;
 		protected internal NUIStyle m_CurrLocalStyle;
-		protected internal NGraphics m_Device;
+		protected internal NGraphicsDevice m_Device;
 		protected internal System.Drawing.Rectangle m_CurrBounds;
 		protected internal System.Drawing.Rectangle m_CurrShapeBounds;
 		protected internal NPaintContext m_CurrContext;
@@ -277,7 +277,7 @@ namespace Nevron.UI
             }
 
             // get the bounds
-            Rectangle bounds = m_CurrItem.m_TextLayoutInfo.TextBounds;
+            Rectangle bounds = m_CurrItem.m_RenderCache.TextBounds;
 
             // if no bounds just return
             if (bounds.Width == 0 || bounds.Height == 0)
@@ -294,7 +294,7 @@ namespace Nevron.UI
             }
 
             Font font = m_CurrItem.Font;
-            string text = m_CurrItem.m_TextLayoutInfo.Text;
+            string text = m_CurrItem.m_RenderCache.Text;
             TextOrientation orientation = m_CurrItem.TextOrientation;
 
             // get the correct render type
@@ -302,7 +302,7 @@ namespace Nevron.UI
             {
                 case TextRenderMode.Gdi:
                 {
-                    int uFormat = m_CurrItem.GdiTextFormat.Flags;
+                    int uFormat = m_CurrItem.GdiTextFormat.FormatMask;
                     NTextRenderer.DrawText(m_CurrGraphics, font, bounds, text, outlineColor, uFormat, orientation);
                     return;
                 }

@@ -54,9 +54,9 @@ namespace Nevron.UI
 				// any thumb is added.
 				int iMinHeight = 2*this.ButtonHeight;
 				
-				if (this.m_wndThumb.Visible)
+				if (this.m_ThumbElement.Visible)
 				{
-					iMinHeight += m_iThumbHeightMin;
+					iMinHeight += m_MinThumbSize;
 				}
 				
 				Size minSize = new Size(m_iMinButtonHeight, iMinHeight);
@@ -81,7 +81,7 @@ namespace Nevron.UI
 		{
 			// The shaft is the layout rectangle minus one button height at the top and one at the
 			// bottom. A bar shorter than two buttons gives a negative shaft height.
-			Rectangle ret = this.m_LayoutRectangle;
+			Rectangle ret = this.m_Bounds;
 
 			int iButtonHeith = this.ButtonHeight;
 			return new Rectangle(
@@ -100,8 +100,8 @@ namespace Nevron.UI
 			base.InitializeDefault ();
 			
 			this.m_Orientation = Orientation.Vertical;
-			this.m_wndUpButton.m_Direction = Direction.Top;
-			this.m_wndDownButton.m_Direction = Direction.Bottom;
+			this.m_FirstButtonElement.m_Direction = Direction.Top;
+			this.m_SecondButtonElement.m_Direction = Direction.Bottom;
 			
 		}
 		#endregion
@@ -114,7 +114,7 @@ namespace Nevron.UI
 		{
 			get 
 			{
-				return new Size(m_LayoutRectangle.Width, this.ButtonHeight);
+				return new Size(m_Bounds.Width, this.ButtonHeight);
 			}
 		}
 		/// <summary>
@@ -124,15 +124,15 @@ namespace Nevron.UI
 		protected override void LayoutButtons()
 		{
 			Size size = this.ButtonSize;
-			m_wndUpButton.m_LayoutRectangle = new Rectangle(
-				m_LayoutRectangle.Left, 
-				m_LayoutRectangle.Top,
+			m_FirstButtonElement.m_Bounds = new Rectangle(
+				m_Bounds.Left, 
+				m_Bounds.Top,
 				size.Width,
 				size.Height);
-			m_wndDownButton.m_LayoutRectangle = new Rectangle(
-				m_LayoutRectangle.Left,
-				m_LayoutRectangle.Bottom - size.Height, 
-				m_LayoutRectangle.Width,
+			m_SecondButtonElement.m_Bounds = new Rectangle(
+				m_Bounds.Left,
+				m_Bounds.Bottom - size.Height, 
+				m_Bounds.Width,
 				size.Height);
 		}
 		#endregion
@@ -173,7 +173,7 @@ namespace Nevron.UI
 
 			// The grab offset inside the thumb is removed, so dragging keeps the thumb in the same
 			// place under the cursor instead of snapping its top to the pointer.
-			devicePos -= (availableRect.Top + m_ptThumbOffset.Y);
+			devicePos -= (availableRect.Top + m_ThumbMouseOffset.Y);
 
 			float fAvailableShaft = (float)rectB.Height;
 			
@@ -208,13 +208,13 @@ namespace Nevron.UI
 			// rounded and clamped size.
 			this.m_ThumbSizeLogical = fAvailableShaft/fRange;
 			
-			int iThumbHeight = (int)Utilities.Round(this.m_ThumbSizeLogical);
+			int iThumbHeight = (int)NMath.Round(this.m_ThumbSizeLogical);
 			// The thumb is capped at the shaft length, then raised to the minimum, so the minimum
-			// wins when the shaft is smaller than m_iThumbHeightMin.
+			// wins when the shaft is smaller than m_MinThumbSize.
 			iThumbHeight = Math.Min((int)Math.Round(fAvailableShaft), iThumbHeight);
-			iThumbHeight = Math.Max(m_iThumbHeightMin, iThumbHeight);
+			iThumbHeight = Math.Max(m_MinThumbSize, iThumbHeight);
 
-			return new Size(m_LayoutRectangle.Width, iThumbHeight);
+			return new Size(m_Bounds.Width, iThumbHeight);
 		}
 		#endregion
 		#region OnPropertyChanged
@@ -230,7 +230,7 @@ namespace Nevron.UI
 			{
 				// Button height changes the shaft and thumb geometry, so the bounds are
 				// recomputed.
-				case PropertyId.ButtonHeight:
+				case PropertyConstants.ButtonHeight:
 					UpdateBounds();
 					break;
 			}
@@ -254,7 +254,7 @@ namespace Nevron.UI
 				// An unset or non-int stored value falls back to the system arrow height, so the
 				// default follows system metrics.
 				bool bValid = false;
-				object obj = this.m_Properties.GetValue((int)PropertyId.ButtonHeight, out bValid);
+				object obj = this.m_Properties.GetValue((int)PropertyConstants.ButtonHeight, out bValid);
 				
 				if (bValid && ((obj is int)))
 					return (int)obj;
@@ -286,13 +286,13 @@ namespace Nevron.UI
 				// Storing the system height is the same as resetting: the entry is removed so the
 				// getter follows the system metric again.
 				if (iValue == System.Windows.Forms.SystemInformation.VerticalScrollBarArrowHeight)
-					this.m_Properties.Remove((int)PropertyId.ButtonHeight);
+					this.m_Properties.Remove((int)PropertyConstants.ButtonHeight);
 				else
-					this.m_Properties.SetValue((int)PropertyId.ButtonHeight, iValue);
+					this.m_Properties.SetValue((int)PropertyConstants.ButtonHeight, iValue);
 				
 				//fire the changed event
 				this.OnPropertyChanged(new NPropertyChangedEventArgs(
-					PropertyNames.PropButtonHeight, PropertyId.ButtonHeight));
+					PropertyNames.PropButtonHeight, PropertyConstants.ButtonHeight));
 			}
 		}
 		#endregion
@@ -300,7 +300,7 @@ namespace Nevron.UI
 		#region Serialization
 		protected virtual bool ShouldSerializeButtonWidth()
 		{
-			return this.m_Properties.Contains((int)PropertyId.ButtonWidth);
+			return this.m_Properties.Contains((int)PropertyConstants.ButtonWidth);
 		}
 		#endregion
 
@@ -340,7 +340,7 @@ namespace Nevron.UI
 		/// <returns>The bounds of the arrow.</returns>
 		public virtual Rectangle GetArrowRect()
 		{
-			Rectangle ret = this.m_LayoutRectangle;
+			Rectangle ret = this.m_Bounds;
 
 			// The arrow is fitted one pixel inside the button edge on each side.
 			ret.Inflate(-1, -1);

@@ -102,7 +102,7 @@ namespace Nevron.UI
 		public void Invalidate()
 		{
 			// Get the paint rectangle from the element
-			Rectangle bounds = this.l11lllIl1l;
+			Rectangle bounds = this.m_Bounds;
 			
 			// The invalidated area is grown by InvalidateMargin on every side, so a 10x10 element
 			// at (5,5) invalidates (3,3) with size 14x14, covering drawing that spills just past
@@ -170,7 +170,7 @@ namespace Nevron.UI
 				return style;
 
 			// The whole theme can't provide with the default style, so use the default theme
-			return NThemeManager.Instance.l1IllIlIll.GetStyle(m_PartStateInfo);					
+			return NThemeManager.Instance.CurrentTheme.GetStyle(m_PartStateInfo);					
 		}
 		/// <summary>
 		/// Gets the rectangle that encloses all stuff, painted by this element.
@@ -178,11 +178,11 @@ namespace Nevron.UI
 		/// <returns>The painting rectangle of this element, represented in client co-ordinates.</returns>
 		public virtual Rectangle GetPaintRect()
 		{
-			return this.l11lllIl1l;
+			return this.m_Bounds;
 		}
 		public virtual Rectangle GetShapePaintRect()
 		{
-			return this.l11lllIl1l;
+			return this.m_Bounds;
 		}
 		/// <summary>
 		/// Gets a bitmap representation of this element.
@@ -201,16 +201,16 @@ namespace Nevron.UI
 		{
 			// An empty width or height yields null rather than a bitmap, because a zero-sized
 			// Bitmap cannot be created.
-			if (this.l11lllIl1l.Width == 0 || this.l11lllIl1l.Height == 0)
+			if (this.m_Bounds.Width == 0 || this.m_Bounds.Height == 0)
 				return null;
 
 			// The bitmap is sized to the element and drawn at the origin, so the paint rectangle
 			// is moved to (0,0) for the duration and restored afterwards; a 40x20 element at
 			// (100,50) paints into a 40x20 bitmap at (0,0).
-			Bitmap bitmap = new Bitmap(this.l11lllIl1l.Width, this.l11lllIl1l.Height, PixelFormat.Format32bppPArgb);
+			Bitmap bitmap = new Bitmap(this.m_Bounds.Width, this.m_Bounds.Height, PixelFormat.Format32bppPArgb);
 
-			Rectangle r = this.l11lllIl1l;
-			this.l11lllIl1l = new Rectangle(0, 0, r.Width, r.Height);
+			Rectangle r = this.m_Bounds;
+			this.m_Bounds = new Rectangle(0, 0, r.Width, r.Height);
 
 			Graphics g = System.Drawing.Graphics.FromImage(bitmap);
 
@@ -234,7 +234,7 @@ namespace Nevron.UI
 
 			// The original rectangle must be put back, otherwise later painting, hit testing and
 			// invalidation would use the bitmap's origin.
-			this.l11lllIl1l = r;
+			this.m_Bounds = r;
 
 			return bitmap;
 		}
@@ -251,11 +251,11 @@ namespace Nevron.UI
 			{
 				// An element counts as painting when its own flag is set or any visual ancestor is
 				// painting.
-				if (l111I1ll1l[l111111lI1.m_iStatePainting])
+				if (m_State[NElementStateMasks.m_iStatePainting])
 					return true;
 
 				// Ask for the parent painting state
-				INVisualElement visParent = this.l1lIIIIll1 as INVisualElement;
+				INVisualElement visParent = this.ParentNode as INVisualElement;
 				if (visParent == null)
 					return false;
 				return visParent.Painting;
@@ -267,28 +267,28 @@ namespace Nevron.UI
 			get 
 			{
                 // Visible is true only when this element and every visual ancestor are visible.
-                bool bVisible = l111I1ll1l[l111111lI1.m_iStateVisible];
+                bool bVisible = m_State[NElementStateMasks.m_iStateVisible];
                 if (!bVisible)
                     return false;
-				INVisualElement visParent = this.l1lIIIIll1 as INVisualElement;
+				INVisualElement visParent = this.ParentNode as INVisualElement;
 				if (visParent == null)
 					return bVisible;
 				return visParent.Visible;
 			}
             set
 			{
-                if (l111I1ll1l[l111111lI1.m_iStateVisible] == value)
+                if (m_State[NElementStateMasks.m_iStateVisible] == value)
 					return;
 
 				NPropertyChangingEventArgs args = new NPropertyChangingEventArgs(PropertyNames.PropVisible, value);
 				this.OnPropertyChanging(args);
 				// A handler can cancel the change, and the value actually stored is the one left
 				// in the arguments, which a handler may have replaced.
-				if (args.l111II1l)
+				if (args.Cancel)
 					return;
 
-                bool bVisible = (bool)args.l1l1IlIIIl;
-                l111I1ll1l[l111111lI1.m_iStateVisible] = bVisible;
+                bool bVisible = (bool)args.NewValue;
+                m_State[NElementStateMasks.m_iStateVisible] = bVisible;
 
 				this.OnVisibleChanged(EventArgs.Empty);
 
@@ -300,11 +300,11 @@ namespace Nevron.UI
 		{
 			get 
 			{
-				return l111I1ll1l[l111111lI1.m_iStateInvalidateOnResize];
+				return m_State[NElementStateMasks.m_iStateInvalidateOnResize];
 			}
 			set 
 			{
-				l111I1ll1l[l111111lI1.m_iStateInvalidateOnResize] = value;
+				m_State[NElementStateMasks.m_iStateInvalidateOnResize] = value;
 			}
 		}
 		[Description("Gets or sets a value indicating whether the element will automatically invalidate itself when its location is changed.")]
@@ -312,22 +312,22 @@ namespace Nevron.UI
 		{
 			get 
 			{
-				return l111I1ll1l[l111111lI1.m_iStateInvalidateOnLocationChanged];
+				return m_State[NElementStateMasks.m_iStateInvalidateOnLocationChanged];
 			}
 			set 
 			{
-				l111I1ll1l[l111111lI1.m_iStateInvalidateOnLocationChanged] = value;
+				m_State[NElementStateMasks.m_iStateInvalidateOnLocationChanged] = value;
 			}
 		}
 		public event EventHandler Invalidated
 		{
 			add 
 			{
-				l1llllII.AddHandler(EventInvalidated, value);
+				Events.AddHandler(EventInvalidated, value);
 			}
 			remove 
 			{
-				l1llllII.RemoveHandler(EventInvalidated, value);
+				Events.RemoveHandler(EventInvalidated, value);
 			}
 		}
 
@@ -373,14 +373,14 @@ namespace Nevron.UI
 		{
 			get 
 			{
-				return l111I1ll1l[l111111lI1.m_iStateComposeTheme];
+				return m_State[NElementStateMasks.m_iStateComposeTheme];
 			}
 			set 
 			{
-				if (l111I1ll1l[l111111lI1.m_iStateComposeTheme] == value)
+				if (m_State[NElementStateMasks.m_iStateComposeTheme] == value)
 					return;
 
-				l111I1ll1l[l111111lI1.m_iStateComposeTheme] = value;
+				m_State[NElementStateMasks.m_iStateComposeTheme] = value;
 				this.Invalidate();
 			}
 		}
@@ -439,7 +439,7 @@ namespace Nevron.UI
 
 				NPropertyChangingEventArgs args = new NPropertyChangingEventArgs(PropertyNames.PropStyle, value);
 				this.OnPropertyChanging(args);
-				if (args.l111II1l)
+				if (args.Cancel)
 					return;
 
 				// The outgoing style is detached from this element before the new one is attached,
@@ -447,7 +447,7 @@ namespace Nevron.UI
 				if (m_Style != null)
 					m_Style.UpdateReferences(null);
 
-				m_Style = (NUIStyle)args.l1l1IlIIIl;
+				m_Style = (NUIStyle)args.NewValue;
 
 				if (m_Style != null)
 					m_Style.UpdateReferences(this);
@@ -553,11 +553,11 @@ namespace Nevron.UI
 			if (m_Theme != null)
 				return m_Theme;
 			
-			if (!l111I1ll1l[l111111lI1.m_iStateComposeTheme])
-				return NThemeManager.Instance.l1IllIlIll;
+			if (!m_State[NElementStateMasks.m_iStateComposeTheme])
+				return NThemeManager.Instance.CurrentTheme;
 
 			// Get the theme from the parent element
-			INThemable parent = this.l1lIIIIll1 as INThemable;
+			INThemable parent = this.ParentNode as INThemable;
 			if (parent != null)
 				return parent.CurrentTheme;
 			
@@ -585,7 +585,7 @@ namespace Nevron.UI
                     return renderer;
             }
 
-            renderer = NThemeManager.Instance.l1IllIlIll.GetRenderer(this.m_PartStateInfo.ClassId);
+            renderer = NThemeManager.Instance.CurrentTheme.GetRenderer(this.m_PartStateInfo.ClassId);
             if (renderer != null)
                 return renderer;
 			
@@ -604,7 +604,7 @@ namespace Nevron.UI
         {
             // The painting flag is set first so invalidations raised while caches are rebuilt are
             // ignored.
-            l111I1ll1l[l111111lI1.m_iStatePainting] = true;
+            m_State[NElementStateMasks.m_iStatePainting] = true;
 
             this.UpdateCache(g);
 
@@ -622,7 +622,7 @@ namespace Nevron.UI
 		/// </summary>
 		protected virtual void EndPaint()
         {
-            l111I1ll1l[l111111lI1.m_iStatePainting] = false;
+            m_State[NElementStateMasks.m_iStatePainting] = false;
 			// The cached style lives only for one paint pass, so the next paint resolves it again
 			// from the current state.
 			m_CachedStyle = null;
@@ -633,9 +633,9 @@ namespace Nevron.UI
 		/// </summary>
 		protected virtual void UpdateCache(Graphics g)
 		{
-            if (!l111I1ll1l[l111111lI1.m_iStateCachedThemeValid])
+            if (!m_State[NElementStateMasks.m_iStateCachedThemeValid])
                 m_CachedTheme = CacheCurrentTheme();
-            if (!l111I1ll1l[l111111lI1.m_iStateCachedRendererValid])
+            if (!m_State[NElementStateMasks.m_iStateCachedRendererValid])
                 m_CachedRenderer = CacheCurrentRenderer();
 
             m_CachedStyle = GetRenderStyle();			
@@ -647,8 +647,8 @@ namespace Nevron.UI
         {
             // Clearing the valid flags makes the next UpdateCache rebuild theme and renderer
             // instead of reusing them.
-            l111I1ll1l[l111111lI1.m_iStateCachedThemeValid] = false;
-            l111I1ll1l[l111111lI1.m_iStateCachedRendererValid] = false;
+            m_State[NElementStateMasks.m_iStateCachedThemeValid] = false;
+            m_State[NElementStateMasks.m_iStateCachedRendererValid] = false;
             m_CachedTheme = null;
             m_CachedRenderer = null;
             m_CachedStyle = null;
@@ -670,10 +670,10 @@ namespace Nevron.UI
             IN2DShape shape = m_CachedStyle.Shape;
             if (shape == null)
             {
-                shape = PredefinedShapes.GetShape(PredefinedShape.Rectangle);
+                shape = PredefinedShapes.GetShape((int)PredefinedShapes.Shapes.Rectangle);
             }
 
-            shape.Paint(NGdiCache.Device, new NRectangleF(this.l11lllIl1l));
+            shape.Paint(NGdiCache.Device, new NRectangleF(this.m_Bounds));
         }
         protected virtual void PaintContent(NPaintContext context)
         {
@@ -700,9 +700,9 @@ namespace Nevron.UI
 			// Default initialization of all of our fields
 			base.InitializeDefault();
 
-            l111I1ll1l[l111111lI1.m_iStateVisible] = true;
-            l111I1ll1l[l111111lI1.m_iStateInvalidateOnLocationChanged] = false;
-			l111I1ll1l[l111111lI1.m_iStateInvalidateOnResize] = false;
+            m_State[NElementStateMasks.m_iStateVisible] = true;
+            m_State[NElementStateMasks.m_iStateInvalidateOnLocationChanged] = false;
+			m_State[NElementStateMasks.m_iStateInvalidateOnResize] = false;
 
 			m_Style = null;
 			m_Renderer = null;
@@ -716,7 +716,7 @@ namespace Nevron.UI
 
 			// Only a parent Theme change matters here, since a composed theme and its renderer are
 			// derived from the parent.
-			if (e.l1ll1IllI1 != "Theme")
+			if (e.PropName != "Theme")
 				return;
 
 			m_CachedTheme = null;
@@ -727,38 +727,38 @@ namespace Nevron.UI
 		{
 			base.OnLocationChanged (e);
 
-			if (!l111I1ll1l[l111111lI1.m_iStateInvalidateOnLocationChanged])
+			if (!m_State[NElementStateMasks.m_iStateInvalidateOnLocationChanged])
 				return;
 				
 			// Invalidate only the old client rect
-			this.Invalidate(this.l1Il11Il11);
+			this.Invalidate(this.m_NonClampedBounds);
 			
 			// Invalidate the new client rectangle
-			this.Invalidate(this.l11lllIl1l);
+			this.Invalidate(this.m_Bounds);
 		}
 		protected override void OnResize(EventArgs e)
 		{
 			base.OnResize (e);
 
-			if (!l111I1ll1l[l111111lI1.m_iStateInvalidateOnResize])
+			if (!m_State[NElementStateMasks.m_iStateInvalidateOnResize])
 				return;
 
 			// The old rectangle needs its own invalidation only when the new rectangle does not
 			// contain it, that is when the element shrank or moved.
-			if (!this.l11lllIl1l.Contains(this.l1Il11Il11))
+			if (!this.m_Bounds.Contains(this.m_NonClampedBounds))
 			{
 				// Invalidate only the old client rect
-				this.Invalidate(this.l1Il11Il11);
+				this.Invalidate(this.m_NonClampedBounds);
 			}
 			
 			// Invalidate the new client rectangle
-			this.Invalidate(this.l11lllIl1l);
+			this.Invalidate(this.m_Bounds);
 		}
 
 		protected override void OnPropertyChanged (NPropertyChangedEventArgs e)
 		{
 			base.OnPropertyChanged (e);
-			if (this.IsRefreshProperty(e.l11I1111l1))
+			if (this.IsRefreshProperty(e.PropId))
 				this.Invalidate();
 		}
 
@@ -774,15 +774,15 @@ namespace Nevron.UI
 		}
 		protected virtual bool ShouldSerializeComposeTheme()
 		{
-			return l111I1ll1l[l111111lI1.m_iStateComposeTheme];
+			return m_State[NElementStateMasks.m_iStateComposeTheme];
 		}
 		protected virtual bool ShouldSerializeInvalidateOnResize()
 		{
-			return l111I1ll1l[l111111lI1.m_iStateInvalidateOnResize];
+			return m_State[NElementStateMasks.m_iStateInvalidateOnResize];
 		}
 		protected virtual bool ShouldSerializeInvalidateOnLocationChanged()
 		{
-			return l111I1ll1l[l111111lI1.m_iStateInvalidateOnLocationChanged];
+			return m_State[NElementStateMasks.m_iStateInvalidateOnLocationChanged];
 		}
 
 		#endregion
@@ -856,7 +856,7 @@ namespace Nevron.UI
 				return false;
 
             // Mnemonics are handled only when keyboard input is enabled and UseMnemonic is on.
-            if (!l111I1ll1l[l111111lI1.m_iStateUseMnemonic])
+            if (!m_State[NElementStateMasks.m_iStateUseMnemonic])
 				return false;
 
 			return this.ProcessMnemonicCore(key);
@@ -889,7 +889,7 @@ namespace Nevron.UI
 		/// </summary>
 		public void KillFocus()
 		{
-            l111I1ll1l[l111111lI1.m_iStateFocused] = false;
+            m_State[NElementStateMasks.m_iStateFocused] = false;
 			this.OnLostFocus(EventArgs.Empty);
 		}
 
@@ -906,7 +906,7 @@ namespace Nevron.UI
 		{
 			get 
 			{
-                return l111I1ll1l[l111111lI1.m_iStateFocused];
+                return m_State[NElementStateMasks.m_iStateFocused];
 			}
         }
 		/// <summary>
@@ -929,14 +929,14 @@ namespace Nevron.UI
 		{
 			get 
 			{
-                return l111I1ll1l[l111111lI1.m_iStateUseMnemonic];
+                return m_State[NElementStateMasks.m_iStateUseMnemonic];
 			}
 			set 
 			{
-                if (l111I1ll1l[l111111lI1.m_iStateUseMnemonic] == value)
+                if (m_State[NElementStateMasks.m_iStateUseMnemonic] == value)
 					return;
 
-                l111I1ll1l[l111111lI1.m_iStateUseMnemonic] = value;
+                m_State[NElementStateMasks.m_iStateUseMnemonic] = value;
 			}
 		}
 		/// <summary>
@@ -947,14 +947,14 @@ namespace Nevron.UI
 		{
 			get 
 			{
-                return l111I1ll1l[l111111lI1.m_iStateAllowFocus];
+                return m_State[NElementStateMasks.m_iStateAllowFocus];
 			}
 			set 
 			{
-                if (l111I1ll1l[l111111lI1.m_iStateAllowFocus] == value)
+                if (m_State[NElementStateMasks.m_iStateAllowFocus] == value)
 					return;
 
-                l111I1ll1l[l111111lI1.m_iStateAllowFocus] = value;
+                m_State[NElementStateMasks.m_iStateAllowFocus] = value;
 			}
 		}
 		/// <summary>
@@ -965,14 +965,14 @@ namespace Nevron.UI
 		{
 			get 
 			{
-                return l111I1ll1l[l111111lI1.m_iStateKeyboardInputEnabled];
+                return m_State[NElementStateMasks.m_iStateKeyboardInputEnabled];
 			}
 			set 
 			{
-                if (l111I1ll1l[l111111lI1.m_iStateKeyboardInputEnabled] == value)
+                if (m_State[NElementStateMasks.m_iStateKeyboardInputEnabled] == value)
 					return;
 
-                l111I1ll1l[l111111lI1.m_iStateKeyboardInputEnabled] = value;
+                m_State[NElementStateMasks.m_iStateKeyboardInputEnabled] = value;
 			}
 		}			
 
@@ -982,15 +982,15 @@ namespace Nevron.UI
 
 		public virtual void OnGotFocus(EventArgs e)
 		{
-			NElementManager.l11II111lI = this;
+			NElementManager.m_FocusedElement = this;
 			this.Invalidate();
 		}
 		public virtual void OnLostFocus(EventArgs e)
 		{
 			// The manager's focused element is cleared only when it is still this element, so a
 			// newer holder is not removed.
-			if (NElementManager.l11II111lI == (INKeyboardInputElement)this)
-				NElementManager.l11II111lI = null;
+			if (NElementManager.FocusedElement == (INKeyboardInputElement)this)
+				NElementManager.m_FocusedElement = null;
 			this.Invalidate();
 		}
 
@@ -1010,10 +1010,10 @@ namespace Nevron.UI
 		{
 			try
 			{
-                l111I1ll1l[l111111lI1.m_iStateFocused] = true;
+                m_State[NElementStateMasks.m_iStateFocused] = true;
 
 				// Kill the focuse of the control at present holding it
-				INKeyboardInputElement focusedElement = NElementManager.l11II111lI;
+				INKeyboardInputElement focusedElement = NElementManager.FocusedElement;
 				// The element currently recorded by the manager is told to lose focus unless it is
 				// this element, so only one element holds it.
 				if (focusedElement != this && focusedElement != null)
@@ -1054,17 +1054,17 @@ namespace Nevron.UI
 		/// </summary>
 		protected virtual bool CanInterceptKeyboardInput()
 		{
-            return l111I1ll1l[l111111lI1.m_iStateKeyboardInputEnabled];
+            return m_State[NElementStateMasks.m_iStateKeyboardInputEnabled];
 		}
 
 		protected override void InitializeDefault()
 		{
 			base.InitializeDefault ();
 
-            l111I1ll1l[l111111lI1.m_iStateAllowFocus] = true;
-            l111I1ll1l[l111111lI1.m_iStateKeyboardInputEnabled] = true;
-            l111I1ll1l[l111111lI1.m_iStateFocused] = false;
-            l111I1ll1l[l111111lI1.m_iStateUseMnemonic] = true;
+            m_State[NElementStateMasks.m_iStateAllowFocus] = true;
+            m_State[NElementStateMasks.m_iStateKeyboardInputEnabled] = true;
+            m_State[NElementStateMasks.m_iStateFocused] = false;
+            m_State[NElementStateMasks.m_iStateUseMnemonic] = true;
 		}
 
 		#endregion
@@ -1076,15 +1076,15 @@ namespace Nevron.UI
 		/// </summary>
 		protected virtual bool ShouldSerializeUseMnemonic()
 		{
-            return !l111I1ll1l[l111111lI1.m_iStateUseMnemonic];
+            return !m_State[NElementStateMasks.m_iStateUseMnemonic];
 		}
 		protected virtual bool ShouldSerializeAllowFocus()
 		{
-            return !l111I1ll1l[l111111lI1.m_iStateAllowFocus];
+            return !m_State[NElementStateMasks.m_iStateAllowFocus];
 		}
 		protected virtual bool ShouldSerializeKeyboardInputEnabled()
 		{
-            return !l111I1ll1l[l111111lI1.m_iStateKeyboardInputEnabled];
+            return !m_State[NElementStateMasks.m_iStateKeyboardInputEnabled];
 		}
 
 		#endregion

@@ -1236,7 +1236,7 @@ public virtual void OnChildContextMenuRequested(INUINode sender, NContextMenuEve
 		// The sink is notified before the child learns its parent changed. Keep this order if
 		// handlers on either side depend on it.
 		if (m_EventSinkService != null)
-			m_EventSinkService.FireNodeInserted(m_Reference, node);
+			m_EventSinkService.FireNodeInserted(this, node);
 
 		NUINode childNode = node as NUINode;
 
@@ -1260,7 +1260,7 @@ public virtual void OnChildContextMenuRequested(INUINode sender, NContextMenuEve
 	protected virtual void OnRemoved(INNode node)
 	{
 		if (m_EventSinkService != null)
-			m_EventSinkService.FireNodeRemoved(m_Reference, node);
+			m_EventSinkService.FireNodeRemoved(this, node);
 
 		NUINode childNode = node as NUINode;
 
@@ -1306,7 +1306,7 @@ public virtual void OnChildContextMenuRequested(INUINode sender, NContextMenuEve
 		// Only the moved node is reported, although SetChildIndex also moved the node it swapped
 		// with.
 		if (m_EventSinkService != null)
-			m_EventSinkService.FireNodeIndexChanged(m_Reference, node);
+			m_EventSinkService.FireNodeIndexChanged(this, node);
 	}
 #endregion
 

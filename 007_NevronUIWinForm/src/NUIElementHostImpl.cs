@@ -193,7 +193,7 @@ namespace Nevron.UI.WinForm
 			// on first contact, Move while inside and Leave on exit.
 			if(e.Button == MouseButtons.None)
 			{
-				bool contains = m_Element.GetState(NUIElement.m_iStateMouseEntered);
+				bool contains = m_Element.GetState(NElementStateMasks.m_iStateMouseEntered);
 
 				if(m_Element.HitTest(ptLocation, NHitTestContext.Default))
 				{
@@ -343,11 +343,28 @@ namespace Nevron.UI.WinForm
 			// The remembered element is focused again only if it can still take focus and is still
 			// inside the hosted tree. Otherwise the root element receives focus.
 			if (m_ElementKeyboardFocus != null && m_ElementKeyboardFocus.CanFocus && 
-				((m_Element is INUIElementContainer && ((INUIElementContainer)m_Element).IsDescendant(m_ElementKeyboardFocus)) || 
+				((m_Element is INUIElementContainer && ((INUIElementContainer)m_Element).IsDescendant(m_ElementKeyboardFocus, -1)) || 
 				!(m_Element is INUIElementContainer)))
 				m_ElementKeyboardFocus.Focus();
 			else
 				m_Element.Focus();
+		}
+
+		/// <summary>
+		/// Raises the LostFocus event. The hosted element that holds the keyboard focus loses it and
+		/// is remembered, so OnGotFocus gives the focus back to it.
+		/// </summary>
+		protected internal virtual void OnLostFocus(EventArgs e)
+		{
+			if(m_Element == null)
+				return;
+
+			INKeyboardInputElement focused = NElementManager.FocusedElement;
+			if (focused != null && ContainsElement(focused))
+			{
+				m_ElementKeyboardFocus = focused;
+				focused.KillFocus();
+			}
 		}
 
 		/// <summary>
@@ -455,7 +472,7 @@ namespace Nevron.UI.WinForm
 			if (elementRoot == null) 
 				return false;
 
-			return elementRoot.IsDescendant(element);
+			return elementRoot.IsDescendant(element, -1);
 		}
 
 		/// <summary>
@@ -468,8 +485,8 @@ namespace Nevron.UI.WinForm
 
 			// Both the preferred size and the render cache are marked dirty, so the next layout
 			// measures and draws from scratch.
-			m_Element.SetNodeState(NUIElement.m_iStatePrefferedSizeDirty, true);
-			m_Element.SetNodeState(NUIElement.m_iStateRenderCacheDirty, true);
+			m_Element.SetNodeState(NElementStateMasks.m_iStatePrefferedSizeDirty, true);
+			m_Element.SetNodeState(NElementStateMasks.m_iStateRenderCacheDirty, true);
             this.LayoutElement();
 		}
 		#endregion

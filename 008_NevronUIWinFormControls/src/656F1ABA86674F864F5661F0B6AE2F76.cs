@@ -45,7 +45,7 @@ namespace Nevron.UI.WinForm.Controls
             // must run before DrawProgress or the text and progress rectangles are stale.
             UpdateRenderInfo(info);
 
-            bool bDrawXP = m_Palette.ColorScheme == ColorScheme.OriginalXP && m_Palette.UsesWindowsTheme;
+            bool bDrawXP = m_Palette.Scheme == ColorScheme.OriginalXP && m_Palette.IsXPThemeEnabled;
 
             // background
             Color cBack = m_Palette.m_ColorTable.ButtonFaceLight.Color;
@@ -65,7 +65,7 @@ namespace Nevron.UI.WinForm.Controls
         }
         public virtual void DrawProgress(Graphics g, NProgressBarRenderInfo info)
         {
-            bool bDrawXP = m_Palette.ColorScheme == ColorScheme.OriginalXP && m_Palette.UsesWindowsTheme;
+            bool bDrawXP = m_Palette.Scheme == ColorScheme.OriginalXP && m_Palette.IsXPThemeEnabled;
 
             // The themed look ignores Style and ShowSegments and draws only the system chunk part
             // and the text.
@@ -88,7 +88,7 @@ namespace Nevron.UI.WinForm.Controls
             }
 
             // Segments are drawn after the fill so that their separator lines cut through it.
-            if (info.m_Properties.m_bShowSegments)
+            if (info.m_Properties.segmentsEnabled)
                 DrawProgressSegments(g, info);
 
             DrawProgressText(g, info);
@@ -102,7 +102,7 @@ namespace Nevron.UI.WinForm.Controls
         }
         protected virtual void DrawProgressSegments(Graphics g, NProgressBarRenderInfo info)
         {
-            int nSegmentWidth = info.m_Properties.m_nSegmentWidth;
+            int nSegmentWidth = info.m_Properties.segmentStepWidth;
             // Segments narrower than 4 pixels are not drawn at all.
             if (nSegmentWidth < 4)
                 return;
@@ -133,7 +133,7 @@ namespace Nevron.UI.WinForm.Controls
                     while (nOffset <= nMax)
                     {
                         g.DrawLine(m_Pen, nOffset - 1, x1, nOffset - 1, y2);
-                        nOffset += info.m_Properties.m_nSegmentWidth;
+                        nOffset += info.m_Properties.segmentStepWidth;
                     }
                     break;
 
@@ -145,7 +145,7 @@ namespace Nevron.UI.WinForm.Controls
                     while (nOffset >= x1)
                     {
                         g.DrawLine(m_Pen, y1, nOffset + 1, x2, nOffset + 1);
-                        nOffset -= info.m_Properties.m_nSegmentWidth;
+                        nOffset -= info.m_Properties.segmentStepWidth;
                     }
                     break;
             }
@@ -235,7 +235,7 @@ namespace Nevron.UI.WinForm.Controls
         }
         protected virtual void DrawProgressText(Graphics g, NProgressBarRenderInfo info)
         {
-            if (!info.m_Properties.m_bShowText)
+            if (!info.m_Properties.showTextEnabled)
                 return;
 
             // get the text rectangle
@@ -356,10 +356,10 @@ namespace Nevron.UI.WinForm.Controls
         {
             // Under the XP theme the highlighted text uses ButtonText, and otherwise it uses
             // ControlText.
-            bool bUsesThemes = (m_Palette.ColorScheme == ColorScheme.OriginalXP) && m_Palette.UsesWindowsTheme;
+            bool bUsesThemes = (m_Palette.Scheme == ColorScheme.OriginalXP) && m_Palette.IsXPThemeEnabled;
             return (bUsesThemes) ?
                 m_Palette.m_ColorTable.ButtonText.Color :
-                m_Palette.m_ColorTable.ControlText.Color;
+                m_Palette.m_ColorTable.m_ControlText.Color;
         }
         /// <summary>
         /// Returns Rectangle.Empty when there is no font, and the caller then draws no text.
@@ -417,11 +417,11 @@ namespace Nevron.UI.WinForm.Controls
             // calculate progress
             Rectangle rProgress = Rectangle.Empty;
             Rectangle r = info.m_BackgroundRect;
-            bool bDrawXP = m_Palette.ColorScheme == ColorScheme.OriginalXP && m_Palette.UsesWindowsTheme;
+            bool bDrawXP = m_Palette.Scheme == ColorScheme.OriginalXP && m_Palette.IsXPThemeEnabled;
             // Both value and range are taken relative to the minimum. For example, min 10, max 110
             // and value 60 gives a fraction of 0.5 and 50%.
-            float nVal = info.m_Properties.m_nValue - info.m_Properties.m_nMinimum;
-            float nMax = info.m_Properties.m_nMaximum - info.m_Properties.m_nMinimum;
+            float nVal = info.m_Properties.currentValue - info.m_Properties.minimumValue;
+            float nMax = info.m_Properties.maximumValue - info.m_Properties.minimumValue;
 
             // When Maximum equals Minimum the float division does not throw, and it yields NaN or
             // infinity.
@@ -470,6 +470,16 @@ namespace Nevron.UI.WinForm.Controls
         /// This is the gradient depth in pixels for the glass style.
         /// </summary>
         internal static int c_GlassHeight = 12;
+        // The format of the progress text: centred on both axes.
+        internal static StringFormat s_StringFormat = CreateStringFormat();
+
+        static StringFormat CreateStringFormat()
+        {
+            StringFormat format = new StringFormat();
+            format.Alignment = StringAlignment.Center;
+            format.LineAlignment = StringAlignment.Center;
+            return format;
+        }
         #endregion
     }
     #endregion
@@ -774,10 +784,10 @@ namespace Nevron.UI.WinForm.Controls
             props.Copy(this);
 
             // initialize the editor page
-            NGlobalMenuOptionsEditPage page = new NGlobalMenuOptionsEditPage(props);
+            GlobalMenuOptionsPage page = new GlobalMenuOptionsPage(props);
 
             // initialize the dialog
-            NGlobalMenuEditor gm = new NGlobalMenuEditor(page);
+            PropertyPageForm gm = new PropertyPageForm(page);
 
             // show the dialog
             DialogResult res = gm.ShowDialog();
@@ -796,10 +806,10 @@ namespace Nevron.UI.WinForm.Controls
             props.Copy(this);
 
             // initialize the editor page
-            NGlobalMenuOptionsEditPage page = new NGlobalMenuOptionsEditPage(props);
+            GlobalMenuOptionsPage page = new GlobalMenuOptionsPage(props);
 
             // initialize the dialog
-            NGlobalMenuEditor gm = new NGlobalMenuEditor(page);
+            PropertyPageForm gm = new PropertyPageForm(page);
 
             // A null palette leaves the dialog with its default look.
             if (pall != null)
@@ -823,7 +833,7 @@ namespace Nevron.UI.WinForm.Controls
             get
             {
                 // The page edits this instance directly, not a copy.
-                NGlobalMenuOptionsEditPage page = new NGlobalMenuOptionsEditPage(this);
+                GlobalMenuOptionsPage page = new GlobalMenuOptionsPage(this);
 
                 return page;
             }

@@ -1245,11 +1245,11 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			get
 			{
-				return Palette.m_Inheritance;
+				return Palette.m_PaletteInheritance;
 			}
 			set
 			{
-				Palette.m_Inheritance = value;
+				Palette.m_PaletteInheritance = value;
 			}
 		}
 
@@ -1272,7 +1272,7 @@ namespace Nevron.UI.WinForm.Controls
 					throw new ArgumentException("You may assign a only valid NToolbarDockRenderer to a NToolbarDock!");
 
 				value.m_Palette.Copy(m_Renderer.m_Palette);
-				value.m_Palette.m_Inheritance = m_Renderer.m_Palette.m_Inheritance;
+				value.m_Palette.m_PaletteInheritance = m_Renderer.m_Palette.m_PaletteInheritance;
 
 				m_Renderer = value as NToolbarDockRenderer;
 				m_Renderer.m_Parent = this;
@@ -1295,7 +1295,7 @@ namespace Nevron.UI.WinForm.Controls
 					throw new ArgumentException("You may not assign null as Palette.");
 
 				// The new palette keeps the current inheritance setting, not its own.
-				value.m_Inheritance = m_Renderer.m_Palette.m_Inheritance;
+				value.m_PaletteInheritance = m_Renderer.m_Palette.m_PaletteInheritance;
 				m_Renderer.m_Palette = value;
 
 				this.Invalidate(true);

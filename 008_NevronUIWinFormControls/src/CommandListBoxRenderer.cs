@@ -103,15 +103,15 @@ namespace Nevron.UI.WinForm.Controls
 
 			NPalette pbackPalette = pCB.Palette;
 
-			ColorScheme sch = pbackPalette.m_ColorScheme;
+			ColorScheme sch = pbackPalette.m_Scheme;
 
 			if (pbackPalette.IsWindowsClassicThemeEnabled)
-				pbackPalette.m_ColorScheme = ColorScheme.Standard;
+				pbackPalette.m_Scheme = ColorScheme.Standard;
 
 				
 			//paint the combo
 			pCB.PaintControl(g, rc, pList.Enabled);
-			pbackPalette.m_ColorScheme = sch;
+			pbackPalette.m_Scheme = sch;
 			pCB.m_State = state;
 		}
 	}

@@ -2,6 +2,16 @@ namespace Nevron.UI.WinForm.Controls
 {
 	#region Delegates
 
+	public delegate void CommandEventHandler(object sender, CommandEventArgs e);
+
+	public delegate void CommandContextEventHandler(object sender, CommandContextEventArgs e);
+
+	public delegate void CommandContextCancelEventHandler(object sender, CommandContextCancelEventArgs e);
+
+	public delegate void CommandPropertyChangedEventHandler(object sender, CommandPropertyChangedEventArgs e);
+
+	public delegate void CommandPropertyChangingEventHandler(object sender, CommandPropertyChangingEventArgs e);
+
 	/// <summary>
 	/// Raised before a docking edge changes, so handlers see the pending edge in the event
 	/// arguments.

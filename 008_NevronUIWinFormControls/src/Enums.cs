@@ -75,6 +75,7 @@ namespace Nevron.UI.WinForm.Controls
 		Default = 0,
 		Hovered = 1,
 		Pressed = 2,
+		Disabled = 3,
 	}
 
 	public enum LabelControlRelation
@@ -120,10 +121,11 @@ namespace Nevron.UI.WinForm.Controls
 		BlendStyle = 4,
 		Property = 8,
 		All = 7,
+		None = 0,
 	}
 
-	[Editor(typeof(PaletteInheritanceEditor), typeof(System.Drawing.Design.UITypeEditor))]
-	[TypeConverter(typeof(PaletteInheritanceConverter))]
+	[Editor(typeof(NFlagsEnumTypeEditor), typeof(System.Drawing.Design.UITypeEditor))]
+	[TypeConverter(typeof(NPaletteInheritanceConverter))]
 	public enum PaletteInheritance
 	{
 		None = 0,

@@ -17,7 +17,7 @@ namespace Nevron.UI.WinForm.Controls
 		public NFrameCaptionButton()
 		{
 			this.m_IsMainFrameButton = true;
-			this.m_ID = CaptionButtonID.DocumentMenu;
+			this.Id = (int)CaptionButtonID.DocumentMenu;
 		}
 		#endregion
 
@@ -49,6 +49,8 @@ namespace Nevron.UI.WinForm.Controls
 
 		internal Size m_Size;
 		internal bool m_IsMainFrameButton;
+		// Whether the glyph is drawn in the colour the user gave instead of the frame's.
+		internal bool m_GlyphUsesUserColor;
 
 		#endregion
 	}

@@ -85,21 +85,21 @@ namespace Nevron.UI.WinForm.Controls
 
 			AnimationTypeCombo.FillFromEnum(typeof(MenuAnimation), false);
 			
-			hasShadowCheck.Checked = m_Properties.l1I111llI;
+			hasShadowCheck.Checked = m_Properties.m_bShowShadow;
 			// The button shows the color fully opaque, and the alpha is edited on its own. For
 			// example, a stored (128, 0, 0, 0) shows as opaque black with 128 in the alpha box.
-			shadowColorButton.Color = Color.FromArgb(255, m_Properties.l1IlllII);
-			shadowAlphaUpDown.Value = (decimal)m_Properties.l1IlllII.A;
+			shadowColorButton.Color = Color.FromArgb(255, m_Properties.m_clrShadow);
+			shadowAlphaUpDown.Value = (decimal)m_Properties.m_clrShadow.A;
 
-			animationLengthUpDown.Value = (decimal)m_Properties.l1l1lI111l;
+			animationLengthUpDown.Value = (decimal)m_Properties.m_nAnimationLength;
 
-			AnimationTypeCombo.SelectedIndex = (int)m_Properties.l1llI1lllI;
+			AnimationTypeCombo.SelectedIndex = (int)m_Properties.m_eAnimation;
 
-			shadowOffsetUpDown.Value = (decimal)m_Properties.l1I1lll1I;
+			shadowOffsetUpDown.Value = (decimal)m_Properties.m_nShadowOffset;
 
-			dropDownDelayUpDown.Value = (decimal)m_Properties.lIllIlIlI;
+			dropDownDelayUpDown.Value = (decimal)m_Properties.m_nDropDownDelay;
 
-			shadowOffsetUpDown.Enabled = shadowColorButton.Enabled = shadowAlphaUpDown.Enabled = m_Properties.l1I111llI;
+			shadowOffsetUpDown.Enabled = shadowColorButton.Enabled = shadowAlphaUpDown.Enabled = m_Properties.m_bShowShadow;
 
 			this.LoadDepth--;
 		}
@@ -110,7 +110,7 @@ namespace Nevron.UI.WinForm.Controls
 				return;
 			}
 
-			m_Properties.l1I1lll1I = (int)shadowOffsetUpDown.Value;
+			m_Properties.m_nShadowOffset = (int)shadowOffsetUpDown.Value;
 		}
 
 		private void OnShadowColorChanged(object sender, System.EventArgs e)
@@ -124,7 +124,7 @@ namespace Nevron.UI.WinForm.Controls
 			int a			= (int)shadowAlphaUpDown.Value;
 			// This joins the opaque button color with the separate alpha again, so the stored
 			// color keeps its transparency.
-			m_Properties.l1IlllII	= Color.FromArgb(a, c);
+			m_Properties.m_clrShadow	= Color.FromArgb(a, c);
 		}
 
 		private void OnShadowAlphaChanged(object sender, System.EventArgs e)
@@ -135,7 +135,7 @@ namespace Nevron.UI.WinForm.Controls
 			}
 
 			int a			= (int)shadowAlphaUpDown.Value;
-			m_Properties.l1IlllII	= Color.FromArgb(a, m_Properties.l1IlllII);
+			m_Properties.m_clrShadow	= Color.FromArgb(a, m_Properties.m_clrShadow);
 		}
 
 		private void OnHasShadowChanged(object sender, System.EventArgs e)
@@ -146,7 +146,7 @@ namespace Nevron.UI.WinForm.Controls
 			}
 
 			bool enabled	= hasShadowCheck.Checked;
-			m_Properties.l1I111llI = enabled;
+			m_Properties.m_bShowShadow = enabled;
 			
 			shadowOffsetUpDown.Enabled = 
 			shadowColorButton.Enabled = 
@@ -161,7 +161,7 @@ namespace Nevron.UI.WinForm.Controls
 				return;
 			}
 
-			m_Properties.l1llI1lllI = (MenuAnimation)AnimationTypeCombo.SelectedIndex;
+			m_Properties.m_eAnimation = (MenuAnimation)AnimationTypeCombo.SelectedIndex;
 		}
 
 		private void OnAnimationLengthChanged(object sender, System.EventArgs e)
@@ -171,7 +171,7 @@ namespace Nevron.UI.WinForm.Controls
 				return;
 			}
 
-			m_Properties.l1l1lI111l	= (int)animationLengthUpDown.Value;
+			m_Properties.m_nAnimationLength	= (int)animationLengthUpDown.Value;
 		}
 
 		private void OnDropDownDelayChanged(object sender, System.EventArgs e)
@@ -182,7 +182,7 @@ namespace Nevron.UI.WinForm.Controls
 			}
 
 			int ii			= (int)dropDownDelayUpDown.Value;
-			m_Properties.lIllIlIlI	= ii;
+			m_Properties.m_nDropDownDelay	= ii;
 		}
 
 		#region Component Designer generated code

@@ -133,7 +133,7 @@ namespace Nevron.UI.WinForm.Controls
 			// draw inner and outer border
 			BorderStyle3D style = BorderStyle3D.BoundsOuter;
 			
-			if (p.m_VisualStyle == VisualStyle.IDEControl && !p.m_UseThemes)
+			if (p.BlendStyle == BlendStyle.Flat && !p.m_UseThemes)
 			{
 				style = BorderStyle3D.Flat;
 				NUIRenderer.DrawBorder3D(g, rect, style, back, dark);

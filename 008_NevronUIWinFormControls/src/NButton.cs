@@ -234,7 +234,7 @@ namespace Nevron.UI.WinForm.Controls
 
 			// OnPaint draws the focus rectangle only when focus cues are on, so without them a
 			// focus change does not alter the look and no repaint is needed.
-			if(m_Info.m_bUseFocusCues)
+			if(m_Info.m_ShowFocusRect)
 				Refresh();
 		}
 		/// <summary>
@@ -245,7 +245,7 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			base.OnLostFocus(e);
 
-			if(m_Info.m_bUseFocusCues)
+			if(m_Info.m_ShowFocusRect)
 				Refresh();
 		}
 
@@ -283,7 +283,7 @@ namespace Nevron.UI.WinForm.Controls
 			m_Renderer.DrawBorder(g, m_Info);
 
 			// break if no focus
-			if(!m_Info.m_bUseFocusCues || !Focused)
+			if(!m_Info.m_ShowFocusRect || !Focused)
 				return;
 
 			// draw focus rect
@@ -388,7 +388,7 @@ namespace Nevron.UI.WinForm.Controls
 				value.m_Palette.Copy(m_Renderer.m_Palette);
 				// The colors and the inheritance style of the old renderer carry over, so swapping
 				// the renderer does not change the palette.
-				value.m_Palette.m_InheritanceStyle = m_Renderer.m_Palette.m_InheritanceStyle;
+				value.m_Palette.m_PaletteInheritance = m_Renderer.m_Palette.m_PaletteInheritance;
 
 				// assign renderer
 				m_Renderer = value as NButtonRenderer;
@@ -423,7 +423,7 @@ namespace Nevron.UI.WinForm.Controls
 					throw new ArgumentException("You may not assign null as Palette.");
 
 				// save inheritance style	
-				value.m_InheritanceStyle = m_Renderer.m_Palette.m_InheritanceStyle;
+				value.m_PaletteInheritance = m_Renderer.m_Palette.m_PaletteInheritance;
 
 				// set new palette
 				m_Renderer.m_Palette = value;
@@ -453,11 +453,11 @@ namespace Nevron.UI.WinForm.Controls
 			{
 				// The inheritance style lives on the palette object. The Palette setter carries it
 				// over when the palette is replaced.
-				return this.Palette.m_InheritanceStyle;
+				return this.Palette.m_PaletteInheritance;
 			}
 			set
 			{
-				Palette.m_InheritanceStyle = value;
+				Palette.m_PaletteInheritance = value;
 			}
 		}		
 		#endregion

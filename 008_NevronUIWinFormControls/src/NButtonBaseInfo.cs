@@ -112,11 +112,11 @@ namespace Nevron.UI.WinForm.Controls
 				// with the number of lines.
 				Rectangle rect = this.GetPaintRect();
 
-				this.m_TextSize = Size.Ceiling(g.MeasureString(m_Parent.Text, m_Parent.Font, rect.Width, renderer.TextFormatFlags));
+				this.m_TextSize = Size.Ceiling(g.MeasureString(m_Parent.Text, m_Parent.Font, rect.Width, renderer.m_StringFormat));
 			}
 			else
 			{
-				this.m_TextSize = NUIRenderer.MeasureText(g, m_Parent.Text, m_Parent.Font, renderer.TextFormatFlags				);
+				this.m_TextSize = NUIRenderer.MeasureText(g, m_Parent.Text, m_Parent.Font, renderer.m_StringFormat				);
 			}
 		}
 		
@@ -414,6 +414,9 @@ namespace Nevron.UI.WinForm.Controls
 		internal bool m_TextOffset;
 		internal bool m_ImageUseDefaultSize;
 		internal bool m_WrapText;
+		internal bool m_bIsChecked;
+		internal bool m_bIsCheckedArmed;
+		internal bool m_bIsDefault;
 
 		//default proeprties
 		//show focus rect
@@ -433,6 +436,36 @@ namespace Nevron.UI.WinForm.Controls
 
 	#region NPanelBarButtonInfo
 	[EditorBrowsable(EditorBrowsableState.Never)]
+	/// <summary>
+	/// The button info of a plain NButton: the base layout and states as they are.
+	/// </summary>
+	internal class NButtonDefaultInfo : NButtonBaseInfo
+	{
+		internal NButtonDefaultInfo(ButtonBase parent) : base(parent)
+		{
+		}
+	}
+
+	/// <summary>
+	/// The button info of an NOptionButton: the face it lays out its image and text in leaves out
+	/// the drop-down arrow on the right.
+	/// </summary>
+	internal class NOptionButtonInfo : NButtonBaseInfo
+	{
+		internal NOptionButtonInfo(NOptionButton parent) : base(parent)
+		{
+		}
+
+		protected internal override Rectangle GetPaintRect()
+		{
+			Rectangle r = base.GetPaintRect();
+			NOptionButton button = (NOptionButton)m_Parent;
+			if (button.m_bShowArrow)
+				r.Width = Math.Max(0, button.GetArrowRect().Left - r.Left);
+			return r;
+		}
+	}
+
 	internal class NPanelBarButtonInfo : NButtonBaseInfo
 	{
 		internal NPanelBarButtonInfo(ButtonBase parent) : base(parent)

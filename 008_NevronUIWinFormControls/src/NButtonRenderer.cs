@@ -42,7 +42,7 @@ namespace Nevron.UI.WinForm.Controls
 			// provides information for a border location
 			INControlBorderProvider borderProvider = m_Parent as INControlBorderProvider;
 
-			if (borderProvider == null || borderProvider.Border.BorderThickness == 0)
+			if (borderProvider == null || borderProvider.Border.BorderWidth == 0)
 			{
 				return;
 			}
@@ -54,7 +54,7 @@ namespace Nevron.UI.WinForm.Controls
 			Rectangle rect = new Rectangle(0,0,m_Parent.Width-1, m_Parent.Height-1);
 
 			// draw the base border first
-			int borderIndent = border.BorderThickness-1;
+			int borderIndent = border.BorderWidth-1;
 			// For thickness 1 the indent is 0 and this step is skipped; for thickness 3 the rect
 			// shrinks by 2 on each side, a back-colour ring is drawn there, and the rect is
 			// restored before the outer border is drawn.
@@ -67,7 +67,7 @@ namespace Nevron.UI.WinForm.Controls
 			}
 			  
 			// determine the border style
-			BorderStyle3D borderStyle = border.BorderStyle;
+			BorderStyle3D borderStyle = border.Style;
 			// Default defers to the provider's own style, so the 3D helpers never receive Default.
 			if (borderStyle == BorderStyle3D.Default)
 			{
@@ -78,10 +78,10 @@ namespace Nevron.UI.WinForm.Controls
 			Color baseColor = border.BaseColor;
 
 			// determine the border color
-			m_Pen.Color = (border.FocusedBorderColor == Color.Empty) ? m_Palette.m_ColorTable.m_Border.Color: border.FocusedBorderColor;
+			m_Pen.Color = (border.BaseColorValue == Color.Empty) ? m_Palette.m_ColorTable.m_Border.Color: border.BaseColorValue;
 			  
 			// draw the border
-			if (border.HighlightWhenHot)
+			if (border.InteractiveBorder)
 			{
 				// The hot variant receives the provider's IsBorderHot flag; without
 				// HighlightWhenHot the border stays static whatever the hover state.
@@ -120,7 +120,7 @@ namespace Nevron.UI.WinForm.Controls
 			}
 	  
 			// combine with mouse check
-			shift = shift && info.m_UseMnemonics;
+			shift = shift && info.m_TextOffset;
  
 			if(shift)
 			{
@@ -146,7 +146,7 @@ namespace Nevron.UI.WinForm.Controls
 			}
 
 			// set the mnemonic flag
-			if (info.m_NoMnemonic)
+			if (info.m_WrapText)
 			{
 				// Note that the flag is set per call and stays on the shared m_Format, so the next
 				// draw of any kind inherits it until it is set again.
@@ -192,7 +192,7 @@ namespace Nevron.UI.WinForm.Controls
 			Rectangle textRect = info.GetTextRect();
 	  
 			// combine with mouse check
-			shift = shift && info.m_UseMnemonics;
+			shift = shift && info.m_TextOffset;
  
 			if (shift)
 			{
@@ -376,7 +376,7 @@ namespace Nevron.UI.WinForm.Controls
 		/// </summary>
 		protected internal virtual void DrawCheckBackgroundWinDef(Graphics g, NButtonBaseInfo info, CheckState state)
 		{
-			if (!m_Palette.UseXPTheme)
+			if (!m_Palette.IsXPThemeEnabled)
 			{
 				// Adjust is only a placeholder; each CheckState case replaces it.
 				Border3DStyle winDefCheckBoxStyle = Border3DStyle.Adjust;
@@ -475,13 +475,12 @@ namespace Nevron.UI.WinForm.Controls
 			Rectangle rect = m_Parent.ClientRectangle;
 
 			// without xp themes
-			if (!m_Palette.UseXPTheme)
+			if (!m_Palette.IsXPThemeEnabled)
 			{
 				rect.Width -= 1;
 				rect.Height -= 1;
 		 
-				// m_Hot selects the contoured raised style even when the button is not hovered.
-				BorderStyle3D borderStyle = (info.m_Hot == true) ? BorderStyle3D.RaisedContour: BorderStyle3D.Raised;
+				BorderStyle3D borderStyle = (info.m_State == InteractiveState.Hovered) ? BorderStyle3D.RaisedContour: BorderStyle3D.Raised;
 				switch (info.m_State)
 				{
 					case InteractiveState.Default:
@@ -514,7 +513,7 @@ namespace Nevron.UI.WinForm.Controls
 			{
 				case InteractiveState.Default:
 					// Id 5 is chosen for a hot button at rest and 1 otherwise.
-					stateId = info.m_Hot ? 5: 1;
+					stateId = info.m_State == InteractiveState.Hovered ? 5: 1;
 					break;
 				case InteractiveState.Pressed:
 					stateId = 3;
@@ -573,7 +572,7 @@ namespace Nevron.UI.WinForm.Controls
 
 				NUIRenderer.DrawBorder3D(g, rect, style, m_Palette.m_ColorTable.m_Control.Color, m_Pen.Color);
 
-				if (!info.m_Hot)
+				if (info.m_State != InteractiveState.Hovered)
 				{
 					return;
 				}
@@ -598,7 +597,7 @@ namespace Nevron.UI.WinForm.Controls
 
 			if (m_Palette.Scheme == ColorScheme.WindowsDefault)
 			{
-				if (m_Palette.UseXPTheme)
+				if (m_Palette.IsXPThemeEnabled)
 				{
 					// paint the disabled button bitmap
 					NUxTheme.DrawThemeBackground(WindowClass.Button, g, 1, 4, rect);
@@ -631,7 +630,7 @@ namespace Nevron.UI.WinForm.Controls
 			if (m_Parent.Text.Length > 0)
 			{
 				// Same per-draw NoWrap rule as DrawText; the flag stays on m_Format afterwards.
-				if (info.m_NoMnemonic)
+				if (info.m_WrapText)
 				{
 					m_Format.FormatFlags &= (~StringFormatFlags.NoWrap);
 				}
@@ -774,7 +773,7 @@ namespace Nevron.UI.WinForm.Controls
 
 		protected internal virtual void DrawCheckGlyphWinDef(Graphics g, NButtonBaseInfo info)
 		{
-			if (m_Palette.UseXPTheme)
+			if (m_Palette.IsXPThemeEnabled)
 			{
 				info.DrawThemeCheckMark(g);
 				return; 
@@ -892,7 +891,7 @@ namespace Nevron.UI.WinForm.Controls
 		}
 		protected internal virtual void DrawRadioGlyphWinDef(Graphics g, NButtonBaseInfo info)
 		{
-			if (m_Palette.UseXPTheme)
+			if (m_Palette.IsXPThemeEnabled)
 			{
 				info.DrawThemeRadioMark(g);
 				return; 
@@ -969,6 +968,11 @@ namespace Nevron.UI.WinForm.Controls
 			// restore the smoothing mode
 			g.SmoothingMode = mode;
 		}
+		#endregion
+
+		#region Fields
+		// The format of the buttons' text.
+		internal StringFormat m_Format = new StringFormat();
 		#endregion
 	}
 }

@@ -198,7 +198,7 @@ namespace Nevron.UI.WinForm.Controls
 			this.DrawColorRect(e.Graphics, drawRect);
 			// draw the thumb
 			this.DrawThumb(e.Graphics, thumbBounds);
-			Pen pen = new Pen(palette.ColorTable.Border.Color);
+			Pen pen = new Pen(palette.ColorTable.m_Border.Color);
 			e.Graphics.DrawRectangle(pen, colorBounds);
 			// dispose drawing objects
 			pen.Dispose();
@@ -388,7 +388,7 @@ namespace Nevron.UI.WinForm.Controls
 			// create brush to draw the thumb
 			SolidBrush brush = new SolidBrush(palette.ColorTable.TrackBarThumb.Dark);
 			// create pen to draw the borders
-			Pen pen = new Pen(palette.ColorTable.Border.Color);
+			Pen pen = new Pen(palette.ColorTable.m_Border.Color);
 
 			// draw the thumb
 			g.FillPolygon(brush, points);

@@ -115,13 +115,13 @@ namespace Nevron.UI.WinForm.Controls
 			{
 				// No selection yields Transparent, while a selected item without a Color tag
 				// yields Empty, so callers can tell the two cases apart.
-				if(this.SelectedItem == null)
+				if(this.m_SelectedItem == null)
 					return Color.Transparent;
 
-				if(!(this.SelectedItem.Tag is Color))
+				if(!(this.m_SelectedItem.Tag is Color))
 					return Color.Empty;
 
-				Color selectedColor = (Color)this.SelectedItem.Tag;
+				Color selectedColor = (Color)this.m_SelectedItem.Tag;
 				return selectedColor;
 			}
 			set

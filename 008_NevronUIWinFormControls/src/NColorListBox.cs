@@ -113,10 +113,10 @@ namespace Nevron.UI.WinForm.Controls
 				if(item == null)
 					return Color.Empty; 
 				// check data
-				if(!(item.l1II1lIIl is Color))
+				if(!(item.m_Tag is Color))
 					return Color.Empty; 
 				
-				return (Color)item.l1II1lIIl;
+				return (Color)item.m_Tag;
 			}
 			set
 			{
@@ -124,9 +124,9 @@ namespace Nevron.UI.WinForm.Controls
 				for(int i = 0; i < this.Items.Count; i ++)
 				{
 					NListBoxItem item = this.Items[i] as NListBoxItem;
-					if(item.l1II1lIIl is Color)
+					if(item.m_Tag is Color)
 					{
-						Color itemColor = (Color)item.l1II1lIIl;
+						Color itemColor = (Color)item.m_Tag;
 
 						// The false argument is passed through to the comparison helper unchanged.
 						if(NColorHelper.AreEqual(itemColor, value, false))

@@ -239,7 +239,7 @@ namespace Nevron.UI.WinForm.Controls
 
 			ctTab.ShowFocusRect = false;
 
-			textRed.InputMode = textBlue.InputMode = textGreen.InputMode = TextBoxInputMode.Integer;
+			textRed.InputMode = textBlue.InputMode = textGreen.InputMode = TextBoxInputMode.NumericInteger;
 			textRed.MaxLength = textBlue.MaxLength = textGreen.MaxLength = 3;
 
 			// A control that was never given a color, or was given Transparent, starts out white;
@@ -660,7 +660,7 @@ namespace Nevron.UI.WinForm.Controls
 		private void OnSelectedTabChanged(object sender, EventArgs e)
 		{
 		}
-		private void transparencyScroll_ValueChanged(object sender, System.Windows.Forms.ScrollBarEventArgs e)
+		private void transparencyScroll_ValueChanged(object sender, ScrollBarEventArgs e)
 		{
 			// don't loop
 			if(m_LockUpdate != 0)
@@ -1037,7 +1037,7 @@ namespace Nevron.UI.WinForm.Controls
 			this.transparencyScroll.Size = new System.Drawing.Size(264, 17);
 			this.transparencyScroll.TabIndex = 1;
 			this.transparencyScroll.Text = "nhScrollBar1";
-			this.transparencyScroll.ValueChanged += new System.Windows.Forms.ScrollBarEventHandler(this.transparencyScroll_ValueChanged);
+			this.transparencyScroll.ValueChanged += new ScrollBarEventHandler(this.transparencyScroll_ValueChanged);
 			// 
 			// transparencyPanel
 			// 

@@ -11,6 +11,7 @@ using Nevron.Utility;
 namespace Nevron.UI.WinForm.Controls
 {
 	#region NComboBoxData
+#if NComboBoxData_InNComboBox // a second copy: the built one is NComboBoxData.cs
 
 	/// <summary>
 	/// NComboBox data object.
@@ -38,6 +39,7 @@ namespace Nevron.UI.WinForm.Controls
 			}
 		}
 	}
+#endif
 
 	#endregion
 
@@ -939,8 +941,8 @@ namespace Nevron.UI.WinForm.Controls
 			}
 			else
 			{
-				if ( renderer.m_Palette.m_eVisualStyle == NVisualStyle.Office_XP &&
-					renderer.m_Palette.m_bUseXPThemeColors)
+				if ( renderer.m_Palette.BlendStyle == BlendStyle.OfficeXP &&
+					renderer.m_Palette.m_ThemeEnabled)
 				{
 					#region vb.net
 					rectangle.Inflate(-1, -1);
@@ -1172,7 +1174,7 @@ namespace Nevron.UI.WinForm.Controls
 			// The height is visible rows times item height plus a border margin on both sides,
 			// plus a horizontal scroll bar if shown. Example: 8 of 20 items at 16 px with margin 1
 			// gives 130.
-			int iResultingHeight = iHeight * this.m_List.ItemHeight + 2 * this.m_List.m_CommonProperties.BorderMargin;
+			int iResultingHeight = iHeight * this.m_List.ItemHeight + 2 * this.m_List.Border.BorderWidth;
 			if (this.m_List.HorizontalScrollbar)
 			{
 				iResultingHeight += SystemInformation.HorizontalScrollBarHeight;
@@ -1241,8 +1243,8 @@ namespace Nevron.UI.WinForm.Controls
 
 			#region Script
 			NPalette palette = this.m_List.m_Renderer.m_Palette;
-			if ( palette.m_eVisualStyle == NVisualStyle.Office_XP &&
-				palette.m_bUseXPThemeColors == false)
+			if ( palette.BlendStyle == BlendStyle.OfficeXP &&
+				palette.m_ThemeEnabled == false)
 			{
 				// Office XP without theme colors gives the button a 2-pixel inset; other styles
 				// use 1. Both use the shared static ArrowWidth, not m_iArrowWidth.
@@ -1268,8 +1270,8 @@ namespace Nevron.UI.WinForm.Controls
 
 			#region Script
 			NPalette palette = this.m_List.m_Renderer.m_Palette;
-			if ( palette.m_eVisualStyle == NVisualStyle.Office_XP &&
-				palette.m_bUseXPThemeColors == false)
+			if ( palette.BlendStyle == BlendStyle.OfficeXP &&
+				palette.m_ThemeEnabled == false)
 			{
 				#region vb.net
 				// The text area uses a 3-pixel inset in Office XP without theme colors and 2
@@ -2113,6 +2115,10 @@ namespace Nevron.UI.WinForm.Controls
 		/// </summary>
 		[NonSerialized]
 		internal bool m_bInLoop;
+		/// <summary>
+		/// Whether the combo draws its drop-down button
+		/// </summary>
+		internal bool m_bDrawButton = true;
 
 		/// <summary>
 		/// Whether the control has an edit portion

@@ -34,7 +34,7 @@ namespace Nevron.UI.WinForm.Controls
 			// The base save stored the inner list's type, so it is replaced here with the combo
 			// box type that CreateObject needs.
 			this.m_Type = m_ComboBox.GetType();
-			m_Editable = m_ComboBox.lIll1Il11;
+			m_Editable = m_ComboBox.Editable;
 		}
 
 		/// <summary>

@@ -36,7 +36,7 @@ namespace Nevron.UI.WinForm.Controls
 
 		protected internal override bool ShouldDrawItemRect(NListBoxItem item)
 		{
-			return item.l1111lI;
+			return item.m_bSelected;
 		}
 
 		protected override ListBox.ObjectCollection CreateItemCollection()
@@ -74,16 +74,16 @@ namespace Nevron.UI.WinForm.Controls
 			
 
 			// if the check box itself has been clicked, return
-			if(this.l1II111I)
+			if(this.CheckBoxes)
 			{
 				NListBoxItem item = (NListBoxItem)this.Items[itemIndex]; 
 				// A click on an item's check box only toggles it and keeps the list open.
-				if(this.lIIlI1llI(item).Contains(pt))
+				if(this.GetCheckRect(item).Contains(pt))
 					return; 
 			}
 
 			// return if the selected index has been changed
-			if(m_Parent.l11l11lllI)
+			if(m_Parent.m_bDisposed)
 				return;
 
 			// set the new selection and exit the loop
@@ -118,7 +118,7 @@ namespace Nevron.UI.WinForm.Controls
 			base.Refresh ();
 
 			// While the parent's flag is set, the parent is not repainted along with the list.
-			if(m_Parent != null && !m_Parent.l11l11lllI)
+			if(m_Parent != null && !m_Parent.m_bDisposed)
 				m_Parent.Invalidate(true);
 		}
 		#endregion

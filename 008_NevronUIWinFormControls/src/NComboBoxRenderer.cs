@@ -34,7 +34,7 @@ namespace Nevron.UI.WinForm.Controls
 			// ----- Draw Border
 			Color colBorder = GetComboBorderColor ();
 			Rectangle r = new Rectangle(0, 0, list.Width, list.Height); 
-			if (m_Palette.ForeColorStyle == ForeColorStyle.WinDef)
+			if (m_Palette.m_Scheme == ColorScheme.WindowsDefault)
 			{
 				r.Width -= 1; r.Height -= 1; 
 				m_Pen.Color = colBorder; 
@@ -57,7 +57,7 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			NComboBox cmb = ((NComboBoxList)m_Parent).m_Parent;
 			Rectangle r = (Rectangle)cmb.GetItemRect();
-			if (cmb.ItemSelected == null)
+			if (cmb.m_SelectedItem == null)
 			{
 				if (!cmb.ContainsFocus)
 					return;
@@ -75,13 +75,13 @@ namespace Nevron.UI.WinForm.Controls
 			// The selected item is drawn in the combo's text area by swapping in temporary bounds
 			// and hover state, which are restored afterwards so the drop-down list keeps its own
 			// layout.
-			Rectangle rTmp = cmb.ItemSelected.m_Bounds;
-			bool bHover = cmb.ItemSelected.m_bHovered;
-			cmb.ItemSelected.m_bHovered = cmb.Focused;
-			cmb.ItemSelected.m_Bounds = r;
-			DrawItem (g, cmb.ItemSelected);
-			cmb.ItemSelected.m_bHovered = bHover;
-			cmb.ItemSelected.m_Bounds = rTmp;
+			Rectangle rTmp = cmb.m_SelectedItem.m_Bounds;
+			bool bHover = cmb.m_SelectedItem.m_bHot;
+			cmb.m_SelectedItem.m_bHot = cmb.Focused;
+			cmb.m_SelectedItem.m_Bounds = r;
+			DrawItem (g, cmb.m_SelectedItem);
+			cmb.m_SelectedItem.m_bHot = bHover;
+			cmb.m_SelectedItem.m_Bounds = rTmp;
 		}
 
 		protected internal virtual void DrawComboBorder(Graphics g)
@@ -90,7 +90,7 @@ namespace Nevron.UI.WinForm.Controls
 			Rectangle r = cmb.ClientRectangle;
 			m_Pen.Color = GetComboBorderColor();
 
-			if (m_Palette.ForeColorStyle == ForeColorStyle.WinDef)
+			if (m_Palette.m_Scheme == ColorScheme.WindowsDefault)
 			{
 				DrawComboBorderWinDef(g);
 				return ;
@@ -104,13 +104,13 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			NComboBox cmb = ((NComboBoxList)m_Parent).m_Parent; 
 			Rectangle r = cmb.ClientRectangle;
-			if (!cmb.Enabled && !m_Palette.IsVisualStyleEnabled)
+			if (!cmb.Enabled && !m_Palette.IsXPThemeEnabled)
 			{
 				ControlPaint.DrawBorder3D(g, r, Border3DStyle.Sunken);
 				return; 
 			}
 
-			if (m_Palette.IsVisualStyleEnabled)
+			if (m_Palette.IsXPThemeEnabled)
 			{
 				r.Width -= 1; r.Height -= 1;
 				g.DrawRectangle(m_Pen, r); 
@@ -135,7 +135,7 @@ namespace Nevron.UI.WinForm.Controls
 		protected internal virtual void DrawButton(Graphics g, Rectangle r)
 		{
 			NComboBox cmb = ((NComboBoxList)m_Parent).m_Parent; 
-			if (m_Palette.ForeColorStyle == ForeColorStyle.WinDef)
+			if (m_Palette.m_Scheme == ColorScheme.WindowsDefault)
 			{
 				DrawButtonWinDef (g, r);
 				return ;
@@ -158,7 +158,7 @@ namespace Nevron.UI.WinForm.Controls
 			{
 				case InteractiveState.Default :
 					FillDefault(g, r, fAngle);
-					m_Brush.Color = m_Palette.m_ColorTable.MenuText.Color;
+					m_Brush.Color = m_Palette.m_ColorTable.m_MenuText.Color;
 					bDrawBorder = false;
 					break;
 				case InteractiveState.Hovered :
@@ -185,7 +185,7 @@ namespace Nevron.UI.WinForm.Controls
 		protected internal virtual void DrawButtonWinDef(Graphics g, Rectangle r)
 		{
 			NComboBox cmb = ((NComboBoxList)m_Parent).m_Parent; 
-			if (!m_Palette.IsVisualStyleEnabled)
+			if (!m_Palette.IsXPThemeEnabled)
 			{
 				// ----- Draw legacy
 				m_Brush.Color = m_Palette.m_ColorTable.m_Control.Color;
@@ -276,6 +276,18 @@ namespace Nevron.UI.WinForm.Controls
 					Color col = cmb.m_bDrawButton ? cmb.BackColor : m_Palette.m_ColorTable.BtnCoolShadow.Color;
 					return col; 
 			}
+		}
+
+		// The drop-down arrow glyph of a disabled combo: "6" in the Marlett font, centred.
+		internal Font m_ArrowFont = new Font("Marlett", 8f);
+		internal StringFormat m_ArrowFormat = CreateArrowFormat();
+
+		static StringFormat CreateArrowFormat()
+		{
+			StringFormat format = new StringFormat();
+			format.Alignment = StringAlignment.Center;
+			format.LineAlignment = StringAlignment.Center;
+			return format;
 		}
 	}
 }

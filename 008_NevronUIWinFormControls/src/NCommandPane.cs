@@ -122,10 +122,10 @@ namespace Nevron.UI.WinForm.Controls
 		/// <summary>
 		/// Controls what commands are inserted in the command pane.
 		/// </summary>
-		protected override bool GetCommandSupported(MeaningType meaning)
+		protected override bool GetCommandSupported(CommandMeaning meaning)
 		{
 			// Control hosts and MDI commands are kept out of the pane.
-			if(meaning == MeaningType.ControlHost || meaning == MeaningType.Mdi)
+			if(meaning == CommandMeaning.ControlHost || meaning == CommandMeaning.Mdi)
 				return false;
 
 			return true;

@@ -1576,8 +1576,8 @@ namespace Nevron.UI.WinForm.Controls
 		[Description("Gets or sets a value which Palette value will be applied on a higher level Palette change.")]
 		public virtual PaletteInheritance PaletteInheritance 
 		{ 
-			get { return Palette.m_Inheritance; }
-			set { Palette.m_Inheritance = value;}
+			get { return Palette.m_PaletteInheritance; }
+			set { Palette.m_PaletteInheritance = value;}
 		}
 
 		
@@ -1599,7 +1599,7 @@ namespace Nevron.UI.WinForm.Controls
 
 				// copy the matching fields
 				value.m_Palette.Copy(m_Renderer.m_Palette);
-                value.m_Palette.m_Inheritance = m_Renderer.m_Palette.m_Inheritance;
+                value.m_Palette.m_PaletteInheritance = m_Renderer.m_Palette.m_PaletteInheritance;
 
 				m_Renderer = value as NCommandRenderer;
 				// The renderer is pointed back at this parent in case it was created for another
@@ -1631,7 +1631,7 @@ namespace Nevron.UI.WinForm.Controls
 
                 // The assigned palette takes over the current inheritance mode before replacing
                 // the renderer's palette.
-                value.m_Inheritance = m_Renderer.m_Palette.m_Inheritance;
+                value.m_PaletteInheritance = m_Renderer.m_Palette.m_PaletteInheritance;
                 m_Renderer.m_Palette = value;
 
                 Invalidate(true);

@@ -164,14 +164,14 @@ namespace Nevron.UI.WinForm.Controls
                 r = NLayoutHelper.CenterRect(r, new Size(9, 9));
 
                 Color c;
-                c = m_Palette.m_ColorTable.lII1l1I11.Color;
+                c = m_Palette.m_ColorTable.m_ControlText.Color;
 									
                 // A disabled command gets a gray version of the text color. A hovered or pushed
                 // command uses the alternate color.
                 if (!comm.l1l1lI1lII)
                     c = NColorHelper.ToGrayScale(c, 0.6f);
                 else if(comm.m_State.m_State == CommandState.Hovered || comm.m_State.m_State == CommandState.Pushed)
-                    c = m_Palette.m_ColorTable.l11IIIll1.Color;
+                    c = m_Palette.m_ColorTable.m_HighlightText.Color;
 
                 switch (comm.m_Properties.l11ll11II1)
                 {
@@ -195,7 +195,7 @@ namespace Nevron.UI.WinForm.Controls
             Rectangle imgRect = GetImageRect(comm);
             
             // shift it down and right
-            bool pushed = m_Palette.l1llll1I == ColorScheme.WindowsDefault && comm.m_State.m_State == CommandState.Pushed;
+            bool pushed = m_Palette.m_Scheme == ColorScheme.WindowsDefault && comm.m_State.m_State == CommandState.Pushed;
             if (pushed)
                 imgRect.Offset(1, 1);
 
@@ -213,12 +213,12 @@ namespace Nevron.UI.WinForm.Controls
 
             NDrawImageInfo drawInfo = new NDrawImageInfo();
             // A disabled command forces this flag on. Otherwise the command's own setting is used.
-            drawInfo.l1lI11IIll = !comm.l1l1lI1lII || props.l1lI11IIll;
-            drawInfo.lI11ll1ll = useOpacity ? 0.65f : props.lI11ll1ll;
+            drawInfo.m_Disabled = !comm.l1l1lI1lII || props.m_Disabled;
+            drawInfo.m_Alpha = useOpacity ? 0.65f : props.m_Alpha;
             drawInfo.m_Image = image;
-            drawInfo.l11lIlll11 = highlight || props.l11lIlll11;
+            drawInfo.m_Shadow = highlight || props.m_Shadow;
             drawInfo.m_DestRect = imgRect;
-            drawInfo.l1IIIl1lI = props.l1IIIl1lI;
+            drawInfo.m_DrawMode = props.m_DrawMode;
 
             NUIRenderer.DrawImage(g, drawInfo);
 
@@ -243,7 +243,7 @@ namespace Nevron.UI.WinForm.Controls
             Rectangle textRect = this.GetTextRect(comm);
 
 			// move the text if the command has been pushed
-			bool windef = m_Palette.l1llll1I == ColorScheme.WindowsDefault;
+			bool windef = m_Palette.m_Scheme == ColorScheme.WindowsDefault;
 			if (windef && comm.m_State.m_State == CommandState.Pushed)
 				textRect.Offset(1,1);
 
@@ -259,7 +259,7 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			// The WindowsDefault scheme is handled by the theme-based path, and the gradient fills
 			// below are skipped.
-			if (m_Palette.l1llll1I == ColorScheme.WindowsDefault)
+			if (m_Palette.m_Scheme == ColorScheme.WindowsDefault)
 			{
 				DrawCommandBackgroundWinDef(comm,g);
 				return;
@@ -309,7 +309,7 @@ namespace Nevron.UI.WinForm.Controls
             Rectangle r = comm.m_State.l11lllIl1l;
 			// When the theme flag is off, no themed background is drawn. Only a dropped-down
 			// command gets a plain vertical fill.
-			if (!m_Palette.l1IIIII1l)
+			if (!m_Palette.m_ThemeEnabled)
 			{
 				if (comm.m_State.m_State == CommandState.DroppedDown)
 					this.FillDefault(g,r,90);
@@ -424,14 +424,14 @@ namespace Nevron.UI.WinForm.Controls
             bool drawBorder = false;
 			// This is the default pen color. The branches below may replace it, and only when
 			// drawBorder ends up true is anything drawn.
-			m_Pen.Color = m_Palette.m_ColorTable.lIl1l11l1.Color;
-            if (m_Palette.l1llll1I == ColorScheme.WindowsDefault && m_Palette.l1IIIII1l)
+			m_Pen.Color = m_Palette.m_ColorTable.m_Border.Color;
+            if (m_Palette.m_Scheme == ColorScheme.WindowsDefault && m_Palette.m_ThemeEnabled)
             {
                 // With the WindowsDefault scheme and the theme flag set, the theme draws the
                 // background, so a border is added here only for the dropped-down state.
                 drawBorder = comm.m_State.m_State == CommandState.DroppedDown;
             }
-            else if (m_Palette.l1llll1I == ColorScheme.WindowsDefault && !m_Palette.l1IIIII1l)
+            else if (m_Palette.m_Scheme == ColorScheme.WindowsDefault && !m_Palette.m_ThemeEnabled)
             {
                 switch (comm.m_State.m_State)
                 {
@@ -461,7 +461,7 @@ namespace Nevron.UI.WinForm.Controls
                 {
                     case CommandState.Default:
                         {
-                            m_Pen.Color = m_Palette.m_ColorTable.lIl1l11l1.Color;
+                            m_Pen.Color = m_Palette.m_ColorTable.m_Border.Color;
                             if (comm.l1I1lll)	// draw a fill check back
                                 drawBorder = true;
                             break;
@@ -469,11 +469,11 @@ namespace Nevron.UI.WinForm.Controls
                     case CommandState.Pushed:
                     case CommandState.Hovered:
                         drawBorder = true;
-                        m_Pen.Color = m_Palette.m_ColorTable.l11Ill1II.Color;
+                        m_Pen.Color = m_Palette.m_ColorTable.m_HighlightBorder.Color;
                         break;
                     case CommandState.DroppedDown:
                         drawBorder = true;
-                        m_Pen.Color = m_Palette.m_ColorTable.lIl1l11l1.Color;
+                        m_Pen.Color = m_Palette.m_ColorTable.m_Border.Color;
                         break;
                 }
             }
@@ -486,8 +486,8 @@ namespace Nevron.UI.WinForm.Controls
             r.Width -= 1;
             r.Height -= 1;
 
-            if (m_Palette.BlendStyle == BlendStyle.OfficeXP || m_Palette.l1llll1I == ColorScheme.WindowsDefault)
-                NUIRenderer.DrawBorder3D(g, r, this.GetBorderStyle(comm), m_Palette.m_ColorTable.lIIIl1llI.Color,
+            if (m_Palette.BlendStyle == BlendStyle.OfficeXP || m_Palette.m_Scheme == ColorScheme.WindowsDefault)
+                NUIRenderer.DrawBorder3D(g, r, this.GetBorderStyle(comm), m_Palette.m_ColorTable.m_ControlGradientBegin.Color,
                     m_Pen.Color);
             else
             {
@@ -529,7 +529,7 @@ namespace Nevron.UI.WinForm.Controls
 			// it.
 			Rectangle r = new Rectangle(0,0,m_Parent.Width, m_Parent.lI1I1IlI1 + 1);			
 		
-			m_Brush.Color = m_Palette.m_ColorTable.l11II1I.Color;	//commands background color
+			m_Brush.Color = m_Palette.m_ColorTable.m_Caption.Color;	//commands background color
 			g.FillRectangle(m_Brush,r);
 			SmoothingMode sm = g.SmoothingMode;
 
@@ -541,7 +541,7 @@ namespace Nevron.UI.WinForm.Controls
 			l1II1llI1.Alignment = StringAlignment.Near;
 			r.Width = m_Parent.Width-caption - 1;
 
-			m_Brush.Color = m_Palette.m_ColorTable.lI1ll1llI.Color;
+			m_Brush.Color = m_Palette.m_ColorTable.m_CaptionText.Color;
 
 			try 
 			{
@@ -566,7 +566,7 @@ namespace Nevron.UI.WinForm.Controls
 		/// <param name="r">Rectangle in which we should draw the gripper</param>
 		protected internal virtual void DrawGripper(Graphics g, Rectangle r)
 		{
-			Color c1 = m_Palette.m_ColorTable.lIIIl1llI.Color;  //background color - gripper
+			Color c1 = m_Palette.m_ColorTable.m_ControlGradientBegin.Color;  //background color - gripper
 			Color c2 = NColorHelper.InterpolateColors(c1, Color.White,0.9f);	//white part of the gripper
 			Color c3 = NColorHelper.Dark(c1); //dark part of the gripper
 			Rectangle gripp;
@@ -705,23 +705,23 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			if (!comm.l1l1lI1lII)
 			{
-				m_Brush.Color = NColorHelper.ToGrayScale(m_Palette.m_ColorTable.lII1l1I11.Color, 0.6f);
+				m_Brush.Color = NColorHelper.ToGrayScale(m_Palette.m_ColorTable.m_ControlText.Color, 0.6f);
 				return;
 			}
-			bool xpDef = m_Palette.l1llll1I == ColorScheme.WindowsDefault;
+			bool xpDef = m_Palette.m_Scheme == ColorScheme.WindowsDefault;
 			switch (comm.m_State.m_State)
 			{
 				case CommandState.Default :			// comm is in default state
-					m_Brush.Color = m_Palette.m_ColorTable.lII1l1I11.Color;
+					m_Brush.Color = m_Palette.m_ColorTable.m_ControlText.Color;
 					break;
 				case CommandState.Hovered :			// mouse is hovering over comm					
-					m_Brush.Color = xpDef ? m_Palette.m_ColorTable.lII1l1I11.Color : m_Palette.m_ColorTable.l11IIIll1.Color;
+					m_Brush.Color = xpDef ? m_Palette.m_ColorTable.m_ControlText.Color : m_Palette.m_ColorTable.m_HighlightText.Color;
 					break;
 				case CommandState.Pushed :			// the comm is down					
-					m_Brush.Color = xpDef ? m_Palette.m_ColorTable.lII1l1I11.Color : m_Palette.m_ColorTable.l11IIIll1.Color;
+					m_Brush.Color = xpDef ? m_Palette.m_ColorTable.m_ControlText.Color : m_Palette.m_ColorTable.m_HighlightText.Color;
 					break;
 				case CommandState.DroppedDown :
-					m_Brush.Color = m_Palette.m_ColorTable.lII1l1I11.Color;
+					m_Brush.Color = m_Palette.m_ColorTable.m_ControlText.Color;
 					break;
 			}			
 		}	
@@ -773,7 +773,7 @@ namespace Nevron.UI.WinForm.Controls
 			if (r.Width == 0 || r.Height == 0)
 				return;
 
-			if (m_Palette.l1llll1I == ColorScheme.WindowsDefault && !m_Palette.l1IIIII1l)
+			if (m_Palette.m_Scheme == ColorScheme.WindowsDefault && !m_Palette.m_ThemeEnabled)
 			{
 				// With the WindowsDefault scheme and the theme flag off, a flat blend of two
 				// system colors is used instead of a gradient.
@@ -782,8 +782,8 @@ namespace Nevron.UI.WinForm.Controls
 			}
 			else
 			{
-				Color gradientStart	= m_Palette.m_ColorTable.lIIIl1llI.Color;
-				Color gradientEnd	= m_Palette.m_ColorTable.lIllll11l.Color;
+				Color gradientStart	= m_Palette.m_ColorTable.m_ControlGradientBegin.Color;
+				Color gradientEnd	= m_Palette.m_ColorTable.m_ControlGradientEnd.Color;
 				LinearGradientBrush gradientBrush = new LinearGradientBrush(r,gradientStart,gradientEnd,gradientMode);					
 				gradientBrush.Blend = m_Blend;
 				g.FillRectangle(gradientBrush,r);				
@@ -856,16 +856,16 @@ namespace Nevron.UI.WinForm.Controls
             switch (comm.m_State.m_State)
             {
                 case CommandState.Default:
-                    lightColor = m_Palette.m_ColorTable.lIllll11l.Color;
+                    lightColor = m_Palette.m_ColorTable.m_ControlGradientEnd.Color;
                     darkColor = m_Palette.m_ColorTable.m_Control.Dark;
                     break;
                 case CommandState.Hovered:
-                    lightColor = m_Palette.m_ColorTable.l1llIlIl1.Color;
-                    darkColor = m_Palette.m_ColorTable.l1IlIl1l1.Dark;
+                    lightColor = m_Palette.m_ColorTable.m_HotGradientBegin.Color;
+                    darkColor = m_Palette.m_ColorTable.m_HotGradientEnd.Dark;
                     break;
                 case CommandState.DroppedDown:
-                    lightColor = m_Palette.m_ColorTable.lIlllIl1.Color;
-                    darkColor = m_Palette.m_ColorTable.l1lIl1l11I.Dark;
+                    lightColor = m_Palette.m_ColorTable.m_PressedGradientBegin.Color;
+                    darkColor = m_Palette.m_ColorTable.m_PressedGradientEnd.Dark;
                     break;
             }
 
@@ -882,7 +882,7 @@ namespace Nevron.UI.WinForm.Controls
         {
             Rectangle r = comm.m_State.l11lllIl1l;
             
-            ColorScheme m = m_Palette.l1llll1I;
+            ColorScheme m = m_Palette.m_Scheme;
 
             // The floating chevron uses the normal command background and border, then sets the
             // brush color that the arrows will use.
@@ -892,11 +892,11 @@ namespace Nevron.UI.WinForm.Controls
             switch (comm.m_State.m_State)
             {
                 case CommandState.Default:
-                    m_Brush.Color = m_Palette.m_ColorTable.lI1ll1llI.Color;
+                    m_Brush.Color = m_Palette.m_ColorTable.m_CaptionText.Color;
                     break;
                 case CommandState.Hovered:
                 case CommandState.DroppedDown:
-                    m_Brush.Color = m_Palette.m_ColorTable.lII1l1I11.Color;
+                    m_Brush.Color = m_Palette.m_ColorTable.m_ControlText.Color;
                     break;
             }
 
@@ -925,13 +925,13 @@ namespace Nevron.UI.WinForm.Controls
                 r2.X += 1;
 
                 // draw a down arrow
-                DrawArrow(g, r2,Direction.East);
+                DrawArrow(g, r2,Direction.Right);
             }
             else
             {
                 bool vertical = comm.IsVertical();
 
-                Direction arrowDir = vertical ? Direction.North : Direction.East;
+                Direction arrowDir = vertical ? Direction.Top : Direction.Right;
 
                 if (vertical)
                 {
@@ -990,7 +990,7 @@ namespace Nevron.UI.WinForm.Controls
                 {
                     if (vertical)
                     {
-                        arrowDir = Direction.East;
+                        arrowDir = Direction.Right;
 
                         r2 = new Rectangle(r.Left + 4, r.Top + 4, 4, 2);
                         r2.Offset(1, 1);
@@ -1012,7 +1012,7 @@ namespace Nevron.UI.WinForm.Controls
                     }
                     else
                     {
-                        arrowDir = Direction.North;
+                        arrowDir = Direction.Top;
 
                         r2 = new Rectangle(r.Left + 3, r.Top + 4, 2, 4);
                         r2.Offset(1, 1);

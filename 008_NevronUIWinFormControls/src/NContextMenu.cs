@@ -7,10 +7,10 @@ using System.Windows.Forms.Design;
 
 namespace Nevron.UI.WinForm.Controls
 {
-	//	Class - NContextMenu
+	//	Class - NPopupMenuWindow
 	[EditorBrowsable(EditorBrowsableState.Never)]
 	[LicenseProvider(typeof(NLicenseProvider))]
-	public class NContextMenu : NMenuWindow, INHookProvider
+	public class NPopupMenuWindow : NMenuWindow, INHookProvider
 	{
 		#region Fields
 
@@ -25,13 +25,13 @@ namespace Nevron.UI.WinForm.Controls
 
 		#region Constructors and Finalizer
 
-		public NContextMenu()
+		public NPopupMenuWindow()
 		{
 			// The hook runs this menu's modal message loop.
 			m_Hook = new NContextMenuHook(this);
 		}
 
-		public NContextMenu(
+		public NPopupMenuWindow(
 			NCommandBarsManager manager)
 			: 
 			base(manager)

@@ -64,7 +64,7 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			get
 			{
-				return new BorderPropertyPage(this);
+				return new NControlBorderPropertyPage(this);
 			}
 		}
 
@@ -101,7 +101,7 @@ namespace Nevron.UI.WinForm.Controls
 			// only on OK.
 			NControlBorder border = new NControlBorder(m_Control);
 			border.Copy(this);
-			BorderPropertyPage page = new BorderPropertyPage(border);
+			NControlBorderPropertyPage page = new NControlBorderPropertyPage(border);
 
 			PropertyPageForm dialog = new PropertyPageForm(page);
 			if(dialog.ShowDialog() != DialogResult.OK)
@@ -275,7 +275,7 @@ namespace Nevron.UI.WinForm.Controls
 			Color base_color = BaseColor;
 			// An empty BaseColorValue makes this colour fall back to the palette. BaseColor
 			// instead falls back to the parent's colour or the system colour.
-			Color button_im_color = (BaseColorValue == Color.Empty) ? palette.m_ColorTable.lIIlIlIll.Color : BaseColorValue;
+			Color button_im_color = (BaseColorValue == Color.Empty) ? palette.m_ColorTable.m_ControlBorder.Color : BaseColorValue;
 			if(IsInteractive)
 				NUIRenderer.DrawInteractiveBorder(g, style, small_rect, 
 					parent.BackColor,

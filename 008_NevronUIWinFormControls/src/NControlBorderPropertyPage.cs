@@ -56,8 +56,8 @@ namespace Nevron.UI.WinForm.Controls
             foreach (BorderStyle3D border in Enum.GetValues(typeof(BorderStyle3D)))
                 m_StyleCombo.Items.Add(border);
 
-            m_StyleCombo.SelectedItem = m_Border.m_BorderStyle;
-            m_InteractiveCheck.Checked = m_Border.m_Interactive;
+            m_StyleCombo.SelectedItem = m_Border.StyleValue;
+            m_InteractiveCheck.Checked = m_Border.IsInteractive;
             m_BaseColorButton.Color = m_Border.BaseColor;
             // Must be paired with the increment above; a nonzero count leaves every change handler
             // ignored.
@@ -69,12 +69,12 @@ namespace Nevron.UI.WinForm.Controls
             // Sets both the control and the border directly, as handlers are suppressed while
             // m_Updating is raised.
             m_StyleCombo.SelectedItem = BorderStyle3D.Flat;
-            m_Border.m_BorderStyle = BorderStyle3D.Flat;
+            m_Border.StyleValue = BorderStyle3D.Flat;
             m_InteractiveCheck.Checked = false;
-            m_Border.m_Interactive = false;
+            m_Border.IsInteractive = false;
             // An empty base color is stored; the button then shows whatever BaseColor reports for
             // it.
-            m_Border.m_BaseColor = Color.Empty;
+            m_Border.BaseColorValue = Color.Empty;
             m_BaseColorButton.Color = m_Border.BaseColor;
             m_Updating--;
         }
@@ -94,19 +94,19 @@ namespace Nevron.UI.WinForm.Controls
             if (m_Updating != 0)
                 return;
             BorderStyle3D style = (BorderStyle3D)m_StyleCombo.SelectedItem;
-            m_Border.m_BorderStyle = style;
+            m_Border.StyleValue = style;
         }
         private void checkBox1_CheckedChanged(object sender, EventArgs e)
         {
             if (m_Updating != 0)
                 return;
-            m_Border.m_Interactive = m_InteractiveCheck.Checked;
+            m_Border.IsInteractive = m_InteractiveCheck.Checked;
         }
         private void colorButton1_ColorChanged(object sender, EventArgs e)
         {
             if (m_Updating != 0)
                 return;
-            m_Border.m_BaseColor = m_BaseColorButton.Color;
+            m_Border.BaseColorValue = m_BaseColorButton.Color;
         }
         #endregion
 

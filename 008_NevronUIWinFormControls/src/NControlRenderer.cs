@@ -187,7 +187,7 @@ namespace Nevron.UI.WinForm.Controls
 
 			// Both offsets use the left/right border width, so the bottom edge is measured with
 			// the side border width as well.
-			Rectangle scrollRect = new Rectangle(r.Width - border.leftrightBorderWidth - VScrollWidth, r.Height - border.leftrightBorderWidth - HScrollHeight, VScrollWidth, HScrollHeight);
+			Rectangle scrollRect = new Rectangle(r.Width - border.CachedBorderWidth - VScrollWidth, r.Height - border.CachedBorderWidth - HScrollHeight, VScrollWidth, HScrollHeight);
 
 			this.m_Brush.Color = backColor;
 			g.FillRectangle(this.m_Brush, scrollRect);

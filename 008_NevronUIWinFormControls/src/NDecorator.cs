@@ -254,7 +254,7 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			// Fill Info
 			FillSettings.FillColor = m_Palette.m_ColorTable.m_Control.Color; 
-			FillSettings.HatchColor = m_Palette.m_ColorTable.Border.Color; 
+			FillSettings.HatchColor = m_Palette.m_ColorTable.m_Border.Color; 
 			FillSettings.GradientColor = m_Palette.m_ColorTable.Shadow.Color; 
 
 			// Outset Info

@@ -9,6 +9,7 @@ using Nevron.Utility;
 
 namespace Nevron.UI.WinForm.Controls
 {
+#if LabelControlRelation_InEntryContainer // a second copy: the built one is in Enums.cs
 	// Summary:
 	//		Defines the relation between a Label and a Control.
 	public enum LabelControlRelation
@@ -29,6 +30,7 @@ namespace Nevron.UI.WinForm.Controls
 		//		Control above label.
 		ControlAboveLabel
 	}
+#endif
 
 	// Summary:
 	//		Defines the generic features of a container control
@@ -191,10 +193,10 @@ namespace Nevron.UI.WinForm.Controls
 			NRectangle controlBounds = new NRectangle(m_EntryControl.Bounds);
 			
 			// Create the offset
-			int offset = (int)NMath.Round(m_EdgeInfo.m_CornerRadius / 2.0f);
+			int offset = (int)NMath.Round(m_EdgeInfo.m_Rounding / 2.0f);
 
 			// Create the radius
-			int radius = (int)m_EdgeInfo.m_CornerRadius;
+			int radius = (int)m_EdgeInfo.m_Rounding;
 
 			// Create the focus rectangle bounds
 			NRectangle focusBounds = new NRectangle(controlBounds.X - offset, 
@@ -481,7 +483,7 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			Nevron.GraphicsCore.NSize labelSize = new Nevron.GraphicsCore.NSize (m_Item.Size);
 			Nevron.GraphicsCore.NRectangle displayRect = new Nevron.GraphicsCore.NRectangle (DisplayRectangle);
-			int cornerOffset = (int)NMath.Round (m_EdgeInfo.m_CornerRadius / 2.0f);
+			int cornerOffset = (int)NMath.Round (m_EdgeInfo.m_Rounding / 2.0f);
 			
 			// The remaining width after the label, the spacing and a corner offset on each side.
 			// For example a 200 wide display area, an 80 wide label, radius 5 (offset 3) and
@@ -504,7 +506,7 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			Nevron.GraphicsCore.NSize labelSize = new Nevron.GraphicsCore.NSize (m_Item.Size);
 			Nevron.GraphicsCore.NRectangle displayRect = new Nevron.GraphicsCore.NRectangle (DisplayRectangle);
-			int cornerOffset = (int)NMath.Round (m_EdgeInfo.m_CornerRadius / 2.0f);
+			int cornerOffset = (int)NMath.Round (m_EdgeInfo.m_Rounding / 2.0f);
 
 			int width = Math.Max (0, displayRect.Width - 2 * cornerOffset);
 			// For a 34 high display area, a 13 high label, offset 3 and spacing 6, the height is
@@ -627,10 +629,10 @@ namespace Nevron.UI.WinForm.Controls
 			m_State = InteractiveState.Default;
 	
 			// Set borders
-			m_BorderWidth.All = 2; 
+			m_DisplayRectPadding.All = 2; 
 
 			// Init corner radius
-			m_EdgeInfo.m_CornerRadius = 5;
+			m_EdgeInfo.m_Rounding = 5;
 
 			// Init spacing
 			m_LabelControlSpacing = 6;
@@ -650,29 +652,29 @@ namespace Nevron.UI.WinForm.Controls
 					break;
 				case InteractiveState.Hovered:
 					// Set default values for all tiems
-					m_BoxInfo.m_ForeColor = m_Palette.m_ColorTable.BoxForegroundHover.Color;
-					m_BoxInfo.m_BorderColor = m_Palette.m_ColorTable.BoxBorderHover.Color;
-					m_BoxInfo.m_BackColor = m_Palette.m_ColorTable.BoxBackgroundHover.Color;
+					this.ForeColor = m_Palette.m_ColorTable.BoxForegroundHover.Color;
+					StrokeSettings.m_Color = m_Palette.m_ColorTable.BoxBorderHover.Color;
+					FillSettings.m_Color = m_Palette.m_ColorTable.BoxBackgroundHover.Color;
 
 					// Set CheckBoxSet Border Color to indicate entry container is focused.
-					m_EdgeInfo.m_ForeColor = m_Palette.m_ColorTable.EditHoverEdge.Color;
+					m_EdgeInfo.m_Color = m_Palette.m_ColorTable.EditHoverEdge.Color;
 
 					// Set Button backcolors				
-					m_BoxInfo.m_BorderColor = m_Palette.m_ColorTable.BoxBorderHover.Color;
-					m_BoxInfo.m_BackColor = m_Palette.m_ColorTable.BoxBackgroundHover.Color;
+					StrokeSettings.m_Color = m_Palette.m_ColorTable.BoxBorderHover.Color;
+					FillSettings.m_Color = m_Palette.m_ColorTable.BoxBackgroundHover.Color;
 					break;
 				case InteractiveState.Pressed:
 					// Set default values for all tiems
-					m_BoxInfo.m_ForeColor = m_Palette.m_ColorTable.BoxForegroundHover.Color;
-					m_BoxInfo.m_BorderColor = m_Palette.m_ColorTable.BoxBorderPressed.Color;
-					m_BoxInfo.m_BackColor = m_Palette.m_ColorTable.BoxBackgroundPressed.Color;
+					this.ForeColor = m_Palette.m_ColorTable.BoxForegroundHover.Color;
+					StrokeSettings.m_Color = m_Palette.m_ColorTable.BoxBorderPressed.Color;
+					FillSettings.m_Color = m_Palette.m_ColorTable.BoxBackgroundPressed.Color;
 
 					// Set CheckBoxSet Border Color to indicate entry container is focused
-					m_EdgeInfo.m_ForeColor = m_Palette.m_ColorTable.EditHoverEdge.Color;
+					m_EdgeInfo.m_Color = m_Palette.m_ColorTable.EditHoverEdge.Color;
 
 					// Set Button backcolors
-					m_BoxInfo.m_BorderColor = m_Palette.m_ColorTable.BoxBorderPressed.Color;
-					m_BoxInfo.m_BackColor = m_Palette.m_ColorTable.BoxBackgroundPressed.Color;
+					StrokeSettings.m_Color = m_Palette.m_ColorTable.BoxBorderPressed.Color;
+					FillSettings.m_Color = m_Palette.m_ColorTable.BoxBackgroundPressed.Color;
 
 					break;
 			}
@@ -862,6 +864,8 @@ namespace Nevron.UI.WinForm.Controls
 		// Summary:
 		//		Holds the interactive state
 		internal InteractiveState m_State;
+		// The rounded edge painted around the entry control while the container is hot.
+		internal NStrokeInfo m_EdgeInfo = new NStrokeInfo();
 		// Summary:
 		//		Holds the entry control		
 		internal System.Windows.Forms.Control m_EntryControl;

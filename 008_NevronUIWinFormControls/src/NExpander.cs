@@ -92,7 +92,7 @@ namespace Nevron.UI.WinForm.Controls
 		public NExpander()
 		{                  
 			// Validate the license
-			NUIManager.ValidateLicense(this.GetType(), EditionType.PROFESSIONAL);
+			NUIManager.ValidateLicense(this.GetType(), EditionType.Professional);
 
 			// Set up drawing style
 			this.SetStyle(ControlStyles.ResizeRedraw, false);
@@ -194,7 +194,7 @@ namespace Nevron.UI.WinForm.Controls
 			m_Palette.m_WizProtFlag--;
 
 			// Update the arrow images
-			if(m_Palette.ColorScheme == ColorScheme.WindowsDefault)
+			if(m_Palette.Scheme == ColorScheme.WindowsDefault)
 			{
 				if(m_Palette.IsXPThemeEnabled)
 					m_ArrowImageSetCollapsed.ResetXPAssets();
@@ -1022,7 +1022,7 @@ namespace Nevron.UI.WinForm.Controls
 				
 				NExpanderRenderer renderer = null;
 
-				ColorScheme scheme = m_Palette.ColorScheme;
+				ColorScheme scheme = m_Palette.Scheme;
 
 				if(scheme == ColorScheme.WindowsDefault)
 				{

@@ -145,12 +145,12 @@ namespace Nevron.UI.WinForm.Controls
 
 			// The header text, the focus rectangle and the glyph all share this palette entry, so
 			// header elements stay the same colour.
-			Color textColor = m_Palette.m_ColorTable.lII1l1I11.Color;
+			Color textColor = m_Palette.m_ColorTable.m_ControlText.Color;
 
 			// adjust the text brightness on hover
 			switch (m_Expander.l11l111l1l.ItemState)
 			{
-				case ItemState.Hovered:
+				case ItemState.Hot:
 				case ItemState.Pressed:
 					// Brightness is the HSL lightness, from 0 to 1. Dark text below 0.4 is
 					// lightened by 100 and lighter text is darkened by 50, so hovering always
@@ -194,7 +194,7 @@ namespace Nevron.UI.WinForm.Controls
 			rect.Height--;
             
             // draw the focus rect
-			NBorderRenderer.DrawFocusRect(g, rect, m_Palette.m_ColorTable.lII1l1I11.Color);
+			NBorderRenderer.DrawFocusRect(g, rect, m_Palette.m_ColorTable.m_ControlText.Color);
 		}
 
 		/// <summary>
@@ -229,7 +229,7 @@ namespace Nevron.UI.WinForm.Controls
 			Image image = null;
 			// Pressed counts as hovered, so the hover arrow image stays visible while the mouse
 			// button is held down.
-			bool hoverState = (itemState == ItemState.Hovered || itemState == ItemState.Pressed);
+			bool hoverState = (itemState == ItemState.Hot || itemState == ItemState.Pressed);
 
 			bool xpState = this.m_Palette.IsXPThemeEnabled;
 
@@ -304,10 +304,10 @@ namespace Nevron.UI.WinForm.Controls
 			// The brush and pen are shared from NGdiCache and are recoloured here instead of being
 			// created, so they must not be disposed.
 			SolidBrush brush = NGdiCache.SharedBrush;
-			brush.Color = m_Palette.m_ColorTable.lIIIl1llI.Color;
+			brush.Color = m_Palette.m_ColorTable.m_ControlGradientBegin.Color;
 
 			Pen pen = NGdiCache.SharedPen;
-			pen.Color = m_Palette.m_ColorTable.lIIlIlIll.Color;
+			pen.Color = m_Palette.m_ColorTable.m_ControlBorder.Color;
 
 			g.FillEllipse(brush, rect);
 			g.DrawEllipse(pen, rect);
@@ -320,27 +320,27 @@ namespace Nevron.UI.WinForm.Controls
 			// further 2 left and 2 down, ending at (-1, +1) from the centre.
 			rect.Offset(1, -1);
 
-			Direction direction = Direction.None;
+			Direction direction = Direction.Unknown;
 
 			switch (m_Expander.m_State)
 			{
 				case ExpanderState.Expanded:
-					direction = Direction.Up;
+					direction = Direction.Top;
 					break;
 				case ExpanderState.Collapsed:
-					direction = Direction.Down;
+					direction = Direction.Bottom;
 					rect.Offset(-2, 2);
 					break;
 				default:
 					break;
 			}
 
-			Color glyphColor = m_Palette.m_ColorTable.lII1l1I11.Color;
+			Color glyphColor = m_Palette.m_ColorTable.m_ControlText.Color;
 
             // lighten the glyph on hover
 			switch (m_Expander.l11l111l1l.ItemState)
 			{
-				case ItemState.Hovered:
+				case ItemState.Hot:
 				case ItemState.Pressed:
 					glyphColor = NColorHelper.IncreaseBrightness(glyphColor, 100);
 					break;

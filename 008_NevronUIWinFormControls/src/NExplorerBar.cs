@@ -35,7 +35,7 @@ namespace Nevron.UI.WinForm.Controls
 	// Provide TB graphics when item are dragged from the toolbox
 	ToolboxBitmap(typeof(NExplorerBar), "Resources.ToolboxBitmaps.NExplorerbar.bmp"), 
 	// Provide a design time support
-	Designer(typeof(NExplorerBarDesigner)),
+	Designer(typeof(ExplorerBarDesigner)),
 	// Provide a default property in the designer
 	DefaultProperty("Palette")
 	]
@@ -344,7 +344,7 @@ namespace Nevron.UI.WinForm.Controls
 			if (m_Background.Image != null)
 			{
 				// A user image replaces both the themed and gradient backgrounds.
-				m_Background.Paint(g, rect, ImageSegment.AllSegments);
+				m_Background.Paint(g, rect, ImageSegment.All);
 
 				// don't paint anything else
 				return;
@@ -354,14 +354,14 @@ namespace Nevron.UI.WinForm.Controls
 			Color gcTo = Color.Empty;
 
 			// 2. Paint the background
-			ColorScheme colorScheme = m_Palette.ColorScheme;
+			ColorScheme colorScheme = m_Palette.Scheme;
 		
 			// The themed or flat system background is used only for the WindowsDefault scheme;
 			// every other scheme gets a vertical light-to-dark gradient.
 			if (colorScheme == ColorScheme.WindowsDefault)
 			{
                 // use visual styles
-                if (m_Palette.ApplyVisualStyles)
+                if (m_Palette.IsXPThemeEnabled)
                     NUxTheme.DrawThemeBackground(WindowClass.ExplorerBar, g, 13, 1, rect);
                 else
                     // use flat style background
@@ -370,8 +370,8 @@ namespace Nevron.UI.WinForm.Controls
 			else
 			{
 				// For some UI styles paint a gradient background
-				gcFrom = m_Palette.ColorTable.Control.Light;
-				gcTo = m_Palette.ColorTable.Control.Dark;
+				gcFrom = m_Palette.ColorTable.m_Control.Light;
+				gcTo = m_Palette.ColorTable.m_Control.Dark;
 
 				// paint gradient background
 				LinearGradientBrush brush = new LinearGradientBrush(rect, gcFrom, gcTo, 90);

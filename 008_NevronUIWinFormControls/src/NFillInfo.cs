@@ -30,6 +30,7 @@ namespace Nevron.UI.WinForm.Controls
 		internal ColorBlend m_ColorBlend;
 		internal Image m_Texture;
 		internal NSegmentedImage m_SegmentedImage;
+		internal bool m_RenderCompletedElementPItems;
 		[NonSerialized]
 		internal Matrix m_Offset;
 		[NonSerialized]

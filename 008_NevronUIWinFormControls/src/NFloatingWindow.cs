@@ -116,20 +116,20 @@ namespace Nevron.UI.WinForm.Controls
 			// Only the first matching strip is used. If the press hits no strip, m_Direction keeps
 			// its previous value, which OnMouseUp sets back to None.
 			if (m_WestRect.Contains(point))
-				m_Direction = Direction.West;
+				m_Direction = Direction.Left;
 			else if (m_NorthRect.Contains(point))
-				m_Direction = Direction.North;
+				m_Direction = Direction.Top;
 			else if (m_EastRect.Contains(point))
-				m_Direction = Direction.East;
+				m_Direction = Direction.Right;
 			else if (m_SouthRect.Contains(point))
-				m_Direction = Direction.South;
+				m_Direction = Direction.Bottom;
 		}
 		// ------------------------------------------------------------------------
 		protected override void OnMouseUp(MouseEventArgs e)
 		{
 			// The direction and cursor are reset before the base handler runs, so handlers of the
 			// MouseUp event already see that no resize is in progress.
-			m_Direction = Direction.None;
+			m_Direction = Direction.Unknown;
 			this.Cursor = Cursors.Default;
 			
 			base.OnMouseUp (e);

@@ -81,9 +81,9 @@ namespace Nevron.UI.WinForm.Controls
 
 			// Is the list size automatically adjusted according to the widest sample.
 			if(m_bAutoSizeList)
-				m_nMaxWidthToDropDown = m_nMaxWidth;
+				m_iDropDownWidth = m_nMaxWidth;
 			else
-				m_nMaxWidthToDropDown = 0;
+				m_iDropDownWidth = 0;
 		}
 		#endregion
 
@@ -130,10 +130,10 @@ namespace Nevron.UI.WinForm.Controls
 				if(!value)
 				{
 					// Let the control automatically calculate the dropdown width.
-					this.m_nMaxWidthToDropDown = 0;
+					this.m_iDropDownWidth = 0;
 				}
 				else
-					this.m_nMaxWidthToDropDown = this.m_nMaxWidth;
+					this.m_iDropDownWidth = this.m_nMaxWidth;
 
 				// Initialize recomputes the widest sample and sets the dropdown width again from
 				// the new flag, so the assignment above is confirmed with a fresh width.

@@ -52,18 +52,18 @@ namespace Nevron.UI.WinForm.Controls
 			}
 
 			//----- Draw background
-			if(item.m_bHovered)
+			if(item.m_bHot)
 			{
 				FillHover(g, m_FillRect, 90);
 				m_Brush.Color = m_Palette.m_ColorTable.ButtonHoverForeText.Color;
 			}
 			else
 			{
-				if (m_List.UseColumnOnLeft)
+				if (m_List.ColumnOnLeft)
 					DrawColumn (g, item);
 				m_Brush.Color = m_Palette.m_ColorTable.MenuBack.Color; 
 				g.FillRectangle(m_Brush, m_TextRect); 
-				m_Brush.Color = m_Palette.m_ColorTable.MenuText.Color;
+				m_Brush.Color = m_Palette.m_ColorTable.m_MenuText.Color;
 			}
 
 			//----- Draw through font
@@ -77,10 +77,10 @@ namespace Nevron.UI.WinForm.Controls
 
 			//----- Draw image
 			if (fontItem.m_Info.IsTruetypeFont)
-				g.DrawImage (NUIManager.FontImages.Images[0], m_ImageRect); 
+				g.DrawImage (NUIManager.m_InternalImages.Images[0], m_ImageRect); 
 
 			//----- Check for check mark drawing
-			if (m_List.UseCheckMarks)
+			if (m_List.CheckBoxes)
 				DrawCheckMark (g, item);
 
 			//----- Check for border drawing
@@ -92,7 +92,7 @@ namespace Nevron.UI.WinForm.Controls
 			m_Pen.Color = m_Palette.m_ColorTable.MenuBorder.Color;
 			g.DrawRectangle(m_Pen, m_FillRect);
 
-			if (m_Palette.BlendStyle == BlendStyle.WinDef || m_Palette.ForeColorStyle == ForeColorStyle.WinDef)
+			if (m_Palette.BlendStyle == BlendStyle.WinDef || m_Palette.m_Scheme == ColorScheme.WindowsDefault)
 				return;
 
 			m_Pen.Color = Color.White;
@@ -108,7 +108,7 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			// The sample is shifted by the item's text offset so it clears the font name drawn on
 			// the same line.
-			Rectangle rSample = new Rectangle(m_TextRect.Left + item.m_iShiftText, m_TextRect.Top, m_TextRect.Width, m_TextRect.Height);
+			Rectangle rSample = new Rectangle(m_TextRect.Left + item.m_nMaxNameSize, m_TextRect.Top, m_TextRect.Width, m_TextRect.Height);
 			Font fSample;
 			switch(item.m_Style)
 			{
@@ -127,7 +127,7 @@ namespace Nevron.UI.WinForm.Controls
 				case FontDisplayStyle.NameAndSample :
 					NTextRenderer.DrawText(g, m_List.Font, m_TextRect, item.m_sText, col, DrawTextFlags);
 					fSample = item.m_Info.CreateFont(); 
-					NTextRenderer.DrawText(g, fSample, rSample, NFontListBoxRenderer.m_sSampleText, col, DrawTextFlags);
+					NTextRenderer.DrawText(g, fSample, rSample, NFontListBoxRenderer.m_sample, col, DrawTextFlags);
 					fSample.Dispose(); 
 					break;
 

@@ -153,7 +153,7 @@ namespace Nevron.UI.WinForm.Controls
             
 				infoFont = info.CreateFont();
 				item = new NFontListBoxItem(info);
-				item.m_sText = info.m_sName;
+				item.m_sText = info.m_Name;
 				item.m_Style = style;
 
 				string sMeasure = item.m_sText;
@@ -182,12 +182,12 @@ namespace Nevron.UI.WinForm.Controls
 						rectText, sMeasure, font, NListBoxRenderer.DrawTextFlags);
 
                     szSample = NTextRenderer.MeasureText(NGdiCache.MeasurementGraphics,
-                        rectText, NFontListBoxRenderer.c_strSample, infoFont, NListBoxRenderer.DrawTextFlags);
+                        rectText, NFontListBoxRenderer.m_sample, infoFont, NListBoxRenderer.DrawTextFlags);
 					break;
 				}
 				
-				item.m_SizeName = szName.Width;
-				item.m_SizeSample =szSample.Width;
+				item.m_NameWidth = szName.Width;
+				item.m_SampleWidth =szSample.Width;
 
 				maxNameWidth = Math.Max(szName.Width, maxNameWidth);
 				maxSampleWidth = Math.Max(maxSampleWidth, szSample.Width);

@@ -70,6 +70,16 @@ namespace Nevron.UI.WinForm.Controls
 				m_Name = value;
 			}
 		}
+		/// <summary>
+		/// Gets whether the font is a TrueType font.
+		/// </summary>
+		public bool IsTruetypeFont
+		{
+			get
+			{
+				return m_bTrueType;
+			}
+		}
 		#endregion
 
 		#region Fields
@@ -78,6 +88,7 @@ namespace Nevron.UI.WinForm.Controls
 		internal FontStyle m_Style;
 		internal float m_Size;
 		internal bool m_bValid;
+		internal bool m_bTrueType;
 		#endregion
 	}
 }

@@ -33,6 +33,8 @@ namespace Nevron.UI.WinForm.Controls
 		internal int m_SampleWidth;
 		internal int m_NameHeight;
 		internal int m_SampleHeight;
+		internal int m_nMaxNameSize;
+		internal int m_nMaxSampleSize;
 		internal FontDisplayStyle	m_Style;
 		#endregion
 	}

@@ -54,7 +54,7 @@ namespace Nevron.UI.WinForm.Controls
 				return;
 			}
 					
-			if(item.m_bHovered)
+			if(item.m_bHot)
 			{
 				// draw the hover fill
 				FillHover(g, m_FillRect, 90);
@@ -63,7 +63,7 @@ namespace Nevron.UI.WinForm.Controls
 			}
 			else
 			{
-				if(m_List.m_bDrawColumnOnLeft)
+				if(m_List.m_ColumnOnLeft)
 				{
 					DrawColumn(g, item);
 				}
@@ -91,11 +91,11 @@ namespace Nevron.UI.WinForm.Controls
 			if(fontItem.m_Info.m_bValid)
 			{
 				// A check image is shown only for fonts whose info is marked valid.
-				g.DrawImage(NUIManager.m_ResX.Images[0], m_ImageRect);
+				g.DrawImage(NUIManager.m_InternalImages.Images[0], m_ImageRect);
 			}
 
 			// check whether to draw check box 
-			if(m_List.m_bCheckBoxes)
+			if(m_List.m_CheckBoxes)
 			{
 				DrawCheckMark(g, item);
 			}
@@ -112,7 +112,7 @@ namespace Nevron.UI.WinForm.Controls
 			// The inner white highlight frame is skipped for the opaque blend and the
 			// WindowsDefault scheme.
 			if(m_Palette.BlendStyle == BlendStyle.Opaque) return;
-			if(m_Palette.m_eColorScheme == ColorScheme.WindowsDefault) return;
+			if(m_Palette.m_Scheme == ColorScheme.WindowsDefault) return;
 		
 			m_Pen.Color = Color.White;
 			m_FillRect.Inflate(-1, -1);
@@ -128,7 +128,7 @@ namespace Nevron.UI.WinForm.Controls
 		internal void DrawItemText(Graphics g, NFontListBoxItem item, Color color)
 		{
 			// The sample text is shifted right by the item's offset so it sits after the name.
-			Rectangle r = new Rectangle(m_TextRect.Left + item.m_nXOffset, m_TextRect.Top, m_TextRect.Width, m_TextRect.Height);
+			Rectangle r = new Rectangle(m_TextRect.Left + item.m_nMaxNameSize, m_TextRect.Top, m_TextRect.Width, m_TextRect.Height);
 
 			Font font;
 			

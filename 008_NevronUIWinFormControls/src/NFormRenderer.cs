@@ -86,14 +86,14 @@ namespace Nevron.UI.WinForm.Controls
 			if (!ImageMissing)
 			{
 				// 2.1 Paint the custom image and return
-				segImage.Paint(gr2, this.CaptionBounds, ImageSegment.TopLeft | ImageSegment.TopCenter | ImageSegment.TopRight);
+				segImage.Paint(gr2, this.CaptionBounds, ImageSegment.TopLeft | ImageSegment.Top | ImageSegment.TopRight);
 			}
 			else
 			{
 				// 2.2 Raw paint caption backgound
-				Color c0 = IsActive ? this.m_Palette.m_ColorTable.l11II1I.Color : this.m_Palette.m_ColorTable.l11II1I.Light;
-				Color c1 = this.m_Palette.m_ColorTable.l11II1I.LightLight;
-				Color c2 = this.m_Palette.m_ColorTable.l11II1I.Dark;
+				Color c0 = IsActive ? this.m_Palette.m_ColorTable.m_Caption.Color : this.m_Palette.m_ColorTable.m_Caption.Light;
+				Color c1 = this.m_Palette.m_ColorTable.m_Caption.LightLight;
+				Color c2 = this.m_Palette.m_ColorTable.m_Caption.Dark;
 
 				// Inflated by one pixel on each side so the gradient fill extends past every
 				// caption edge.
@@ -165,7 +165,7 @@ namespace Nevron.UI.WinForm.Controls
 				// This clip stays on g after the method returns.
 				g.ExcludeClip(ClientBounds);
 				// 4. Draw custom image and exit
-				segImage.Paint(g, this.FormBounds, ImageSegment.CenterBottom | ImageSegment.CenterLeft | ImageSegment.CenterRight | ImageSegment.BottomRight | ImageSegment.BottomLeft); 
+				segImage.Paint(g, this.FormBounds, ImageSegment.Bottom | ImageSegment.Left | ImageSegment.Right | ImageSegment.BottomRight | ImageSegment.BottomLeft); 
 				return;
 			}
 			else
@@ -174,8 +174,8 @@ namespace Nevron.UI.WinForm.Controls
 				this.ComputeFrameBounds();
 
 				// Dark is used for outlines and LightLight for fills.
-				Color c0 = this.m_Palette.m_ColorTable.l11II1I.Dark;
-				Color c1 = this.m_Palette.m_ColorTable.l11II1I.LightLight;
+				Color c0 = this.m_Palette.m_ColorTable.m_Caption.Dark;
+				Color c1 = this.m_Palette.m_ColorTable.m_Caption.LightLight;
 
 				Pen p = NGdiCache.SharedPen;
 				SolidBrush sb = NGdiCache.SharedBrush;
@@ -353,21 +353,21 @@ namespace Nevron.UI.WinForm.Controls
 				case ItemState.Disabled:
 					#region Normal or Disabled
 					renderBackground = false;
-					border = this.m_Palette.m_ColorTable.lI1ll1llI.Color;
+					border = this.m_Palette.m_ColorTable.m_CaptionText.Color;
 					#endregion
 					break;
 				case ItemState.Hot:
 					#region Hot
-					mainColor = this.m_Palette.m_ColorTable.l1llIlIl1.Color;
-					paintColor = this.m_Palette.m_ColorTable.l1IlIl1l1.Color;
-					border = this.m_Palette.m_ColorTable.l11IIIll1.Color;
+					mainColor = this.m_Palette.m_ColorTable.m_HotGradientBegin.Color;
+					paintColor = this.m_Palette.m_ColorTable.m_HotGradientEnd.Color;
+					border = this.m_Palette.m_ColorTable.m_HighlightText.Color;
 					#endregion
 					break;
 				case ItemState.Pressed:
 					#region Pressed
-					mainColor = this.m_Palette.m_ColorTable.lIlllIl1.Color;
-					paintColor = this.m_Palette.m_ColorTable.l1lIl1l11I.Color;
-					border = this.m_Palette.m_ColorTable.l11IIIll1.Color;
+					mainColor = this.m_Palette.m_ColorTable.m_PressedGradientBegin.Color;
+					paintColor = this.m_Palette.m_ColorTable.m_PressedGradientEnd.Color;
+					border = this.m_Palette.m_ColorTable.m_HighlightText.Color;
 					#endregion
 					break;
 			}
@@ -383,7 +383,7 @@ namespace Nevron.UI.WinForm.Controls
 				lgb.Dispose();
 
 				Pen p = NGdiCache.SharedPen;
-				p.Color = this.m_Palette.m_ColorTable.l11II1I.Dark;
+				p.Color = this.m_Palette.m_ColorTable.m_Caption.Dark;
 				g.DrawRectangle(p, r);
 			}
 
@@ -397,13 +397,13 @@ namespace Nevron.UI.WinForm.Controls
 			{
 				if (m_Controller.m_WindowState == FormWindowState.Maximized)
 				{
-					glyph = CommonGlyphs.PushPinned;
+					glyph = CommonGlyphs.PinDown;
 					r.Inflate(1,1);
 				}
 			}
 			else if (glyph == CommonGlyphs.Maximize && !item.m_GlyphUsesUserColor && m_Controller.m_WindowState == FormWindowState.Minimized)
 			{
-				glyph = CommonGlyphs.PushPinned;
+				glyph = CommonGlyphs.PinDown;
 				r.Inflate(1,1);
 			}
 
@@ -441,31 +441,31 @@ namespace Nevron.UI.WinForm.Controls
 				if (this.appearance.m_ActiveCaptionTextColor != Color.Empty)
 					mainColor = this.appearance.m_ActiveCaptionTextColor;
 				else
-					mainColor = this.m_Palette.m_ColorTable.lI1ll1llI.Color;
+					mainColor = this.m_Palette.m_ColorTable.m_CaptionText.Color;
 
 				if (this.appearance.m_ActiveCaptionTextHighlightColor != Color.Empty)
 					highlightColor = this.appearance.m_ActiveCaptionTextHighlightColor;
 				else
-					highlightColor = this.m_Palette.m_ColorTable.lI1ll1llI.DarkDark;
+					highlightColor = this.m_Palette.m_ColorTable.m_CaptionText.DarkDark;
 			}
 			else
 			{
 				if (this.appearance.m_InactiveCaptionTextColor != Color.Empty)
 					mainColor = this.appearance.m_InactiveCaptionTextColor;
 				else
-					mainColor = this.m_Palette.m_ColorTable.lI1ll1llI.GetGrayed(-50);
+					mainColor = this.m_Palette.m_ColorTable.m_CaptionText.GetGrayed(-50);
 
 				if (this.appearance.m_InactiveCaptionTextShadowColor != Color.Empty)
 					shadowColor = this.appearance.m_InactiveCaptionTextShadowColor;
 				else
-					shadowColor  = this.m_Palette.m_ColorTable.lI1ll1llI.Dark;
+					shadowColor  = this.m_Palette.m_ColorTable.m_CaptionText.Dark;
 			}
 
 			// With shadow on, the text is drawn twice: first in borderColor shifted by (1,1), then
 			// in mainColor at the original place, so the main text is on top.
 			if (!appearance.m_CaptionTextShadow)
 			{
-				NTextRenderer.DrawText(g, font, textRect, captionCache.Text, mainColor, format, TextOrientation.HorizontalLR);
+				NTextRenderer.DrawText(g, font, textRect, captionCache.Text, mainColor, format, TextOrientation.Horizontal);
 				return;
 			}
 			else
@@ -477,24 +477,24 @@ namespace Nevron.UI.WinForm.Controls
 					if (this.appearance.m_ActiveCaptionTextHighlightColor != Color.Empty)
 						borderColor = this.appearance.m_ActiveCaptionTextHighlightColor;
 					else
-						borderColor = this.m_Palette.m_ColorTable.lI1ll1llI.DarkDark;
+						borderColor = this.m_Palette.m_ColorTable.m_CaptionText.DarkDark;
 				}
 				else if (this.appearance.m_InactiveCaptionTextShadowColor != Color.Empty)
 					borderColor = this.appearance.m_InactiveCaptionTextShadowColor;
 				else
-					borderColor = this.m_Palette.m_ColorTable.lI1ll1llI.Dark;
+					borderColor = this.m_Palette.m_ColorTable.m_CaptionText.Dark;
 				
 				#region Draw Shadow
 				if (borderColor != Color.Empty)
 				{
 					// The shift is undone so the main text uses the unshifted rectangle.
 					textRect.Offset(1, 1);
-					NTextRenderer.DrawText(g, font, textRect, captionCache.Text, borderColor, format, TextOrientation.HorizontalLR);
+					NTextRenderer.DrawText(g, font, textRect, captionCache.Text, borderColor, format, TextOrientation.Horizontal);
 					textRect.Offset(-1, -1);
 				}
 				#endregion
 
-				NTextRenderer.DrawText(g, font, textRect, captionCache.Text, mainColor, format, TextOrientation.HorizontalLR);
+				NTextRenderer.DrawText(g, font, textRect, captionCache.Text, mainColor, format, TextOrientation.Horizontal);
 			}
 		}
 

@@ -37,7 +37,7 @@ namespace Nevron.UI.WinForm.Controls
 			m_Palette.PaletteChanged += new PaletteChangeEventHandler(OnPaletteChanged);
             // The text color starts from the palette table and is replaced in ApplyPalette, which
             // runs at the end of the constructor.
-            m_iBackColor = m_Palette.m_ColorTable.lII1l1I11.Color;
+            m_iBackColor = m_Palette.m_ColorTable.m_ControlText.Color;
 
 			m_TextFormat = new StringFormat();
 			m_TextFormat.Alignment = StringAlignment.Center;
@@ -157,7 +157,7 @@ namespace Nevron.UI.WinForm.Controls
 			}
 			else
 			{
-                m_iBackColor = m_Palette.m_ColorTable.lII1l1I11.Color;
+                m_iBackColor = m_Palette.m_ColorTable.m_ControlText.Color;
 			}
 
             NUIManager.UpdateChildControls(this, m_Palette);
@@ -178,10 +178,10 @@ namespace Nevron.UI.WinForm.Controls
 			rect.Width -= 1;
 			rect.Height -= height + 1;
 			Color color1 = m_Palette.m_ColorTable.m_Control.Color;
-			Color color2 = m_Palette.m_ColorTable.lIIlIlIll.Color;
+			Color color2 = m_Palette.m_ColorTable.m_ControlBorder.Color;
 
 
-			if (m_Palette.Style == PaletteStyle.Default)
+			if (m_Palette.m_Scheme == ColorScheme.WindowsDefault)
 			{
 				if (!m_Palette.IsXPThemeEnabled)
 					NUIRenderer.DrawBorder3D(g, rect, Nevron.UI.BorderStyle3D.OuterSingleFlat, color1, color2);

@@ -68,7 +68,7 @@ namespace Nevron.UI.WinForm.Controls
 			{ 
 				Rectangle rect = base.DisplayRectangle;
 
-				int titleOffset				= this.m_PanelContainer.m_ShadowInfo.m_Enabled	? this.m_PanelContainer.m_ShadowInfo.m_YOffset : 0;
+				int titleOffset				= this.m_PanelContainer.ShadowSettings.m_Enabled	? this.m_PanelContainer.ShadowSettings.m_ShadowOffsetY : 0;
 				int additionalRectHeight	= Math.Max(0, titleOffset + this.m_PanelContainer.Height / 2);
 
 				rect.Offset(0, additionalRectHeight);
@@ -90,7 +90,7 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			Rectangle rect = base.GetRenderRect();
 
-			int titleOffset				= this.m_PanelContainer.m_ShadowInfo.m_Enabled	? this.m_PanelContainer.m_ShadowInfo.m_YOffset : 0;
+			int titleOffset				= this.m_PanelContainer.ShadowSettings.m_Enabled	? this.m_PanelContainer.ShadowSettings.m_ShadowOffsetY : 0;
 			int additionalRectHeight	= Math.Max(0, (this.m_PanelContainer.Height - titleOffset) / 2);
 			
 			rect.Offset(0, additionalRectHeight);
@@ -132,24 +132,24 @@ namespace Nevron.UI.WinForm.Controls
 			Size prefSize	= this.m_PanelContainer.CalculatePreferredSize();
 			int cx			= this.Width - 2 * this.m_HeaderLeftPadding;
 
-			if (this.m_StrokeInfo.m_Enabled)
-				cx -= (int)(2 * this.m_StrokeInfo.m_Rounding);
+			if (this.StrokeSettings.m_Enabled)
+				cx -= (int)(2 * this.StrokeSettings.m_Rounding);
 
-			if (this.m_ShadowInfo.m_Enabled)
-				cx -= this.m_ShadowInfo.m_XOffset;
+			if (this.ShadowSettings.m_Enabled)
+				cx -= this.ShadowSettings.m_ShadowOffsetX;
 
 			int width		= Math.Min(cx, prefSize.Width);
 			int height		= prefSize.Height;
 			int left		= this.m_HeaderLeftPadding;
 			int top			= 0;
 
-			if (this.m_ShadowInfo.m_Enabled)
+			if (this.ShadowSettings.m_Enabled)
 			{
-				if (this.m_ShadowInfo.m_XOffset < 0)
-					left += -this.m_ShadowInfo.m_XOffset;
+				if (this.ShadowSettings.m_ShadowOffsetX < 0)
+					left += -this.ShadowSettings.m_ShadowOffsetX;
 
-				if (this.m_ShadowInfo.m_YOffset < 0)
-					top += - this.m_ShadowInfo.m_YOffset;
+				if (this.ShadowSettings.m_ShadowOffsetY < 0)
+					top += - this.ShadowSettings.m_ShadowOffsetY;
 			}
 			
 			// This flag is set while the caption bounds change and cleared straight after.
@@ -176,7 +176,7 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			get
 			{
-				return this.m_PanelContainer.m_FillInfo;
+				return this.m_PanelContainer.FillSettings;
 			}
 		}
 
@@ -185,7 +185,7 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			get
 			{
-				return this.m_PanelContainer.m_StrokeInfo;
+				return this.m_PanelContainer.StrokeSettings;
 			}
 		}
 
@@ -194,7 +194,7 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			get
 			{
-				return this.m_PanelContainer.m_ShadowInfo;
+				return this.m_PanelContainer.ShadowSettings;
 			}
 		}
 		
@@ -223,17 +223,17 @@ namespace Nevron.UI.WinForm.Controls
 
 		private bool ShouldSerializeHeaderFillInfo()
 		{
-			return NUISystem.ShouldSerializeObject(this.m_PanelContainer.m_FillInfo);
+			return NUISystem.ShouldSerializeObject(this.m_PanelContainer.FillSettings);
 		}
 
 		private bool ShouldSerializeHeaderStrokeInfo()
 		{
-			return NUISystem.ShouldSerializeObject(this.m_PanelContainer.m_StrokeInfo);
+			return NUISystem.ShouldSerializeObject(this.m_PanelContainer.StrokeSettings);
 		}
 
 		private bool ShouldSerializeHeaderShadowInfo()
 		{
-			return NUISystem.ShouldSerializeObject(this.m_PanelContainer.m_ShadowInfo);
+			return NUISystem.ShouldSerializeObject(this.m_PanelContainer.ShadowSettings);
 		}
 
 		private bool ShouldSerializeHeaderGraphicsOptions()

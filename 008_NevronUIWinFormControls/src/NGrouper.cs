@@ -131,9 +131,9 @@ namespace Nevron.UI.WinForm.Controls
 			Color control = this.m_Palette.m_ColorTable.m_Control.Color;
 			Color over = NColorHelper.InterpolateColors(Color.White, control, 0.1f);
 
-			this.m_FillInfo.m_Color = over;
-			this.m_FillInfo.m_Gradient1 = over;
-			this.m_FillInfo.m_Gradient2 = control;
+			this.FillSettings.m_Color = over;
+			this.FillSettings.m_Gradient1 = over;
+			this.FillSettings.m_Gradient2 = control;
 
 			this.m_HeaderFillInfo.m_Color		= this.m_Palette.m_ColorTable.m_Caption.Color;
 			this.m_HeaderFillInfo.m_Gradient1	= this.m_Palette.m_ColorTable.m_Caption.Light;
@@ -185,13 +185,13 @@ namespace Nevron.UI.WinForm.Controls
 					imageRect.Width += 1;
 					imageRect.Height += 1;
 
-					this.m_HeaderFillInfo.m_ImageInfo.Paint(g, imageRect);
+					this.m_HeaderFillInfo.m_SegmentedImage.Paint(g, imageRect);
 				}
 				else
 				{
 					// Only the top corners are rounded, so the header meets the body with a square
 					// bottom edge.
-					path = NPathHelper.CreateRoundedPath(rect, ref radius, RoundingEdges.Top);
+					path = NPathHelper.CreateRoundedPath(rect, ref radius, (RoundingEdges.TopLeft | RoundingEdges.TopRight));
 
 					if (path != null)
 					{
@@ -210,7 +210,7 @@ namespace Nevron.UI.WinForm.Controls
 			{
 				// A segmented image fill builds no path, so the stroke creates its own path here.
 				if (path == null)
-					path = NPathHelper.CreateRoundedPath(rect, ref radius, RoundingEdges.Top);
+					path = NPathHelper.CreateRoundedPath(rect, ref radius, (RoundingEdges.TopLeft | RoundingEdges.TopRight));
 
 				if (path != null)
 				{
@@ -245,11 +245,11 @@ namespace Nevron.UI.WinForm.Controls
 					imageRect.Width += 1;
 					imageRect.Height += 1;
 
-					this.m_FooterFillInfo.m_ImageInfo.Paint(g, imageRect);
+					this.m_FooterFillInfo.m_SegmentedImage.Paint(g, imageRect);
 				}
 				else
 				{
-					path = NPathHelper.CreateRoundedPath(rect, ref radius, RoundingEdges.Bottom);
+					path = NPathHelper.CreateRoundedPath(rect, ref radius, (RoundingEdges.BottomLeft | RoundingEdges.BottomRight));
 
 					if (path != null)
 					{
@@ -267,7 +267,7 @@ namespace Nevron.UI.WinForm.Controls
 			if (this.m_FooterStrokeInfo.m_Enabled)
 			{
 				if (path == null)
-					path = NPathHelper.CreateRoundedPath(rect, ref radius, RoundingEdges.Bottom);
+					path = NPathHelper.CreateRoundedPath(rect, ref radius, (RoundingEdges.BottomLeft | RoundingEdges.BottomRight));
 
 				if (path != null)
 				{

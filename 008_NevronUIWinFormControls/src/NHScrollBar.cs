@@ -22,9 +22,9 @@ namespace Nevron.UI.WinForm.Controls
 		/// </summary>
 		public NHScrollBar()
 		{
-			this.m_LeftButton.m_Direction = Direction.LeftToRight;
-			this.m_RightButton.m_Direction = Direction.RightToLeft;
-			this.m_Thumb.m_Direction = Direction.LeftToRight;
+			this.m_FirstBtn.m_Direction = Direction.Left;
+			this.m_SecondBtn.m_Direction = Direction.Right;
+			this.m_Thumb.m_Direction = Direction.Left;
 		}
 
 		#endregion
@@ -70,7 +70,7 @@ namespace Nevron.UI.WinForm.Controls
 
                 // Room for both arrow buttons plus two minimum thumb widths; the setter ignores
                 // assigned values.
-                return new Size(2 * widht + 2 * (int)NScrollBar.c_MinThumbWidth, height);
+                return new Size(2 * widht + 2 * MinimumThumbSize, height);
 			}
 			set
 			{
@@ -84,7 +84,7 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			// update buttons
 			Size szButton = this.ButtonSize;
-			this.m_LeftButton.Bounds = new Rectangle(0, 
+			this.m_FirstBtn.m_cBounds = new Rectangle(0, 
 													 0, 
 													 szButton.Width,
 													 this.Height);
@@ -97,21 +97,21 @@ namespace Nevron.UI.WinForm.Controls
                 --szArrow;
 
 			int arrowSize = szArrow / 2;
-			Rectangle rectBound = m_LeftButton.Bounds;
-			this.m_LeftButton.ArrowRect = new Rectangle(rectBound.Left + (rectBound.Width - arrowSize) / 2,
+			Rectangle rectBound = m_FirstBtn.Bounds;
+			this.m_FirstBtn.m_cbtnBounds = new Rectangle(rectBound.Left + (rectBound.Width - arrowSize) / 2,
 														rectBound.Top + (rectBound.Height - 2 * arrowSize) / 2,
 														arrowSize, 
 														szArrow);
 
-			this.m_RightButton.Bounds = new Rectangle(this.Width - szButton.Width, 
+			this.m_SecondBtn.m_cBounds = new Rectangle(this.Width - szButton.Width, 
 													  0, 
 													  szButton.Width,
 													  this.Height);
 
-			rectBound = m_RightButton.Bounds;
+			rectBound = m_SecondBtn.Bounds;
 			// The extra pixel shifts the right arrow so it sits visually centred against the left
 			// one, whose glyph points the other way.
-			this.m_RightButton.ArrowRect = new Rectangle(rectBound.Left + (rectBound.Width - arrowSize) / 2 + 1,
+			this.m_SecondBtn.m_cbtnBounds = new Rectangle(rectBound.Left + (rectBound.Width - arrowSize) / 2 + 1,
 														 rectBound.Top + (rectBound.Height - 2 * arrowSize) / 2,
 														 arrowSize, 
 														 szArrow);
@@ -126,7 +126,7 @@ namespace Nevron.UI.WinForm.Controls
 			int nThumbSize = this.GetThumbPixelSize();
 
 			// determine thumb visibility
-			if (this.m_nThumbSize < NScrollBar.c_MinThumbWidth)
+			if (this.m_ThumbSize < MinimumThumbSize)
 				this.m_Thumb.m_bVisible = this.Width > this.MinimumSize.Width;
 			else
 				this.m_Thumb.m_bVisible = true;
@@ -140,7 +140,7 @@ namespace Nevron.UI.WinForm.Controls
 			nThumbSize = Math.Min(nThumbSize, this.Width - nButtonWidth * 2);
 			nThumbPos = Math.Min(this.Width - nButtonWidth - nThumbSize, nThumbPos);
 
-			this.m_Thumb.Bounds = new Rectangle(nThumbPos, 
+			this.m_Thumb.m_cBounds = new Rectangle(nThumbPos, 
 											   0,
 											   nThumbSize,
 											   this.Height);
@@ -153,10 +153,10 @@ namespace Nevron.UI.WinForm.Controls
 		protected internal override void OnThumbMove(Point pt)
 		{
 			Size sz = ButtonSize;
-			int offsetPos = m_ptDragOffset.X;
+			int offsetPos = m_Diff.X;
 
 			int newPos;
-			if (pt.X >= m_ptThumbDrag.X)
+			if (pt.X >= m_ThumbPoint.X)
 				newPos = pt.X - offsetPos;
 			else
 				newPos = -(offsetPos - pt.X);
@@ -166,17 +166,17 @@ namespace Nevron.UI.WinForm.Controls
 
 			// Once the thumb would pass the end of the track, the value snaps to maximum minus
 			// large change, the furthest a full page can scroll.
-			bool bIsControlMaxThumbPosition = newPos > nWidth - sz.Width - m_nThumbSize;
+			bool bIsControlMaxThumbPosition = newPos > nWidth - sz.Width - m_ThumbSize;
 			if (bIsControlMaxThumbPosition)
-				this.Value = m_dfMaximum - m_dfLargeChange;
+				this.Value = m_Maximum - m_LargeChange;
 			else
 			{
 				int nValue = (int)Math.Round((double)GetThumbLogicalPosition(newPos));
-				this.Value = nValue + m_dfMinimum;
+				this.Value = nValue + m_Minimum;
 			}
 			
 			// Remembered so the next move can compare direction against this point.
-			m_ptThumbDrag = pt;
+			m_ThumbPoint = pt;
 		}
 
 		/// <summary>
@@ -188,19 +188,19 @@ namespace Nevron.UI.WinForm.Controls
 			Rectangle rectThumb = this.m_Thumb.Bounds;
 			// The track rectangle is the page area between the thumb and the pressed side, used
 			// for repeated page clicks; other states have no track.
-			switch (m_ClickPos)
+			switch (m_State)
 			{
-				case ScrollBarButtonPos.BeforeThumbPressed:
+				case HitTestResult.BeforeThumbPressed:
 					return new Rectangle(szButton.Width, 
 										 0,
 										 rectThumb.Left - szButton.Width, 
 										 this.Height);
-				case ScrollBarButtonPos.AfterThumbPressed:
+				case HitTestResult.AfterThumbPressed:
 					return new Rectangle(rectThumb.Right, 
 										 0,
 										 Width - szButton.Width - rectThumb.Right, 
 										 this.Height);
-				case ScrollBarButtonPos.AfterThumb:
+				case HitTestResult.AfterThumb:
 				default:
 					return Rectangle.Empty;
 			}
@@ -215,9 +215,9 @@ namespace Nevron.UI.WinForm.Controls
 			Size szButton = this.ButtonSize;
 
 			double Width = rect.Width - (double)(szButton.Width * 2);
-			float fRange = (float)this.m_dfMaximum;
-			float fMinimum = (float)this.m_dfMinimum;
-			float fLines = (float)this.m_dfLargeChange;
+			float fRange = (float)this.m_Maximum;
+			float fMinimum = (float)this.m_Minimum;
+			float fLines = (float)this.m_LargeChange;
 
 			// Range divided by large change is the number of pages; the track width divided by
 			// that gives the thumb length, e.g. a 100 px track with range 0..100 and large change
@@ -226,12 +226,12 @@ namespace Nevron.UI.WinForm.Controls
 			int nSize = (int)Math.Round((double)Width / fRealRange);
 			// The unclamped size is kept so UpdateThumb can tell when the real thumb would be
 			// below the minimum width.
-			m_nThumbSize = nSize;
+			m_ThumbSize = nSize;
 			
 			nSize = Math.Min((int)Math.Round(Width), nSize);
 			// Applied after the track clamp, so on a very narrow bar the minimum width wins over
 			// the track width.
-			nSize = Math.Max(NScrollBar.c_MinThumbWidth, nSize);
+			nSize = Math.Max(MinimumThumbSize, nSize);
 
 			return nSize;
 		}
@@ -243,10 +243,10 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			SizeF szButton = (SizeF)this.ButtonSize;
 			float fRealWidth = (float)ClientRectangle.Width - (szButton.Width * 2f);
-			float fRange = (float)this.m_dfMaximum - 
-							(float)this.m_dfMinimum;
-			float fPos = (float)this.m_dfValue - 
-							(float)this.m_dfMinimum;
+			float fRange = (float)this.m_Maximum - 
+							(float)this.m_Minimum;
+			float fPos = (float)this.m_Value - 
+							(float)this.m_Minimum;
 			
 			// Maps value into the track linearly and then offsets by the left button, e.g. value
 			// 50 of 0..100 on a 100 px track with 17 px buttons lands at 67.
@@ -261,7 +261,7 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			Size szButton = ButtonSize;
 			float fScrollbarDrawable = (float)ClientRectangle.Width - (szButton.Width * 2);
-			float fScrollbarRange = (float)m_dfMaximum - (float)m_dfMinimum;
+			float fScrollbarRange = (float)m_Maximum - (float)m_Minimum;
 			// Inverse of GetThumbPixelPosition, returning a value relative to the minimum; the
 			// caller adds the minimum back.
 			return fScrollbarRange * (pixelPos - szButton.Width) / fScrollbarDrawable;
@@ -271,30 +271,30 @@ namespace Nevron.UI.WinForm.Controls
 		/// Hit tests the pt point and returns the scroll bar region the point is over
 		/// </summary>
 		/// <param name="pt">The point to test.</param>
-		protected internal override ScrollBarButtonPos HitTest(Point pt)
+		protected internal override HitTestResult HitTest(Point pt)
 		{
-			Rectangle rectLeftBtn = this.m_LeftButton.Bounds;
+			Rectangle rectLeftBtn = this.m_FirstBtn.Bounds;
 			
 			if (rectLeftBtn.Contains(pt))
-				return this.m_bThumbPressed ? ScrollBarButtonPos.LeftButtonPressed : ScrollBarButtonPos.LeftButton;
+				return this.m_bMouseCaptured ? HitTestResult.FirstButtonPressed : HitTestResult.FirstButton;
 
 			Rectangle rectThumb = this.m_Thumb.Bounds;
 			if (rectThumb.Contains(pt)) 
-				return this.m_bThumbPressed ? ScrollBarButtonPos.ThumbPressed : ScrollBarButtonPos.Thumb;
+				return this.m_bMouseCaptured ? HitTestResult.ThumbPressed : HitTestResult.Thumb;
 
 			// Checked before the right button; points between the left button and the thumb count
 			// as the page-before area.
 			if (rectThumb.Left > pt.X)
-				return this.m_bThumbPressed ? ScrollBarButtonPos.BeforeThumbPressed : ScrollBarButtonPos.BeforeThumb;
+				return this.m_bMouseCaptured ? HitTestResult.BeforeThumbPressed : HitTestResult.BeforeThumb;
 
-			Rectangle rectRightBtn = this.m_RightButton.Bounds;
+			Rectangle rectRightBtn = this.m_SecondBtn.Bounds;
 			if (rectRightBtn.Contains(pt))
-				return this.m_bThumbPressed ? ScrollBarButtonPos.RightButtonPressed : ScrollBarButtonPos.RightButton;
+				return this.m_bMouseCaptured ? HitTestResult.SecondButtonPressed : HitTestResult.SecondButton;
 
 			if (pt.X > rectThumb.Right)
-				return this.m_bThumbPressed ? ScrollBarButtonPos.AfterThumbPressed : ScrollBarButtonPos.AfterThumb;
+				return this.m_bMouseCaptured ? HitTestResult.AfterThumbPressed : HitTestResult.AfterThumb;
 
-			return ScrollBarButtonPos.None;
+			return HitTestResult.None;
 		}
 
 		#endregion

@@ -161,7 +161,7 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			get
 			{
-				return m_Palette.m_Inheritance;
+				return m_Palette.m_PaletteInheritance;
 			}
 			set
 			{

@@ -11,6 +11,8 @@ public class NListBoxItem : INImageListProvider, System.ICloneable
 	[System.NonSerialized]
 	internal object m_Tag;
 	[System.NonSerialized]
+	internal object m_DataBoundItem;
+	[System.NonSerialized]
 	internal NListBox m_List;
 	[System.NonSerialized]
 	internal System.Drawing.Rectangle m_Bounds;
@@ -98,7 +100,7 @@ public class NListBoxItem : INImageListProvider, System.ICloneable
 			if(m_List == null)
 				return null;
 			
-			return m_List.l1Illl1II;
+			return m_List.m_ImageList;
 		}
 		// The setter ignores assignments; the image list always comes from the owning list.
 		set

@@ -116,7 +116,7 @@ namespace Nevron.UI.WinForm.Controls
 			for (int i = 0; i < this.Count; i++)
 			{
 				NListBoxItem current = this[i];
-				if (current.l1II1lIIl.Equals(o) || current.l1II1lIIl == o)
+				if (current.m_Tag.Equals(o) || current.m_Tag == o)
 				{
 					item = current;
 					break;
@@ -128,7 +128,7 @@ namespace Nevron.UI.WinForm.Controls
 
 			// The removed item's list and value references are cleared.
 			item.m_List = null;
-			item.l1II1lIIl = null;
+			item.m_Tag = null;
             base.Remove(item);
 		}
 
@@ -177,7 +177,7 @@ namespace Nevron.UI.WinForm.Controls
 
 			foreach (NListBoxItem item in this)
 			{
-				if (item.l1II1lIIl.Equals(o) || item.l1II1lIIl == o)
+				if (item.m_Tag.Equals(o) || item.m_Tag == o)
 					return true;
 			}
 
@@ -199,11 +199,11 @@ namespace Nevron.UI.WinForm.Controls
 			{
 				NListBoxItem item = this[i];
 
-				if (item.l1II1lIIl != null)
+				if (item.m_Tag != null)
 				{
 					// A value can match either an item's wrapped value or the item itself, so the
 					// same search works for both.
-					if (item.l1II1lIIl.Equals(o) || item.l1II1lIIl == o)
+					if (item.m_Tag.Equals(o) || item.m_Tag == o)
                         return i;
 				}
 
@@ -274,7 +274,7 @@ namespace Nevron.UI.WinForm.Controls
 				for(int i = 0; i < count; i++)
 				{
 					item = this[i];
-					if (item.l1I1lll)
+					if (item.m_bChecked)
 						items.Add(item);
 				}
 

@@ -49,7 +49,7 @@ namespace Nevron.UI.WinForm.Controls
 				return ;
 
 			// ----- Check for column drawing
-			m_bUseColumnOnLeft = m_List.UseColumnOnLeft;
+			m_bUseColumnOnLeft = m_List.ColumnOnLeft;
 			
 			// The left column is also used when a column renderer is attached, even if
 			// UseColumnOnLeft is off.
@@ -73,7 +73,7 @@ namespace Nevron.UI.WinForm.Controls
 				return;
 
 			// ----- Draw background
-			if (item.m_bHovered)
+			if (item.m_bHot)
 			{
 				FillHover(g, m_FillRect, 90);
 				m_Brush.Color = m_Palette.m_ColorTable.ButtonHoverForeText.Color;
@@ -82,11 +82,11 @@ namespace Nevron.UI.WinForm.Controls
 			{
 				// DrawColumn is only called from here when the list flag is set; a column turned
 				// on only by ColumnLeftRenderer is not painted on this path.
-				if (m_List.UseColumnOnLeft)
+				if (m_List.ColumnOnLeft)
 					DrawColumn (g, item);
 				m_Brush.Color = m_Palette.m_ColorTable.MenuBack.Color; 
 				g.FillRectangle(m_Brush, m_TextRect); 
-				m_Brush.Color = m_Palette.m_ColorTable.MenuText.Color;
+				m_Brush.Color = m_Palette.m_ColorTable.m_MenuText.Color;
 			}
 
 			// ----- Draw text
@@ -103,7 +103,7 @@ namespace Nevron.UI.WinForm.Controls
 			DrawImage (g, item);
 
 			// ----- Check for check mark drawing
-			if (m_List.UseCheckMarks)
+			if (m_List.CheckBoxes)
 				DrawCheckMark (g, item);
 
 			// ----- Check for border drawing
@@ -118,7 +118,7 @@ namespace Nevron.UI.WinForm.Controls
 			g.DrawRectangle(m_Pen, m_FillRect);
 
 			// The inner white line is only drawn for non-classic blend and fore color styles.
-			if (m_Palette.BlendStyle == BlendStyle.WinDef || m_Palette.ForeColorStyle == ForeColorStyle.WinDef)
+			if (m_Palette.BlendStyle == BlendStyle.WinDef || m_Palette.m_Scheme == ColorScheme.WindowsDefault)
 				return;
 
 			m_Pen.Color = Color.White;
@@ -135,13 +135,13 @@ namespace Nevron.UI.WinForm.Controls
 
 			m_Brush.Color = m_Palette.m_ColorTable.m_Control.GetGrayed(-30);
 			g.FillRectangle(m_Brush, m_FillRect); 
-			m_Brush.Color = m_Palette.m_ColorTable.MenuText.GetGrayed(-60);
+			m_Brush.Color = m_Palette.m_ColorTable.m_MenuText.GetGrayed(-60);
 			// Disabled text sits 3 px in, compared with 5 px in the enabled path, and is drawn
 			// with GDI+ rather than NTextRenderer.
 			m_TextRect.X += 3; m_TextRect.Width -= 4;
 			g.DrawString(item.Text, m_List.Font, m_Brush, m_TextRect, m_StringFormat);
 			DrawImage (g, item);
-			if (m_List.UseCheckMarks)
+			if (m_List.CheckBoxes)
 				DrawCheckMark (g, item);
 		}
 
@@ -156,7 +156,7 @@ namespace Nevron.UI.WinForm.Controls
 		public virtual void DrawColumn(Graphics g, NListBoxItem item)
 		{
 			// ----- Check for column drawing
-			if (!m_List.UseColumnOnLeft)
+			if (!m_List.ColumnOnLeft)
 				return;
 			Rectangle r = m_LeftRect; 
 			if (r.Width == 0 || r.Height == 0)
@@ -169,7 +169,7 @@ namespace Nevron.UI.WinForm.Controls
 				return;
 			}
 			r.Inflate(1, 0);
-			LinearGradientBrush brush = new LinearGradientBrush(r, m_Palette.m_ColorTable.SelectedItemBegin.Color, m_Palette.m_ColorTable.SelectedItemEnd.Color, 0);  
+			LinearGradientBrush brush = new LinearGradientBrush(r, m_Palette.m_ColorTable.SelectedItemBegin.Color, m_Palette.m_ColorTable.SelectedItemEnd.Color, 0f);  
 			brush.Blend = m_Blend; 
 			g.FillRectangle(brush, m_LeftRect); 
 			brush.Dispose(); 
@@ -201,7 +201,7 @@ namespace Nevron.UI.WinForm.Controls
 			// Example: with ItemHeight 16 and a left column, the column is 22 px wide; check marks
 			// add an 18 px slot ahead of it.
 			int iHeight = m_List.ItemHeight, iLeftWidth = m_bUseColumnOnLeft ? iHeight + 6 : 0, iCheckWidth = 0;
-			if (m_List.UseCheckMarks)
+			if (m_List.CheckBoxes)
 				iCheckWidth += 18;
 			// ----- Calc Check Rect
 			m_CheckRect = new Rectangle

@@ -84,7 +84,7 @@ namespace Nevron.UI.WinForm.Controls
 			if(palette == null)
 				palette = NUIManager.Palette;
 
-			pen.Color = palette.ColorTable.Border.Color;
+			pen.Color = palette.ColorTable.m_Border.Color;
 
 			e.Graphics.DrawRectangle(pen, colorBounds);
 			// dispose drawing objects

@@ -13,7 +13,7 @@ namespace Nevron.UI.WinForm.Controls
 	//		Holds information about an NMenu's options
 	[Serializable]
 	[TypeConverter(typeof(ExpandableObjectConverter))]
-	public class NMenuOptions : Nevron.UI.INPropertyPageProvider
+	public class NMenuOptions : INPropertyPageProvider
 	{
 		#region Constructors
 		public NMenuOptions()
@@ -90,8 +90,8 @@ namespace Nevron.UI.WinForm.Controls
 			NMenuOptions menuOptions = new NMenuOptions();
 			menuOptions.Copy(this);
 
-			NMenuOptionsEditor editor = new NMenuOptionsEditor(menuOptions);
-			NMenuOptionsEditorForm form = new NMenuOptionsEditorForm(editor);
+			NMenuOptionsPropertyPage editor = new NMenuOptionsPropertyPage(menuOptions);
+			PropertyPageForm form = new PropertyPageForm(editor);
 
 			// Apply the palette
 			NUIManager.ApplyPalette(form, palette);
@@ -145,7 +145,7 @@ namespace Nevron.UI.WinForm.Controls
 		#region Properties
 
 		#region PropertyPage
-		public Nevron.UI.NPropertyPage PropertyPage
+		public NPropertyPage PropertyPage
 		{
 			get
 			{

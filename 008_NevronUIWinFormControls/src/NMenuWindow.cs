@@ -869,7 +869,7 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			if(m_ScrollUp == null)
 			{
-				m_ScrollUp = new NScrollButton(this, Nevron.UI.Direction.Up);
+				m_ScrollUp = new NScrollButton(this, Nevron.UI.Direction.Top);
 				// Both buttons are 22 pixels high and 1 pixel in from each side, leaving 24 pixel
 				// bands at top and bottom.
 				m_ScrollUp.Location = new Point(1, 2);
@@ -883,7 +883,7 @@ namespace Nevron.UI.WinForm.Controls
 
 			if(m_ScrollDown == null)
 			{
-				m_ScrollDown = new NScrollButton(this, Nevron.UI.Direction.Down);
+				m_ScrollDown = new NScrollButton(this, Nevron.UI.Direction.Bottom);
 				m_ScrollDown.Location = new Point(1, Height - 24);
 				m_ScrollDown.Height = 22;
 				m_ScrollDown.Width = Width - 2;

@@ -41,7 +41,7 @@ namespace Nevron.UI.WinForm.Controls
 			if(m_NavigationPane == null) return;
 
 			// dispatch to the color scheme
-			switch(m_Palette.m_eColorScheme)
+			switch(m_Palette.m_Scheme)
 			{
 				case ColorScheme.WindowsDefault:
 					DrawItemWindowsDefault(g, item);
@@ -76,7 +76,7 @@ namespace Nevron.UI.WinForm.Controls
 			Rectangle gripperBounds = new Rectangle(left, bounds.Top + 1, width, bounds.Height);
 
 			// dispatch to the color scheme
-			switch(m_Palette.m_eColorScheme)
+			switch(m_Palette.m_Scheme)
 			{
 				case ColorScheme.WindowsDefault:
 				case ColorScheme.Standard:
@@ -120,7 +120,7 @@ namespace Nevron.UI.WinForm.Controls
 			Rectangle captionBounds = item.Bounds;
 
 			// draw the caption area background
-			switch(m_Palette.m_eColorScheme)
+			switch(m_Palette.m_Scheme)
 			{
 				case ColorScheme.WindowsDefault:
 					m_Brush.Color = NColorHelper.Dark(m_Palette.m_ColorTable.m_Control.Color);
@@ -172,14 +172,14 @@ namespace Nevron.UI.WinForm.Controls
 		// DRAW TOOLBAR BACKGROUND
 		public virtual void DrawToolbarBackground(Graphics g, Rectangle r)
 		{
-			switch(m_Palette.m_eColorScheme)
+			switch(m_Palette.m_Scheme)
 			{
 				case ColorScheme.Standard:
 					g.Clear(m_Palette.m_ColorTable.m_Control.Color);
 					break;				
 
 				case ColorScheme.WindowsDefault:
-					if(m_Palette.m_bUseXPColors) 
+					if(m_Palette.m_ThemeEnabled) 
 					{
 						g.Clear(m_Palette.m_ColorTable.m_Control.Color);
 					}
@@ -232,7 +232,7 @@ namespace Nevron.UI.WinForm.Controls
 			// colours when hovered; Pushed ignores the checked state.
 			switch(item.ItemState)
 			{
-				case ItemState.Hovered:
+				case ItemState.Hot:
 					if(bChecked)
 					{
 						item1 = m_Palette.m_ColorTable.m_menuPushHover.Color;
@@ -246,7 +246,7 @@ namespace Nevron.UI.WinForm.Controls
 
 					break;
 
-				case ItemState.Pushed:
+				case ItemState.Pressed:
 					item1 = m_Palette.m_ColorTable.m_menuPushHover.Color;
 					item2 = m_Palette.m_ColorTable.m_menuPushFill.Color;
 					break;
@@ -284,7 +284,7 @@ namespace Nevron.UI.WinForm.Controls
 			bool bChecked = item.Checked;
 
 			// determine which color scheme to use
-			if(m_Palette.m_bUseXPColors)
+			if(m_Palette.m_ThemeEnabled)
 			{
 				// Part 1 and states 0, 2, 3, 5 and 6 are passed unchanged to the Rebar theme
 				// drawing.
@@ -293,11 +293,11 @@ namespace Nevron.UI.WinForm.Controls
 
 				switch(item.ItemState)
 				{
-					case ItemState.Hovered:
+					case ItemState.Hot:
 						myState = (bChecked) ? 6 : 2;
 						break;
 
-					case ItemState.Pushed:
+					case ItemState.Pressed:
 						myState = 3;
 						break;
 
@@ -318,11 +318,11 @@ namespace Nevron.UI.WinForm.Controls
 
 				switch(item.ItemState)
 				{
-					case ItemState.Default:
+					case ItemState.Normal:
 						if(bChecked) style = BorderStyle3D.ThinLoweredHiLight;
 						break;
 
-					case ItemState.Hovered:
+					case ItemState.Hot:
 						if(!bChecked) 
 						{
 							style = BorderStyle3D.Hot;
@@ -334,7 +334,7 @@ namespace Nevron.UI.WinForm.Controls
 
 						break;
 
-					case ItemState.Pushed:
+					case ItemState.Pressed:
 						style = BorderStyle3D.ThinLoweredHiLight;
 						break;
 				}
@@ -376,7 +376,7 @@ namespace Nevron.UI.WinForm.Controls
 
 					break;
 
-				case ItemState.Hovered:
+				case ItemState.Hot:
 					if(bChecked)
 					{
 						fill = m_Palette.m_ColorTable.m_menuPushHover.Color;
@@ -388,7 +388,7 @@ namespace Nevron.UI.WinForm.Controls
 					
 					break;
 
-				case ItemState.Pushed:
+				case ItemState.Pressed:
 					fill = m_Palette.m_ColorTable.m_menuPushHover.Color;
 					break;
 			}
@@ -438,17 +438,17 @@ namespace Nevron.UI.WinForm.Controls
 			else
 			{
 				// dispatch to the color scheme
-				switch(m_Palette.m_eColorScheme)
+				switch(m_Palette.m_Scheme)
 				{
 					case ColorScheme.WindowsDefault:
-						textColor = (m_Palette.m_bUseXPColors) ? m_Palette.m_ColorTable.m_Text.Color : m_Palette.m_ColorTable.m_menuBorderMajor.Color;
+						textColor = (m_Palette.m_ThemeEnabled) ? m_Palette.m_ColorTable.m_Text.Color : m_Palette.m_ColorTable.m_menuBorderMajor.Color;
 						break;
 
 					default:
 						switch(item.ItemState)
 						{
-							case ItemState.Hovered:
-							case ItemState.Pushed:
+							case ItemState.Hot:
+							case ItemState.Pressed:
 								textColor = m_Palette.m_ColorTable.m_menuBorderMajor.Color;
 								break;
 
@@ -477,7 +477,7 @@ namespace Nevron.UI.WinForm.Controls
 		protected virtual void DrawCommandBackground(Graphics g, NCommand comm)
 		{
 			// dispatch to the color scheme
-			switch(m_Palette.m_eColorScheme)
+			switch(m_Palette.m_Scheme)
 			{
 				case ColorScheme.WindowsDefault:
 					DrawCommandBackgroundWinDef(g, comm);
@@ -536,7 +536,7 @@ namespace Nevron.UI.WinForm.Controls
 
 
             // Windows default fill
-            if(!m_Palette.m_bUseXPColors)
+            if(!m_Palette.m_ThemeEnabled)
 			{
 				BorderStyle3D style = BorderStyle3D.ThinRaised;
 
@@ -673,7 +673,7 @@ namespace Nevron.UI.WinForm.Controls
 			// The image sits 3 pixels from the left edge and is centred vertically; a 24-high
 			// button with a 16-high image gives a top of 4.
 			Rectangle rImage = new Rectangle(rectCommand.Left + 3 , rectCommand.Top + (rectCommand.Height - sizeImage.Height)/ 2, sizeImage.Width, sizeImage.Height);
-			bool lowerIcon = (m_Palette.m_eColorScheme == ColorScheme.WindowsDefault) ;
+			bool lowerIcon = (m_Palette.m_Scheme == ColorScheme.WindowsDefault) ;
 
 			if(lowerIcon)
 			{
@@ -716,8 +716,8 @@ namespace Nevron.UI.WinForm.Controls
 					break;
 			}
 
-			NGlyphRenderer.DrawDoubleArrow(g, arrowBounds1, Direction.East, color);
-			NGlyphRenderer.DrawArrow(g, arrowBounds2, Direction.South, color, true);
+			NGlyphRenderer.DrawDoubleArrow(g, arrowBounds1, Direction.Right, color);
+			NGlyphRenderer.DrawArrow(g, arrowBounds2, Direction.Bottom, color, true);
 		}
 
 		#endregion
@@ -737,10 +737,10 @@ namespace Nevron.UI.WinForm.Controls
 			Color borderColor = Color.Empty;
 
 			// dispatch to the color scheme
-			switch(m_Palette.m_eColorScheme)
+			switch(m_Palette.m_Scheme)
 			{
 				case ColorScheme.WindowsDefault:
-					if(m_Palette.m_bUseXPColors)
+					if(m_Palette.m_ThemeEnabled)
 					{
 						style = BorderStyle3D.FlatBorder;
 						borderColor = m_Palette.m_ColorTable.m_controlDark.Color;

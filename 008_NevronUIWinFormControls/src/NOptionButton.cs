@@ -333,7 +333,7 @@ namespace Nevron.UI.WinForm.Controls
 			// In the WindowsDefault scheme, a pressed arrow shifts by 1,1 so it follows the sunken
 			// face.
 			bool bOffset = 
-				(m_Renderer.m_Palette.m_ColorScheme == ColorScheme.WindowsDefault) &&
+				(m_Renderer.m_Palette.m_Scheme == ColorScheme.WindowsDefault) &&
 				(m_Info.m_State == InteractiveState.Pressed);
 			if(bOffset)
 				rect.Offset(1, 1);
@@ -360,7 +360,7 @@ namespace Nevron.UI.WinForm.Controls
 					m_Renderer.m_Brush.Color = m_Renderer.m_Palette.m_ColorTable.m_HighlightText.Color;
 					// Office2003 uses ControlText instead of HighlightText for the hovered and
 					// pressed arrow.
-					if(m_Renderer.m_Palette.m_ColorScheme == ColorScheme.Office2003)
+					if(m_Renderer.m_Palette.m_Scheme == ColorScheme.Office2003)
 						m_Renderer.m_Brush.Color = m_Renderer.m_Palette.m_ColorTable.m_ControlText.Color;
 					break;
 			}
@@ -373,11 +373,11 @@ namespace Nevron.UI.WinForm.Controls
 					// This centers a 6×3 glyph and shifts it 1 px left. For example, rect
 					// 84,5,14×20 gives 87,13,6×3.
 					rect = new Rectangle(rect.Left + (rect.Width - iArrowWidth) / 2 - 1, rect.Top + (rect.Height - iArrowHeight) / 2, iArrowWidth, iArrowHeight);
-					NUIRenderer.DrawArrow(g, rect, Direction.South, m_Renderer.m_Brush.Color, true);
+					NUIRenderer.DrawArrow(g, rect, Direction.Bottom, m_Renderer.m_Brush.Color, true);
 					break;
 				case OptionButtonMode.Modal:
 					// Modal mode draws dots instead of an arrow.
-					g.DrawString("...", Font, m_Renderer.m_Brush, rect, m_Renderer.m_formatString);
+					g.DrawString("...", Font, m_Renderer.m_Brush, rect, m_Renderer.m_Format);
 					break;
 			}		
 		}

@@ -252,7 +252,7 @@ namespace Nevron.UI.WinForm.Controls
 			uied.Dock = DockStyle.Fill;
 
 			// Create Form
-			NPropertyPageHost host = new NPropertyPageHost(uied);
+			PropertyPageForm host = new PropertyPageForm(uied);
 			DialogResult result = host.ShowDialog();
 
 			// Only an accepted dialog with a real difference is copied back, so cancelling or
@@ -410,8 +410,7 @@ namespace Nevron.UI.WinForm.Controls
 
 		public virtual void SaveToFile(string filePath)
 		{
-			// The extension test is case-sensitive, so a path ending in ".XML" is rejected.
-			if(!filePath.EndsWith(".xml"))
+			if(!filePath.EndsWith(".xml", StringComparison.OrdinalIgnoreCase))
 				throw new ArgumentException("You may serialize a NPalette object to a XML files only");
 
 			try
@@ -1569,6 +1568,7 @@ namespace Nevron.UI.WinForm.Controls
 		protected internal NColorTable m_ColorTable;
 
 		internal bool m_ThemeEnabled;
+		internal bool m_bDisableColorChange;
 		internal PaletteInheritance m_PaletteInheritance;
 
 		[NonSerialized()]

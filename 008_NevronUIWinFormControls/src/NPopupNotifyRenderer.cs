@@ -38,7 +38,7 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			// The caption background is filled only when a fill is given and enabled; otherwise
 			// the existing background shows through.
-			if(info != null && info.m_UseFill)
+			if(info != null && info.m_Enabled)
 			{
 				Rectangle r = caption.Bounds;	
 
@@ -48,7 +48,7 @@ namespace Nevron.UI.WinForm.Controls
 				br.Dispose();
 			}
 
-			NNodeList list = caption.Children();
+			NNodeList list = caption.Children(null);
 				
 			// Only visible caption button children are painted; any other child type is skipped.
 			for(int i = 0, count = list.Count; i < count; i++)

@@ -292,7 +292,7 @@ namespace Nevron.UI.WinForm.Controls
 			StateFlags = new BitVector32();
 			
 			// Initialize the graphics object
-			m_RenderInfo.SmoothingMode = SmoothingMode.Default;
+			m_GraphicsOptions.SmoothingMode = SmoothingMode.Default;
 
 			// Initialize APPBAR data
 			TaskBarData = new NShell32.APPBARDATA();
@@ -374,9 +374,9 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			base.UpdateFromPalette (palette);
 			ForeColor = m_Palette.m_ColorTable.m_TextNormal.Color;
-			CaptionFill.m_Color1	= m_Palette.m_ColorTable.m_LightArea.Color;
-			CaptionFill.m_Color2	= m_Palette.m_ColorTable.m_LightArea.Light;
-			CaptionFill.m_ColorMiddle = m_Palette.m_ColorTable.m_LightArea.Color;
+			CaptionFill.m_Gradient1	= m_Palette.m_ColorTable.m_LightArea.Color;
+			CaptionFill.m_Gradient2	= m_Palette.m_ColorTable.m_LightArea.Light;
+			CaptionFill.m_Color = m_Palette.m_ColorTable.m_LightArea.Color;
 
 			// Update caption element
 			m_Element.m_CaptionItem.Content.ForeColor = m_Palette.m_ColorTable.m_CaptionText.Color;

@@ -139,6 +139,13 @@ namespace Nevron.UI.WinForm.Controls
 
 		internal bool m_bMouseCaptured;
 		internal bool m_bHotTrack;
+		internal bool m_bRaiseInnerBorder;
+
+		// Whether the mouse is over the bar.
+		internal bool m_bMouseIn
+		{
+			get { return ClientRectangle.Contains(PointToClient(Control.MousePosition)); }
+		}
 
 		internal HitTestResult m_State;
 		internal Timer m_Timer;
@@ -892,9 +899,9 @@ namespace Nevron.UI.WinForm.Controls
 	{
 		public NVScrollBar()
 		{
-			m_FirstBtn.m_Direction = Nevron.UI.Direction.Up;
-			m_SecondBtn.m_Direction = Nevron.UI.Direction.Down;
-			m_Thumb.m_Direction = Nevron.UI.Direction.Up;
+			m_FirstBtn.m_Direction = Nevron.UI.Direction.Top;
+			m_SecondBtn.m_Direction = Nevron.UI.Direction.Bottom;
+			m_Thumb.m_Direction = Nevron.UI.Direction.Top;
 		}
 
 		protected override Size DefaultSize

@@ -14,10 +14,10 @@ namespace Nevron.UI.WinForm.Controls
 		internal NScrollBarButton(NScrollBar parent)
 		{
 			this.m_Parent = parent;
-			this.BoundsRect = Rectangle.Empty;
+			this.m_cBounds = Rectangle.Empty;
 			this.m_State = InteractiveState.Default;
-			this.ThumbFlag = false;
-			this.CaptureFlag = false;
+			this.m_bThumb = false;
+			this.m_bCaptured = false;
 			this.m_bVisible = true;
 			this.m_Direction = Direction.Left;
 		}
@@ -39,7 +39,7 @@ namespace Nevron.UI.WinForm.Controls
 
 				m_State = value;
 
-				m_Parent.Invalidate(BoundsRect);
+				m_Parent.Invalidate(m_cBounds);
 				// Update paints the invalidated area at once, so the new state shows without
 				// waiting for a later paint.
 				m_Parent.Update();
@@ -53,13 +53,13 @@ namespace Nevron.UI.WinForm.Controls
 		internal void UpdateState()
 		{
 			Point pt = m_Parent.PointToClient(Control.MousePosition);
-			bool bInBounds = BoundsRect.Contains(pt);
+			bool bInBounds = m_cBounds.Contains(pt);
 
 			// While captured, the thumb stays Pressed even when the pointer leaves its bounds.
 			// Other buttons show Pressed only while the pointer is over them.
-			if (CaptureFlag)
+			if (m_bCaptured)
 			{
-				if (ThumbFlag)
+				if (m_bThumb)
 				{
 					this.State = InteractiveState.Pressed;
 				}
@@ -84,28 +84,28 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			get
 			{
-				return BoundsRect;
+				return m_cBounds;
 			}
 		}
 		public Rectangle ArrowRect
 		{
 			get
 			{
-				return ArrowRectangle;
+				return m_cbtnBounds;
 			}
 		}
 		public bool IsThumb
 		{
 			get
 			{
-				return ThumbFlag;
+				return m_bThumb;
 			}
 		}
 		public bool Capture
 		{
 			get
 			{
-				return CaptureFlag;
+				return m_bCaptured;
 			}
 		}
 		public Direction Direction
@@ -134,13 +134,13 @@ namespace Nevron.UI.WinForm.Controls
 
 		#region Fields
 
-		internal Rectangle	BoundsRect,
-								ArrowRectangle;
+		internal Rectangle	m_cBounds,
+								m_cbtnBounds;
 
 		internal InteractiveState m_State;
 
-		internal bool		ThumbFlag,
-								CaptureFlag,
+		internal bool		m_bThumb,
+								m_bCaptured,
 								m_bVisible;
 
 		internal NScrollBar	m_Parent;

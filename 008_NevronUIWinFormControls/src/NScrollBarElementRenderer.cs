@@ -1,3 +1,5 @@
+using System;
+using System.Drawing.Drawing2D;
 using System.Drawing;
 using System.Drawing.Design;
 using System.Windows.Forms;
@@ -110,7 +112,7 @@ namespace Nevron.UI.WinForm.Controls
 				case Direction.Left:
 					switch (state)
 					{
-						case ItemState.Default:
+						case ItemState.Normal:
 							glyphId = 9;
 							break;
 						case ItemState.Disabled:
@@ -127,7 +129,7 @@ namespace Nevron.UI.WinForm.Controls
 				case Direction.Right:
 					switch (state)
 					{
-						case ItemState.Default:
+						case ItemState.Normal:
 							glyphId = 13;
 							break;
 						case ItemState.Disabled:
@@ -144,7 +146,7 @@ namespace Nevron.UI.WinForm.Controls
 				case Direction.Top:
 					switch (state)
 					{
-						case ItemState.Default:
+						case ItemState.Normal:
 							glyphId = 1;
 							break;
 						case ItemState.Disabled:
@@ -161,7 +163,7 @@ namespace Nevron.UI.WinForm.Controls
 				case Direction.Bottom:
 					switch (state)
 					{
-						case ItemState.Default:
+						case ItemState.Normal:
 							glyphId = 5;
 							break;
 						case ItemState.Disabled:
@@ -251,7 +253,7 @@ namespace Nevron.UI.WinForm.Controls
 			// at 1.
 			switch (t.ItemState)
 			{
-				case ItemState.Default:
+				case ItemState.Normal:
 					glyphId = glyphId2 = 1;
 					break;
 				case ItemState.Hot:
@@ -274,5 +276,152 @@ namespace Nevron.UI.WinForm.Controls
 
 		#endregion
 	}
+	#endregion
+}
+
+namespace Nevron.UI.WinForm.Controls
+{
+	#region Classic ScrollBar Element Renderers
+
+	/// <summary>
+	/// Draws a scroll bar element the classic way: 3D arrow buttons, a raised thumb and a
+	/// checkered shaft (flat when Flat is set).
+	/// </summary>
+	internal class Office2000ScrollBarElementRenderer : NScrollBarElementRenderer
+	{
+		internal Office2000ScrollBarElementRenderer()
+		{
+		}
+
+		protected virtual bool Flat
+		{
+			get { return false; }
+		}
+
+		public override void RenderButton(Graphics g, NScrollBarButtonElement button)
+		{
+			Rectangle r = button.Bounds;
+			if (r.Width <= 0 || r.Height <= 0)
+				return;
+
+			ButtonState state = ButtonState.Normal;
+			if (button.ItemState == ItemState.Pressed)
+				state |= ButtonState.Pushed;
+			else if (button.ItemState == ItemState.Disabled)
+				state |= ButtonState.Inactive;
+			if (Flat)
+				state |= ButtonState.Flat;
+
+			ControlPaint.DrawScrollButton(g, r, GetScrollButton(button.Direction), state);
+		}
+
+		public override void RenderThumb(Graphics g, NScrollBarElement element)
+		{
+			if (element.Thumb == null)
+				return;
+
+			Rectangle r = element.Thumb.Bounds;
+			if (r.Width <= 0 || r.Height <= 0)
+				return;
+
+			ControlPaint.DrawButton(g, r, Flat ? ButtonState.Flat : ButtonState.Normal);
+		}
+
+		public override void RenderShaft(Graphics g, NScrollBarElement element)
+		{
+			Rectangle r = element.GetShaftBounds();
+			if (r.Width <= 0 || r.Height <= 0)
+				return;
+
+			using (Brush brush = new HatchBrush(HatchStyle.Percent50, SystemColors.ControlLightLight, SystemColors.Control))
+				g.FillRectangle(brush, r);
+		}
+
+		static ScrollButton GetScrollButton(Direction direction)
+		{
+			switch (direction)
+			{
+				case Direction.Left: return ScrollButton.Left;
+				case Direction.Right: return ScrollButton.Right;
+				case Direction.Top: return ScrollButton.Up;
+				default: return ScrollButton.Down;
+			}
+		}
+	}
+
+	/// <summary>The classic renderer with flat buttons and thumb.</summary>
+	internal class New_FlatStyleScrollBarElementRenderer : Office2000ScrollBarElementRenderer
+	{
+		protected override bool Flat
+		{
+			get { return true; }
+		}
+	}
+
+	/// <summary>
+	/// Draws a scroll bar element in the palette's colours: the shaft in the control colour, the
+	/// thumb and the hot or pressed buttons in the palette's gradients.
+	/// </summary>
+	internal class Office2003ScrollBarElementRenderer : NScrollBarElementRenderer
+	{
+		internal Office2003ScrollBarElementRenderer()
+		{
+		}
+
+		NColorTable Colors
+		{
+			get { return (m_Palette != null ? m_Palette : NUIManager.Palette).m_ColorTable; }
+		}
+
+		public override void RenderShaft(Graphics g, NScrollBarElement element)
+		{
+			Rectangle r = element.GetShaftBounds();
+			if (r.Width <= 0 || r.Height <= 0)
+				return;
+
+			using (SolidBrush brush = new SolidBrush(Colors.m_Control.Light))
+				g.FillRectangle(brush, r);
+		}
+
+		public override void RenderThumb(Graphics g, NScrollBarElement element)
+		{
+			if (element.Thumb == null)
+				return;
+
+			Rectangle r = element.Thumb.Bounds;
+			if (r.Width <= 0 || r.Height <= 0)
+				return;
+
+			FillGradient(g, r, element.Thumb.ItemState, element.Orientation);
+		}
+
+		public override void RenderButton(Graphics g, NScrollBarButtonElement button)
+		{
+			Rectangle r = button.Bounds;
+			if (r.Width <= 0 || r.Height <= 0)
+				return;
+
+			if (button.ItemState == ItemState.Hot || button.ItemState == ItemState.Pressed)
+				FillGradient(g, r, button.ItemState, Orientation.Horizontal);
+
+			Color arrow = button.ItemState == ItemState.Disabled ? Colors.m_ControlText.GetGrayed(-100) : Colors.m_ControlText.Color;
+			Rectangle a = Rectangle.Inflate(r, -r.Width / 4, -r.Height / 4);
+			NUIRenderer.DrawArrow(g, a, button.Direction, arrow, true);
+		}
+
+		void FillGradient(Graphics g, Rectangle r, ItemState state, Orientation orientation)
+		{
+			NColorInfo begin = state == ItemState.Pressed ? Colors.m_PressedGradientBegin : state == ItemState.Hot ? Colors.m_HotGradientBegin : Colors.m_ControlGradientBegin;
+			NColorInfo end = state == ItemState.Pressed ? Colors.m_PressedGradientEnd : state == ItemState.Hot ? Colors.m_HotGradientEnd : Colors.m_ControlGradientEnd;
+			float angle = orientation == Orientation.Horizontal ? 90f : 0f;
+
+			using (LinearGradientBrush brush = new LinearGradientBrush(r, begin.Color, end.Color, angle))
+				g.FillRectangle(brush, r);
+
+			using (Pen pen = new Pen(Colors.m_Border.Color))
+				g.DrawRectangle(pen, r.X, r.Y, r.Width - 1, r.Height - 1);
+		}
+	}
+
 	#endregion
 }

@@ -51,10 +51,10 @@ namespace Nevron.UI.WinForm.Controls
             if (ShadowSettings.Visible)
             {
 				// Add the shadow offsets
-                preferredSize.Width += ShadowSettings.ShadowOffsetX;
+                preferredSize.Width += ShadowSettings.OffsetX;
                 // The offsets are added as signed values, so a negative offset lowers the
                 // preferred size.
-                preferredSize.Height += ShadowSettings.ShadowOffsetY;
+                preferredSize.Height += ShadowSettings.OffsetY;
             }
 
 			return preferredSize;
@@ -89,18 +89,18 @@ namespace Nevron.UI.WinForm.Controls
 				// The shape shrinks by the absolute offsets to leave room for the shadow. A
 				// negative offset also moves it right or down so the shadow can extend left or up.
 				// For example, an X offset of -4 takes 4 from the width and adds 3 to X.
-				int shadowOffsetX = Math.Abs(ShadowSettings.ShadowOffsetX);
-				int shadowOffsetY = Math.Abs(ShadowSettings.ShadowOffsetY);
+				int shadowOffsetX = Math.Abs(ShadowSettings.OffsetX);
+				int shadowOffsetY = Math.Abs(ShadowSettings.OffsetY);
 
 				rect.Width -= shadowOffsetX;
 				rect.Height -= shadowOffsetY;
 
-				if(ShadowSettings.ShadowOffsetX < 0)
+				if(ShadowSettings.OffsetX < 0)
 				{
 					rect.X += shadowOffsetX - 1;
 				}
 
-				if(ShadowSettings.ShadowOffsetY < 0)
+				if(ShadowSettings.OffsetY < 0)
 				{
 					rect.Y += shadowOffsetY - 1;
 				}
@@ -125,8 +125,8 @@ namespace Nevron.UI.WinForm.Controls
 			// Get render rectangle
 			Rectangle bounds = this.RenderRect;
 			
-			int shadowX = ShadowSettings.ShadowOffsetX;
-			int shadowY = ShadowSettings.ShadowOffsetY;
+			int shadowX = ShadowSettings.OffsetX;
+			int shadowY = ShadowSettings.OffsetY;
 
 			// Adjust for pen offset
 			if(StrokeSettings.Visible && StrokeSettings.Width > 1)

@@ -192,7 +192,7 @@ namespace Nevron.UI.WinForm.Controls
 			m_Bounds = r;
 
 			// Adjust
-			if (m_Parent != null && m_Parent.m_bSizingGrip)
+			if (m_Parent != null && m_Parent.SizingGrip)
 				r.Width -= 2;
 
 			// Inflate

@@ -60,12 +60,12 @@ namespace Nevron.UI.WinForm.Controls
             // separators are on.
             if (panel.m_Control != null)
             {
-                if (panel.m_Parent != null && panel.m_Parent.UseSeparators)
+                if (panel.m_Parent != null && panel.m_Parent.Separators)
                     DrawPanelBorder(g, panel);
                 return;
             }
 
-            Rectangle r = panel.PanelBounds;
+            Rectangle r = panel.Bounds;
             if (m_Palette.IsXPThemeEnabled)
             {
                 // XP style, let NT do the rendering
@@ -98,7 +98,7 @@ namespace Nevron.UI.WinForm.Controls
             NStatusBar statusBar = m_Parent as NStatusBar;
             if (statusBar == null)
                 return;
-            Rectangle r = panel.ItemBounds;
+            Rectangle r = panel.m_RectItem;
 
             int count = statusBar.Panels.Count;
          
@@ -152,7 +152,7 @@ namespace Nevron.UI.WinForm.Controls
             g.FillRectangle(m_Brush, ncr);
 
             if (statusBar.m_GripperStyle == GripperStyle.Default)
-                gs = m_Palette.m_ColorSource == NColorProvider.ColorSource.Static ? GripperStyle.Dots2 : GripperStyle.Resize;
+                gs = !m_Palette.IsXPThemeEnabled ? GripperStyle.Dots2 : GripperStyle.Resize;
             else
                 gs = statusBar.m_GripperStyle;
 
@@ -168,12 +168,12 @@ namespace Nevron.UI.WinForm.Controls
 		/// </summary>
 		protected internal virtual void DrawPanelBorder(Graphics g, NStatusBarPanel panel)
 		{
-			Rectangle r = panel.PanelBounds;
+			Rectangle r = panel.Bounds;
 			// One pixel narrower so the right border line falls inside the panel bounds.
 			r.Width -= 1;
 			
 			NStatusBar statusBar = ((NStatusBar)(Control)m_Parent);
-			if (!statusBar.UseSeparators)
+			if (!statusBar.Separators)
 			{
 				NUIRenderer.DrawBorder3D(g, r,
 					panel.m_BorderStyle,
@@ -185,7 +185,7 @@ namespace Nevron.UI.WinForm.Controls
 			// The last panel has no separator after it.
 			if (panel.Index == statusBar.Panels.Count - 1)
 				return;
-			r = panel.ItemBounds;
+			r = panel.m_RectItem;
 			Color color = statusBar.BackColor;
 			Color left = NColorHelper.LightLight(color);
 			Color right = NColorHelper.Dark( color);
@@ -255,7 +255,7 @@ namespace Nevron.UI.WinForm.Controls
 			if (img == null)
 				return Rectangle.Empty;
 
-			Rectangle r = panel.PanelBounds;
+			Rectangle r = panel.Bounds;
 			Size s = panel.m_TextSize;
 			// Width spans the 16-pixel image plus the measured text, so centered alignment centers
 			// image and text as one block.
@@ -267,7 +267,7 @@ namespace Nevron.UI.WinForm.Controls
 			switch (panel.Alignment)
 			{
 				case HorizontalAlignment.Left:
-					r1 = new Rectangle(r.Left + 3 + panel.m_Indent,
+					r1 = new Rectangle(r.Left + 3 + panel.m_Padding.Left,
 							top, 16, 16);
 					break;
 				case HorizontalAlignment.Center:
@@ -277,7 +277,7 @@ namespace Nevron.UI.WinForm.Controls
 					break;
 				case HorizontalAlignment.Right:
 					r1 = new Rectangle(r.Right - width - 3
-										- panel.m_Indent,
+										- panel.m_Padding.Left,
 										top, 16, 16);
 					break;
 			}
@@ -298,7 +298,7 @@ namespace Nevron.UI.WinForm.Controls
 		/// </summary>
 		protected internal virtual Rectangle GetTextRect(NStatusBarPanel panel)
 		{
-			Rectangle r = panel.PanelBounds;
+			Rectangle r = panel.Bounds;
             r.Inflate(-2, 0);
             Rectangle textRect = r;
 			Size s = panel.m_TextSize;
@@ -307,7 +307,7 @@ namespace Nevron.UI.WinForm.Controls
 			// 6 pixels of room.
 			int left = ir == Rectangle.Empty ? r.Left : ir.Right;
 			int ext = ir == Rectangle.Empty ? 0 : ir.Width + 6;
-			int g = panel.m_Indent;
+			int g = panel.m_Padding.Left;
 			switch (panel.Alignment)
 			{
 				case HorizontalAlignment.Left:
@@ -341,6 +341,11 @@ namespace Nevron.UI.WinForm.Controls
 			r.Width = Math.Min(panel.Width, r.Width);
 			return r;
 		}
+		#endregion
+
+		#region Fields
+		// The format of the panels' text.
+		internal StringFormat m_sfText = new StringFormat();
 		#endregion
 	}
 	#endregion

@@ -312,7 +312,7 @@ public NUIRenderer Renderer
 			throw new ArgumentException("You should assign a valid NTabControlRenderer to a NTabControl");
 
 		value.m_Palette.Copy(m_Renderer.m_Palette);
-		value.m_Palette.l1lllI11 = m_Renderer.m_Palette.l1lllI11;
+		value.m_Palette.m_PaletteInheritance = m_Renderer.m_Palette.m_PaletteInheritance;
 		m_Renderer = value as NTabControlRenderer;
 		m_Renderer.m_Parent = this;
 
@@ -328,11 +328,11 @@ public PaletteInheritance PaletteInheritance
 {
 	get
 	{
-		return Palette.l1lllI11;
+		return Palette.m_PaletteInheritance;
 	}
 	set
 	{
-		Palette.l1lllI11 = value;
+		Palette.m_PaletteInheritance = value;
 	}
 }
 [
@@ -353,7 +353,7 @@ public NPalette Palette
 		{
 			throw new ArgumentException("You may not assign a null as a Palette!");
 		}
-		value.l1lllI11 = this.m_Renderer.m_Palette.l1lllI11;
+		value.m_PaletteInheritance = this.m_Renderer.m_Palette.m_PaletteInheritance;
 		m_Renderer.m_Palette = value;
 		this.Refresh();
 	}
@@ -378,7 +378,7 @@ public virtual void ApplyPalette(NPalette palette)
 	NUIManager.UpdateChildControls(this, m_Renderer.m_Palette);
 
 	this.BackColor = m_Renderer.m_Palette.m_ColorTable.m_Control.Color;
-	this.ForeColor = m_Renderer.m_Palette.m_ColorTable.lII1l1I11.Color;
+	this.ForeColor = m_Renderer.m_Palette.m_ColorTable.m_ControlText.Color;
 	this.UpdateTabStripColors();
 		
 	this.Invalidate(true);
@@ -476,8 +476,8 @@ protected internal virtual void Init()
 	if ((this.IsHandleCreated)&&(isPainted))
 		NControlHelper.BeginUpdate(this);
 
-	bool windowsDefaultMode = (m_Renderer.m_Palette.l1llll1I == Theme.WindowsDefault) &&
-		(!m_Renderer.m_Palette.l1IIIII1l);
+	bool windowsDefaultMode = (m_Renderer.m_Palette.m_Scheme == ColorScheme.WindowsDefault) &&
+		(!m_Renderer.m_Palette.m_ThemeEnabled);
 
 	// init border thickness
 	int borderThickness = windowsDefaultMode ? 2 : 1;
@@ -554,8 +554,8 @@ internal void LayoutTabStrip()
 	this.tabHost.Visible = true;
 	this.UpdateTabStripColors();
 
-	bool windowsDefaultMode = (m_Renderer.m_Palette.l1llll1I == Theme.WindowsDefault) &&
-	(!m_Renderer.m_Palette.l1IIIII1l);
+	bool windowsDefaultMode = (m_Renderer.m_Palette.m_Scheme == ColorScheme.WindowsDefault) &&
+	(!m_Renderer.m_Palette.m_ThemeEnabled);
 
 	// if Multi document offset the strip by the border thickness
 	int effectiveBorder = tabHost.l1l11IIlI1.l1lIIl1I1 == TabStyle.MultiDocument ? contentInset : 0;
@@ -689,8 +689,8 @@ internal Rectangle GetContentRectangle()
 		return rect;
 	}
 
-	bool windowsDefaultMode = (pt.l1llll1I == Theme.WindowsDefault) &&	(pt.l1IIIII1l);
-	bool whidbeyMode = (pt.l1llll1I == Theme.WindowsDefault) && (!pt.l1IIIII1l);
+	bool windowsDefaultMode = (pt.m_Scheme == ColorScheme.WindowsDefault) &&	(pt.m_ThemeEnabled);
+	bool whidbeyMode = (pt.m_Scheme == ColorScheme.WindowsDefault) && (!pt.m_ThemeEnabled);
 
 	int minBorderThickness = (windowsDefaultMode) ? contentInset : contentInset;
 

@@ -40,17 +40,17 @@ namespace Nevron.UI.WinForm.Controls
 			{
 				if (m_Palette.FlatAppearance)
 				{
-					m_Pen.Color = m_Palette.m_ColorTable.Border.Color;
+					m_Pen.Color = m_Palette.m_ColorTable.m_Border.Color;
 					g.DrawRectangle(m_Pen, borderRect);
 				}
 				else
-					NUIRenderer.DrawBorder3D(g, borderRect, BorderStyle3D.SingleOuterRaisedInnerFlat, m_Palette.m_ColorTable.m_Control.Color, m_Palette.m_ColorTable.Border.Color);
+					NUIRenderer.DrawBorder3D(g, borderRect, BorderStyle3D.SingleOuterRaisedInnerFlat, m_Palette.m_ColorTable.m_Control.Color, m_Palette.m_ColorTable.m_Border.Color);
 			}
 			else
 			{
 				BorderStyle3D borderStyle = BorderStyle3D.FlatOuterBorder;
 				// Draw border to container
-				NUIRenderer.DrawBorder3D(g, borderRect, borderStyle, m_Palette.m_ColorTable.m_Control.Color, m_Palette.m_ColorTable.Border.Color);
+				NUIRenderer.DrawBorder3D(g, borderRect, borderStyle, m_Palette.m_ColorTable.m_Control.Color, m_Palette.m_ColorTable.m_Border.Color);
 			}
 		}
 

@@ -163,8 +163,8 @@ namespace Nevron.UI.WinForm.Controls
 								this.m_iMaxTabHeight = Math.Max(this.m_iMaxTabHeight, imageSize.Height + 2*imageSpace);
 							}
 								break;
-							case TextOrientation.Rotated90:
-							case TextOrientation.Rotated270:
+							case TextOrientation.Vertical90:
+							case TextOrientation.Vertical270:
 							{
 								// For rotated text, the text height plus padding becomes the tab's
 								// width. The extra 2 matches the Horizontal case on a left or
@@ -195,9 +195,9 @@ namespace Nevron.UI.WinForm.Controls
 					case TabAlign.Right:
 						switch(this.m_TabInfo.TextOrientation)
 						{
-							case TextOrientation.Rotated90:
+							case TextOrientation.Vertical90:
 							case TextOrientation.StackedHorizontal:
-							case TextOrientation.Rotated270:
+							case TextOrientation.Vertical270:
 							{ 
 								this.m_iMaxTabWidth  = dstSize.Height + vPadding;
 								this.m_iMaxTabWidth = Math.Max(m_iMaxTabWidth, imageSize.Width + 2*imageSpace);
@@ -551,8 +551,8 @@ namespace Nevron.UI.WinForm.Controls
 				case TabAlign.Bottom:
 					// Rotated text on a horizontal strip, or Horizontal text on a vertical strip,
 					// is not shrunk, and the method returns false so no re-layout happens.
-					if(this.m_TabInfo.TextOrientation == TextOrientation.Rotated90 || 
-						this.m_TabInfo.TextOrientation == TextOrientation.Rotated270)
+					if(this.m_TabInfo.TextOrientation == TextOrientation.Vertical90 || 
+						this.m_TabInfo.TextOrientation == TextOrientation.Vertical270)
 						return false;
 
 					// The fixed pixels each style needs beyond the tab bodies are subtracted. For
@@ -734,8 +734,8 @@ namespace Nevron.UI.WinForm.Controls
 									? -this.m_TabInfo.SelectedTabOffset : this.m_TabInfo.SelectedTabOffset;
 							}
 							break;
-						case TextOrientation.Rotated90:
-						case TextOrientation.Rotated270:
+						case TextOrientation.Vertical90:
+						case TextOrientation.Vertical270:
 							if(tabRect.Height < 22)
 								return WDRectangle.Empty;
 
@@ -767,8 +767,8 @@ namespace Nevron.UI.WinForm.Controls
 					switch(this.m_TabInfo.TextOrientation)
 					{
 						case TextOrientation.StackedHorizontal:
-						case TextOrientation.Rotated90:
-						case TextOrientation.Rotated270:
+						case TextOrientation.Vertical90:
+						case TextOrientation.Vertical270:
 							if(tabRect.Height < 22)
 								return WDRectangle.Empty;
 							
@@ -880,8 +880,8 @@ namespace Nevron.UI.WinForm.Controls
 									? -this.m_TabInfo.SelectedTabOffset : this.m_TabInfo.SelectedTabOffset;
 							}
 							break;
-						case TextOrientation.Rotated90:
-						case TextOrientation.Rotated270:
+						case TextOrientation.Vertical90:
+						case TextOrientation.Vertical270:
 							maxWidth = tabRect.Height - ImageSize.Height - 2*Space - imageSpace;
 							// For rotated text, width and height swap. The measured text height
 							// becomes the rectangle width, and the length is capped by the tab
@@ -889,7 +889,7 @@ namespace Nevron.UI.WinForm.Controls
 							tabTextWidth  = TextSize.Height;
 							tabTextHeight = Math.Min(TextSize.Width, maxWidth);
 							tabTextX = tabRect.Left + (tabRect.Width - tabTextWidth)/2; 
-							if(this.m_TabInfo.TextOrientation == TextOrientation.Rotated90)
+							if(this.m_TabInfo.TextOrientation == TextOrientation.Vertical90)
 								tabTextX+=2; // align with the stacked horizontal
 
 							if(IsTopTabAlignment)
@@ -915,8 +915,8 @@ namespace Nevron.UI.WinForm.Controls
 					switch(this.m_TabInfo.TextOrientation)
 					{
 						case TextOrientation.StackedHorizontal:
-						case TextOrientation.Rotated90:
-						case TextOrientation.Rotated270:
+						case TextOrientation.Vertical90:
+						case TextOrientation.Vertical270:
 							maxWidth = tabRect.Height - ImageSize.Height - 2*Space - imageSpace;
 							tabTextWidth  = TextSize.Height; 
 							tabTextHeight = Math.Min(TextSize.Width, maxWidth);

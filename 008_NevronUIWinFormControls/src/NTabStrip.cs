@@ -17,7 +17,7 @@ namespace Nevron.UI.WinForm.Controls
 	/// Class representing a control that consists of a row of tabs that can be selected by the user.
 	/// </summary>
 	[ToolboxBitmap (typeof(NTabStrip), "Resources.ToolboxBitmaps.NTabStrip.bmp")]
-	[Designer(typeof(NTabStripDesigner))]
+	[Designer(typeof(TabStripDesigner))]
 	[LicenseProvider(typeof(NControlLP))]
 	public class NTabStrip: System.Windows.Forms.Control, INRendererProvider, INPaletteProvider, INSuspendable
 	{	

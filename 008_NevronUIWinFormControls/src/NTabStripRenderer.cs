@@ -68,15 +68,15 @@ namespace Nevron.UI.WinForm.Controls
 
 					switch (this.m_Tab.m_Info.TextOrientation)
 					{
-						case TextOrientation.Auto:
+						case TextOrientation.Automatic:
 						case TextOrientation.Horizontal:
 							// For top and bottom tabs, Auto means horizontal text, so the vertical
 							// flag is cleared; otherwise it would linger from a tab drawn earlier
 							// on a side edge.
 							this.m_TabTextFormat.FormatFlags&= ~StringFormatFlags.DirectionVertical; 
 							break;
-						case TextOrientation.Rotate90:
-						case TextOrientation.Rotate270:
+						case TextOrientation.Vertical90:
+						case TextOrientation.Vertical270:
 							this.m_TabTextFormat.FormatFlags |= StringFormatFlags.DirectionVertical; 
 							break;
 					}
@@ -92,9 +92,9 @@ namespace Nevron.UI.WinForm.Controls
 					switch (this.m_Tab.m_Info.TextOrientation)
 					{
 						// For left and right tabs, Auto means vertical text.
-						case TextOrientation.Auto:
-						case TextOrientation.Rotate90:
-						case TextOrientation.Rotate270:
+						case TextOrientation.Automatic:
+						case TextOrientation.Vertical90:
+						case TextOrientation.Vertical270:
 							this.m_TabTextFormat.FormatFlags |= StringFormatFlags.DirectionVertical; 
 							break;
 						case TextOrientation.Horizontal:
@@ -125,7 +125,7 @@ namespace Nevron.UI.WinForm.Controls
 				return;
 			}
 
-			bool bIsWinDefPalette		= m_Palette.ColorScheme == ColorScheme.WindowsDefault;
+			bool bIsWinDefPalette		= m_Palette.Scheme == ColorScheme.WindowsDefault;
 
 			bool bHot					= m_Tab.m_bHot && m_Tab.m_Info.HotTrack;
 			// A selected tab returns right after choosing its color, so hover colors never apply
@@ -184,8 +184,8 @@ namespace Nevron.UI.WinForm.Controls
 				case TabAlign.Top:
 					switch (this.m_Tab.m_Info.TextOrientation)
 					{
-						case TextOrientation.Rotate90:
-						case TextOrientation.Rotate270:
+						case TextOrientation.Vertical90:
+						case TextOrientation.Vertical270:
 							m_TextAngle = -900;
 							// When the text is turned -90 degrees, the origin moves to the right
 							// edge of the text rectangle, and width and height swap. For a 60x16
@@ -201,9 +201,9 @@ namespace Nevron.UI.WinForm.Controls
 				case TabAlign.Left:
 					switch (this.m_Tab.m_Info.TextOrientation)
 					{
-						case TextOrientation.Auto:
-						case TextOrientation.Rotate90:
-						case TextOrientation.Rotate270:
+						case TextOrientation.Automatic:
+						case TextOrientation.Vertical90:
+						case TextOrientation.Vertical270:
 							m_TextAngle = 900;
 							// When the text is turned +90 degrees, the origin moves to the
 							// bottom-left corner. The extra pixel of width and the -1 on X keep
@@ -217,9 +217,9 @@ namespace Nevron.UI.WinForm.Controls
 				case TabAlign.Right:
 					switch (this.m_Tab.m_Info.TextOrientation)
 					{
-						case TextOrientation.Auto:
-						case TextOrientation.Rotate90:
-						case TextOrientation.Rotate270:
+						case TextOrientation.Automatic:
+						case TextOrientation.Vertical90:
+						case TextOrientation.Vertical270:
 							m_TextAngle = -900;
 							m_TextBounds = new Rectangle(rcText.Left + rcText.Width + 
 							this.m_Tab.m_Info.Parent.TotalTabsOffset, rcText.Y, rcText.Height + 1, rcText.Width);
@@ -230,8 +230,8 @@ namespace Nevron.UI.WinForm.Controls
 				case TabAlign.Bottom:
 					switch (this.m_Tab.m_Info.TextOrientation)
 					{
-						case TextOrientation.Rotate90:
-						case TextOrientation.Rotate270:
+						case TextOrientation.Vertical90:
+						case TextOrientation.Vertical270:
 							m_TextAngle = 900;
 							m_TextBounds = new Rectangle(rcText.Left - 1, rcText.Y + 
 								rcText.Height, rcText.Height + 1, rcText.Width);
@@ -267,12 +267,12 @@ namespace Nevron.UI.WinForm.Controls
 				{
 					switch (this.m_Tab.m_Info.TextOrientation)
 					{
-						case TextOrientation.Auto:
+						case TextOrientation.Automatic:
 						case TextOrientation.Horizontal:
 							return rcBounds.Width > c_TextMinSize;
 
-						case TextOrientation.Rotate90:
-						case TextOrientation.Rotate270:
+						case TextOrientation.Vertical90:
+						case TextOrientation.Vertical270:
 							return rcBounds.Height > c_TextMinSize;
 					}
 				} break;
@@ -282,9 +282,9 @@ namespace Nevron.UI.WinForm.Controls
 				{
 					switch (this.m_Tab.m_Info.TextOrientation)
 					{
-						case TextOrientation.Auto:
-						case TextOrientation.Rotate90:
-						case TextOrientation.Rotate270:
+						case TextOrientation.Automatic:
+						case TextOrientation.Vertical90:
+						case TextOrientation.Vertical270:
 							return rcBounds.Height > c_TextMinSize;
 
 						case TextOrientation.Horizontal:
@@ -319,18 +319,18 @@ namespace Nevron.UI.WinForm.Controls
 			{
 				case TabAlign.Top:
 				case TabAlign.Bottom:
-					if(textOrientation == TextOrientation.Auto )
+					if(textOrientation == TextOrientation.Automatic )
 						textOrientation = TextOrientation.Horizontal;
 					break; 
 
 				case TabAlign.Left:
-					if (textOrientation == TextOrientation.Auto)
-						textOrientation = TextOrientation.Rotate270;
+					if (textOrientation == TextOrientation.Automatic)
+						textOrientation = TextOrientation.Vertical270;
 					break;
 
 				case TabAlign.Right:
-					if (textOrientation == TextOrientation.Auto)
-						textOrientation = TextOrientation.Rotate90;
+					if (textOrientation == TextOrientation.Automatic)
+						textOrientation = TextOrientation.Vertical90;
 					break;
 			}
 
@@ -639,7 +639,7 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			// With visual styles on, the themed background already includes the border, so nothing
 			// is drawn here.
-			if(m_Palette.IsVisualStyleEnabled)
+			if(m_Palette.IsXPThemeEnabled)
 				return;
 
 			switch(m_Tab.m_Info.Style)
@@ -1136,7 +1136,7 @@ namespace Nevron.UI.WinForm.Controls
 			{
 				case TabStyle.Standard:
 				{
-					if(m_Palette.IsVisualStyleEnabled)
+					if(m_Palette.IsXPThemeEnabled)
 					{
 						DrawTabThemeBackground(g);
 					}
@@ -1152,7 +1152,7 @@ namespace Nevron.UI.WinForm.Controls
 				
 				case TabStyle.Buttons:
 				{
-					if(m_Palette.IsVisualStyleEnabled)
+					if(m_Palette.IsXPThemeEnabled)
 					{
 						DrawTabThemeButtonsBackground(g);
 					}
@@ -1161,7 +1161,7 @@ namespace Nevron.UI.WinForm.Controls
 
 				case TabStyle.MultiDocument:
 				{
-					if(m_Palette.IsVisualStyleEnabled)
+					if(m_Palette.IsXPThemeEnabled)
 					{
 						DrawTabThemeBackground(g);
 					}
@@ -1199,7 +1199,7 @@ namespace Nevron.UI.WinForm.Controls
 
 			// The WindowsDefault scheme takes its own path, which paints the background and border
 			// with system colors or visual styles instead of the palette gradients.
-			if(m_Palette.ColorScheme == ColorScheme.WindowsDefault)
+			if(m_Palette.Scheme == ColorScheme.WindowsDefault)
 			{
 				DrawTabWinDef(g);
 				return;
@@ -1244,13 +1244,13 @@ namespace Nevron.UI.WinForm.Controls
 		/// <param name="info"></param>
 		internal void DrawUnselectedTabArea(Graphics g, Rectangle rect, NTabInfo info)
 		{
-			bool bIsWinDefPalette		= m_Palette.ColorScheme == ColorScheme.WindowsDefault;
-			bool bIsClassicWinDef		= bIsWinDefPalette && m_Palette.IsVisualStyleEnabled;
+			bool bIsWinDefPalette		= m_Palette.Scheme == ColorScheme.WindowsDefault;
+			bool bIsClassicWinDef		= bIsWinDefPalette && m_Palette.IsXPThemeEnabled;
 
 
 			// The classic look without visual styles draws a two-line 3D edge instead of a single
 			// border line.
-			if(bIsWinDefPalette && !m_Palette.IsVisualStyleEnabled)
+			if(bIsWinDefPalette && !m_Palette.IsXPThemeEnabled)
 			{
 				DrawTabAreaWinDef(g, rect, info);
 				return;
@@ -1427,7 +1427,7 @@ namespace Nevron.UI.WinForm.Controls
 
 			Rectangle rect = button.ClientRectangle;
 
-			if(this.m_Palette.ColorScheme != ColorScheme.WindowsDefault)
+			if(this.m_Palette.Scheme != ColorScheme.WindowsDefault)
 			{
 				switch(button.m_Info.m_State)
 				{
@@ -1443,7 +1443,7 @@ namespace Nevron.UI.WinForm.Controls
 			{
 				// Without visual styles the classic state is drawn by
 				// DrawTabArrowButtonWinDefState instead.
-				if(!this.m_Palette.IsVisualStyleEnabled)
+				if(!this.m_Palette.IsXPThemeEnabled)
 					return;
 
 				int nPart		= 1; 
@@ -1472,9 +1472,9 @@ namespace Nevron.UI.WinForm.Controls
 
 			Rectangle r					= button.ClientRectangle;
 	
-			if(this.m_Palette.ColorScheme == ColorScheme.WindowsDefault)
+			if(this.m_Palette.Scheme == ColorScheme.WindowsDefault)
 			{
-				if(this.m_Palette.IsVisualStyleEnabled)
+				if(this.m_Palette.IsXPThemeEnabled)
 					return;
 
 				Border3DStyle eBorderStyle		= Border3DStyle.Raised;
@@ -1542,7 +1542,7 @@ namespace Nevron.UI.WinForm.Controls
 
 			// A pressed classic button shifts its glyph by one pixel to look pushed in.
 			if(button.m_Info.m_State == InteractiveState.Pressed && 
-				this.m_Palette.ColorScheme == ColorScheme.WindowsDefault)
+				this.m_Palette.Scheme == ColorScheme.WindowsDefault)
 				rect.Offset(1, 1);
 
 			if(button.m_bBtnType == TabArrowbuttonType.Close)
@@ -1577,7 +1577,7 @@ namespace Nevron.UI.WinForm.Controls
 								break;
 
 							case TabArrowbuttonType.DropDown :
-								nDirection			= Direction.Down;
+								nDirection			= Direction.Bottom;
 								rect.Width		/= 2;
 								rect.X			= rect.Left + rect.Width / 4 + 1;
 								break;
@@ -1593,7 +1593,7 @@ namespace Nevron.UI.WinForm.Controls
 							case TabArrowbuttonType.RightScroll:
 								nDirection			= button.m_bBtnType == 
 									TabArrowbuttonType.LeftScroll ? 
-									Direction.Up : Direction.Down;
+									Direction.Top : Direction.Bottom;
 								rect.X				= rect.Left +  rect.Width / 4;
 								rect.Width			/= 2;
 								rect.Y				-= 1;

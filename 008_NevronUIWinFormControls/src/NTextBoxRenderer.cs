@@ -23,8 +23,8 @@ namespace Nevron.UI.WinForm.Controls
             // anything the base class sets.
             base.Update ();
             
-            m_Parent.BackColor = m_Palette.m_ColorTable.l1lll1II.Color;
-            m_Parent.ForeColor = m_Palette.m_ColorTable.l1IIl1II1.Color;
+            m_Parent.BackColor = m_Palette.m_ColorTable.m_Window.Color;
+            m_Parent.ForeColor = m_Palette.m_ColorTable.m_WindowText.Color;
         }
 		#endregion 
 	}

@@ -142,7 +142,7 @@ namespace Nevron.UI.WinForm.Controls
 			Point other;
 			Point offset = tb.m_DragOffset;
 			Point pt = new Point(location.X, m_CurrentPoint.Y - offset.Y);
-			if( (m_Direction & Direction.Up) != 0 )
+			if( (m_Direction & Direction.Top) != 0 )
 			{
 				NDockingToolbar prev = m_Row.GetPrevious(tb);
 				if( prev != null )
@@ -152,7 +152,7 @@ namespace Nevron.UI.WinForm.Controls
 						m_Row.Swap(tb, prev);
 				}
 			}
-			else if( (m_Direction & Direction.Down) != 0 )
+			else if( (m_Direction & Direction.Bottom) != 0 )
 			{
 				NDockingToolbar next = m_Row.GetNext(tb);
 				if( next != null )
@@ -183,9 +183,9 @@ namespace Nevron.UI.WinForm.Controls
 			if( m_CurrentPoint.X > m_LastPoint.X )
 				m_Direction |= Direction.Right;
 			if( m_CurrentPoint.Y > m_LastPoint.Y )
-				m_Direction |= Direction.Down;
+				m_Direction |= Direction.Bottom;
 			if( m_CurrentPoint.Y < m_LastPoint.Y )
-				m_Direction |= Direction.Up;
+				m_Direction |= Direction.Top;
 			m_LastPoint = m_CurrentPoint;
 
 			// While the mouse stays inside its own row, there is no undock and no row change.
@@ -206,14 +206,14 @@ namespace Nevron.UI.WinForm.Controls
 			{
 				case DockStyle.Top:
 				case DockStyle.Bottom:
-					if( (m_Direction & Direction.Up) != 0 )
+					if( (m_Direction & Direction.Top) != 0 )
 					{
 						// The row changes only when the mouse is moving toward the edge it has
 						// crossed.
 						m_ChangeRow = r.Top > m_CurrentPoint.Y;
 						return;
 					}
-					if( (m_Direction & Direction.Down) != 0 )
+					if( (m_Direction & Direction.Bottom) != 0 )
 					{
 						m_ChangeRow = r.Bottom < m_CurrentPoint.Y;
 						return;
@@ -243,9 +243,9 @@ namespace Nevron.UI.WinForm.Controls
 			if( m_CurrentPoint.X > m_LastPoint.X )
 				m_Direction |= Direction.Right;
 			if( m_CurrentPoint.Y > m_LastPoint.Y )
-				m_Direction |= Direction.Down;
+				m_Direction |= Direction.Bottom;
 			if( m_CurrentPoint.Y < m_LastPoint.Y )
-				m_Direction |= Direction.Up;
+				m_Direction |= Direction.Top;
 			m_LastPoint = m_CurrentPoint;
 		}
 	}

@@ -126,7 +126,7 @@ namespace Nevron.UI.WinForm.Controls
 					}
 					arrowChanged = true;
 					if( m_Palette.m_PaletteMode == PaletteMode.Office2000 &&
-						m_Palette.m_XPThemeEnabled)
+						m_Palette.m_ThemeEnabled)
 						arrowChanged = false;
 					break;
 			}

@@ -60,13 +60,13 @@ namespace Nevron.UI.WinForm.Controls
                         comboBox.m_State = InteractiveState.Default;
 
                     NPalette pal = comboBox.Palette;
-                    ColorScheme oldScheme = pal.m_ColorScheme;
+                    ColorScheme oldScheme = pal.m_Scheme;
                     // Under the Windows classic theme the combo is painted with the Standard
                     // scheme, and the previous scheme is restored right after.
                     if (pal.IsWindowsClassicThemeEnabled)
-                        pal.m_ColorScheme = ColorScheme.Standard;
+                        pal.m_Scheme = ColorScheme.Standard;
                     comboBox.PaintControl(g, arrowRect, list.Enabled);
-                    pal.m_ColorScheme = oldScheme;
+                    pal.m_Scheme = oldScheme;
                     // The state is restored so that painting inside the list does not change the
                     // live combo box state.
                     comboBox.m_State = oldState;
@@ -172,8 +172,8 @@ namespace Nevron.UI.WinForm.Controls
 			Color textColor = NUxTheme.GetThemeColor(WindowClass.ExplorerBar, 8, 2, TMT_TEXTCOLOR);
 			switch(expander.renderInfo.ItemState)
 			{
-				case UI.ItemState.Hovered:
-				case UI.ItemState.MouseDown:
+				case UI.ItemState.Hot:
+				case UI.ItemState.Pressed:
 					// Hovered and pressed headers use a lighter version of the theme text colour.
 					textColor = NColorHelper.LightLight(textColor);
 					break;

@@ -23,7 +23,7 @@ namespace Nevron.UI.WinForm.Controls
 			// treats the real initial values as changed.
 			m_ShowDelay = 700;
 			m_HideDelay = 100;
-			m_ToolTip = new InnerToolTip(this);
+			m_ToolTip = new TooltipControl(this);
 		}
 
 		
@@ -50,7 +50,7 @@ namespace Nevron.UI.WinForm.Controls
 		/// </summary>
 		public void RemoveTooltip(bool delay)
 		{
-			m_ToolTip.m_TimerH.Interval = m_HideDelay;
+			m_ToolTip.HideDelayTimer.Interval = m_HideDelay;
 			m_ToolTip.RemoveTooltip(true);
 		}
 
@@ -113,7 +113,7 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			get 
 			{
-				return m_ToolTip.m_bVisible;
+				return m_ToolTip.IsShown;
 			}
 		}
 
@@ -124,7 +124,7 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			get
 			{
-				return m_ToolTip.m_ContentItem;
+				return m_ToolTip.BodyItem;
 			}
 		}
 
@@ -135,7 +135,7 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			get
 			{
-				return m_ToolTip.m_HeadingItem;
+				return m_ToolTip.HeaderItem;
 			}
 		}
 
@@ -144,7 +144,7 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			get
 			{
-				return InnerToolTip.m_bAppActive;
+				return TooltipControl.SuppressBackground;
 			}
 		}
 
@@ -164,7 +164,7 @@ namespace Nevron.UI.WinForm.Controls
 
 		internal int m_ShowDelay;
 		internal int m_HideDelay;	
-		internal InnerToolTip m_ToolTip;
+		internal TooltipControl m_ToolTip;
 		internal bool m_bDisposing;
 
 		#endregion

@@ -144,7 +144,7 @@ namespace Nevron.UI.WinForm.Controls
 			Graphics g = e.Graphics;
 			// The graphics state is applied before rendering so the renderer draws with this
 			// control's settings.
-			m_GraphicsStateManager.Apply(g);
+			m_GraphicsOptions.Apply(g);
 			renderer.Render(g, m_TrackBarElement, m_Palette);
 		}
 		/// <summary>
@@ -247,7 +247,7 @@ namespace Nevron.UI.WinForm.Controls
 		protected virtual bool ShouldAutoSize()
 		{
 			// Ignore
-			if (m_bApplyingChanges || !m_bAutoSizeEnabled)
+			if (m_InitCount != 0 || !m_bAutoSizeEnabled)
 				return false;
 
 			// Check
@@ -277,18 +277,18 @@ namespace Nevron.UI.WinForm.Controls
 				NTrackBarRenderer renderer = null;
 
 				// Assign
-				ColorScheme colorScheme = m_Palette.m_ColorScheme;
+				ColorScheme colorScheme = m_Palette.m_Scheme;
 				// Only the Windows default scheme follows the system theme, choosing the XP or the
 				// classic renderer; every other scheme uses the default renderer.
 				if (colorScheme == ColorScheme.WindowsDefault)
 				{
 					if (m_Palette.IsXPThemeEnabled)
 					{
-						renderer = NTrackBarRenderer.WindowsXP;
+						renderer = NTrackBarRenderer.New_XPRenderer;
 					}
 					else
 					{
-						renderer = NTrackBarRenderer.WindowsClassic;
+						renderer = NTrackBarRenderer.Office2000Renderer;
 					}
 				}
 				else
@@ -311,7 +311,7 @@ namespace Nevron.UI.WinForm.Controls
 			Invalidate(true);
 
 			// Check
-			if (m_bApplyingChanges || !m_bAutoSizeEnabled || m_TrackBarElement.AutoSizeMask == AutoSizeMask.None)
+			if (m_InitCount != 0 || !m_bAutoSizeEnabled || m_TrackBarElement.AutoSizeMask == AutoSizeMask.None)
 				return;
 
 			// Perform swap
@@ -383,6 +383,24 @@ namespace Nevron.UI.WinForm.Controls
 		internal bool m_bAutoSizeEnabled;
 		[NonSerialized]
 		internal NTrackBarRenderer m_Renderer;
+		// Which cached areas the hosted widget keeps.
+		[NonSerialized]
+		internal CacheOptions m_CacheOptions;
+		// The colours the widget's default state starts from.
+		[NonSerialized]
+		internal StateAppearances m_WidgetStateAppearances;
+
+		internal struct CacheOptions
+		{
+			internal bool LargeClientArea;
+			internal bool LargeWindowArea;
+		}
+
+		internal struct StateAppearances
+		{
+			internal Color DefaultColor1;
+			internal Color DefaultColor2;
+		}
 		#endregion
 	}
 }

@@ -32,7 +32,7 @@ namespace Nevron.UI.WinForm.Controls
 				System.Windows.Forms.Design.SelectionRules selectionRules = System.Windows.Forms.Design.SelectionRules.Moveable | System.Windows.Forms.Design.SelectionRules.Visible;
 				AutoSizeMask autoSizeMask = _TrackBar.Element.AutoSizeMask;
 
-				switch (_TrackBar.Element.Orientation)
+				switch (_TrackBar.m_TrackBarElement.Orientation)
 				{
 					// A horizontal bar can always be stretched along its length, but its height is
 					// only resizable while vertical auto-size is off.
@@ -40,7 +40,7 @@ namespace Nevron.UI.WinForm.Controls
 
 						selectionRules |= System.Windows.Forms.Design.SelectionRules.LeftSizeable | System.Windows.Forms.Design.SelectionRules.RightSizeable;
 
-						if ((autoSizeMask & AutoSizeMask.Vertical) == 0)
+						if ((autoSizeMask & AutoSizeMask.Height) == 0)
 							selectionRules |= System.Windows.Forms.Design.SelectionRules.TopSizeable | System.Windows.Forms.Design.SelectionRules.BottomSizeable;
 
 						break;
@@ -51,7 +51,7 @@ namespace Nevron.UI.WinForm.Controls
 
 						selectionRules |= System.Windows.Forms.Design.SelectionRules.TopSizeable | System.Windows.Forms.Design.SelectionRules.BottomSizeable;
 
-						if ((autoSizeMask & AutoSizeMask.Horizontal) == 0)
+						if ((autoSizeMask & AutoSizeMask.Width) == 0)
 							selectionRules |= System.Windows.Forms.Design.SelectionRules.LeftSizeable | System.Windows.Forms.Design.SelectionRules.RightSizeable;
 
 						break;

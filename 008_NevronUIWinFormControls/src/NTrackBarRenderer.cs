@@ -44,7 +44,7 @@ namespace Nevron.UI.WinForm.Controls
 
 			// The focus rectangle is inset one pixel and shrunk by one more so its right and
 			// bottom lines stay inside the element bounds.
-			if (element.FocusCues == FocusCues.AlwaysVisible && cache.m_bFocused)
+			if (element.FocusCues == FocusCues.Yes && cache.m_bFocused)
 			{
 				Rectangle r = element.Bounds;
 
@@ -53,7 +53,7 @@ namespace Nevron.UI.WinForm.Controls
 				r.Width -= 1;
 				r.Height -= 1;
 
-				Nevron.UI.NBorderRenderer.DrawFocusRect(g, r, palette.m_ColorTable.ControlText.Color);
+				Nevron.UI.NBorderRenderer.DrawFocusRect(g, r, palette.m_ColorTable.m_ControlText.Color);
 			}
 
 			// The cache is built for a single call and cleared at the end, so nothing is carried
@@ -86,7 +86,7 @@ namespace Nevron.UI.WinForm.Controls
 			// light and dark border.
 			if (lineWidth == 1)
 			{
-				Pen linePen = new Pen(cache.m_Palette.m_ColorTable.ControlDark.Color);
+				Pen linePen = new Pen(cache.m_Palette.m_ColorTable.m_ControlDark.Color);
 
 				g.DrawLine(linePen, shaftModel.Left, shaftModel.Top, shaftModel.Right - 1, shaftModel.Bottom - 1);
 
@@ -123,7 +123,7 @@ namespace Nevron.UI.WinForm.Controls
 
 			switch(d_state)
 			{
-				case ItemState.Default:
+				case ItemState.Normal:
 					if (!cache.m_bFocused)
 					{
 						c1 = cache.m_Palette.m_ColorTable.ControlLigth.Color;
@@ -164,15 +164,15 @@ namespace Nevron.UI.WinForm.Controls
 
 			switch (d_state)
 			{
-				case ItemState.Default:
-					borderColor = cache.m_Palette.m_ColorTable.ControlDark.Color;
+				case ItemState.Normal:
+					borderColor = cache.m_Palette.m_ColorTable.m_ControlDark.Color;
 				break;
 				case ItemState.Hot:
 				case ItemState.Pressed:
-					borderColor = cache.m_Palette.m_ColorTable.Border.Color;
+					borderColor = cache.m_Palette.m_ColorTable.m_Border.Color;
 					break;
 				case ItemState.Disabled:
-					borderColor = cache.m_Palette.m_ColorTable.ControlDark.LightLight;
+					borderColor = cache.m_Palette.m_ColorTable.m_ControlDark.LightLight;
 					break;
 			}
 			
@@ -427,7 +427,7 @@ namespace Nevron.UI.WinForm.Controls
 			float y1 = 0;
 			float y2 = 0;
 
-			Pen pen = new Pen(cache.m_Palette.m_ColorTable.ControlText.Color);
+			Pen pen = new Pen(cache.m_Palette.m_ColorTable.m_ControlText.Color);
 
 			switch(cache.m_TickStyle)
 			{
@@ -516,7 +516,7 @@ namespace Nevron.UI.WinForm.Controls
 			float x1 = 0;
 			float x2 = 0;
 
-			Pen pen = new Pen(cache.m_Palette.m_ColorTable.ControlText.Color);
+			Pen pen = new Pen(cache.m_Palette.m_ColorTable.m_ControlText.Color);
 
 			switch(cache.m_TickStyle)
 			{
@@ -617,5 +617,62 @@ namespace Nevron.UI.WinForm.Controls
 		internal static int TIC_MARGINS_SMALL = 4;
 		
 		#endregion
+	}
+}
+
+namespace Nevron.UI.WinForm.Controls
+{
+	/// <summary>
+	/// Renders track bars the classic way: a button-face thumb with a raised 3D border.
+	/// </summary>
+	internal class Office2000TrackBarRenderer : NTrackBarRenderer
+	{
+		protected override void RenderThumbFilling(Graphics g, NTrackBarRenderCache cache, GraphicsPath path)
+		{
+			using (SolidBrush brush = new SolidBrush(SystemColors.Control))
+				g.FillPath(brush, path);
+		}
+
+		protected override void RenderThumbBorder(Graphics g, NTrackBarRenderCache cache, GraphicsPath path)
+		{
+			bool pressed = cache.m_ThumbItemState == ItemState.Pressed;
+			using (Pen outer = new Pen(pressed ? SystemColors.ControlDarkDark : SystemColors.ControlLightLight))
+				g.DrawPath(outer, path);
+
+			Rectangle r = cache.m_ThumbBounds;
+			using (Pen shadow = new Pen(pressed ? SystemColors.ControlLightLight : SystemColors.ControlDarkDark))
+			{
+				g.DrawLine(shadow, r.Right - 1, r.Top, r.Right - 1, r.Bottom - 1);
+				g.DrawLine(shadow, r.Left, r.Bottom - 1, r.Right - 1, r.Bottom - 1);
+			}
+		}
+	}
+
+	/// <summary>
+	/// Renders track bars with a thumb in the palette's hover and pressed gradients.
+	/// </summary>
+	internal class New_XPTrackBarRenderer : NTrackBarRenderer
+	{
+		protected override void RenderThumbFilling(Graphics g, NTrackBarRenderCache cache, GraphicsPath path)
+		{
+			NColorTable colors = cache.m_Palette.m_ColorTable;
+			NColorInfo begin = colors.m_ControlGradientBegin, end = colors.m_ControlGradientEnd;
+			if (cache.m_ThumbItemState == ItemState.Pressed)
+			{
+				begin = colors.m_PressedGradientBegin;
+				end = colors.m_PressedGradientEnd;
+			}
+			else if (cache.m_ThumbItemState == ItemState.Hot || cache.m_bFocused)
+			{
+				begin = colors.m_HotGradientBegin;
+				end = colors.m_HotGradientEnd;
+			}
+
+			Rectangle r = cache.m_ThumbBounds;
+			r.Inflate(1, 1);
+			float angle = cache.m_Orientation == Orientation.Horizontal ? 90f : 0f;
+			using (LinearGradientBrush brush = new LinearGradientBrush(r, begin.Color, end.Color, angle))
+				g.FillPath(brush, path);
+		}
 	}
 }

@@ -24,7 +24,7 @@ namespace Nevron.UI.WinForm.Controls
 			switch (cache.m_ThumbItemState)
 			{
 				case ItemState.Normal:
-				case ItemState.Active:
+				case ItemState.Pressed:
 					brush = new SolidBrush(SystemColors.Control);
 					break ;
 				case ItemState.Hot:

@@ -117,7 +117,7 @@ namespace Nevron.UI.WinForm.Controls
 		/// </summary>
 		protected internal virtual void RenderCheckBoxes(Bitmap bmp)
 		{
-			if(m_Palette.FlatTreeElements == false)
+			if(m_Palette.BlendStyle != BlendStyle.Flat)
 			{
 				RenderCheckBoxesWindowsDefault(ref bmp);
 				return;
@@ -131,7 +131,7 @@ namespace Nevron.UI.WinForm.Controls
 			int glyphSize = bmp.Width / 3;
 			Rectangle r = new Rectangle(glyphSize, 0, glyphSize - 3, glyphSize - 3);
 
-			m_Pen.Color = m_Palette.m_ColorTable.ControlDark.Color;
+			m_Pen.Color = m_Palette.m_ColorTable.m_ControlDark.Color;
 			m_Brush.Color = m_Parent.BackColor;
 				
 			// render an unchecked box
@@ -154,7 +154,7 @@ namespace Nevron.UI.WinForm.Controls
 			int glyphSize = bmp.Width / 3;
 			Rectangle r = new Rectangle(glyphSize, 0, glyphSize - 3, glyphSize - 3);
 
-			if(m_Palette.UseVisualStyle)
+			if(m_Palette.IsXPThemeEnabled)
 			{
 				//render Unchecked box
 				int iPartID = (int)VisualStylePart.BP_CHECKBOX;
@@ -241,7 +241,7 @@ namespace Nevron.UI.WinForm.Controls
 
 				// The inner white border is drawn only for flat tree elements and blend styles
 				// other than Web.
-				if((m_Palette.BlendStyle == BlendStyle.Web) || (m_Palette.FlatTreeElements == false))
+				if((m_Palette.BlendStyle == BlendStyle.Web) || (m_Palette.BlendStyle != BlendStyle.Flat))
 					return;
 
 				//draw second border

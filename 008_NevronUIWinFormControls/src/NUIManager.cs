@@ -160,13 +160,13 @@ namespace Nevron.UI.WinForm.Controls
 				// color.
 				if (NControlHelper.IsWindow(topLevelControl))
 				{
-					topLevelControl.BackColor	= palette.m_ColorTable.l1lll1II.Color;
-					topLevelControl.ForeColor	= palette.m_ColorTable.l1IIl1II1.Color;
+					topLevelControl.BackColor	= palette.m_ColorTable.m_Window.Color;
+					topLevelControl.ForeColor	= palette.m_ColorTable.m_WindowText.Color;
 				}
 				else
 				{
 					topLevelControl.BackColor	= palette.m_ColorTable.m_Control.Color;
-					topLevelControl.ForeColor	= palette.m_ColorTable.lII1l1I11.Color;
+					topLevelControl.ForeColor	= palette.m_ColorTable.m_ControlText.Color;
 				}
 
 				// A palette provider paints itself, so its children are not walked here.
@@ -203,13 +203,13 @@ namespace Nevron.UI.WinForm.Controls
 				{
 					if (NControlHelper.IsWindow(topLevelControl))
 					{
-						topLevelControl.BackColor	= palette.m_ColorTable.l1lll1II.Color;
-						topLevelControl.ForeColor	= palette.m_ColorTable.l1IIl1II1.Color;
+						topLevelControl.BackColor	= palette.m_ColorTable.m_Window.Color;
+						topLevelControl.ForeColor	= palette.m_ColorTable.m_WindowText.Color;
 					}
 					else
 					{
 						topLevelControl.BackColor	= palette.m_ColorTable.m_Control.Color;
-						topLevelControl.ForeColor	= palette.m_ColorTable.lII1l1I11.Color;
+						topLevelControl.ForeColor	= palette.m_ColorTable.m_ControlText.Color;
 					}
 				}
 
@@ -433,8 +433,11 @@ namespace Nevron.UI.WinForm.Controls
 						return;
 					m_ProfessionalLicenseWarned = true;
 					break;
-				// Other editions set no flag and are warned again on every call.
-				default: break;
+				default:
+					if (m_WarnedEditions.Contains(eType))
+						return;
+					m_WarnedEditions.Add(eType, null);
+					break;
 			}
 
 			m_ShowingLicenseMessage = true;
@@ -456,6 +459,18 @@ namespace Nevron.UI.WinForm.Controls
 			
 			if (!NArray.Contains( lI111Il11l, type))
 				lI111Il11l = (Type[])NArray.Add(typeof(Type), lI111Il11l, type);
+		}
+		#endregion
+
+		#region Inside UI
+		/// <summary>
+		/// Whether the component is part of one of this library's own forms (a dialog of the suite).
+		/// </summary>
+		internal static bool IsInsideUI(IComponent component)
+		{
+			Control control = component as Control;
+			Form form = control == null ? null : control.FindForm();
+			return form != null && form.GetType().Assembly == typeof(NUIManager).Assembly;
 		}
 		#endregion
 
@@ -619,8 +634,8 @@ namespace Nevron.UI.WinForm.Controls
 			{
 				if (NControlHelper.IsWindow(parent))
 				{
-					parent.BackColor	= palette.m_ColorTable.l1lll1II.Color;
-					parent.ForeColor	= palette.m_ColorTable.l1IIl1II1.Color;
+					parent.BackColor	= palette.m_ColorTable.m_Window.Color;
+					parent.ForeColor	= palette.m_ColorTable.m_WindowText.Color;
 				}
 				// A child that is a palette provider or property grid is not descended into; the
 				// provider handles its own children.
@@ -635,9 +650,9 @@ namespace Nevron.UI.WinForm.Controls
 		private static void UpdatePropertyGrid(PropertyGrid grid, NPalette Palette)
 		{
 			grid.HelpBackColor	= Palette.m_ColorTable.m_Control.Color;
-			grid.HelpForeColor	= Palette.m_ColorTable.lII1l1I11.Color;
-			grid.ViewBackColor	= Palette.m_ColorTable.l1lll1II.Color;
-			grid.ViewForeColor	= Palette.m_ColorTable.l1IIl1II1.Color; 
+			grid.HelpForeColor	= Palette.m_ColorTable.m_ControlText.Color;
+			grid.ViewBackColor	= Palette.m_ColorTable.m_Window.Color;
+			grid.ViewForeColor	= Palette.m_ColorTable.m_WindowText.Color; 
 			grid.LineColor		= Palette.m_ColorTable.m_Control.Color;
 		}
 		
@@ -797,6 +812,8 @@ namespace Nevron.UI.WinForm.Controls
 
 		#region Image Data
 		internal static ImageList m_InternalImages;
+		// The editions other than Standard and Professional already warned about.
+		static readonly Hashtable m_WarnedEditions = new Hashtable();
 		#endregion
 
 		#region Events

@@ -30,7 +30,7 @@ namespace Nevron.UI.WinForm.Controls
 
         public override string ToString()
         {
-            return "ColorScheme: " + this.ColorScheme.ToString();
+            return "ColorScheme: " + this.Scheme.ToString();
         }
 
         #endregion
@@ -159,7 +159,7 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			// Without visual styles, each gradient pair gets one colour for both ends, so the
 			// control draws as a flat fill rather than a gradient.
-			if(!this.m_bThemed)
+			if(!this.m_ThemeEnabled)
 			{
 				// The begin and end of the control gradient share one value, so the control
 				// gradient is flat on this path.

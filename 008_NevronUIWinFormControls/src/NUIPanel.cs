@@ -221,7 +221,7 @@ namespace Nevron.UI.WinForm.Controls
 				if(m_Border == null)
 					return 0;
 
-				BorderStyle3D style = m_Border.m_Style;
+				BorderStyle3D style = m_Border.StyleValue;
 
 				// NotSet means "use the scheme's default", so the width follows the palette.
 				if(style == BorderStyle3D.NotSet)
@@ -268,9 +268,9 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			get
 			{
-				if(m_Palette.ColorScheme == ColorScheme.WindowsDefault)
+				if(m_Palette.Scheme == ColorScheme.WindowsDefault)
 				{
-					if(!m_Palette.PreferXPColor)
+					if(!m_Palette.m_ThemeEnabled)
 						return BorderStyle3D.Round3DFlatGray;
 				    
 					return BorderStyle3D.Flat;
@@ -344,14 +344,14 @@ namespace Nevron.UI.WinForm.Controls
 				NScrollBarElementRenderer renderer = null;
 				NPalette palette = this.Palette;
 
-				switch(palette.ColorScheme)
+				switch(palette.Scheme)
 				{
 					case ColorScheme.WindowsDefault :
-						renderer = palette.PreferXPColor ? NScrollBarElementRenderer.XP : NScrollBarElementRenderer.Classic;
+						renderer = palette.m_ThemeEnabled ? NScrollBarElementRenderer.XPThemes : NScrollBarElementRenderer.New_XP;
 						break;
 					default:
 						if(palette.BlendStyle != BlendStyle.Office2003)
-							renderer = NScrollBarElementRenderer.Office2007;
+							renderer = NScrollBarElementRenderer.New_FlatStyle;
 						else
 							renderer = NScrollBarElementRenderer.Office2003;
 						break;
@@ -644,7 +644,7 @@ namespace Nevron.UI.WinForm.Controls
 
 			if(m_FillInfo.m_FillStyle == FillStyle.SegmentedImage)
 			{
-				m_FillInfo.m_SegmentedImage.Paint(g, rect, ImageSegment.AllExceptContent);
+				m_FillInfo.m_SegmentedImage.Paint(g, rect, ImageSegment.All & ~ImageSegment.Inner);
 				return;
 			}
 
@@ -1063,9 +1063,9 @@ namespace Nevron.UI.WinForm.Controls
 		/// </summary>
 		protected virtual void InitDefaultColors()
 		{
-			m_FillInfo.m_BasicColor = m_Palette.m_ColorTable.m_Control.Color;
-			m_FillInfo.m_EndColor   = m_Palette.m_ColorTable.m_ControlLightLight.Color;
-			m_FillInfo.m_StartColor = m_Palette.m_ColorTable.m_MenuItemSelected.Color;
+			m_FillInfo.m_Color = m_Palette.m_ColorTable.m_Control.Color;
+			m_FillInfo.m_Gradient2   = m_Palette.m_ColorTable.m_ControlLightLight.Color;
+			m_FillInfo.m_Gradient1 = m_Palette.m_ColorTable.m_MenuItemSelected.Color;
 		}
 		/// <summary>
 		/// This method is used internally, to compute new client size.

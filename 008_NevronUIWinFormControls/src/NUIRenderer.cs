@@ -314,8 +314,8 @@ namespace Nevron.UI.WinForm.Controls
 			if (r.Width == 0 || r.Height == 0)
 				return;
 
-			Color firstColor = m_Palette.m_ColorTable.lIIIl1llI.Color;
-			Color secondColor = m_Palette.m_ColorTable.lIllll11l.Color;
+			Color firstColor = m_Palette.m_ColorTable.m_ControlGradientBegin.Color;
+			Color secondColor = m_Palette.m_ColorTable.m_ControlGradientEnd.Color;
 
 			LinearGradientBrush brush = new LinearGradientBrush(r, firstColor, secondColor, angle);
 			// BlendStyle reshapes how the two colors spread across the rectangle; the angle still
@@ -334,8 +334,8 @@ namespace Nevron.UI.WinForm.Controls
 			if (r.Width == 0 || r.Height == 0)
 				return;
 
-			Color firstColor = m_Palette.m_ColorTable.l1llIlIl1.Color;
-			Color secondColor = m_Palette.m_ColorTable.l1IlIl1l1.Color;
+			Color firstColor = m_Palette.m_ColorTable.m_HotGradientBegin.Color;
+			Color secondColor = m_Palette.m_ColorTable.m_HotGradientEnd.Color;
 
 			LinearGradientBrush brush = new LinearGradientBrush(r, firstColor, secondColor, angle);
 			NBrushHelper.ApplyBlend(brush, m_Palette.BlendStyle);
@@ -352,8 +352,8 @@ namespace Nevron.UI.WinForm.Controls
 			if (r.Width == 0 || r.Height == 0)
 				return;
 
-			Color firstColor = m_Palette.m_ColorTable.l1Illll11.Color;
-			Color secondColor = m_Palette.m_ColorTable.l111l1IIl.Color;
+			Color firstColor = m_Palette.m_ColorTable.m_CheckedGradientBegin.Color;
+			Color secondColor = m_Palette.m_ColorTable.m_CheckedGradientEnd.Color;
 
 			LinearGradientBrush brush = new LinearGradientBrush(r, firstColor, secondColor, angle);			
 			NBrushHelper.ApplyBlend(brush, m_Palette.BlendStyle);
@@ -370,8 +370,8 @@ namespace Nevron.UI.WinForm.Controls
 			if (r.Width == 0 || r.Height == 0)
 				return;
 
-			Color firstColor = m_Palette.m_ColorTable.lIlllIl1.Color;
-			Color secondColor = m_Palette.m_ColorTable.l1lIl1l11I.Color;
+			Color firstColor = m_Palette.m_ColorTable.m_PressedGradientBegin.Color;
+			Color secondColor = m_Palette.m_ColorTable.m_PressedGradientEnd.Color;
 
 			LinearGradientBrush brush = new LinearGradientBrush(r, firstColor, secondColor, angle);
 			NBrushHelper.ApplyBlend(brush, m_Palette.BlendStyle);
@@ -444,7 +444,7 @@ namespace Nevron.UI.WinForm.Controls
 
 			switch(dir)
 			{
-				case Direction.Down:
+				case Direction.Bottom:
 				{
 					// Shrinking the width by one makes the right side match the left around the
 					// apex. Example: width 9 becomes 8, so the apex is at Left+4, 4 px from each
@@ -455,7 +455,7 @@ namespace Nevron.UI.WinForm.Controls
 					pts[2] = new Point(bounds.Right, bounds.Top);
 					break;
 				}
-				case Direction.Up:
+				case Direction.Top:
 				{
 					pts[0] = new Point(bounds.Left, bounds.Bottom);
 					pts[1] = new Point(bounds.Right, bounds.Bottom);
@@ -508,7 +508,7 @@ namespace Nevron.UI.WinForm.Controls
 
 			switch(dir)
 			{
-				case Direction.Down:
+				case Direction.Bottom:
 				{
 					pts[0] = new Point(bounds.Left, bounds.Top);
 					pts[1] = new Point(bounds.Left + bounds.Width/2 + widthMod, bounds.Bottom);
@@ -523,7 +523,7 @@ namespace Nevron.UI.WinForm.Controls
 					}
 					break;
 				}
-				case Direction.Up:
+				case Direction.Top:
 				{
 					if (filled)
 						bounds.Inflate(1, 1);	
@@ -861,7 +861,7 @@ namespace Nevron.UI.WinForm.Controls
 
 			// Unlike the instance FillHover, no blend style is applied, so the gradient is linear.
 			LinearGradientBrush brush = new LinearGradientBrush(bounds, 
-				palette.m_ColorTable.l1llIlIl1.Color, palette.m_ColorTable.l1IlIl1l1.Color, angle);
+				palette.m_ColorTable.m_HotGradientBegin.Color, palette.m_ColorTable.m_HotGradientEnd.Color, angle);
 			g.FillRectangle(brush, bounds);
 			brush.Dispose();		
 		}
@@ -1026,7 +1026,7 @@ namespace Nevron.UI.WinForm.Controls
 			Bitmap bitmap = new Bitmap(info.m_Image);
 
 			// set its disabled, pushed, etc state
-			if (info.l1lI11IIll)
+			if (info.m_Disabled)
 			{
 				// Disabled takes priority: alpha and gray flags from the info are ignored in this
 				// state.
@@ -1036,35 +1036,35 @@ namespace Nevron.UI.WinForm.Controls
 			else
 			{	
 				// Only values below 1 are applied, so 1 or more leaves the alpha unchanged.
-				if (info.lI11ll1ll < 1F)
-					NUIRenderer.ApplyAlpha(bitmap, info.lI11ll1ll);
+				if (info.m_Alpha < 1F)
+					NUIRenderer.ApplyAlpha(bitmap, info.m_Alpha);
 
-				if (info.l1l1Il1l1I)
+				if (info.m_Reserved)
 					NUIRenderer.ToGrayScale(bitmap, 3);
 			}		
           
 			Bitmap shadow = null;
 			TextureBrush textureBrush = null;
 			
-			switch(info.l1IIIl1lI)
+			switch(info.m_DrawMode)
 			{
 				case ImageDrawMode.Normal:
 				case ImageDrawMode.Stretch:
 				case ImageDrawMode.Center:
 				{
-					if (info.l1IIIl1lI == ImageDrawMode.Normal)
+					if (info.m_DrawMode == ImageDrawMode.Normal)
 					{
 						// Normal keeps the destination location but uses the image's own size, so
 						// the image is not scaled.
 						destRect.Size = imgSize;
 					}
-					else if (info.l1IIIl1lI == ImageDrawMode.Center)
+					else if (info.m_DrawMode == ImageDrawMode.Center)
 					{
 						destRect = NLayoutHelper.CenterRect(destRect, imgSize);
 					}
 	            
 					// draw the bitmap
-					if (!info.l11lIlll11)
+					if (!info.m_Shadow)
 					{
 						g.DrawImage(bitmap, destRect, srcRect, GraphicsUnit.Pixel);
 					}
@@ -1091,7 +1091,7 @@ namespace Nevron.UI.WinForm.Controls
 					System.Drawing.Drawing2D.Matrix matrix = new System.Drawing.Drawing2D.Matrix();
 
 					// draw the bitmap and lookup the transform
-					if (!info.l11lIlll11)
+					if (!info.m_Shadow)
 					{
 						textureBrush = new TextureBrush(bitmap, WrapMode.Tile);
 						// Translating the brush to the destination corner makes the tiles start at
@@ -1662,7 +1662,7 @@ namespace Nevron.UI.WinForm.Controls
 			NPalette palette, Rectangle check, ButtonState state, bool hot)
 		{
 			// draw with themes
-			if (palette.l1llll1I == NUseTheme.No)	
+			if (palette.m_Scheme == ColorScheme.WindowsDefault)	
 			{
 				NUIRenderer.DrawThemedCheckBox(g, palette, check, state, hot);
 				return;
@@ -1678,18 +1678,18 @@ namespace Nevron.UI.WinForm.Controls
 			// Pushed wins over hot, and hot wins over normal.
 			if (bPushed)
 			{
-				borderColor = palette.m_ColorTable.l11IIIll1.Color;
-				fillColor = palette.m_ColorTable.lIlllIl1.Color;
+				borderColor = palette.m_ColorTable.m_HighlightText.Color;
+				fillColor = palette.m_ColorTable.m_PressedGradientBegin.Color;
 			}
 			else if (hot)
 			{
-				borderColor = palette.m_ColorTable.l11IIIll1.Color;
-				fillColor = palette.m_ColorTable.l1IlIl1l1.Color;
+				borderColor = palette.m_ColorTable.m_HighlightText.Color;
+				fillColor = palette.m_ColorTable.m_HotGradientEnd.Color;
 			}
 			else
 			{
-				borderColor = palette.m_ColorTable.lII1l1I11.Color;
-				fillColor = palette.m_ColorTable.l1lll1II.Color;
+				borderColor = palette.m_ColorTable.m_ControlText.Color;
+				fillColor = palette.m_ColorTable.m_Window.Color;
 			}
 
 			// draw a simple border and fill the region
@@ -1702,7 +1702,7 @@ namespace Nevron.UI.WinForm.Controls
 
 			// Disabled boxes ignore the state colors and use a half-gray border.
 			borderColor = bEnabled ? borderColor : 
-				NColorHelper.ToGrayScale(palette.m_ColorTable.lII1l1I11.Color, 0.5f);
+				NColorHelper.ToGrayScale(palette.m_ColorTable.m_ControlText.Color, 0.5f);
 
 			NUIRenderer.DrawBorder3D(g, check, BorderStyle3D.Flat, palette.m_ColorTable.m_Control.Color, borderColor);
 
@@ -1722,7 +1722,7 @@ namespace Nevron.UI.WinForm.Controls
 			NPalette palette, Rectangle check, ButtonState state, bool hot)
 		{
 			// draw with themes
-			if (palette.l1llll1I == NUseTheme.No)	
+			if (palette.m_Scheme == ColorScheme.WindowsDefault)	
 			{
 				NUIRenderer.DrawThemedRadioButton(g, palette, check, state, hot);
 				return;
@@ -1735,18 +1735,18 @@ namespace Nevron.UI.WinForm.Controls
 
 			if (bPushed)
 			{
-				borderColor = palette.m_ColorTable.l11IIIll1.Color;
-				fillColor = palette.m_ColorTable.lIlllIl1.Color;
+				borderColor = palette.m_ColorTable.m_HighlightText.Color;
+				fillColor = palette.m_ColorTable.m_PressedGradientBegin.Color;
 			}
 			else if (hot)
 			{
-				borderColor = palette.m_ColorTable.l11IIIll1.Color;
-				fillColor = palette.m_ColorTable.l1IlIl1l1.Color;
+				borderColor = palette.m_ColorTable.m_HighlightText.Color;
+				fillColor = palette.m_ColorTable.m_HotGradientEnd.Color;
 			}
 			else
 			{
-				borderColor = palette.m_ColorTable.lII1l1I11.Color;
-				fillColor = palette.m_ColorTable.l1lll1II.Color;
+				borderColor = palette.m_ColorTable.m_ControlText.Color;
+				fillColor = palette.m_ColorTable.m_Window.Color;
 			}
 
 			// draw a simple border and fill the region
@@ -1756,7 +1756,7 @@ namespace Nevron.UI.WinForm.Controls
 			g.FillEllipse(brush, check);
 
 			borderColor = bEnabled ? borderColor 
-				: NColorHelper.ToGrayScale(palette.m_ColorTable.lII1l1I11.Color, 0.5f);
+				: NColorHelper.ToGrayScale(palette.m_ColorTable.m_ControlText.Color, 0.5f);
 
 			NUIRenderer.DrawEllipseBorder3D(g, check, BorderStyle3D.Flat, palette.m_ColorTable.m_Control.Color, borderColor);
 
@@ -1825,7 +1825,7 @@ namespace Nevron.UI.WinForm.Controls
 		private static void DrawThemedCheckBox(Graphics g, NPalette palette, Rectangle check, ButtonState state, bool hot)
 		{
 			// Without the palette's theme flag, ControlPaint draws the classic look.
-			if (!palette.l1IIIII1l)
+			if (!palette.m_ThemeEnabled)
 			{
 				ControlPaint.DrawCheckBox(g, check, state);
 				return;
@@ -1861,7 +1861,7 @@ namespace Nevron.UI.WinForm.Controls
 		/// </summary>
 		private static void DrawThemedRadioButton(Graphics g, NPalette palette, Rectangle check, ButtonState state, bool hot)
 		{
-			if (!palette.l1IIIII1l)
+			if (!palette.m_ThemeEnabled)
 			{
 				ControlPaint.DrawRadioButton(g, check, state);
 				return;

@@ -25,7 +25,7 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			// A rendering state of 0 selects the Windows-default painting path, which ignores the
 			// palette colors below.
-			if (this.m_Palette.renderingState == 0)
+			if (this.m_Palette.m_Scheme == ColorScheme.WindowsDefault)
 			{
 				DrawButtonWindowsDefault(g, button);
 				return;
@@ -41,17 +41,17 @@ namespace Nevron.UI.WinForm.Controls
 				{
 					case InteractiveState.Default:
 						this.m_Brush.Color = this.m_Palette.m_ColorTable.m_Control.Color;
-						this.m_Pen.Color = this.m_Palette.m_ColorTable.ControlDark.Color;
+						this.m_Pen.Color = this.m_Palette.m_ColorTable.m_ControlDark.Color;
 						borderStyle = Nevron.UI.BorderStyle3D.Raised;
 						break;
 					case InteractiveState.Hovered:
 						this.m_Brush.Color = this.m_Palette.m_ColorTable.ControlMedium.Color;
-						this.m_Pen.Color = this.m_Palette.m_ColorTable.Border.Color;
+						this.m_Pen.Color = this.m_Palette.m_ColorTable.m_Border.Color;
 						borderStyle = Nevron.UI.BorderStyle3D.Raised;
 						break;
 					case InteractiveState.Pressed:
 						this.m_Brush.Color = this.m_Palette.m_ColorTable.ControlPressed.Color;
-						this.m_Pen.Color = this.m_Palette.m_ColorTable.Border.Color;
+						this.m_Pen.Color = this.m_Palette.m_ColorTable.m_Border.Color;
 						borderStyle = Nevron.UI.BorderStyle3D.Sunken;
 						break;
 				}
@@ -65,11 +65,11 @@ namespace Nevron.UI.WinForm.Controls
 
 				g.FillRectangle(this.m_Brush, r);
 
-				this.m_Brush.Color = this.m_Palette.m_ColorTable.ControlText.Color;
+				this.m_Brush.Color = this.m_Palette.m_ColorTable.m_ControlText.Color;
 
 				if (!this.m_Parent.Enabled)
 				{
-					this.m_Brush.Color = this.m_Palette.m_ColorTable.ControlText.GetGrayed(-100);
+					this.m_Brush.Color = this.m_Palette.m_ColorTable.m_ControlText.GetGrayed(-100);
 				}
 
 				this.DrawArrow(g, arrowRect, button.m_Direction);
@@ -91,7 +91,7 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			Rectangle r = button.rect_Button;
 
-			if (!this.m_Palette.IsVisualStyle)
+			if (!this.m_Palette.IsXPThemeEnabled)
 			{
 				switch (button.m_State)
 				{
@@ -104,7 +104,7 @@ namespace Nevron.UI.WinForm.Controls
 						break;
 				}
 
-				this.m_Brush.Color = this.m_Palette.m_ColorTable.ControlText.Color;
+				this.m_Brush.Color = this.m_Palette.m_ColorTable.m_ControlText.Color;
 
 				Rectangle arrowRect = button.rect_Arrow;
 

@@ -36,10 +36,10 @@ namespace Nevron.UI.WinForm.Controls
 		/// </summary>
 		public virtual void DrawBackground(Graphics g, NWaitingBarRenderInfo info)
 		{            
-			bool isXPRendering = this.m_Palette.Style == UIStyle.Default && this.m_Palette.UseVisualStyleAPI;
+			bool isXPRendering = this.m_Palette.IsXPThemeEnabled;
                                     
 			// This is the whole background unless the themed fill is drawn over it.
-			g.Clear(m_Palette.m_ColorTable.Window.Color);
+			g.Clear(m_Palette.m_ColorTable.m_Window.Color);
 
 			if(!isXPRendering || info.m_hTheme == IntPtr.Zero)
 				return;
@@ -60,7 +60,7 @@ namespace Nevron.UI.WinForm.Controls
 			// m_SupplementaryRect from the values it sets.
 			this.GetWaitingRect(info);
 
-			bool isXPRendering = this.m_Palette.Style == UIStyle.Default && this.m_Palette.UseVisualStyleAPI;
+			bool isXPRendering = this.m_Palette.IsXPThemeEnabled;
 
 			if(isXPRendering)
 			{
@@ -199,7 +199,7 @@ namespace Nevron.UI.WinForm.Controls
 			// into the background.
 			float [] posArray = new float[]{0, 0.5f, 1};
 			Color color = GetWaitingColor();
-			Color backColor = m_Palette.m_ColorTable.Window.Color;                     
+			Color backColor = m_Palette.m_ColorTable.m_Window.Color;                     
 
 			blend.Colors = new Color[]{backColor, color, backColor};
 			blend.Positions = posArray;

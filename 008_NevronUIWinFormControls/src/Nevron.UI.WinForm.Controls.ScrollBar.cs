@@ -73,10 +73,10 @@ namespace Nevron.UI.WinForm.Controls
 
 			NScrollBar pBar = m_Parent as NScrollBar;
 			// use the theme only with the windows default palette
-			bool bXPThemeActive = m_Palette.IsWindowsClassicThemeEnabled && m_Palette.IsXPThemeActive;
+			bool bXPThemeActive = m_Palette.IsWindowsClassicThemeEnabled && m_Palette.IsXPThemeEnabled;
 			// A horizontal thumb (RightToLeft direction) picks the horizontal track part; every
 			// other direction picks the vertical one.
-			int iPart = pBar.m_Thumb.m_Direction == Direction.RightToLeft ? SBP_UPPERTRACKHORZ : SBP_UPPERTRACKVERT;
+			int iPart = pBar.m_Thumb.m_Direction == Direction.Left ? SBP_UPPERTRACKHORZ : SBP_UPPERTRACKVERT;
 
             if (!pBar.Enabled)
             {
@@ -99,8 +99,8 @@ namespace Nevron.UI.WinForm.Controls
 
 			// When the press is on the track either side of the thumb, the whole track rectangle
 			// is drawn pressed, but only while the cursor stays over it.
-			bool bHotThumbTrack = pBar.m_nHotRulerButtonIndex == ScrollBarPressState.BeforeThumbPressed ||
-				pBar.m_nHotRulerButtonIndex == ScrollBarPressState.AfterThumbPressed;
+			bool bHotThumbTrack = pBar.m_State == HitTestResult.BeforeThumbPressed ||
+				pBar.m_State == HitTestResult.AfterThumbPressed;
 
             // draw themed
 			if (bXPThemeActive)
@@ -155,7 +155,7 @@ namespace Nevron.UI.WinForm.Controls
                 return;
 
         	// if thumb and disabled
-			if (button.m_bIsThumb && !m_Parent.Enabled)
+			if (button.m_bThumb && !m_Parent.Enabled)
 				return;
 
 			// windows default
@@ -175,7 +175,7 @@ namespace Nevron.UI.WinForm.Controls
             // Nothing sets this to true, so flat arrows are never offset when pressed.
             bool bDrawPressed = false;
 			NScrollBar pBar = m_Parent as NScrollBar;
-			Rectangle rcButton = button.m_Bounds;
+			Rectangle rcButton = button.m_cBounds;
 
             // draw background color flat
 			if (!pBar.Enabled)
@@ -199,7 +199,7 @@ namespace Nevron.UI.WinForm.Controls
 			NUIRenderer.DrawBorder3D(g, rcButton, eStyle, m_Pen.Color, m_Pen.Color);
 
             // if thumb
-            if (button.m_bIsThumb)
+            if (button.m_bThumb)
             {
                 // draw the thumb gripper
                 DrawThumbGripper(g, button);
@@ -212,7 +212,7 @@ namespace Nevron.UI.WinForm.Controls
                 else
                     m_Brush.Color = GetArrowColor(button);
 			
-                Rectangle rcArrow = button.m_ArrowBounds;
+                Rectangle rcArrow = button.m_cbtnBounds;
 			
                 if (bDrawPressed)
                     rcArrow.Offset(1, 1);
@@ -228,15 +228,15 @@ namespace Nevron.UI.WinForm.Controls
 		public virtual void DrawButtonWindowsDefault(Graphics g, NScrollBarButton button)
 		{
 			NScrollBar pBar = m_Parent as NScrollBar;
-			Rectangle rcButton = button.m_Bounds;
+			Rectangle rcButton = button.m_cBounds;
 		
-			if (m_Palette.IsXPThemeActive)
+			if (m_Palette.IsXPThemeEnabled)
 			{
 				DrawThemeButton(g, button);
 				return;
 			}
 			
-			Rectangle rcArrow = button.m_ArrowBounds;
+			Rectangle rcArrow = button.m_cbtnBounds;
 
 			if (!m_Parent.Enabled)
 			{
@@ -263,7 +263,7 @@ namespace Nevron.UI.WinForm.Controls
 					break;
 				case InteractiveState.Pressed:
 				{
-					if (button.m_bIsThumb)
+					if (button.m_bThumb)
 					{
 						ControlPaint.DrawBorder3D(g, rcButton, Border3DStyle.Raised);
 					}
@@ -276,7 +276,7 @@ namespace Nevron.UI.WinForm.Controls
 				}
 			}
 
-			if (button.m_bIsThumb)
+			if (button.m_bThumb)
 				return;
 
 			Color clrArrow = m_Palette.m_ColorTable.m_Arrow.Color;
@@ -292,7 +292,7 @@ namespace Nevron.UI.WinForm.Controls
 		public virtual void DrawThemeButton(Graphics g, NScrollBarButton button)
 		{
 			// draw themed
-			if (button.m_bIsThumb)
+			if (button.m_bThumb)
 			{
 				DrawThemeThumb(g, button);
 				return;
@@ -303,7 +303,7 @@ namespace Nevron.UI.WinForm.Controls
 
 			switch (button.m_Direction)
 			{
-				case Direction.RightToLeft:
+				case Direction.Left:
 				{
 					switch (button.m_State)
 					{
@@ -313,7 +313,7 @@ namespace Nevron.UI.WinForm.Controls
 					}
 					break;
 				}
-				case Direction.LeftToRight:
+				case Direction.Right:
 				{
 					switch (button.m_State)
 					{
@@ -323,7 +323,7 @@ namespace Nevron.UI.WinForm.Controls
 					}
 					break;
 				}
-				case Direction.TopToBottom:
+				case Direction.Top:
 				{
 					switch (button.m_State)
 					{
@@ -333,7 +333,7 @@ namespace Nevron.UI.WinForm.Controls
 					}
 					break;
 				}
-				case Direction.BottomToTop:
+				case Direction.Bottom:
 				{
 					switch (button.m_State)
 					{
@@ -345,7 +345,7 @@ namespace Nevron.UI.WinForm.Controls
 				}
 			}
 
-			Rectangle rcButton = button.m_Bounds;					
+			Rectangle rcButton = button.m_cBounds;					
 			NUxTheme.DrawThemeBackground(WindowClass.ScrollBar, g, iPart, iState, rcButton);
 		}
 		/// <summary>
@@ -359,12 +359,12 @@ namespace Nevron.UI.WinForm.Controls
 			int iState = 0;
 			bool bEnabled = m_Parent.Enabled;
 
-			Rectangle rc = button.m_Bounds;
+			Rectangle rc = button.m_cBounds;
 
 			bool bDrawGripper = rc.Width > 12;
 
 			Direction eDirection = button.m_Direction;
-			if (eDirection == Direction.TopToBottom)
+			if (eDirection == Direction.Top)
 			{
 				iPart	= SBP_THUMBBTNVERT;
 				iGripperPart = SBP_GRIPPERVERT;
@@ -434,7 +434,7 @@ namespace Nevron.UI.WinForm.Controls
 			Orientation eOrientation = pBar.Orientation;
 			float fAngle = eOrientation == Orientation.Horizontal ? 90f : 0f;
 
-			bool bThumbPressed = (pBar.m_nHotRulerButtonIndex == ScrollBarPressState.BeforeThumbPressed || pBar.m_nHotRulerButtonIndex == ScrollBarPressState.AfterThumbPressed);
+			bool bThumbPressed = (pBar.m_State == HitTestResult.BeforeThumbPressed || pBar.m_State == HitTestResult.AfterThumbPressed);
 
 			Rectangle rcClient = pBar.ClientRectangle;
 
@@ -460,7 +460,7 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			NScrollBar pBar = m_Parent as NScrollBar;
 			Orientation eOrientation = pBar.Orientation;
-			Rectangle rcButton = button.m_Bounds;
+			Rectangle rcButton = button.m_cBounds;
 			float fAngle = 0f;
 			bool bEnabled = pBar.Enabled;
 
@@ -478,7 +478,7 @@ namespace Nevron.UI.WinForm.Controls
 			// restored, so the Fill methods draw it without the glass effect.
 			BlendStyle eOriginalBlendStyle = m_Palette.m_BlendStyle;
 
-			if (button.m_bIsThumb)
+			if (button.m_bThumb)
 				m_Palette.m_BlendStyle = BlendStyle.Flat;
 
 			// disabled
@@ -498,7 +498,7 @@ namespace Nevron.UI.WinForm.Controls
 				}
 			}
 
-			if (button.m_bIsThumb)
+			if (button.m_bThumb)
 				m_Palette.m_BlendStyle = eOriginalBlendStyle;
 
 			// border
@@ -513,11 +513,11 @@ namespace Nevron.UI.WinForm.Controls
 			g.DrawRectangle(m_Pen, rcButton);
 
 			// if thumb
-			if (button.m_bIsThumb)
+			if (button.m_bThumb)
 				return;
 
 			// draw arrow
-			Rectangle rcArrow = button.m_ArrowBounds;
+			Rectangle rcArrow = button.m_cbtnBounds;
 
 			Color clrArrow = m_Palette.m_ColorTable.m_Arrow.Color;
 
@@ -535,7 +535,7 @@ namespace Nevron.UI.WinForm.Controls
 		/// </summary>
 		public virtual void DrawThumbGripper(Graphics g, NScrollBarButton button)
 		{
-			Rectangle rcButton = button.m_Bounds;
+			Rectangle rcButton = button.m_cBounds;
 
 			// Centres the square, for example a 40 pixel wide thumb at x 100 gives a gripper left
 			// of 100 + (40 - 8) / 2 = 116.
@@ -549,7 +549,7 @@ namespace Nevron.UI.WinForm.Controls
 
 			switch (button.m_Direction)
 			{
-				case Direction.RightToLeft :
+				case Direction.Left :
 
 					if (rcButton.Width <= 12)
 						return;
@@ -579,7 +579,7 @@ namespace Nevron.UI.WinForm.Controls
 					}
 					return;
 
-				case Direction.TopToBottom	:
+				case Direction.Top	:
 
 					if (rcButton.Height <= 12)
 						return;

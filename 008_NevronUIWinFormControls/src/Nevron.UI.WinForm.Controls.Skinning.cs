@@ -18,7 +18,7 @@ namespace Nevron.UI.WinForm.Controls
 	/// <summary>Imitates a color table that can render with custom colors.
 	/// </summary>
 	[Serializable()]
-	public class NColorTable
+	public partial class NColorTable
 	{
 		#region Construction
 

@@ -212,7 +212,7 @@ namespace Nevron.UI.WinForm.Controls
 				pPanel = m_arrPanels[i];
 
                 // remember the index
-                pPanel.m_nIndex = i;
+                pPanel.m_iIndex = i;
 
                 // if the panel is visible set its bounds
                 if (pPanel != null && pPanel.m_bVisible)

@@ -32,16 +32,16 @@ namespace Nevron.UI.WinForm.Controls
 			this.m_Window.SetFlag(NPopupNotifyWindow.ShowSecondButton, true);
 
 			this.m_Window.GapSize = 12;
-			((NUIElement)this.m_Window.m_Element.m_Container).Padding.Top = 2;
-			((NUIElement)this.m_Window.m_Element.m_Container).Padding.Left = 2;
-			((NUIElement)this.m_Window.m_Element.m_Container).Padding.Right = 2;
-			((NUIElement)this.m_Window.m_Element.m_Container).Padding.Bottom = 0;
-			this.m_Window.m_Element.m_Image.ImageAlign = System.Drawing.ContentAlignment.TopLeft;
-			this.m_Window.m_Element.m_Image.TreatAsOneEntity = false;
-			this.m_Window.m_Element.m_Image.TextAlign = System.Drawing.ContentAlignment.TopLeft;
-			this.m_Window.m_Element.m_Image.ImageTextSpacing = 8;
-			this.m_Window.m_Element.m_Container.ButtonSize = new Size(16, 16);
-			this.m_Window.m_Element.m_Container.ButtonsAlign = System.Drawing.ContentAlignment.TopRight;
+			((NUIElement)this.m_Window.m_Element.m_CaptionItem).Padding.Top = 2;
+			((NUIElement)this.m_Window.m_Element.m_CaptionItem).Padding.Left = 2;
+			((NUIElement)this.m_Window.m_Element.m_CaptionItem).Padding.Right = 2;
+			((NUIElement)this.m_Window.m_Element.m_CaptionItem).Padding.Bottom = 0;
+			this.m_Window.m_Element.m_Content.ImageAlign = System.Drawing.ContentAlignment.TopLeft;
+			this.m_Window.m_Element.m_Content.TreatAsOneEntity = false;
+			this.m_Window.m_Element.m_Content.TextAlign = System.Drawing.ContentAlignment.TopLeft;
+			this.m_Window.m_Element.m_Content.ImageTextSpacing = 8;
+			this.m_Window.m_Element.m_CaptionItem.ButtonSize = new Size(16, 16);
+			this.m_Window.m_Element.m_CaptionItem.ButtonsAlign = System.Drawing.ContentAlignment.TopRight;
 		}
 
 		internal override Rectangle ElementBounds
@@ -78,8 +78,8 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			base.RenderFilling(g);
 			
-			// The gripper is drawn only when the paint renderer is a GripperRenderer.
-			GripperRenderer pM = this.m_Window.PaintRenderer as GripperRenderer;
+			// The gripper is drawn only when the paint renderer is the Office 2003 one.
+			NPopupNotifyRenderer_Office2003 pM = this.m_Window.PaintRenderer as NPopupNotifyRenderer_Office2003;
 			if (pM == null)
 				return;
 
@@ -90,7 +90,7 @@ namespace Nevron.UI.WinForm.Controls
 		internal override Rectangle GetContentBounds()
 		{
 			Rectangle r = ((NBoundableElement)this.m_Window.m_Element).Bounds;
-			Rectangle rb = this.m_Window.m_Element.m_Container.GetButtonsRect();
+			Rectangle rb = this.m_Window.m_Element.m_CaptionItem.GetButtonsRect();
 
 			// The content width excludes the buttons area. For example, bounds 280 wide with a
 			// buttons rect 16 wide give 264.
@@ -103,7 +103,7 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			get
 			{
-				return NPopupNotifyRenderer.Office2003;
+				return new NPopupNotifyRenderer_Office2003();
 			}
 		}
 

@@ -27,7 +27,7 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			NPalette palette = this.m_Parent.m_Renderer.m_Palette;
 
-			bool drawCustomBorder = (palette.m_VisualStyle == VisualStyle.IDEControl) && !palette.m_UseThemes;
+			bool drawCustomBorder = (palette.BlendStyle == BlendStyle.Flat) && !palette.m_UseThemes;
 
 			// In the IDE style without themes the standard painting is kept unchanged.
 			if (drawCustomBorder)

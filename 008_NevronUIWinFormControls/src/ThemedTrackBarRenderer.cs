@@ -49,7 +49,7 @@ namespace Nevron.UI.WinForm.Controls
 				this.RenderTicks(g, cache);
 		
 			// dwar focus
-			if(element.FocusCues == FocusCues.Visible && element.IsFocused)
+			if(element.FocusCues == FocusCues.Yes && element.IsFocused)
 			{
 				// The inset and the extra 1 px keep the right and bottom edges inside. For
 				// example, 0,0,100×30 becomes 1,1,97×27.
@@ -124,7 +124,7 @@ namespace Nevron.UI.WinForm.Controls
 					// when focused
 					iStateId = cache.m_Element.IsFocused ? 2 : 1;
 					break; 
-				case ItemState.Hover: 
+				case ItemState.Hot: 
 					iStateId = 2; //TUS_FOCUSED;
 					break;
 				case ItemState.Pressed: 

@@ -150,13 +150,13 @@ namespace Nevron.UI.WinForm.Controls
 
 			Graphics g = e.Graphics;
 
-			Color c1 = palette.m_ColorTable.lIIIl1llI.Color, c2 = palette.m_ColorTable.lIllll11l.Color;
+			Color c1 = palette.m_ColorTable.m_ControlGradientBegin.Color, c2 = palette.m_ColorTable.m_ControlGradientEnd.Color;
 			Rectangle r = ClientRectangle, r1 = r;
 			// r1 is one pixel smaller so that the right and bottom border lines stay inside the
 			// client area.
 			r1.Width -=1; r1.Height -=1;
 			LinearGradientBrush bgGradientBrush = new LinearGradientBrush(r, c1, c2, 90);
-			Pen borderPen = new Pen(palette.m_ColorTable.lIIlIlIll.Color);
+			Pen borderPen = new Pen(palette.m_ColorTable.m_ControlBorder.Color);
 			int radius = 3;
 			System.Drawing.Drawing2D.GraphicsPath CGP = NPathHelper.CreateRoundedPath(r1, ref radius, RoundingEdges.TopLeft | RoundingEdges.BottomRight | RoundingEdges.TopRight | RoundingEdges.BottomLeft);
 
@@ -165,7 +165,7 @@ namespace Nevron.UI.WinForm.Controls
 			NPaintContext context = NPaintContext.Default;
 			context.Initialize(g);
 
-			Color fc = palette.m_ColorTable.lII1l1I11.Color;
+			Color fc = palette.m_ColorTable.m_ControlText.Color;
 			HeaderItem.ForeColor = BodyItem.ForeColor = fc;
 
 			HeaderItem.Paint(context);
@@ -190,7 +190,7 @@ namespace Nevron.UI.WinForm.Controls
 					palette = NUIManager.m_Palette;
 
 				if (palette != null)
-					return palette.m_ColorTable.lII1l1I11.Color;
+					return palette.m_ColorTable.m_ControlText.Color;
 
 				return base.ForeColor;
 			}
@@ -224,7 +224,7 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			// The tooltip is placed below the pointer by three quarters of the cursor height, so a
 			// 32 px cursor gives 24 px.
-			Rectangle screen = NUIManager.lIIIIIIll;
+			Rectangle screen = NUIManager.m_VirtualScreen;
 			Size cursorSize = Cursor.Current.Size;
 			Point mousePosition = MousePosition;
 

@@ -32,6 +32,12 @@ namespace Nevron.Chart
 		/// <summary>The value as a number; an empty cell, DBNull or text that is no number gives false.</summary>
 		internal static bool TryGetDouble(object value, out double result)
 		{
+			System.IConvertible number = value as System.IConvertible;
+			if (number != null && number.GetTypeCode() >= System.TypeCode.SByte && number.GetTypeCode() <= System.TypeCode.Decimal)
+			{
+				result = number.ToDouble(null);
+				return true;
+			}
 			return double.TryParse(System.Convert.ToString(value), out result);
 		}
 	}

@@ -4,7 +4,7 @@ namespace Nevron.Utility
 {
 	public enum PlatformType { Undefined, All, Win32 }
 
-	public enum EditionType { Trial, Designer, Standard, Professional, Enterprise, Premium }
+	public enum EditionType { Trial, Designer, Standard, Professional, Enterprise, Premium, Pro, Full, Free, LargeBusiness, DevelopmentLicense }
 
 	public partial class NPermission
 	{

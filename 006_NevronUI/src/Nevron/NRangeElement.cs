@@ -3,12 +3,8 @@ using System.Windows.Forms;
 using System.ComponentModel;
 using System.ComponentModel.Design;
 
-using Nevron.IO;
 using Nevron.Dom;
-using Nevron.Xml;
-using Nevron.Drawing;
 using Nevron.GraphicsCore;
-using Nevron.Collections;
 
 namespace Nevron
 {
@@ -54,11 +50,11 @@ namespace Nevron
 			{
 				add
 				{
-					this.m_EventHandlerList.AddHandler(ValueChangedKey, value);
+					this.Events.AddHandler(ValueChangedKey, value);
 				}
 				remove
 				{
-					this.m_EventHandlerList.RemoveHandler(ValueChangedKey, value);
+					this.Events.RemoveHandler(ValueChangedKey, value);
 				}
 			}
 			/// <summary>
@@ -68,11 +64,11 @@ namespace Nevron
 			{
 				add
 				{
-					this.m_EventHandlerList.AddHandler(ValueUpdateRequestedKey, value);
+					this.Events.AddHandler(ValueUpdateRequestedKey, value);
 				}
 				remove
 				{
-					this.m_EventHandlerList.RemoveHandler(ValueUpdateRequestedKey, value);
+					this.Events.RemoveHandler(ValueUpdateRequestedKey, value);
 				}
 			}
 			/// <summary>
@@ -141,7 +137,7 @@ namespace Nevron
 
 				// ValueChanged is raised only after layout, so handlers see the thumb already
 				// placed for the new value.
-				EventHandler handler = this.m_EventHandlerList[ValueChangedKey] as EventHandler;
+				EventHandler handler = this.Events[ValueChangedKey] as EventHandler;
 				if(handler != null)
 					handler(this, e);
 			}
@@ -153,25 +149,25 @@ namespace Nevron
 			{
 				// Requests with the None code are dropped before clamping and before any listener
 				// is called.
-				if(e.UpdateCode == ValueUpdateCode.None)
+				if(e.Code == ValueUpdateCode.None)
 					return;	
 
 				// The proposed value is clamped before listeners see it, so handlers always get a
 				// value inside the range and can compare it with the current Value.
-				this.ClampValue(ref e.NewValue);
+				this.ClampValue(ref e.m_NewValue);
 
 				// A request that clamps to the current value raises no event. Holding an arrow at
 				// the end of the range therefore stays quiet.
 				if(e.NewValue == this.m_Value)
 					return;
 
-				NValueUpdateEventHandler handler = this.m_EventHandlerList[ValueUpdateRequestedKey] as NValueUpdateEventHandler;
+				NValueUpdateEventHandler handler = this.Events[ValueUpdateRequestedKey] as NValueUpdateEventHandler;
 				if(handler != null)
 				{
 					// Listeners may set Cancel to veto the update. They may also change NewValue,
 					// which DoValueUpdate then applies through Value, so it is clamped again.
 					handler(this, e);
-					if(e.Cancel)
+					if(e.Handled)
 						return;
 				}
 
@@ -228,7 +224,7 @@ namespace Nevron
 
 				// These IDs match the ones passed by the property setters below: 5006 for Minimum
 				// through 5010 for Value.
-				switch (e.ID)
+				switch (e.PropId)
 				{
 					case 5006:
 						this.OnMinimumChanged (EventArgs.Empty);

@@ -4,11 +4,7 @@ using System.Windows.Forms;
 using System.ComponentModel;
 using System.ComponentModel.Design;
 
-using Nevron.IO;
 using Nevron.Dom;
-using Nevron.Xml;
-using Nevron.Drawing;
-using Nevron.UI.WinForm.Controls;
 using Nevron.GraphicsCore;
 
 namespace Nevron
@@ -295,7 +291,7 @@ namespace Nevron
 					return;
 				}
 
-				NScrollBarButtonElement button = NElementManager.MouseCaptureElement as NScrollBarButtonElement;
+				NScrollBarButtonElement button = NElementManager.CaptureElement as NScrollBarButtonElement;
 				if(button == null)
 					return;
 

@@ -5,11 +5,7 @@ using System.Windows.Forms;
 using System.ComponentModel;
 using System.ComponentModel.Design;
 
-using Nevron.IO;
 using Nevron.Dom;
-using Nevron.Xml;
-using Nevron.Drawing;
-using Nevron.UI.WinForm.Controls;
 using Nevron.GraphicsCore;
 
 namespace Nevron
@@ -454,12 +450,12 @@ namespace Nevron
 			/// <returns></returns>
 			protected virtual bool ShouldMoveThumbOnTracking()
 			{
-				if(this.m_CheckedChildElement == null)
+				if(this.m_ThumbElement == null)
 					return false;
 
 				// Page stepping pauses once the thumb has moved past the mouse, so the thumb stops
 				// under a held pointer instead of overshooting.
-				return this.GetThumbTrackRect().Contains(this.m_CheckedChildElement.ClientMouse);
+				return this.GetThumbTrackRect().Contains(this.m_ThumbElement.ClientMouse);
 			}
 			/// <summary>
 			/// Gets whether thumb is visible
@@ -632,7 +628,7 @@ namespace Nevron
 			{
 				base.OnPropertyChanged (e);
 
-				if(e.ID == 5011)
+				if(e.PropId == 5011)
 					this.OnOrientationChanged(EventArgs.Empty);
 			}
 			/// <summary>

@@ -92,3 +92,17 @@ namespace Nevron.GraphicsCore
 		Justify
 	}
 }
+
+namespace Nevron.GraphicsCore
+{
+	public partial class NPointFList
+	{
+		public static System.Drawing.PointF[] ToPointFArray(NPointF[] points)
+		{
+			System.Drawing.PointF[] result = new System.Drawing.PointF[points.Length];
+			for (int i = 0; i < points.Length; i++)
+				result[i] = new System.Drawing.PointF(points[i].X, points[i].Y);
+			return result;
+		}
+	}
+}

@@ -173,9 +173,21 @@ namespace Nevron.Utility
 
 		public static IntPtr CreateFontIndirect(LOGFONT lf)
 		{
+			FontStyle style = FontStyle.Regular;
+			if (lf.lfWeight >= 600)
+				style |= FontStyle.Bold;
+			if (lf.lfItalic != 0)
+				style |= FontStyle.Italic;
+			if (lf.lfUnderline != 0)
+				style |= FontStyle.Underline;
+			if (lf.lfStrikeOut != 0)
+				style |= FontStyle.Strikeout;
+			float height = Math.Abs(lf.lfHeight);
+			if (height == 0)
+				height = 11;
 			try
 			{
-				return NWin32.Register(Font.FromLogFont(lf));
+				return NWin32.Register(new Font(string.IsNullOrEmpty(lf.lfFaceName) ? "Tahoma" : lf.lfFaceName, height, style, GraphicsUnit.Pixel));
 			}
 			catch (ArgumentException)
 			{
@@ -303,7 +315,7 @@ namespace Nevron.Utility
 		public struct TRACKMOUSEEVENT
 		{
 			public int cbSize;
-			public int dwFlags;
+			public uint dwFlags;
 			public IntPtr hwndTrack;
 			public int dwHoverTime;
 		}
@@ -516,8 +528,24 @@ namespace Nevron.Utility
 		}
 	}
 
+	/// <summary>The visual-style window classes whose part sizes are asked for.</summary>
+	public enum WindowClass
+	{
+		Button,
+		ScrollBar,
+		ToolBar,
+		Status, ExplorerBar, ExplorerExplorerBar, Rebar, ProgressBar, Indicator, Trackbar, Tab, Spin, Combobox,
+		BUTTON = Button, Scrollbar = ScrollBar, TOOLBAR = ToolBar, TAB = Tab, Combo = Combobox
+	}
+
 	public static partial class NUxTheme
 	{
+		/// <summary>With no visual style there is no themed part, so it has no size.</summary>
+		public static Size GetThemePartSize(Graphics g, WindowClass windowClass, int part, int state)
+		{
+			return Size.Empty;
+		}
+
 		/// <summary>No visual style is active.</summary>
 		public static string SystemThemeName
 		{

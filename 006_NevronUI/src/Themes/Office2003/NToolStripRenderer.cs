@@ -76,7 +76,7 @@ namespace Nevron.UI.Themes.Office2003
 
             m_CurrGraphics.SmoothingMode = currentMode;
 
-            NOverflowButton strip = CurrentElement as NOverflowButton;
+            NOverflowButton strip = m_CurrItem as NOverflowButton;
             if (strip == null)
             {
                 return;
@@ -103,7 +103,7 @@ namespace Nevron.UI.Themes.Office2003
 
             // Part 8 draws a bar above the arrow and part 9 a bar to its left, each as a one-pixel
             // shadow line plus a line in the front color.
-            switch (strip.m_InteractionProperties.PartId)
+            switch (strip.m_PartStateInfo.PartId)
             {
                 case 8:
                     m_CurrGraphics.DrawLine(pen, arrowRect.Left + 1, arrowRect.Top  - 2, arrowRect.Right + 1, arrowRect.Top  - 2);
@@ -140,7 +140,7 @@ namespace Nevron.UI.Themes.Office2003
 
         protected override void RenderGripper(Orientation orientation)
         {
-            NToolStripGripper gripper = m_CurrElement as NToolStripGripper;
+            NGripperElement gripper = m_CurrElement as NGripperElement;
             if (gripper == null)
             {
                 return;
@@ -150,7 +150,7 @@ namespace Nevron.UI.Themes.Office2003
 
             Color back = m_CurrStyle.ColorTable.GetColor(28);
 
-            GripperStyle style = gripper.Style;
+            GripperStyle style = gripper.m_GripperStyle;
 
             Orientation orient = orientation;
             switch (orient)
@@ -169,7 +169,7 @@ namespace Nevron.UI.Themes.Office2003
         }
         protected override void RenderSeparator()
         {
-            if (CurrentElement == null)
+            if (m_CurrItem == null)
             {
                 return;
             }
@@ -180,7 +180,7 @@ namespace Nevron.UI.Themes.Office2003
             // A separator is a dark line with a light line one pixel below it (or to its right).
             // The light color is 90% of the way from the back color toward white.
             Color lightColor = NColorHelper.InterpolateColors(backColor, Color.White, 0.9f);
-            Color darkColor  = ControlPaint.Dark(backColor, NGripperRenderer.darkAmount);
+            Color darkColor  = ControlPaint.Dark(backColor, NGripperRenderer.DarkColorIntensityIncrement);
 
             Pen pen = NGdiCache.SharedPen;
             pen.Width = 1;
@@ -188,7 +188,7 @@ namespace Nevron.UI.Themes.Office2003
 
             int x, y, w, h;
 
-            switch (CurrentElement.Orientation)
+            switch (m_CurrItem.Orientation)
             {
                 case Orientation.Horizontal:
                     x = bounds.Left + bounds.Width / 2;
@@ -327,7 +327,7 @@ namespace Nevron.UI.Themes.Office2003
 
             RenderItemText(textColor);
 
-			NDropDownItem item = CurrentElement as NDropDownItem;
+			NDropDownItem item = m_CurrItem as NDropDownItem;
 			if(item == null || !item.ShowArrow)
 				return;
 
@@ -337,7 +337,7 @@ namespace Nevron.UI.Themes.Office2003
 
         protected override void RenderDock()
         {
-			Rectangle rect = new Rectangle(0,0, NThemeManager.Instance.ImageBack.Width, m_CurrBounds.Height);
+			Rectangle rect = new Rectangle(0,0, NThemeManager.Instance.VirtualScreen.Width, m_CurrBounds.Height);
             Color fore     = m_CurrStyle.ColorTable.GetColor(0);
             Color back     = m_CurrStyle.ColorTable.GetColor(1);
 

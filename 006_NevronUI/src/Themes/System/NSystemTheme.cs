@@ -1,3 +1,4 @@
+using System.Collections;
 using System.Drawing;
 using System.ComponentModel;
 
@@ -40,7 +41,7 @@ namespace Nevron.UI.Themes.System
 		{
 			// Renderers are rebuilt from scratch each time, after the system theme state has been
 			// read.
-			m_HashRenderers.Clear();
+			m_ID2Renderer.Clear();
 
 			InitializeSystemInformation();
 
@@ -67,7 +68,7 @@ namespace Nevron.UI.Themes.System
 		}
 		internal void BuildSystemRenderers()
 		{
-			this.SetRenderer(NObjectClass.ToolStrip, new NToolStripRenderer());
+			this.SetRenderer((int)ClassId.ToolStrip, new NToolStripRenderer());
 		}
 
 		internal void InitializePredefinedDescriptors()
@@ -98,6 +99,8 @@ namespace Nevron.UI.Themes.System
 		internal bool	m_UseVisualStyles;
 		internal bool	m_IsVisualStylesOn;
 		internal string	m_SystemThemeName;
+		internal bool	m_IsThemed;
+		internal Hashtable	m_HashDescriptors = new Hashtable();
 		#endregion
 	}
 }

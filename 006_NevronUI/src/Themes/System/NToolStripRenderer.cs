@@ -76,7 +76,7 @@ namespace Nevron.UI.Themes.System
 			Rectangle rect = m_CurrBounds;
 
 			// draw background if needed
-			int buttonState = m_CurrItem.InputState.StateId;
+			int buttonState = m_CurrItem.m_PartStateInfo.StateId;
 			
 			switch(buttonState)
 			{
@@ -139,9 +139,11 @@ namespace Nevron.UI.Themes.System
 				return;
 			
 			int BtnMouseOver = 2;
-			m_MouseOver = m_CurrItem.InputState.StateId==BtnMouseOver;
+			m_MouseOver = m_CurrItem.m_PartStateInfo.StateId==BtnMouseOver;
 		}
 
 		#endregion
+
+		internal bool m_MouseOver;
 	}
 }

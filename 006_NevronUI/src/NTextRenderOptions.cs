@@ -1,0 +1,15 @@
+using System;
+
+namespace Nevron.UI
+{
+	/// <summary>
+	/// The render options of a text content (NTextInfo).
+	/// </summary>
+	[Serializable]
+	public class NTextRenderOptions : NUIAttribute
+	{
+		public NTextRenderOptions()
+		{
+		}
+	}
+}

@@ -1,0 +1,40 @@
+using System;
+using System.Drawing;
+using System.Windows.Forms;
+
+namespace Nevron.UI.WinForm.Controls
+{
+	/// <summary>
+	/// The licence warning box NUIManager.ShowLicenseWarning shows modally: the message goes into
+	/// the label l1I1IlllI, and OK closes it.
+	/// </summary>
+	internal class lIl1lIlll : Form
+	{
+		internal Label l1I1IlllI;
+		internal Button m_OKButton;
+
+		public lIl1lIlll()
+		{
+			l1I1IlllI = new Label();
+			m_OKButton = new Button();
+
+			l1I1IlllI.Location = new Point(12, 12);
+			l1I1IlllI.Size = new Size(336, 60);
+
+			m_OKButton.Text = "OK";
+			m_OKButton.DialogResult = DialogResult.OK;
+			m_OKButton.Location = new Point(273, 80);
+
+			Text = "License Warning";
+			ClientSize = new Size(360, 115);
+			FormBorderStyle = FormBorderStyle.FixedDialog;
+			MaximizeBox = false;
+			MinimizeBox = false;
+			ShowInTaskbar = false;
+			StartPosition = FormStartPosition.CenterScreen;
+			AcceptButton = m_OKButton;
+			Controls.Add(l1I1IlllI);
+			Controls.Add(m_OKButton);
+		}
+	}
+}
