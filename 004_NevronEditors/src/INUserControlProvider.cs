@@ -11,6 +11,6 @@ namespace Nevron.Editors
         /// <summary>
         /// Provides the user control that hosts the editor.
         /// </summary>
-        NEditorUserControl GetUserControl();
+        NObjectUserControl GetUserControl();
     }
 }

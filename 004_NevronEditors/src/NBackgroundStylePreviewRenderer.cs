@@ -24,12 +24,12 @@ namespace Nevron.Editors
 				m_BackgroundStyle = (NBackgroundStyle)value;	
 			}
 		}
-		protected override void OnCalculateBounds(NGraphicsContext context)
+		protected override void OnCalculateBounds(NGdiPlusRenderContext context)
 		{
 			base.OnCalculateBounds (context);
 		}
 
-		protected override void OnPaintPreview(NGraphicsContext context)
+		protected override void OnPaintPreview(NGdiPlusRenderContext context)
 		{
 			if (m_BackgroundStyle != null)
 			{

@@ -28,7 +28,7 @@ namespace Nevron.Editors
 				m_BackplaneStyle = (Nevron.GraphicsCore.NBackplaneStyle)value;
 			}
 		}
-		protected override void OnCalculateBounds(Nevron.GraphicsCore.NPaintContext context)
+		protected override void OnCalculateBounds(Nevron.GraphicsCore.NGdiPlusRenderContext context)
 		{
 			base.OnCalculateBounds (context);
 
@@ -41,7 +41,7 @@ namespace Nevron.Editors
 				m_CombinedBounds = Nevron.GraphicsCore.NRectangleF.Union(paintableRect1, m_CombinedBounds);
 			}
 		}
-		protected override void OnPaintPreview(Nevron.GraphicsCore.NPaintContext context)
+		protected override void OnPaintPreview(Nevron.GraphicsCore.NGdiPlusRenderContext context)
 		{
 			// Painted before the base call so the backplane lies behind the shape.
 			if (m_BackplaneStyle != null)

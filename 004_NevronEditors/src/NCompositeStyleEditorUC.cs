@@ -140,7 +140,7 @@ namespace Nevron.Editors
 						editorUC.Style = subAttribs[i];
 
 						// Set the text
-						page.Text = NTypeNameTranslator.TypeNameToName(subAttribs[i].AttributeName, true, true);
+						page.Text = NStringHelpers.TypeNameToName(subAttribs[i].AttributeName, true, true);
 
 						// Sized before the editor is put in the page, so its own size counts.
 						AcommodateControl(editorUC);

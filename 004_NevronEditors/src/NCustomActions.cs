@@ -9,7 +9,7 @@ using Nevron.Utility;
 namespace Nevron.Editors
 { 
 	[EditorBrowsable( EditorBrowsableState.Never )]
-	public class NNodeCommandList: NCommandList
+	public class NNodeCommandList: NStudioNodeBase
 	{
 		public NNodeCommandList()
 		{
@@ -29,7 +29,7 @@ namespace Nevron.Editors
 		/// <summary>
 		/// Only a node with a parent and a position above 0 can move up; root nodes never can.
 		/// </summary>
-		public override bool CanExecute(ref NTreeCommandInfo info)
+		public override bool CanExecute(ref NTreeEventInfo info)
 		{
 			TreeNode selNode = info.TreeView.SelectedNode;
 			if ( selNode == null )
@@ -40,7 +40,7 @@ namespace Nevron.Editors
 			int pos = parent.Nodes.IndexOf( selNode );
 			return pos > 0;
 		}
-		public override void Execute(ref NTreeCommandInfo info)
+		public override void Execute(ref NTreeEventInfo info)
 		{
 			TreeNode selNode = info.TreeView.SelectedNode;
 			// Execute assumes CanExecute passed and that the node's Tag holds an INNode whose

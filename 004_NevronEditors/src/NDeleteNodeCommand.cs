@@ -11,7 +11,7 @@ namespace Nevron.Editors
 	// Provides a way to specify a custom command icon
 	[EditorBrowsable(EditorBrowsableState.Never)]
 	[NIconAttribute("Framework.Delete.ico")]
-	public class NDeleteNodeCommand : NNodeCommand
+	public class NDeleteNodeCommand : NTreeCommand
 	{		
 		// Summary:
 		// Constructor
@@ -20,7 +20,7 @@ namespace Nevron.Editors
 		}
 		// Summary:
 		// Overriden to determine whether the command can be executed or not.
-		public override bool CanExecute(ref NCommandInfo info)
+		public override bool CanExecute(ref NTreeEventInfo info)
 		{
 			TreeNode selectedNode = info.TreeView.SelectedNode;
 			if(selectedNode == null)
@@ -32,7 +32,7 @@ namespace Nevron.Editors
 		}
 		// Summary:
 		// Overriden to execute the command.
-		public override void Execute(ref NCommandInfo info)
+		public override void Execute(ref NTreeEventInfo info)
 		{
 			TreeNode selectedNode = info.TreeView.SelectedNode;
 			// Assumes a tree parent exists; a selected tree root whose model parent is composite

@@ -6,7 +6,7 @@ namespace Nevron.Editors
 	/// <summary>
 	/// Summary description for NDomTreeNodeBuilder.
 	/// </summary>
-	public class NDomTreeNodeBuilder : l1lIlll1Il
+	public class NDomTreeNodeBuilder : NStudioBase
 	{
 		#region Constructors
 
@@ -31,7 +31,7 @@ namespace Nevron.Editors
 			TreeNode treeNode = new TreeNode();
 			
 			// The text comes from NDomHelpers; the icon is chosen by the node's runtime type.
-			treeNode.Text = NDomHelpers.l1IlII11II(node);
+			treeNode.Text = NDomHelpers.GetDefaultNodeName(node);
 
 			// update the image
 			treeNode.ImageIndex = this.GetImageIndexForType(node.GetType());

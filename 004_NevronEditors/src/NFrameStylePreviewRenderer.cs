@@ -15,11 +15,11 @@ namespace Nevron.Editors
 				this.m_FrameStyle = (NFrameStyle)value;
 			}
 		}
-		protected override void OnCalculateBounds(l11lI111II context)
+		protected override void OnCalculateBounds(NGdiPlusRenderContext context)
 		{
 			base.OnCalculateBounds(context);
 		}
-		protected override void OnPaintPreview(l11lI111II context)
+		protected override void OnPaintPreview(NGdiPlusRenderContext context)
 		{
 			// Nothing is painted until a frame style has been set.
 			if(this.m_FrameStyle == null)

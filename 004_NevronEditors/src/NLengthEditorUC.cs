@@ -65,7 +65,7 @@ namespace Nevron.Editors
 				// The cast throws if the value falls outside the control's range of -1000000 to
 				// 1000000.
 				this.LengthValueNumericUpDown.Value = (decimal)value.Value;
-				this.LengthMeasurementUnitButton.SetSystemManagerAndUnit(m_MeasurementSystemManager, value.Unit);
+				this.LengthMeasurementUnitButton.SetSystemManagerAndUnit(m_MeasurementSystemManager, value.MeasurementUnit);
 				m_bUpdating = false;
 			}
 		}

@@ -37,7 +37,7 @@ namespace Nevron.Editors
 			ShowCaptionImage = false;
 			// The user control must get the manager before margins are set, so values are shown in
 			// the right units.
-			m_NMarginsEditorUC.SetMeasurementSystemManager(measurementSystemManager);
+			m_NMarginsEditorUC.InitMeasurementSystemManager(measurementSystemManager);
 		}
 		#endregion
 

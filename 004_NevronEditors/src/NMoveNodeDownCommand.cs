@@ -12,7 +12,7 @@ namespace Nevron.Editors
 	// Provides a way to specify a custom command icon
 	[EditorBrowsable(EditorBrowsableState.Never)]
 	[NIconAttribute("Framework.DownArrow.ico")]
-	public class NMoveNodeDownCommand : NNodeCommand
+	public class NMoveNodeDownCommand : NTreeCommand
 	{		
 		// Summary:
 		// Constructor
@@ -21,7 +21,7 @@ namespace Nevron.Editors
 		}
 		// Summary:
 		// Overriden to determine whether the command can be executed or not.
-		public override bool CanExecute(ref NCommandInfo info)
+		public override bool CanExecute(ref NTreeEventInfo info)
 		{
 			TreeNode selectedNode = info.TreeView.SelectedNode;
 			if(selectedNode == null)
@@ -37,7 +37,7 @@ namespace Nevron.Editors
 		}
 		// Summary:
 		// Overriden to execute the command.
-		public override void Execute(ref NCommandInfo info)
+		public override void Execute(ref NTreeEventInfo info)
 		{
 			TreeNode selectedNode = info.TreeView.SelectedNode;
 

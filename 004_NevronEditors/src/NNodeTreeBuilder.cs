@@ -58,7 +58,7 @@ namespace Nevron.Editors
 			}
 
 			// The root is a collection, build the tree from that this collection root node
-			NNodeTreeEnumerator enumerator = new NNodeTreeEnumerator(nodeContainer, m_DisplayedObjectFilter, -1, TreeTraversalOrder.ParentFirst);
+			NNodeTreeEnumerator enumerator = new NNodeTreeEnumerator(nodeContainer, m_DisplayedObjectFilter, -1, TreeTraversalOrder.DepthFirstPreOrder);
 			while(enumerator.MoveNext())
 			{
 				INNode node = (INNode)enumerator.Current;

@@ -30,7 +30,7 @@ namespace Nevron.Editors
 
 			// The checkerboard shows through a translucent colour; with no shadow it is the only
 			// thing drawn.
-			if(shadowStyle.m_Color.A != 255 || shadowStyle.m_ShadowType == gray.ShadowType.None)
+			if(shadowStyle.Color.A != 255 || shadowStyle.Type == gray.ShadowType.None)
 			{
 				syst.Drawing2D.HatchBrush hb = new System.Drawing.Drawing2D.HatchBrush(System.Drawing.Drawing2D.HatchStyle.LargeCheckerBoard, System.Drawing.Color.Gray, System.Drawing.Color.White);
 				e.Graphics.FillRectangle(hb, e.Bounds);
@@ -39,9 +39,9 @@ namespace Nevron.Editors
 
 			// The shadow colour is drawn over the checkerboard, so with alpha below 255 the two
 			// blend.
-			if(shadowStyle.m_ShadowType != gray.ShadowType.None)
+			if(shadowStyle.Type != gray.ShadowType.None)
 			{
-				System.Drawing.SolidBrush b = new System.Drawing.SolidBrush(shadowStyle.m_Color);
+				System.Drawing.SolidBrush b = new System.Drawing.SolidBrush(shadowStyle.Color);
 				e.Graphics.FillRectangle(b, e.Bounds);
 				b.Dispose();
 			}

@@ -339,12 +339,8 @@ namespace Nevron.Editors
 				m_StyleUserControl = styleInfo.CreateStyleUserControl();
 				m_StyleUserControl.Location = new Point(0, 0);
 				this.StyleUserControlPanel.Controls.Add(m_StyleUserControl);
+				m_StyleUserControl.StyleChanged += OnStyleChanged;
 			}
-
-			// Subscribed on every call, including when the control is reused, so repeated calls
-			// for the same type add the handler again and the preview updates once per
-			// subscription.
-			m_StyleUserControl.StyleChanged += OnStyleChanged;
 			// Keeps the editor disabled when the automatic box was checked before the control
 			// existed.
 			m_StyleUserControl.Enabled = !this.UseAutomaticCheckBox.Checked;

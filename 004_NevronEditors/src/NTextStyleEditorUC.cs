@@ -141,7 +141,7 @@ namespace Nevron.Editors
 				ReplaceTabsWithSpacesCheckBox.Checked = style.ReplaceTabsWithSpaces;
 				TabSizeInSpacesNumericUpDown.Value = (decimal)style.TabSizeInSpaces;
 
-				this.l1l1Illl1I(style);
+				this.DecomposeStyle(style);
 
 				m_bUpdating = false;
 			}
@@ -164,7 +164,7 @@ namespace Nevron.Editors
 			base.Dispose(disposing);
 		}
 
-		internal override bool l1l1IIII1l(INAttribute style)
+		internal override bool CanComposeStyle(INAttribute style)
 		{
 			// True only for the two style kinds edited by the nested font and string format
 			// editors.

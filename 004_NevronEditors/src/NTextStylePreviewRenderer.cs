@@ -25,7 +25,7 @@ namespace Nevron.Editors
 				m_TextStyle = (NTextStyle)((NAttribute) (NTextStyle)value).Clone();
 			}
 		}
-		protected override void OnCalculateBounds(NGraphicsContext context)
+		protected override void OnCalculateBounds(NGdiPlusRenderContext context)
 		{
 			if (m_TextStyle == null)
 				return;
@@ -45,7 +45,7 @@ namespace Nevron.Editors
 			m_CombinedBounds = m_TextStyle.GetPaintableRect(m_ShapeBounds, converter);
 		}
 
-		protected override void OnPaintPreview(NGraphicsContext context)
+		protected override void OnPaintPreview(NGdiPlusRenderContext context)
 		{
 			if (m_TextStyle == null)
 				return;

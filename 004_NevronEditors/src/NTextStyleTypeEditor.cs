@@ -78,7 +78,7 @@ namespace Nevron.Editors
 			}
 			
 			using (Bitmap preview = 
-					   textStyle.m_FillStyle.CreatePreview(
+					   textStyle.FillStyle.CreatePreview(
 					   new NSize(e.Bounds.Size), 
 					   Color.Black, 
 					   0))

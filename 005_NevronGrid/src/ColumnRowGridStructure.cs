@@ -324,7 +324,7 @@ namespace Nevron.Grid
 			cellStyleRenderer.m_bEnableRebuild = false;
 			cellStyleRenderer.ControlsEnabled = false;
 			
-			if (MergeCellsAutoSize.NoAutoSize != MergeCellsAutoSizeMode)
+			if (MergeCellsAutoSize.None != MergeCellsAutoSizeMode)
 			{
                 // Update the measure region, so that it contains all merged cells that overlap
                 // with the original measurement region
@@ -336,7 +336,7 @@ namespace Nevron.Grid
 			MeasureRows(context, region.Y, region.Bottom);
 			MeasureColumns(context, region.X, region.Right);
 			
-			if(MergeCellsAutoSize.NoAutoSize != MergeCellsAutoSizeMode)
+			if(MergeCellsAutoSize.None != MergeCellsAutoSizeMode)
 				MeasureMergeCells(context, mergeCellRanges);
 			
 			// Stop ignoring events

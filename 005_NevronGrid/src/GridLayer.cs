@@ -53,7 +53,7 @@ namespace Nevron.Grid
 				return;
 
 			// Get grid bounds
-			int maxRight  = m_Grid.ColCount;
+			int maxRight  = m_Grid.ColumnCount;
 			// Bounds use columns as X and rows as Y, matching NRectangle.Contains(col, row) in the
 			// lookups below.
 			int maxBottom = m_Grid.m_nRows;
@@ -235,16 +235,16 @@ namespace Nevron.Grid
 			StyledRange processedRange;
 
 			// Get grid bounds
-			int maxRight  = m_Grid.ColCount;
+			int maxRight  = m_Grid.ColumnCount;
 			// Merged ranges are laid over the processed styles, so each merged block is drawn as
 			// one unit using the style of its master cell.
 			int maxBottom = m_Grid.m_nRows;
 
 			// Create a loop and go trough all merged cells
-			for(int i = 0; i < m_Grid.m_MergedCells.Count; i++)
+			for(int i = 0; i < m_Grid.MergedCells.Count; i++)
 			{
 				// Get the current merge cells
-				curMergeRange = (NRange)m_Grid.m_MergedCells[i];
+				curMergeRange = (NRange)m_Grid.MergedCells[i];
 
 				// Draw only mergecells that are contained within the region
 				if(curMergeRange.IntersectsWith(rcRegion))

@@ -41,10 +41,9 @@ namespace Nevron.Grid
 		/// </summary>
 		public IndexedSizeTable(float defaultValue, bool bDefaultAutoSize)
 		{
-			// This constructor does not set m_fScale, so it stays 0 and every scaled value and
-			// offset comes out as 0 until it is assigned.
 			m_DefaultValue = defaultValue;
 			m_bDefaultAutoSize = bDefaultAutoSize;
+			m_fScale = 1;
 
 			m_IndexValues = new SortedList();
 			m_IndexAutoSize = new SortedList();

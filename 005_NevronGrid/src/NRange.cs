@@ -193,10 +193,8 @@ namespace Nevron.Grid
 		/// </summary>
 		public NRectangle Intersect(NRectangle region)
 		{
-			// The intersection test's return value is discarded, so the result returned here is
-			// always a copy of this range's rectangle.
 			NRectangle result = m_Rectangle;
-			result.IntersectsWith(region);
+			result.Intersect(region);
 			return result;
 		}
 		/// <summary>

@@ -48,7 +48,7 @@ namespace Nevron.Grid
 			int iRanges = this.m_ProcessedRangeToStyle.Count;
 			// Lines are clipped at the current column count of the grid, so an infinite range ends
 			// at the last real column.
-			float fCurrentWidth = m_Grid.GridWidth;
+			float fCurrentWidth = m_Grid.ColumnCount;
 
 			//iterate thru all ranges
 			for(int tupleIndex = 0; tupleIndex < iRanges; tupleIndex++)

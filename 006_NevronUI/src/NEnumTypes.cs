@@ -430,6 +430,9 @@ namespace Nevron.UI
 		/// Shaft is a 4-pixel-wide line. This entry is used with Office XP and later themes.
 		/// </summary>
 		Line4PX		= 0x0003,
+		Both,
+		Flat3D,
+		Sunken3D
 	}
 	#endregion
 
@@ -454,7 +457,8 @@ namespace Nevron.UI
 		/// <summary>
 		/// Text is drawn vertically, turned 270 degrees clockwise. - not GDI family compatility.
 		/// </summary>
-		Vertical270 = 0x0003
+		Vertical270 = 0x0003,
+		StackedHorizontal
 	}
 	#endregion
 
@@ -476,6 +480,8 @@ namespace Nevron.UI
 		/// This mode uses the Nevron device renderer.
 		/// </summary>
 		NevronDevice = 0x0002,
+		ClipText,
+		Present
 	}
 	#endregion
 
@@ -486,9 +492,10 @@ namespace Nevron.UI
 	public enum ThumbStyle
 	{
 		/// <summary>
-		/// This is the only member, so every ThumbStyle value is this one.
+		/// The thumb is sized by the ticks.
 		/// </summary>
 		TickDependent = 0x0000, // TBP_THUMBTIC
+		Image
 	}
 	#endregion
 
@@ -718,6 +725,7 @@ namespace Nevron.UI
 		/// The thumb has been moved "right" due to pressing the "Pgdn!".
 		/// </summary>
 		LargeChangeIncrement = 0x0007,
+		Value
 	}
 	#endregion
 }

@@ -95,5 +95,23 @@ namespace Nevron.UI
 		{
 			return Rectangle.FromLTRB(rect.left, rect.top, rect.right, rect.bottom);
 		}
+
+		public static Rectangle InflateRect(Rectangle r, NPadding padding)
+		{
+			if (padding == null)
+				return r;
+			return new Rectangle(r.X - padding.Left, r.Y - padding.Top,
+				r.Width + padding.Left + padding.Right, r.Height + padding.Top + padding.Bottom);
+		}
+
+		public static NWin32.RECT RectFromRectangle(Rectangle r)
+		{
+			NWin32.RECT rect;
+			rect.left = r.Left;
+			rect.top = r.Top;
+			rect.right = r.Right;
+			rect.bottom = r.Bottom;
+			return rect;
+		}
 	}
 }

@@ -31,7 +31,17 @@ namespace Nevron.UI
 		/// <summary>
 		/// Tells the system to draw as Tube.
 		/// </summary>
-		Tube
+		Tube,
+		Default,
+		WinDef,
+		Flat,
+		Gradient,
+		Opaque,
+		Web,
+		OfficeXP,
+		Office2003,
+		Office2007,
+		Custom
 	}
 	#endregion
 
@@ -311,7 +321,41 @@ namespace Nevron.UI
 		/// <summary>
 		/// Raised frame border.
 		/// </summary>
-		RaisedFrame
+		RaisedFrame,
+		BoundsOuter,
+		FixedSingle,
+		FlatBorder,
+		FlatDiagonalCornersRounded,
+		FlatOuterBorder,
+		FlatRounded,
+		Hot,
+		Inset,
+		InsetHighlight,
+		InsetInnerRedundant,
+		InsetOuterRedundant,
+		Mound,
+		MoundFlat,
+		NotSet,
+		OuterSingleFlat,
+		Outset,
+		OutsetDeep,
+		OutsetOuterHighlight,
+		OutsetOuterRedundant,
+		RaisedContour,
+		Round,
+		Round3D,
+		Round3DFlatGray,
+		Round3DGray,
+		Round4,
+		RoundFlatGray,
+		RoundShadow,
+		Shadow,
+		SingleOuterRaisedInnerFlat,
+		SlightOutset,
+		SolidBorder,
+		SunkenContour,
+		ThinLoweredHiLight,
+		ThinRaised
 	}
 	#endregion
 

@@ -25,7 +25,19 @@ namespace Nevron.UI
 		DotsSunken,
 		Lines,
 		LinesRaised,
-		LinesSunken
+		LinesSunken,
+		Default,
+		Visible,
+		Dots2,
+		Resize,
+		TwoPattern,
+		ThreePattern,
+		FlatLinesWithHighlight,
+		FilledLinesWithFlatHighlight,
+		FilledLinesWithFilledHighlight,
+		FilledOuterDotsClearCenter,
+		FilledClearOuterDotsClearCenter,
+		FilledClearOuterDotsFilledCenter
 	}
 	#endregion
 }

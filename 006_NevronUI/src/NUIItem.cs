@@ -1693,6 +1693,7 @@ namespace Nevron.UI
 			System.Drawing.Color foreColor = this.ForeColor;
 			switch (this.TextRenderMode)
 			{
+				case TextRenderMode.ClipText:
 				case TextRenderMode.Gdi:
 				{
 					int dwTextFormatFlags = m_RenderCache.GdiTextFormat.FormatMask;
@@ -1880,6 +1881,7 @@ namespace Nevron.UI
 
 			switch (this.TextRenderMode)
 			{
+				case TextRenderMode.ClipText:
 				case TextRenderMode.Gdi:
 				{
 					retSize = Nevron.UI.NTextRenderer.MeasureText(g, bounds, strText, Font, GdiTextFormat.FormatMask);

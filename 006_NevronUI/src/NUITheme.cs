@@ -300,6 +300,7 @@ namespace Nevron.UI
             // get the correct render type
             switch (m_CurrItem.TextRenderMode)
             {
+                case TextRenderMode.ClipText:
                 case TextRenderMode.Gdi:
                 {
                     int uFormat = m_CurrItem.GdiTextFormat.FormatMask;

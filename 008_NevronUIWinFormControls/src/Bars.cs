@@ -74,7 +74,7 @@ namespace Nevron.UI.WinForm.Controls
 		protected internal virtual void ArrangeHorizontalSingleRow()
 		{
 			ArrayList arrangeable = m_Parent.m_CommandCollection.GetCommands(
-				CommandType.Arrangeable, true);
+				CommandMeaning.Arrangeable, true);
 
 			int xx = 1, yy = 1;
 			if (m_Parent.ShowCaption)
@@ -125,7 +125,7 @@ namespace Nevron.UI.WinForm.Controls
 		protected internal virtual void ArrangeVerticalMaxWidth()
 		{
 			ArrayList arrangeable = m_Parent.m_CommandCollection.GetCommands(
-				CommandType.Arrangeable, true);
+				CommandMeaning.Arrangeable, true);
 
 			int xx = 2, yy = 2; // top offset
 
@@ -170,7 +170,7 @@ namespace Nevron.UI.WinForm.Controls
 		protected internal virtual void ArrangeVerticalSingleColumn()
 		{
 			ArrayList arrangeable = m_Parent.m_CommandCollection.GetCommands(
-				CommandType.Arrangeable, true);
+				CommandMeaning.Arrangeable, true);
 
 			int xx = 1, yy = 1; // top offset
 
@@ -218,7 +218,7 @@ namespace Nevron.UI.WinForm.Controls
 		protected internal virtual void ArrangeHorizontalWrapping(int maxWidth)
 		{
 			ArrayList commands = m_Parent.m_CommandCollection.GetCommands(
-				CommandType.Arrangeable, false);
+				CommandMeaning.Arrangeable, false);
 
 			m_CommandGroups.Reset();
 
@@ -229,7 +229,7 @@ namespace Nevron.UI.WinForm.Controls
 			populateCommandSetsHorizontal(maxWidth, commands);
 
 			// arrange the commands
-			foreach(NQuickShowCommandGroup set in m_CommandGroups.List)
+			foreach(NGroupCommandData set in m_CommandGroups.List)
 				set.Arrange();
 
 			// from here on we again align to the left
@@ -242,7 +242,7 @@ namespace Nevron.UI.WinForm.Controls
 		/// <param name="maxHeight">Specified the maximum height allowed of the container.</param>
 		protected internal virtual void ArrangeVerticalWrapping(int maxHeight)
 		{
-			ArrayList commands = m_Parent.m_CommandCollection.GetCommands(CommandType.Arrangeable, false);
+			ArrayList commands = m_Parent.m_CommandCollection.GetCommands(CommandMeaning.Arrangeable, false);
 
 			m_CommandGroups.Reset();
 
@@ -253,7 +253,7 @@ namespace Nevron.UI.WinForm.Controls
 			populateCommandSetsVertical(maxHeight, commands);
 
 			// arrange the commands
-			foreach(NQuickShowCommandGroup set in m_CommandGroups.List)
+			foreach(NGroupCommandData set in m_CommandGroups.List)
 				set.Arrange();
 
 			adjustHorizontal();
@@ -320,7 +320,7 @@ namespace Nevron.UI.WinForm.Controls
 			int count = commands.Count;
 			int width;
 
-			NQuickShowCommandGroup set = new NQuickShowCommandGroup(this);
+			NGroupCommandData set = new NGroupCommandData(this);
 			m_CommandGroups.List.Add(set);
 
 			for (int i=0; i<count; i++)
@@ -350,7 +350,7 @@ namespace Nevron.UI.WinForm.Controls
 
 					comm.m_State.m_bFullRow = true;
 
-					set = new NQuickShowCommandGroup(this);
+					set = new NGroupCommandData(this);
 					m_CommandGroups.List.Add(set);
 				}
 				else
@@ -363,7 +363,7 @@ namespace Nevron.UI.WinForm.Controls
 						pos += 6;
 				}
 
-				set.Commands.Add(comm);
+				set.m_Commands.Add(comm);
 			}
 		}
 
@@ -397,7 +397,7 @@ namespace Nevron.UI.WinForm.Controls
 			int count = commands.Count;
 			int height;
 
-			NQuickShowCommandGroup set = new NQuickShowCommandGroup(this);
+			NGroupCommandData set = new NGroupCommandData(this);
 			m_CommandGroups.List.Add(set);
 
 			for (int i=0; i<count; i++)
@@ -425,7 +425,7 @@ namespace Nevron.UI.WinForm.Controls
 
 					comm.m_State.m_bFullRow = true;
 
-					set = new NQuickShowCommandGroup(this);
+					set = new NGroupCommandData(this);
 					m_CommandGroups.List.Add(set);
 				}
 				else
@@ -438,7 +438,7 @@ namespace Nevron.UI.WinForm.Controls
 						pos += 6;
 				}
 
-				set.Commands.Add(comm);
+				set.m_Commands.Add(comm);
 			}
 		}
 
@@ -450,7 +450,7 @@ namespace Nevron.UI.WinForm.Controls
 			// After the groups arrange themselves, every arrange-supported command is moved back
 			// to the origin.
 			ArrayList arrangeable = m_Parent.m_CommandCollection.GetCommands(
-				CommandType.ArrangeSupported, false);
+				CommandMeaning.ArrangeSupported, false);
 
 			foreach(NCommand comm in arrangeable)
 				comm.SetLocation(Point.Empty);
@@ -471,7 +471,7 @@ namespace Nevron.UI.WinForm.Controls
 			}
 
 			ArrayList arrangeable = m_Parent.m_CommandCollection.GetCommands(
-				CommandType.Arrangeable, true);
+				CommandMeaning.Arrangeable, true);
 
 			// With no arrangeable commands, every non-wrapping layout reports an empty size.
 			if ( arrangeable.Count == 0 )
@@ -499,7 +499,7 @@ namespace Nevron.UI.WinForm.Controls
 			Size region = new Size( 0, 0 );
 
 			// loop through the command groups
-			foreach(NQuickShowCommandGroup group in m_CommandGroups.List)
+			foreach(NGroupCommandData group in m_CommandGroups.List)
 			{
 				switch (m_Parent.m_iLayout)
 				{
@@ -540,7 +540,7 @@ namespace Nevron.UI.WinForm.Controls
 
 				// A hidden control host still counts when it is forced valid, so its space is
 				// kept.
-				if (comm.m_CommandType == CommandType.ControlHost && !comm.m_State.Visible && !comm.m_State.m_bForceValid)
+				if (comm.m_CommandType == CommandMeaning.ControlHost && !comm.m_State.Visible && !comm.m_State.m_bForceValid)
 					continue;
 
 				r = comm.m_State.Region;
@@ -576,7 +576,7 @@ namespace Nevron.UI.WinForm.Controls
 				if (!comm.m_Properties.m_bVisible)
 					continue;
 
-				if (comm.m_CommandType == CommandType.ControlHost && !comm.m_State.Visible && !comm.m_State.m_bForceValid)
+				if (comm.m_CommandType == CommandMeaning.ControlHost && !comm.m_State.Visible && !comm.m_State.m_bForceValid)
 					continue;
 
 				r = comm.m_State.Region;
@@ -618,7 +618,7 @@ namespace Nevron.UI.WinForm.Controls
 				if (!comm.m_Properties.m_bVisible)
 					continue;
 
-				if (comm.m_CommandType == CommandType.ControlHost && !comm.m_State.Visible && !comm.m_State.m_bForceValid)
+				if (comm.m_CommandType == CommandMeaning.ControlHost && !comm.m_State.Visible && !comm.m_State.m_bForceValid)
 					continue;
 
 				r = comm.m_State.Region;
@@ -645,10 +645,10 @@ namespace Nevron.UI.WinForm.Controls
 			int count = m_Parent.m_CommandCollection.Count;
 
 			m_iMaxWidth = 0;
-			CommandType mask = CommandType.Normal;
+			CommandMeaning mask = CommandMeaning.Normal;
 			if (includeControlHosts)
 			{
-				mask |= CommandType.ControlHost;
+				mask |= CommandMeaning.ControlHost;
 			}
 
 			for (int i=0; i<count; i++)
@@ -680,8 +680,8 @@ namespace Nevron.UI.WinForm.Controls
 			int count = m_Parent.m_CommandCollection.Count;
 
 			m_iMaxHeight = 0;
-			// Only command types that overlap CommandType.Default count toward the tallest height.
-			CommandType mask = CommandType.Default;
+			// Only command types that overlap CommandMeaning.Default count toward the tallest height.
+			CommandMeaning mask = CommandMeaning.Default;
 
 			for (int i=0; i<count; i++)
 			{
@@ -690,7 +690,7 @@ namespace Nevron.UI.WinForm.Controls
 				if (!comm.m_State.Visible)
 					continue;
 
-				if (comm.m_CommandType == CommandType.ControlHost && !includeControlHosts)
+				if (comm.m_CommandType == CommandMeaning.ControlHost && !includeControlHosts)
 					continue;
 
 				// get it's region
@@ -747,7 +747,7 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			int curRows = m_CommandGroups.List.Count;
 			ArrayList arrangeable = m_Parent.m_CommandCollection.GetCommands(
-				CommandType.Arrangeable, false);
+				CommandMeaning.Arrangeable, false);
 
 			// A request is refused when it asks for more rows than there are commands, for zero or
 			// fewer rows, or for the current row count. A false return means nothing changed.
@@ -847,15 +847,15 @@ namespace Nevron.UI.WinForm.Controls
 				}
 				m_iMaximumCommandsPerSetCount = count / m_iInternalColumns;
 
-				NQuickShowCommandGroup set;
+				NGroupCommandData set;
 				for(int i=0; i<m_iInternalColumns; i++)
 				{
-					set = new NQuickShowCommandGroup(this);
+					set = new NGroupCommandData(this);
 					m_CommandGroups.List.Add(set);
 				}
 
 				int setIndex = 0;
-				set = m_CommandGroups.List[setIndex] as NQuickShowCommandGroup;
+				set = m_CommandGroups.List[setIndex] as NGroupCommandData;
 
 				// fill a command
 				for(int i=0; i<arr.Count; i++)
@@ -869,11 +869,11 @@ namespace Nevron.UI.WinForm.Controls
 						if (setIndex < m_iInternalColumns)
 						{
 							// switch to next set
-							set = m_CommandGroups.List[setIndex] as NQuickShowCommandGroup;
+							set = m_CommandGroups.List[setIndex] as NGroupCommandData;
 						}
 					}
 
-					set.Commands.Add( arr[i] );
+					set.m_Commands.Add( arr[i] );
 				}
 			}
 			catch(System.Exception)
@@ -886,15 +886,15 @@ namespace Nevron.UI.WinForm.Controls
 		/// </summary>
 		/// <param name="comm">Command to be found.</param>
 		/// <returns>The command's container.</returns>
-		internal NQuickShowCommandGroup FindCommandInSets(NCommand comm)
+		internal NGroupCommandData FindCommandInSets(NCommand comm)
 		{
 			int count = m_CommandGroups.List.Count;
 
-			NQuickShowCommandGroup currentSet;
+			NGroupCommandData currentSet;
 			for (int i=0; i<count; i++)
 			{
-				currentSet = (NQuickShowCommandGroup)m_CommandGroups.List[i];
-				if (currentSet.Commands.Contains(comm))
+				currentSet = (NGroupCommandData)m_CommandGroups.List[i];
+				if (currentSet.m_Commands.Contains(comm))
 					return currentSet;
 			}
 

@@ -1,5 +1,5 @@
 using System.Windows.Forms;
-using Nevron.Utility.NWin32;
+using static Nevron.Utility.NWin32;
 
 namespace Nevron.UI.WinForm.Controls
 {

@@ -8,7 +8,7 @@ namespace Nevron.UI.WinForm.Controls
 	/// <summary>
 	/// An event arguments used when Command events are to be thrown
 	/// </summary>
-	public class CommandEventArgs : EventArgs
+	public partial class CommandEventArgs : EventArgs
 	{
 		#region Constructors
 
@@ -201,7 +201,7 @@ namespace Nevron.UI.WinForm.Controls
 	/// <summary>
 	/// A class used when a command is to measure itself
 	/// </summary>
-	public class MeasureCommandEventArgs : CommandEventArgs
+	public partial class MeasureCommandEventArgs : CommandEventArgs
 	{
 		#region Constructors
 

@@ -78,7 +78,7 @@ namespace Nevron.UI.WinForm.Controls
 
 
 			//calculate the part of the item where the combobox is gonna be painted
-			Size sz = NUIRenderer.MeasureText(g, comm.m_Properties.m_sText, m_Parent.Font, TextFormatFlags);
+			Size sz = NUIRenderer.MeasureText(g, comm.m_Properties.m_sText, m_Parent.Font, m_StringFormat);
 
 			sz.Width += nItemHeight + 8;
 			// The label takes text width + item height + 8, capped so the combo gets at least 48

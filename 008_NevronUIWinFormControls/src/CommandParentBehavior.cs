@@ -8,7 +8,7 @@ namespace Nevron.UI.WinForm.Controls
 /// <summary>
 /// Implements the mouse and tooltip behavior of a command parent.
 /// </summary>
-internal class CommandParentBehavior
+internal partial class CommandParentBehavior
 {
 	#region Constructors
 

@@ -10,7 +10,7 @@ namespace Nevron.UI.WinForm.Controls
 	/// This class represents a flattened version of the NCommand object. 
 	/// </summary>
 	[Serializable]
-	public class NCommandData : NCommandBarsData
+	public partial class NCommandData : NCommandBarsData
 	{
 		#region Constructors
 		public NCommandData()	

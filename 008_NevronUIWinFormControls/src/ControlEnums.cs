@@ -165,7 +165,10 @@ namespace Nevron.UI.WinForm.Controls
 		ControlHost = 2,
 		Pendant = 4,
 		Mdi = 8,
-		Default = Normal | ControlHost
+		Caption = 16,
+		Default = Normal | ControlHost,
+		Arrangeable = Normal | ControlHost | Mdi,
+		ArrangeSupported = Arrangeable
 	}
 
 	/// <summary>Whether a command hosts a control.</summary>

@@ -10,7 +10,7 @@ namespace Nevron.UI.WinForm.Controls
 	/// A row of docking toolbars inside a toolbar dock.
 	/// </summary>
 	[System.ComponentModel.EditorBrowsable(System.ComponentModel.EditorBrowsableState.Never)]
-	public class DockingToolbarRow : IDisposable
+	public partial class DockingToolbarRow : IDisposable
 	{
 		// active row index - used for serialization
 		internal int RowIndex;
@@ -20,11 +20,11 @@ namespace Nevron.UI.WinForm.Controls
 		internal NToolbarDock	ParentDock;
 		// contains logic for repositioning the toolbars if the Dock style changes
         [NonSerialized]
-		internal lIlIIII1		m_Layout; 
+		internal ToolbarRowLayout		m_Layout; 
 
 		// drag state of the row
 		[NonSerialized]
-		internal l11IlIIIl DragState;
+		internal NToolbarDragTracker DragState;
 		// list of all the toolbars on this row
 		[NonSerialized]
 		internal ArrayList		Toolbars;
@@ -50,8 +50,8 @@ namespace Nevron.UI.WinForm.Controls
 			
 			Bounds = Rectangle.Empty;
 			
-			m_Layout = new lIlIIII1( this );
-			DragState = new l11IlIIIl( this );
+			m_Layout = new ToolbarRowLayout( this );
+			DragState = new NToolbarDragTracker( this );
 			RowIndex = -1;
 		}
 
@@ -90,16 +90,16 @@ namespace Nevron.UI.WinForm.Controls
 		}
 
 		/// <summary>
-		/// A menu row never splits. The call goes to ParentDock.l1I1I1l1l with the row found at
-		/// DragState.lI111IIIl, and no toolbar moves here. Otherwise the toolbar leaves this row
+		/// A menu row never splits. The call goes to ParentDock.SwapRows with the row found at
+		/// DragState.m_CurrentPoint, and no toolbar moves here. Otherwise the toolbar leaves this row
 		/// and joins the target row, which takes over this row's drag point.
 		/// </summary>
 		internal void MoveToolbar( NDockingToolbar tb, bool alternate )
 		{
 			if ( ContainsMenu )
 			{
-				ParentDock.l1I1I1l1l( this, 
-									ParentDock.lI1l1IIII( DragState.lI111IIIl ) );
+				ParentDock.SwapRows( this, 
+									ParentDock.GetRowFromPoint( DragState.m_CurrentPoint ) );
 				return;
 			}
             
@@ -111,9 +111,9 @@ namespace Nevron.UI.WinForm.Controls
 			RemoveToolbar( tb, false );
 
 			// give the new row same location and size as this one
-			c.m_Layout.l1l1III1l = ParentDock.Size;
-			c.DragState.lI111IIIl   = DragState.lI111IIIl;
-			c.DragState.l1l1l11I1I = DragState.lI111IIIl;
+			c.m_Layout.m_Extent = ParentDock.Size;
+			c.DragState.m_CurrentPoint   = DragState.m_CurrentPoint;
+			c.DragState.m_LastPoint = DragState.m_CurrentPoint;
 	
 			ParentDock.l11lIIIII = true; 
 			// InsertToolbar with false skips PerformLayout on the target row, so layout there is
@@ -185,7 +185,7 @@ namespace Nevron.UI.WinForm.Controls
 			if ( Toolbars.IndexOf( tb ) != -1 )
 				return;
 
-			// The slot depends on DragState.lI111IIIl, so that point must be set before inserting.
+			// The slot depends on DragState.m_CurrentPoint, so that point must be set before inserting.
 			Toolbars.Insert( GetInsertIndex(), tb );
 			tb.l1I1IlI1 = this;
 			
@@ -267,7 +267,7 @@ namespace Nevron.UI.WinForm.Controls
 		}
 
 		/// <summary>
-		/// Returns one past the last visible toolbar whose midpoint lies before DragState.lI111IIIl
+		/// Returns one past the last visible toolbar whose midpoint lies before DragState.m_CurrentPoint
 		/// along the row, or 0 if there is none. On a top dock with toolbars at Left 0 and 100,
 		/// both 80 wide, and X at 150, the midpoints 40 and 140 both come first, so the result is
 		/// 2.
@@ -293,7 +293,7 @@ namespace Nevron.UI.WinForm.Controls
                     {
                         case DockStyle.Top:
                         case DockStyle.Bottom:
-                            if (tb.Left + width >= DragState.lI111IIIl.X)
+                            if (tb.Left + width >= DragState.m_CurrentPoint.X)
                                 continue;
                             next = GetNext(tb);
 
@@ -304,7 +304,7 @@ namespace Nevron.UI.WinForm.Controls
                             break;
                         case DockStyle.Left:
                         case DockStyle.Right:
-                            if (tb.Top + height >= DragState.lI111IIIl.Y)
+                            if (tb.Top + height >= DragState.m_CurrentPoint.Y)
                                 continue;
                             next = GetNext(tb);
 
@@ -695,7 +695,7 @@ namespace Nevron.UI.WinForm.Controls
 			int count     = Toolbars.Count;
 
 			// get the old row at the poisition
-			DockingToolbarRow oldRow = ParentDock.lI1l1IIII( DragState.lI111IIIl );
+			DockingToolbarRow oldRow = ParentDock.GetRowFromPoint( DragState.m_CurrentPoint );
 
 			// check for the condition where the row
 			// does not contain any other tb and there is no row
@@ -710,12 +710,12 @@ namespace Nevron.UI.WinForm.Controls
 			int rowIndex = ParentDock.lIII1lIl.IndexOf( this );
 
 			// if match the position and add
-			bool before =  ( ( alternate && ( DragState.l11Il1l & l111IllI.lI1l1IIII ) != 0 ) ||
-				( alternate == false && ( DragState.l11Il1l & l111IllI.l1llIlI ) != 0 ) );
-			// alternate picks which pair of l111IllI flags in DragState.l11Il1l decides the side.
+			bool before =  ( ( alternate && ( DragState.m_Direction & Direction.Top ) != 0 ) ||
+				( alternate == false && ( DragState.m_Direction & Direction.Left ) != 0 ) );
+			// alternate picks which pair of l111IllI flags in DragState.m_Direction decides the side.
 			// If neither flag is set, a new row goes at index 0.
-			bool after  =  ( ( alternate && ( DragState.l11Il1l & l111IllI.l11lIlll1l ) != 0 ) ||
-				( alternate == false && ( DragState.l11Il1l & l111IllI.lI111l11I ) != 0 ) );
+			bool after  =  ( ( alternate && ( DragState.m_Direction & Direction.Bottom ) != 0 ) ||
+				( alternate == false && ( DragState.m_Direction & Direction.Right ) != 0 ) );
 
 			// create a new row
 			if ( count > 1 )

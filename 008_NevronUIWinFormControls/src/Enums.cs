@@ -47,6 +47,7 @@ namespace Nevron.UI.WinForm.Controls
 		Normal = 0,
 		Vista = 1,
 		SigmaBell = 2,
+		Vertical = 3,
 	}
 
 	public enum GripperVisibility

@@ -18,8 +18,7 @@ namespace Nevron.UI.WinForm.Controls
 			base.Initialize (component);
 
 			this.ExplorerBar = component as NExplorerBar;
-			this.ExplorerBar.m_bInDesignMode = true;
-		}
+					}
 
 		/// <summary>
 		/// While the root is visible, design-time clicks reach the control only inside the root's
@@ -27,11 +26,11 @@ namespace Nevron.UI.WinForm.Controls
 		/// </summary>
 		protected override bool GetHitTest(Point point)
 		{
-			if (this.ExplorerBar == null || !this.ExplorerBar.m_pExpandoIERoot.Visible)
+			if (this.ExplorerBar == null || !this.ExplorerBar.m_Scroll.Visible)
 				return base.GetHitTest (point);
 
 			return this.ExplorerBar.RectangleToScreen
-				(this.ExplorerBar.m_pExpandoIERoot.Bounds).Contains(point);
+				(this.ExplorerBar.m_Scroll.Bounds).Contains(point);
 		}
 
 		#endregion

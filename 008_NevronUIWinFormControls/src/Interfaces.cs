@@ -110,7 +110,7 @@ namespace Nevron.UI.WinForm.Controls
 	/// </summary>
 	public interface INHookProvider
 	{
-		NHook Hook { get; }
+		INHook Hook { get; }
 		bool LoopEntered { get; }
 		void EnterLoop();
 		void ExitLoop();

@@ -30,7 +30,7 @@ namespace Nevron.UI.WinForm.Controls
 			CaptionHeightValue = 22;
 			TextAlignValue = HorizontalAlignment.Left;
 
-			CaptionBar = new BandCaption();
+			CaptionBar = new NPanelBar_NButton();
 			CaptionBar.Height = CaptionHeightValue;
 			CaptionBar.Dock = DockStyle.Top;
 			CaptionBar.Parent = this;
@@ -98,7 +98,7 @@ namespace Nevron.UI.WinForm.Controls
 		#endregion
 
 		#region Internals
-		internal BandCaption CaptionButton
+		internal NPanelBar_NButton CaptionButton
 		{
 			get
 			{
@@ -481,7 +481,7 @@ namespace Nevron.UI.WinForm.Controls
 		internal BandState m_State;
 		internal BandContainer m_Container;
 	
-		internal BandCaption CaptionBar;
+		internal NPanelBar_NButton CaptionBar;
 		internal int CaptionHeightValue;
 		internal string DescriptionText;
 		internal HorizontalAlignment TextAlignValue;

@@ -266,7 +266,7 @@ namespace Nevron.UI.WinForm.Controls
 		/// A null filter returns a copy of all items. The result is always a new list, so later
 		/// changes to the collection do not affect it.
 		/// </summary>
-		public virtual ArrayList Filter(NFilter filter)
+		public virtual ArrayList Filter(INFilter filter)
 		{
 			if (filter == null)
 			{
@@ -344,7 +344,7 @@ namespace Nevron.UI.WinForm.Controls
 	/// Represents a collection of NCommandContext objects.
 	/// </summary>
 	[Editor(typeof(CommandContextCollectionEditor), typeof(UITypeEditor))]
-	public class NCommandContextCollection : NCollectionBase
+	public partial class NCommandContextCollection : NCollectionBase
 	{
 		#region Constructors
 		public NCommandContextCollection(NCommandContext context)

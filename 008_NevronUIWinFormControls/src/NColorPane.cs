@@ -36,7 +36,7 @@ public class NColorPane : NCommandPane
 	public NColorPane()
 	{
 		//Default the command size
-        m_sizeCommand = new Size(21, 21);
+        m_CommandSize = new Size(21, 21);
         //Prevent from focus and selection
         Selectable = false;
         //Default Ringsize
@@ -156,7 +156,7 @@ public class NColorPane : NCommandPane
 	/// <param name="args">NCommandPane.MeasureCommandEventArgs</param>
 	protected internal override void MeasureCommand(MeasureCommandEventArgs args)
 	{
-        args.m_Size = m_sizeCommand;
+        args.m_Size = m_CommandSize;
 	}
     /// <summary>
     /// Draws a command represented as a polygon
@@ -402,7 +402,7 @@ public class NColorPane : NCommandPane
     protected override bool ShouldSerializeCommandSize()
     {
         // 21x21 is the size set in the constructor, so only other sizes are serialized.
-        return m_sizeCommand.Width != 21 || m_sizeCommand.Height != 21;
+        return m_CommandSize.Width != 21 || m_CommandSize.Height != 21;
     }
     
     #endregion
@@ -703,6 +703,9 @@ public class NColorPane : NCommandPane
     internal NCommand 					    m_FocusedCommand;
     internal Color							m_Color;
     internal ColorChangeStyle				m_ChangeStyle;
+    internal int							m_nRingSize;
+    internal bool							m_bManualLayout;
+    internal bool							m_bRepaintOnResize;
     #endregion
 }
 #endregion

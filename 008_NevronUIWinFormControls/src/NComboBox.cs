@@ -53,7 +53,7 @@ namespace Nevron.UI.WinForm.Controls
 	[DefaultEvent("SelectedIndexChanged")]
 	[ToolboxBitmap(typeof(NComboBox), "Resources.ToolboxBitmaps.NComboBox.bmp")]
 	[LicenseProvider(typeof(NLicenseProvider))]
-	public class NComboBox : NInteractiveControl, INHookProvider, INImageListProvider, INSerializable
+	public partial class NComboBox : NInteractiveControl, INHookProvider, INImageListProvider, INSerializable
 	{
 		#region Constructors
 

@@ -172,7 +172,7 @@ namespace Nevron.UI.WinForm.Controls
 		private void OnItemsChanged(object sender, EventArgs e)
 		{
 			// Clearing this cached value on the parent makes it recompute after the items change.
-			m_Parent.l111Ill1 = null;
+			m_Parent.m_SelectedItem = null;
 			m_Parent.Refresh();
 		}
 

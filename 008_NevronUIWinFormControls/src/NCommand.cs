@@ -29,7 +29,7 @@ namespace Nevron.UI.WinForm.Controls
 	TypeConverter(typeof(NCommandTypeConverter)),
 	ToolboxItem(false)
 	]
-	public class NCommand : 
+	public partial class NCommand : 
 		Component, ICloneable, INRendererProvider, INPaletteProvider, 
 		INCommandCollection, INCommandBarsObject, INPropertyPageProvider, INSerializable
 	{
@@ -547,7 +547,7 @@ namespace Nevron.UI.WinForm.Controls
 					if(args.Handled)
 						return;
 				}
-				if(!m_Properties.m_EventFlags.Bubble)
+				if(!m_Properties.m_EventFlags.AllowBubble)
 					return;
 				NCommandParent topParent = TopLevelParent;
 				if(topParent != null)
@@ -603,7 +603,7 @@ namespace Nevron.UI.WinForm.Controls
 
 				}			
 
-				if(!m_Properties.m_EventFlags.Bubble)
+				if(!m_Properties.m_EventFlags.AllowBubble)
 					return;
 				if(m_Context != null && m_Context.ExecuteCommand(this))
 				{
@@ -711,7 +711,7 @@ namespace Nevron.UI.WinForm.Controls
 					return;
 				}
 				
-				if(!m_Properties.m_EventFlags.Bubble)
+				if(!m_Properties.m_EventFlags.AllowBubble)
 					return;
 				NCommandBarsManager manager = Manager;
 

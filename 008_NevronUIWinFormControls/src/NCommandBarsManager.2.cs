@@ -19,7 +19,7 @@ namespace Nevron.UI.WinForm.Controls
 		{
 		}
 
-		internal override void ProcessEnter ()
+		internal override void ProcessEnterKey ()
 		{
 			// Enter on a command with children opens its submenu and moves the selection to the
 			// first child.
@@ -50,7 +50,7 @@ namespace Nevron.UI.WinForm.Controls
 			}
 		}
 		
-		internal override void ProcessUp ()
+		internal override void ProcessUpKey ()
 		{
 			int index = m_Parent.Commands.GetPreviousIndex (CommandState.Hovered, CommandFilter.Default);
 			if (index == -1)
@@ -59,7 +59,7 @@ namespace Nevron.UI.WinForm.Controls
 			SelectCommand (m_Parent.Commands[index]);
 		}
 
-		internal override void ProcessDown ()
+		internal override void ProcessDownKey ()
 		{
 			int index = m_Parent.Commands.GetNextIndex (CommandState.Hovered, CommandFilter.Default);
 			if (index == -1)
@@ -68,7 +68,7 @@ namespace Nevron.UI.WinForm.Controls
 			SelectCommand (m_Parent.Commands[index]);
 		}
 
-		internal override void ProcessRight ()
+		internal override void ProcessRightKey ()
 		{
 			NCommand command = m_Parent.Commands[CommandState.Hovered];
 			if (command != null && command.Commands.Count > 0 && command.IsMenuEnabled)
@@ -106,7 +106,7 @@ namespace Nevron.UI.WinForm.Controls
 			}
 		}
 		
-		internal override void ProcessLeft ()
+		internal override void ProcessLeftKey ()
 		{
 			NMenuWindow parent = m_Parent as NMenuWindow;
 			NCommand item = parent.OwnerCommand;
@@ -140,7 +140,7 @@ namespace Nevron.UI.WinForm.Controls
 			}
 		}
 		
-		internal override void ProcessEscape ()
+		internal override void ProcessEscapeKey ()
 		{
 			NMenuWindow parent = m_Parent as NMenuWindow;
 			// Escape in a root popup with no owner command leaves the popup loop. In a submenu it

@@ -41,7 +41,7 @@ namespace Nevron.UI.WinForm.Controls
 	[LicenseProviderAttribute(typeof(NCommandBarsManagerLicenseProvider))]
 	[Designer(typeof(NCommandBarsManagerDesigner))]
 	[ToolboxBitmap(typeof(NCommandBarsManager), "Resources.ToolboxBitmaps.NCommandBarsManager.bmp")]
-	public class NCommandBarsManager :
+	public partial class NCommandBarsManager :
 		Component,
 		INImageListProvider,
 		INPaletteProvider,
@@ -279,9 +279,9 @@ namespace Nevron.UI.WinForm.Controls
 			}
 			else
 			{
-				m_Form.checkBoxCommands.Visible = m_EditorConfig.AllowCommands;
-				m_Form.checkBoxToolbars.Visible = m_EditorConfig.AllowToolbars;
-				m_Form.checkBoxMenus.Visible = m_EditorConfig.AllowMenus;
+				m_Form.checkBoxCommands.Visible = m_EditorConfig.HasKeyboardButton;
+				m_Form.checkBoxToolbars.Visible = m_EditorConfig.HasPaletteButton;
+				m_Form.checkBoxMenus.Visible = m_EditorConfig.HasMenuOptionsButton;
 			}
 
 			// Every toolbar accepts drops while customizing, and any active menu loop is left so
@@ -1328,7 +1328,7 @@ namespace Nevron.UI.WinForm.Controls
 				NDockingToolbar toolbar = m_arrToolbars[i];
 				if (toolbar.m_DockStyle != DockStyle.None)
 				{
-					toolbar.UpdateDockStyleInternal (toolbar.m_DockStyle);
+					toolbar.ChangeDockStyle (toolbar.m_DockStyle);
 				}
 			}
 			
@@ -1792,7 +1792,7 @@ namespace Nevron.UI.WinForm.Controls
 
 					m_bAlwaysExpandMenus = false;
 
-					ArrayList list = oMb.Commands.GetCommands (CommandWellcomeMode.Default, false);
+					ArrayList list = oMb.Commands.GetCommands (CommandMeaning.Default, false);
 					if (list.Count == 0)
 					{
 						return true;
@@ -1800,7 +1800,7 @@ namespace Nevron.UI.WinForm.Controls
 
 					// The first command returned by GetCommands is selected before entering the
 					// loop, so keyboard navigation has a starting item.
-					oMb.m_DisplayManager.SelectCommand (list[0] as NCommand);
+					oMb.m_KeyboardTool.SelectCommand (list[0] as NCommand);
 					oMb.EnterLoop ();
 
 					return true;

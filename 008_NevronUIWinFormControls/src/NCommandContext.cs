@@ -16,7 +16,7 @@ namespace Nevron.UI.WinForm.Controls
     [ToolboxItem(false)]
 	[DesignTimeVisible(false)]
 	[DefaultProperty("Properties")]
-	public class NCommandContext : Component, INCommandBarsObject, INShortcutProvider, INSerializable, ICloneable
+	public partial class NCommandContext : Component, INCommandBarsObject, INShortcutProvider, INSerializable, ICloneable
 	{
 		#region Constructors
 

@@ -12,6 +12,7 @@ namespace Nevron.UI.WinForm.Controls
         internal NCommandBarsManager BarsManager;
 
         public NCommandBarsManager Manager { get { return BarsManager; } set { BarsManager = value; } }
+        internal ref NCommandBarsManager m_Manager { get { return ref BarsManager; } }
     }
 
     [Serializable]
@@ -53,7 +54,7 @@ namespace Nevron.UI.WinForm.Controls
 
 			// get the key for the context
             ImageListId =
-			NCommandBarsState.l1lllIII1l( BarsManager,
+			NCommandBarsState.GetImageListIndex( BarsManager,
                                           m_Context.m_Properties.l1Illl1II );
 
 			ContextState = m_Context.l1111I1;
@@ -76,7 +77,7 @@ namespace Nevron.UI.WinForm.Controls
             // Without a manager the image list is left alone, while state and properties are still
             // restored.
             if ( BarsManager != null)
-            m_Context.SetImageList(NCommandBarsState.l1I1lII(BarsManager,ImageListId));
+            m_Context.SetImageList(NCommandBarsState.GetImageList(BarsManager,ImageListId));
 		}
 
         public override object CreateObject()

@@ -10,7 +10,7 @@ namespace Nevron.UI.WinForm.Controls
 		/// commands come from every toolbar of the owning manager.
 		/// </summary>
 		[TypeConverter(typeof(ExpandableObjectConverter))]
-	public class NCommandManager : System.IDisposable, INPropertyPageProvider
+	public partial class NCommandManager : System.IDisposable, INPropertyPageProvider
 	{
 				#region Constructors
 		public NCommandManager(NCommandBarsManager manager)
@@ -171,8 +171,8 @@ namespace Nevron.UI.WinForm.Controls
 			for( int i = 0; i < count; i++ )
 			{
 				NRange range = m_arrRanges[i];
-				if ( range.l11l1I1l == rangeID )
-					return range.l1ll1III1I;
+				if ( range.ID == rangeID )
+					return range.EditorBrowsable;
 			}
 			// An id matching no range counts as not browsable.
 			return false;

@@ -17,7 +17,7 @@ namespace Nevron.UI.WinForm.Controls
 	/// <see cref="NCommandBarSet"/>
 	/// <see cref="NCommandPaneRenderer"/>
 	[LicenseProvider(typeof(NControlLicenseProvider))]
-	public class NCommandPane : NCommandParent, INHookProvider
+	public partial class NCommandPane : NCommandParent, INHookProvider
 	{
 		#region Constructor And Destructor
 		/// <summary>
@@ -131,9 +131,9 @@ namespace Nevron.UI.WinForm.Controls
 			return true;
 		}
 
-		internal override void CreateLayoutEngine()
+		internal override void CreateLayout()
 		{
-			this.m_Layout = new CommandPaneLayoutEngine(this);
+			this.m_Layout = new NQuickShowCommandContainerCaption(this);
 		}
 
 		protected override NCommandRenderer CreateRendererCore()
@@ -173,11 +173,11 @@ namespace Nevron.UI.WinForm.Controls
 		/// <param name="e"></param>
 		protected override void OnMouseDown(MouseEventArgs e)
 		{
-			if(this.ActivePopup.HasItems())
+			if(this.m_Commands.Count > 0)
 			{
 				if(e.Button == MouseButtons.Left)
 				{
-					NCommand commandPressed = this.ActivePopup.OnMouseDown(e);
+					NCommand commandPressed = this.m_MouseTool.OnMouseDown(e);
 					// A command that is dropped down keeps its popup open, so the loop is not
 					// exited.
 					if(commandPressed != null && commandPressed.m_State.m_State == CommandState.DroppedDown)
@@ -298,7 +298,7 @@ namespace Nevron.UI.WinForm.Controls
 
 			this.m_Hook.EndMessageLoop();
 			// We are not within the loop anymore.
-			if(this.ParentBar != null && NCommandBarsManager.InSelectedMode)
+			if(this.ParentBar != null && NCommandBarsManager.s_bCustomizing)
 				this.ParentBar.ClearActiveCommands();
 			else
 			{

@@ -18,7 +18,7 @@ namespace Nevron.UI.WinForm.Controls
 	/// </summary>
 	[ToolboxItem(false)]
 	[LicenseProvider(typeof(NCommandParentLicenseProvider))]
-	public abstract class NCommandParent : Control, 
+	public abstract partial class NCommandParent : Control, 
 		INImageListProvider, INRendererProvider, INPaletteProvider, INCommandCollection
 	{
 		#region Construction and Disposal
@@ -548,7 +548,7 @@ namespace Nevron.UI.WinForm.Controls
 				for (int i = 0; i < count; i++)
 				{
 					comm = m_Commands[i];
-					e.Command = comm;
+					e.m_Command = comm;
 					// perform measure
 					if ((comm.m_Meaning & CommandMeaning.Default) == 0)
 						comm.OnMeasure(e);
@@ -938,7 +938,7 @@ namespace Nevron.UI.WinForm.Controls
 		/// </summary>
 		protected virtual void CreateMouseToolCore()
 		{
-			m_MouseTool = new NCommandMouseTool(this);
+			m_MouseTool = new CommandParentBehavior(this);
 		}
 
 		/// <summary>
@@ -965,10 +965,26 @@ namespace Nevron.UI.WinForm.Controls
 		}
 		internal virtual void CreateKeyboardTool()
 		{
+			m_KeyboardTool = new NMenuKeyboardTool(this);
 		}
 		internal virtual void CreateLayout ()
 		{
-			m_Layout = new NCommandLayouter (this);
+			m_Layout = new NQuickShowCommandContainer (this);
+		}
+		internal virtual void CreateScroller()
+		{
+		}
+		internal virtual void CreateStateArray()
+		{
+		}
+		internal virtual void SetLayoutProperties()
+		{
+		}
+		internal virtual void SetCommandRenderProperties()
+		{
+		}
+		internal virtual void InitCommandHosts()
+		{
 		}
 
 		#endregion
@@ -1283,8 +1299,8 @@ namespace Nevron.UI.WinForm.Controls
 
 			// The drag mark is drawn only in customize mode and on top of everything painted
 			// before it.
-			if (client.IntersectsWith(m_DragDropTool.m_DragMarkRect))
-				m_Renderer.DrawDragMark(g, m_DragDropTool.m_DragMarkRect);
+			if (client.IntersectsWith(m_DragDropTool.m_DragMarkBounds))
+				m_Renderer.DrawDragMark(g, m_DragDropTool.m_DragMarkBounds);
 		}
 		/// <summary>
 		/// Paints the background
@@ -1453,7 +1469,7 @@ namespace Nevron.UI.WinForm.Controls
 				return ret;
 
 			if (m_DragDropTool != null)
-				m_DragDropTool.RemoveDraggedCommand();
+				m_DragDropTool.DeleteDraggedCommand();
 
 			return ret;
 		}
@@ -1759,7 +1775,7 @@ namespace Nevron.UI.WinForm.Controls
 		/// The command layouter
 		/// </summary>
 		[NonSerialized]
-		internal NCommandLayouter m_Layout;
+		internal NQuickShowCommandContainer m_Layout;
 		/// <summary>
 		/// The command style to be assigned to command with a style of CommandStyle.Default
 		/// </summary>
@@ -1768,7 +1784,7 @@ namespace Nevron.UI.WinForm.Controls
 		/// The tool object used by this parent
 		/// </summary>
 		[NonSerialized]
-		internal NCommandMouseTool m_MouseTool;
+		internal CommandParentBehavior m_MouseTool;
 		/// <summary>
 		/// The drag and drop tool.
 		/// </summary>

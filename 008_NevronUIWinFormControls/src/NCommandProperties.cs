@@ -13,7 +13,7 @@ namespace Nevron.UI.WinForm.Controls
 	/// </summary>
 	[Serializable]
 	[TypeConverter(typeof(ExpandableObjectConverter))]
-	public class NCommandProperties : ICloneable, INImageListProvider, IDisposable, INPaletteProvider
+	public partial class NCommandProperties : ICloneable, INImageListProvider, IDisposable, INPaletteProvider
 	{
 		#region Fields
 

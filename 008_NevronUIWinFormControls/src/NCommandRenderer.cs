@@ -247,7 +247,7 @@ namespace Nevron.UI.WinForm.Controls
 			if (windef && comm.m_State.m_State == CommandState.Pushed)
 				textRect.Offset(1,1);
 
-			g.DrawString(comm.m_Properties.m_sText,m_Parent.Font,m_Brush,textRect,l1II1llI1);
+			g.DrawString(comm.m_Properties.m_sText,m_Parent.Font,m_Brush,textRect,m_StringFormat);
 		}
     
 		/// <summary>
@@ -385,7 +385,7 @@ namespace Nevron.UI.WinForm.Controls
 
 					// For wrapping layouts the separator spans only the row or column that holds
 					// the command. If no row is found, nothing is drawn.
-					l1111IIl row = m_Parent.m_Layout.l11I1ll11(comm);
+					NGroupCommandData row = m_Parent.m_Layout.FindCommandInSets(comm);
 					if (row == null)
 						break;
 
@@ -399,7 +399,7 @@ namespace Nevron.UI.WinForm.Controls
 
 				case CommandLayout.VerticalWrapping :
 
-					l1111IIl column = m_Parent.m_Layout.l11I1ll11(comm);
+					NGroupCommandData column = m_Parent.m_Layout.FindCommandInSets(comm);
 					if (column == null)
 						break;
 
@@ -517,7 +517,7 @@ namespace Nevron.UI.WinForm.Controls
 		/// <param name="g">Graphics used in the drawing</param>
 		protected internal virtual void DrawCaption(Graphics g)
 		{
-			NCommand c = m_Parent.l11I1Ill1[l111Ill11.Caption];
+			NCommand c = m_Parent.l11I1Ill1[CommandMeaning.Caption];
 			// Reserve room on the right for the caption buttons: one height-sized slot, or two
 			// when a caption command exists.
 			int caption = m_Parent.lI1I1IlI1;
@@ -537,8 +537,8 @@ namespace Nevron.UI.WinForm.Controls
 
 			// The shared string format and smoothing mode are changed only for the caption and are
 			// put back at the end of the method.
-			StringAlignment sa = l1II1llI1.Alignment;
-			l1II1llI1.Alignment = StringAlignment.Near;
+			StringAlignment sa = m_StringFormat.Alignment;
+			m_StringFormat.Alignment = StringAlignment.Near;
 			r.Width = m_Parent.Width-caption - 1;
 
 			m_Brush.Color = m_Palette.m_ColorTable.m_CaptionText.Color;
@@ -548,15 +548,15 @@ namespace Nevron.UI.WinForm.Controls
 				// If the Tahoma font cannot be created or used, the caption falls back to the
 				// parent's own font.
 				Font cap = new Font("Tahoma",m_Parent.Font.SizeInPoints, FontStyle.Bold);
-				g.DrawString(m_Parent.ToString(),cap,m_Brush,r,l1II1llI1);
+				g.DrawString(m_Parent.ToString(),cap,m_Brush,r,m_StringFormat);
 				cap.Dispose();
 			}
 			catch 
 			{
-				g.DrawString(m_Parent.ToString(),m_Parent.Font,m_Brush,r,l1II1llI1);
+				g.DrawString(m_Parent.ToString(),m_Parent.Font,m_Brush,r,m_StringFormat);
 			}
 			
-			l1II1llI1.Alignment = sa;
+			m_StringFormat.Alignment = sa;
 			g.SmoothingMode = sm;
 		}
 		/// <summary>
@@ -738,13 +738,13 @@ namespace Nevron.UI.WinForm.Controls
 				case CommandLayout.VerticalMaxWidth :
 					// Horizontal layouts, and VerticalMaxWidth, clear the vertical text flag. The
 					// narrow vertical layouts set it and align text near the start.
-					l1II1llI1.FormatFlags &= ~StringFormatFlags.DirectionVertical;
+					m_StringFormat.FormatFlags &= ~StringFormatFlags.DirectionVertical;
 					break;
 
 				case CommandLayout.VerticalSingleColumn :
 				case CommandLayout.VerticalWrapping :
-					l1II1llI1.FormatFlags |= StringFormatFlags.DirectionVertical;
-					l1II1llI1.Alignment = StringAlignment.Near;
+					m_StringFormat.FormatFlags |= StringFormatFlags.DirectionVertical;
+					m_StringFormat.Alignment = StringAlignment.Near;
 					break;
 			}
 		}
@@ -826,7 +826,7 @@ namespace Nevron.UI.WinForm.Controls
 
         #region incorporated from old NCommandRendered class
 
-        internal void DrawChevron(Graphics g, lIl11ll1l comm)
+        internal void DrawChevron(Graphics g, NMenuBarPendant comm)
         {
             if (comm.IsFloating())
             {
@@ -878,7 +878,7 @@ namespace Nevron.UI.WinForm.Controls
             // call the other version
             this.DrawChevronArrows(g, comm);
         }
-        internal void DrawFloatingChevron(Graphics g, lIl11ll1l comm)
+        internal void DrawFloatingChevron(Graphics g, NMenuBarPendant comm)
         {
             Rectangle r = comm.m_State.l11lllIl1l;
             
@@ -904,7 +904,7 @@ namespace Nevron.UI.WinForm.Controls
             this.DrawChevronArrows(g, comm);
         }
 
-        internal void DrawChevronArrows(Graphics g, lIl11ll1l comm)
+        internal void DrawChevronArrows(Graphics g, NMenuBarPendant comm)
         {
             // get the bounding rectangle of the command
             Rectangle r = comm.m_State.l11lllIl1l;

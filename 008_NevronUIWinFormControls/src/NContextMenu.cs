@@ -130,10 +130,10 @@ namespace Nevron.UI.WinForm.Controls
 
 		#region INHookProvider Members
 		/// <summary>
-		/// Gets the NWin32Message object.
+		/// Gets the hook of the menu loop.
 		/// </summary>
 		[Browsable(false)]
-		public NWin32Message Hook
+		public INHook Hook
 		{
 			get
 			{

@@ -22,7 +22,7 @@ namespace Nevron.UI.WinForm.Controls
 	/// <summary>
 	/// The NControlHostCommand allows you to host any windows control runtime inside a NPopupWindow and thus inside the menu.
 	/// </summary>
-	public class NControlHostCommand : NCommand
+	public partial class NControlHostCommand : NCommand
 	{
 		#region Construction
 
@@ -44,6 +44,7 @@ namespace Nevron.UI.WinForm.Controls
 			this.m_Focused = false;
 			this.m_DefaultRenderer = eCommandRenderer.ControlHost;
 			this.m_BlockAMP = true;
+			this.m_Meaning = CommandMeaning.ControlHost;
 		}
 		#endregion
 

@@ -16,7 +16,7 @@ namespace Nevron.UI.WinForm.Controls
 {
 	#region NDockingToolbar
 	[ToolboxItem(false), LicenseProvider(typeof(NLicenseProvider)), Designer(typeof(NDockingToolbarDesigner))]
-	public class NDockingToolbar : NToolbar, INDockingControl, INShortcutProvider, INSerializable
+	public partial class NDockingToolbar : NToolbar, INDockingControl, INShortcutProvider, INSerializable
 	{
 		#region Constructors
 
@@ -75,7 +75,7 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			base.OnResize (e);
 			if (m_DockStyle == DockStyle.None)
-				m_Layout.Relayout();
+				m_Layout.Arrange();
 		}
 		protected override void OnLocationChanged(EventArgs e)
 		{
@@ -111,7 +111,7 @@ namespace Nevron.UI.WinForm.Controls
 
 			// No shortcut by default; ShouldSerializeShortcut then skips it.
 			m_Shortcut = new NShortcut (Keys.None, Keys.None);
-			m_PendantCommand = new NPendantCommand();
+			m_PendantCommand = new NMenuBarPendant();
 			this.m_CommandCollection.Add(m_PendantCommand);
 
 			m_Row = null;
@@ -216,7 +216,7 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			base.SetLayout (layout, update);
 			if (m_PendantCommand != null)
-				m_PendantCommand.UpdateOrientation();
+				m_PendantCommand.Update();
 		}
 		public override void UpdateCommands(bool measure, bool refresh)
 		{
@@ -263,7 +263,7 @@ namespace Nevron.UI.WinForm.Controls
 				return;
 
 			NCommand dropped = m_CommandCollection[CommandState.DroppedDown];
-			if (dropped == null || dropped.RowType == CommandRows.Pendant)
+			if (dropped == null || dropped.m_Meaning == CommandMeaning.Pendant)
 				return;
 
 			ClearDropped(dropped);
@@ -573,7 +573,7 @@ namespace Nevron.UI.WinForm.Controls
 
 			System.Drawing.Point pt = dock.PointToClient(Control.MousePosition);
 
-			NRow row = null;
+			DockingToolbarRow row = null;
 			switch (dock.Dock)
 			{
 				case DockStyle.Top:
@@ -589,11 +589,11 @@ namespace Nevron.UI.WinForm.Controls
 			// row's location.
 			if (row == null)
 			{
-				row = new NRow (dock);
+				row = new DockingToolbarRow (dock);
 
 				if (dock.Rows.Count > 0)
 				{
-					NRow last = (dock.Rows[dock.Rows.Count - 1]) as NRow;
+					DockingToolbarRow last = (dock.Rows[dock.Rows.Count - 1]) as DockingToolbarRow;
 					row.Bounds.Location = last.Bounds.Location;
 				}
 				dock.AddRow (row);
@@ -668,7 +668,7 @@ namespace Nevron.UI.WinForm.Controls
 		}
 		internal void UpdateCommandsVisibility(bool force)
 		{
-			ArrayList alC = m_CommandCollection.GetCommands (CommandRows.Default, true);
+			ArrayList alC = m_CommandCollection.GetCommands (CommandMeaning.Default, true);
 
 			for (int i = 0; i < alC.Count; i++)
 			{
@@ -677,7 +677,7 @@ namespace Nevron.UI.WinForm.Controls
 			}
 
 			if (m_PendantCommand != null)
-				m_PendantCommand.UpdateState();
+				m_PendantCommand.Update();
 		}
 		internal virtual void RemoveCaptionCommands()
 		{
@@ -685,7 +685,7 @@ namespace Nevron.UI.WinForm.Controls
 			for (int i = m_CommandCollection.Count - 1; i >= 0; i--)
 			{
 				NCommand command = m_CommandCollection[i];
-				if (command.RowType == CommandRows.Caption)
+				if (command.m_Meaning == CommandMeaning.Caption)
 					command.Dispose ();
 			}
 		}
@@ -763,6 +763,12 @@ namespace Nevron.UI.WinForm.Controls
 
 		#region Internal Methods
 
+		internal virtual void EnsurePendant()
+		{
+		}
+		internal virtual void ClearPendant()
+		{
+		}
 		internal virtual void UpdatePendant()
 		{
 			// Nothing to place when there is no pendant or it is turned off.
@@ -1003,19 +1009,19 @@ namespace Nevron.UI.WinForm.Controls
 				NToolbarDock dock = m_Row.ToolbarDock;
 				value = System.Math.Max(0, value);
 
-				NRow row;
+				DockingToolbarRow row;
 				// An index past the last row appends a new row; the Math.Max above clamps negative
 				// values, although those already return early.
 				bool addRow = value > dock.Rows.Count - 1;
 
 				if (addRow)
 				{
-					row = new NRow (dock);
+					row = new DockingToolbarRow (dock);
 					dock.AddRow (row);
 				}
 				else
 				{
-					row = dock.Rows[value] as NRow;
+					row = dock.Rows[value] as DockingToolbarRow;
 					if (row == m_Row)
 						return;
 
@@ -1143,7 +1149,7 @@ namespace Nevron.UI.WinForm.Controls
 		#region Fields
 
 		[NonSerializedAttribute()]
-		internal NRow m_Row;
+		internal DockingToolbarRow m_Row;
 		
 		[NonSerializedAttribute()]
 		internal int m_PrefferedRowIndex;

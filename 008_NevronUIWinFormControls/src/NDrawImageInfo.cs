@@ -10,7 +10,7 @@ namespace Nevron.UI.WinForm.Controls
 	/// </summary>
 	[Serializable]
 	[TypeConverter(typeof(ExpandableObjectConverter))]
-	public class NDrawImageInfo
+	public partial class NDrawImageInfo
 	{
 		#region Constructors
 

@@ -24,7 +24,7 @@ namespace Nevron.UI.WinForm.Controls
 			m_DropAnimation = true;
 
 			// add a color pane item
-			lII1ll1ll pane = new lII1ll1ll();
+			NColorPaneGroup pane = new NColorPaneGroup();
 			((NColorPane)pane.m_Control).ColorChanged += new EventHandler(OnColorPickerChanged);
 			m_DropDownBar.Add(pane);
 			// add a more item
@@ -64,7 +64,7 @@ namespace Nevron.UI.WinForm.Controls
 
 		public override void Show(Point pt)
 		{
-			lII1ll1ll colorPane = (lII1ll1ll)m_DropDownBar[0];
+			NColorPaneGroup colorPane = (NColorPaneGroup)m_DropDownBar[0];
 			NColorPane pane = colorPane.m_Control as NColorPane;
 			// Loading the current colour into the pane on each open keeps it in step with changes
 			// made through Color.

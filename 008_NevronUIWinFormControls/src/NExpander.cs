@@ -19,7 +19,7 @@ namespace Nevron.UI.WinForm.Controls
 	[DefaultProperty("Text")]
 	[DefaultEvent("StateChanged")]
 	[LicenseProvider(typeof(NPayPerDevLicenseProvider))]
-	public class NExpander : NUIElementHost, INPaletteProvider, INImageAnimationSurface, ISupportInitialize
+	public partial class NExpander : NUIElementHost, INPaletteProvider, INImageAnimationSurface, ISupportInitialize
 	{
 		#region Fields
 
@@ -197,7 +197,7 @@ namespace Nevron.UI.WinForm.Controls
 			if(m_Palette.Scheme == ColorScheme.WindowsDefault)
 			{
 				if(m_Palette.IsXPThemeEnabled)
-					m_ArrowImageSetCollapsed.ResetXPAssets();
+					m_ArrowImageSetCollapsed.LoadDefaultTriangleImages();
 			}
 			else
 				m_ArrowImageSetCollapsed.Dispose();
@@ -344,7 +344,7 @@ namespace Nevron.UI.WinForm.Controls
 			{
 				explorerBar.LayoutExpanders();
 				explorerBar.UpdateScrollBar();
-				explorerBar.OnExpanderStateChangedInternal(this);
+				explorerBar.NotifyAnimationDone(this);
 			}
 
 			// Fire event
@@ -773,7 +773,7 @@ namespace Nevron.UI.WinForm.Controls
 			NExplorerBar explorerBar = Parent as NExplorerBar;
 			if(explorerBar != null)
 			{
-				explorerBar.OnExpanderActivatedInternal(this);
+				explorerBar.AdjustExpandedWidth(this);
 			}
 
 			PerformCollapse();
@@ -786,7 +786,7 @@ namespace Nevron.UI.WinForm.Controls
 			NExplorerBar explorerBar = Parent as NExplorerBar;
 			if (explorerBar != null)
 			{
-				explorerBar.OnExpanderActivatedInternal(this);
+				explorerBar.AdjustExpandedWidth(this);
 			}
 
 			PerformExpand();

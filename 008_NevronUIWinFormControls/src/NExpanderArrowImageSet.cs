@@ -78,7 +78,7 @@ namespace Nevron.UI.WinForm.Controls
         internal void NotifyChange()
         {
             if (m_ExpanderRef != null)
-                m_ExpanderRef.OnArrowImagesChanged();
+                m_ExpanderRef.Invalidate();
         }
         #region Fields
         internal Image m_CollapseNormal;

@@ -66,18 +66,18 @@ namespace Nevron.UI.WinForm.Controls
             {
                 // A background image, when set, replaces DrawBackground. It is painted only in the
                 // area below the header that GetClientRect returns.
-                if (m_Expander.l1lIIIIlII.Image != null)
-                    m_Expander.l1lIIIIlII.Paint(g, this.GetClientRect(), ImageSegment.All);
+                if (m_Expander.m_Background.Image != null)
+                    m_Expander.m_Background.Paint(g, this.GetClientRect(), ImageSegment.All);
                 else
                     this.DrawBackground(g);
             }
 
             // draw the header background
-            if (m_Expander.l11l11II1I.Image != null)
+            if (m_Expander.m_HeaderBackground.Image != null)
             {
                 // A header image replaces the path-based header background, so no header path is
                 // created in that case.
-                m_Expander.l11l11II1I.Paint(g, m_Expander.ElementBounds);
+                m_Expander.m_HeaderBackground.Paint(g, m_Expander.ElementBounds);
             }
             else
             {
@@ -140,7 +140,7 @@ namespace Nevron.UI.WinForm.Controls
 		/// </summary>
 		protected virtual void DrawHeaderText(Graphics g)
 		{
-			NUIItemRenderCache cache = m_Expander.l11l111l1l.GetRenderCache(g);
+			NUIItemRenderCache cache = m_Expander.m_HeaderTextItem.GetRenderCache(g);
 			Rectangle bounds = cache.TextBounds;
 
 			// The header text, the focus rectangle and the glyph all share this palette entry, so
@@ -148,7 +148,7 @@ namespace Nevron.UI.WinForm.Controls
 			Color textColor = m_Palette.m_ColorTable.m_ControlText.Color;
 
 			// adjust the text brightness on hover
-			switch (m_Expander.l11l111l1l.ItemState)
+			switch (m_Expander.m_HeaderTextItem.ItemState)
 			{
 				case ItemState.Hot:
 				case ItemState.Pressed:
@@ -202,7 +202,7 @@ namespace Nevron.UI.WinForm.Controls
 		/// </summary>
 		protected virtual void DrawHeaderImage(Graphics g)
 		{
-			Image image = m_Expander.l1lI1II111;
+			Image image = m_Expander.m_HeaderImage;
 			if (image == null)
 				return;
 
@@ -225,7 +225,7 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			// get the images
 			ExpanderState state = m_Expander.m_State;
-            ItemState itemState = m_Expander.l11l111l1l.ItemState;
+            ItemState itemState = m_Expander.m_HeaderTextItem.ItemState;
 			Image image = null;
 			// Pressed counts as hovered, so the hover arrow image stays visible while the mouse
 			// button is held down.
@@ -235,7 +235,7 @@ namespace Nevron.UI.WinForm.Controls
 
 			// Two image sets are kept. The one used depends on whether the palette reports the XP
 			// theme as enabled.
-			NExpanderArrowImageSet imageSet = xpState ? m_Expander.l1lI1Il11I : m_Expander.l1lII11lll;
+			NExpanderArrowImageSet imageSet = xpState ? m_Expander.m_ArrowImageSetCollapsed : m_Expander.m_ArrowImageSetExpanded;
 
 			// Any state other than Collapsed or Expanded leaves image null, so the header falls
 			// back to the drawn glyph.
@@ -245,16 +245,16 @@ namespace Nevron.UI.WinForm.Controls
 					// A disabled expander always shows the normal image and never the hover one.
 					// The image is then drawn greyed below.
 					if(m_Enabled)
-						image = hoverState ? imageSet.l11l1lII1l : imageSet.l1lI1IIIll;
+						image = hoverState ? imageSet.m_ExpandHot : imageSet.m_ExpandNormal;
 					else
-						image = imageSet.l1lI1IIIll;
+						image = imageSet.m_ExpandNormal;
 					break;
 
 				case ExpanderState.Expanded:
 					if (m_Enabled)
-						image = hoverState ? imageSet.l1lI1111Il : imageSet.l11l1lIIll;
+						image = hoverState ? imageSet.m_CollapseHot : imageSet.m_CollapseNormal;
 					else
-						image = imageSet.l11l1lIIll;
+						image = imageSet.m_CollapseNormal;
 					break;
 			}
 
@@ -285,7 +285,7 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			// The glyph rectangle is inset 2 pixels and then widened by 1, so the ellipse outline
 			// is not clipped at its right and bottom edges.
-			Rectangle rect = this.GetHeaderArrowRect(NExpander.l11lIIl11l, false);
+			Rectangle rect = this.GetHeaderArrowRect(NExpander.HeaderItem_ImageSize, false);
 
 			rect.Inflate(-2, -2);
 			rect.Width += 1;
@@ -338,7 +338,7 @@ namespace Nevron.UI.WinForm.Controls
 			Color glyphColor = m_Palette.m_ColorTable.m_ControlText.Color;
 
             // lighten the glyph on hover
-			switch (m_Expander.l11l111l1l.ItemState)
+			switch (m_Expander.m_HeaderTextItem.ItemState)
 			{
 				case ItemState.Hot:
 				case ItemState.Pressed:
@@ -383,7 +383,7 @@ namespace Nevron.UI.WinForm.Controls
 		/// </summary>
 		protected virtual Rectangle GetHeaderImageRect()
 		{
-			Size size = m_Expander.l11l1l1IlI;
+			Size size = m_Expander.m_HeaderImageSize;
 			Rectangle bounds = m_Expander.ElementBounds;
 			
 			// The image is centred vertically and never placed above the top edge. For example, a

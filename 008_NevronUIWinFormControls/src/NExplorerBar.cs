@@ -287,7 +287,7 @@ namespace Nevron.UI.WinForm.Controls
 				NExpander expander = (NExpander)e.AffectedControl;
 
 				// Using test flag avoids calling Animating twice.
-				bool bAnimating = expander.BoolVector[NExpander.AnimatingMask];
+				bool bAnimating = expander.m_Flags[NExpander.m_iStateAnimating];
 
 				// Only fit the width of the animating expander
 				if (bAnimating)
@@ -412,7 +412,7 @@ namespace Nevron.UI.WinForm.Controls
 				// Only an exact fit resets the position; when content is shorter the value is left
 				// as is while the bar is hidden.
 				if (diff == 0)
-					m_Scroll.InternalValue = 0;
+					m_Scroll.m_Value = 0;
 
 				// Hide the scroll bar
 				m_Scroll.Visible = false;
@@ -577,7 +577,7 @@ namespace Nevron.UI.WinForm.Controls
 						// rather than its current frame.
 						if (expander.Expanding)
 						{
-							Size size = expander.ExpandedSize;
+							Size size = expander.m_ExpandedSize;
 							nHeight = size.Height;
 						}
 						else if (expander.Collapsing)
@@ -668,9 +668,9 @@ namespace Nevron.UI.WinForm.Controls
 			if (bScrollNeeded)
 				r.Width -= (m_Scroll.Width + 1);
 
-			Size size = ex.ExpandedSize;
+			Size size = ex.m_ExpandedSize;
 			size.Width = r.Width;
-			ex.ExpandedSize = size;
+			ex.m_ExpandedSize = size;
 		}
 		/// <summary>
 		/// Determines whether the expanders are higher than the control.
@@ -701,7 +701,7 @@ namespace Nevron.UI.WinForm.Controls
             
 				// Expander?
 				if (exAnim != null && exAnim != exSelected)
-					exAnim.StartCompanionAnimation();
+					exAnim.Invalidate(true);
 			}
 		}
 		/// <summary>
@@ -720,7 +720,7 @@ namespace Nevron.UI.WinForm.Controls
 
 				// Expander?
 				if (exAnim != null && exAnim != exSelected)
-					exAnim.OnCompanionAnimationDone();
+					exAnim.PerformLayout_Control();
 			}			
 		}
 		#endregion

@@ -217,7 +217,7 @@ namespace Nevron.UI.WinForm.Controls
 
 			// The component wraps a single menu window for its whole life. All command, image,
 			// palette and option properties are forwarded to it, and Dispose releases it.
-			m_Menu = new NMenuWindow();
+			m_Menu = new NPopupMenuWindow();
 			
 			m_Menu.CommandClick	+= new CommandEventHandler (OnCommandClick);
 			// eat these events
@@ -478,7 +478,7 @@ namespace Nevron.UI.WinForm.Controls
 
 		#region Fields
 
-		protected internal NMenuWindow m_Menu;
+		protected internal NPopupMenuWindow m_Menu;
 
 		#endregion
 	}
@@ -488,7 +488,7 @@ namespace Nevron.UI.WinForm.Controls
 		#region Fields
 
 		[NonSerialized]
-		internal NChildWindowManager m_Manager;
+		internal NMdiChildHost m_Manager;
 
 		#endregion
 
@@ -534,7 +534,7 @@ namespace Nevron.UI.WinForm.Controls
 			this.RefreshCommands();
 
 			// set the Owner property so that the menu picks a Palette
-			m_Menu.m_PaletteOwner = m_Manager.m_MdiParent;
+			m_Menu.m_PaletteOwner = m_Manager.FindForm();
 
 			base.Show (pt);
 		}
@@ -589,7 +589,7 @@ namespace Nevron.UI.WinForm.Controls
 		// ------------------------------------------------------------------------
 		internal void RefreshCommands()
 		{
-			NMdiChild mc = m_Manager.m_MdiClient.ActiveChild;
+			NMdiChild mc = m_Manager.ActiveChild;
 			// With no active child, the commands keep the enabled states from the last refresh.
 			if (mc == null)
 				return;
@@ -634,7 +634,7 @@ namespace Nevron.UI.WinForm.Controls
 			if (m_Manager == null)
 				return;
 
-			NMdiChild mc = m_Manager.m_MdiClient.ActiveChild;
+			NMdiChild mc = m_Manager.ActiveChild;
 			if (mc == null)
 				return;
 

@@ -16,7 +16,7 @@ namespace Nevron.UI.WinForm.Controls
 	/// displayed side by side with the name of the font.
 	/// </summary>
 	[LicenseProvider(typeof(NControlLicenseProvider))]
-	public class NFontComboBox : NComboBox
+	public partial class NFontComboBox : NCommandComboBox
 	{
 		#region Constructors and destructors
 

@@ -82,8 +82,8 @@ namespace Nevron.UI.WinForm.Controls
                 info.m_bTrueType = NGdi32.IsFontTrueType(font);
 				font.Dispose();
 
-				// Keyed by family name; Hashtable.Add throws if two families report the same name.
-				ms_FontTable.Add(name, info);
+				// Keyed by family name; Mono can list one family name twice, and the later one is kept.
+				ms_FontTable[name] = info;
 				// Each family from FontFamily.Families is disposed once its info has been
 				// captured.
 				family.Dispose();

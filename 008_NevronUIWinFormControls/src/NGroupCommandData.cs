@@ -22,7 +22,7 @@ namespace Nevron.UI.WinForm.Controls
 		[NonSerialized]
 		internal ArrayList m_Commands;
 		[NonSerialized]
-		internal NCommandLayoutData m_Layout;
+		internal NQuickShowCommandContainer m_Layout;
 
 		#endregion
 
@@ -31,7 +31,7 @@ namespace Nevron.UI.WinForm.Controls
 		/// <summary>
 		/// Creates a NGroupCommandData instance.
 		/// </summary>
-		public NGroupCommandData(NCommandLayoutData layout)
+		public NGroupCommandData(NQuickShowCommandContainer layout)
 		{
 			m_Size = Size.Empty;
 			m_Commands = new ArrayList();
@@ -111,10 +111,10 @@ namespace Nevron.UI.WinForm.Controls
 			// Groups stack across the wrap direction: earlier groups push this one down in
 			// horizontal layout and right in vertical layout. Their sizes must already be
 			// computed, so groups are arranged in list order.
-			int groupCount = m_Layout.m_GroupsInfo.m_Groups.Count;
+			int groupCount = m_Layout.m_CommandGroups.List.Count;
 			for (int i = 0; i < groupCount; i++)
 			{
-				NGroupCommandData group = (NGroupCommandData) m_Layout.m_GroupsInfo.m_Groups[i];
+				NGroupCommandData group = (NGroupCommandData) m_Layout.m_CommandGroups.List[i];
 				if (group == this)
 					break;
 				else

@@ -311,7 +311,7 @@ namespace Nevron.UI.WinForm.Controls
         {
             // The hovered command's index is passed with a search mode, and -1 means there is no
             // command to move to in that direction.
-            int index = m_Parent.l11I1Ill1.l11Ill1I(CommandState.Hovered, l111Ill11.Default);
+            int index = m_Parent.l11I1Ill1.GetPreviousIndex(CommandState.Hovered, CommandFilter.Default);
             if (index == -1)
                 return;
 
@@ -320,7 +320,7 @@ namespace Nevron.UI.WinForm.Controls
 
         internal override void ProcessRightKey()
         {
-            int index = m_Parent.l11I1Ill1.lI1111II1(CommandState.Hovered, l111Ill11.Default);
+            int index = m_Parent.l11I1Ill1.GetNextIndex(CommandState.Hovered, CommandFilter.Default);
             if (index == -1)
                 return;
 

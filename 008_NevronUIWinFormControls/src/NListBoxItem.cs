@@ -5,7 +5,7 @@ namespace Nevron.UI.WinForm.Controls
 /// deserialization the item must be attached to a list again before it can invalidate or measure.
 /// </summary>
 [System.Serializable]
-public class NListBoxItem : INImageListProvider, System.ICloneable
+public partial class NListBoxItem : INImageListProvider, System.ICloneable
 {
 	#region Private Fields
 	[System.NonSerialized]

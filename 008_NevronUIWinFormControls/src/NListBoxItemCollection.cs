@@ -226,7 +226,7 @@ namespace Nevron.UI.WinForm.Controls
             if (!(m_List is NComboBoxList))
                 return;
 
-			((NComboBoxList)m_List).m_Parent.l111Ill1 = null;
+			((NComboBoxList)m_List).m_Parent.m_SelectedItem = null;
         }
 		
 		/// <summary>

@@ -37,14 +37,14 @@ namespace Nevron.UI.WinForm.Controls
 			this.SetStyle(ControlStyles.ResizeRedraw, true);			
 			
 			// create the document container and add it as a control
-			m_DocumentContainer = new l1l11l1lI1();
+			m_DocumentContainer = new NMdiClientArea();
 			m_DocumentContainer.l1lIll1111 = this;
 			m_DocumentContainer.Dock = DockStyle.Fill;
 			this.Controls.Add(m_DocumentContainer);
 
 			// create the menu
-			m_Menu = new lIl1IIIl();
-			m_Menu.l1IlI1l11 = this;
+			m_Menu = new NSystemMenu();
+			m_Menu.m_Manager = this;
 			// create the sticky manager
 			m_StickyOptions = new NStickyOptions();
 		}
@@ -308,9 +308,9 @@ namespace Nevron.UI.WinForm.Controls
 		#endregion
 
 		[NonSerialized]
-		internal l1l11l1lI1 m_DocumentContainer;
+		internal NMdiClientArea m_DocumentContainer;
 		[NonSerialized]
-		internal lIl1IIIl m_Menu;
+		internal NSystemMenu m_Menu;
 
 		[NonSerialized]
 		internal bool m_HandleDestroyed = false;

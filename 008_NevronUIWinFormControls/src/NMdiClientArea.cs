@@ -10,7 +10,7 @@ using Nevron.Utility;
 namespace Nevron.UI.WinForm.Controls
 {
 	#region Class NMdiClientArea
-	internal class NMdiClientArea:System.Windows.Forms.Control
+	internal partial class NMdiClientArea:System.Windows.Forms.Control
 	{
 		#region Constructors & Destructors
 		//------------------------------------------------
@@ -352,7 +352,7 @@ namespace Nevron.UI.WinForm.Controls
 			//inform the frame window and redraw it
 			if(Parent != null && Parent.IsHandleCreated)
 			{
-				((NMdiFrame)(object)Parent).RedrawFrames();
+				((NMdiChildHost)Parent).RedrawFrames();
 			}
 
 			//end update if the handle is created
@@ -599,11 +599,14 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			get
 			{
-				// Asks the native client for the active child. The result is null if that window
-				// is not an NMdiChild.
-				int hActive = NUser32.SendMessage(Handle, NWin32.WM_MDIGETACTIVE, IntPtr.Zero, IntPtr.Zero);
-
-				return Control.FromHandle((IntPtr)hActive) as NMdiChild;
+				// The active child is the front-most visible NMdiChild of the client area.
+				foreach (Control control in Controls)
+				{
+					NMdiChild child = control as NMdiChild;
+					if (child != null && child.Visible)
+						return child;
+				}
+				return null;
 			}
 		}
 		#endregion
@@ -637,7 +640,7 @@ namespace Nevron.UI.WinForm.Controls
 		internal System.Drawing.Point m_NextChildLocation = System.Drawing.Point.Empty;
 		//------------------------------------------------
 		[NonSerialized]
-		internal NMdiFrame m_Frame;
+		internal NMdiChildHost m_Frame;
 		//------------------------------------------------
 		[NonSerialized]
 		internal INMdiMenuTarget m_MenuTarget;

@@ -12,7 +12,7 @@ namespace Nevron.UI.WinForm.Controls
 
 	[ToolboxItem(false)]
 	[LicenseProvider(typeof(CommandBarsLicenseProvider))]
-	public class NMenuBar : NDockingToolbar, INMdiMenuTarget
+	public partial class NMenuBar : NDockingToolbar, INMdiMenuTarget
 	{
 		#region Fields
 
@@ -304,12 +304,12 @@ namespace Nevron.UI.WinForm.Controls
 		protected internal override void DropOnDock(NToolbarDock dock)
 		{
 			Point pt = dock.PointToClient(Control.MousePosition);
-			NCommandRow newRow = null;
+			DockingToolbarRow newRow = null;
 			switch(dock.Dock)
 			{
 				case DockStyle.Top:
 				case DockStyle.Bottom:
-					newRow = dock.GetRowFromPoint(pt.Y, true);
+					newRow = dock.GetRowAtY(pt.Y, true);
 					break;
 				case DockStyle.Left:
 				case DockStyle.Right:
@@ -319,10 +319,10 @@ namespace Nevron.UI.WinForm.Controls
 
 			if (newRow == null)
 			{
-				newRow = new NCommandRow(dock);
+				newRow = new DockingToolbarRow(dock);
                 if (dock.Rows.Count > 0)
                 {
-                    NCommandRow lastRow = dock.Rows[dock.Rows.Count - 1] as NCommandRow;
+                    DockingToolbarRow lastRow = dock.Rows[dock.Rows.Count - 1] as DockingToolbarRow;
                     // A new row starts at the last row's location, so its placement follows the
                     // existing rows.
                     newRow.m_rcActualBounds.Location = lastRow.m_rcActualBounds.Location;
@@ -330,18 +330,18 @@ namespace Nevron.UI.WinForm.Controls
 				dock.AddRow(newRow);
 			}
 			m_DockStyle = dock.Dock;
-			newRow.m_Layout.lastPoint = pt;
+			newRow.DragState.m_CurrentPoint = pt;
 
 			// An empty row found under the mouse takes the bar as it is. An occupied row gets a
 			// new row inserted at its index, so the menu bar never shares a row.
 			if (newRow.m_Toolbars.Count == 0)
-				m_Manager.m_Toolbars.Move(dock, this, newRow, false);
+				m_Manager.m_Toolbars.DockToolbar(dock, this, newRow, false);
 			else
 			{
 				int ind = dock.Rows.IndexOf(newRow);
-				newRow = new NCommandRow(dock);
+				newRow = new DockingToolbarRow(dock);
 				dock.AddRow(newRow, ind);
-				m_Manager.m_Toolbars.Move(dock, this, newRow, false);
+				m_Manager.m_Toolbars.DockToolbar(dock, this, newRow, false);
 			}
 
 			SetSize();
@@ -491,7 +491,7 @@ namespace Nevron.UI.WinForm.Controls
 			for(int i=0;i<count;i++)
 			{
 				NCommand comm=m_CommandCollection[i];
-				if ( comm.m_eCommandType == CommandType.Mdi )
+				if ( comm.m_eCommandType == CommandMeaning.Mdi )
 					comm.SetLocation(comm.m_State.m_rcActualBounds.Location);
 			}
 		}
@@ -566,7 +566,7 @@ namespace Nevron.UI.WinForm.Controls
 			for(int i=cnt-1;i>=0;i--)
 			{
 				NCommand comm=m_CommandCollection[i];
-				if(comm.m_eCommandType == CommandType.Mdi)
+				if(comm.m_eCommandType == CommandMeaning.Mdi)
 					m_CommandCollection.Remove(comm);
 			}
 			
@@ -628,9 +628,9 @@ namespace Nevron.UI.WinForm.Controls
         internal NMenuBarPendant()
         {
             m_Properties.m_eShowArrowStyle = ShowArrowStyle.Never;
-            m_eCommandType = CommandType.Pendant;
+            m_eCommandType = CommandMeaning.Pendant;
             m_Properties.m_bLargeBitmap = false;
-            m_Properties.m_MdiButtons.SetAll(false);
+            m_Properties.m_EventPermissions.SetAll(false);
             m_Properties.m_bIsOnQuickAccessGroup = false;
             m_bPlacementFixed = true;
             m_bCanBeMoved = true;
@@ -672,7 +672,7 @@ namespace Nevron.UI.WinForm.Controls
         #region OnPaint
         protected internal override void OnPaint(Graphics g)
         {
-           m_Parent.m_Renderer.OnRenderPendantWithoutLargeImandTexts(g, this);
+           m_Parent.m_Renderer.DrawChevron(g, this);
         }
         #endregion
 
@@ -786,13 +786,13 @@ namespace Nevron.UI.WinForm.Controls
         internal void Init()
         {
             m_AddRemoveCommand = new NCommand();
-            m_AddRemoveCommand.m_Properties.m_MdiButtons.SetAll(false);
+            m_AddRemoveCommand.m_Properties.m_EventPermissions.SetAll(false);
             m_AddRemoveCommand.m_Properties.m_sText = "&Add/Remove Commands";
-            m_AddRemoveCommand.m_Properties.m_BeginGroup.m_bHasSides = true;
+            m_AddRemoveCommand.m_Properties.m_bBeginGroup = true;
             m_CommandCollection.Add(m_AddRemoveCommand);
 
             m_HiddenCommands = new NCommand();
-            m_HiddenCommands.m_Properties.m_MdiButtons.SetAll(false);
+            m_HiddenCommands.m_Properties.m_EventPermissions.SetAll(false);
             m_HiddenCommands.m_Properties.m_sText = "&Hidden Commands";
             m_CommandCollection.Add(m_HiddenCommands);
 
@@ -807,7 +807,7 @@ namespace Nevron.UI.WinForm.Controls
         #region AddSystemCommands
         internal void AddSystemCommands()
         {
-            ArrayList arr = m_Parent.m_CommandCollection.GetCommands(CommandType.Default, true);
+            ArrayList arr = m_Parent.m_CommandCollection.GetCommands(CommandMeaning.Default, true);
             
             int cnt = arr.Count;
             
@@ -829,8 +829,8 @@ namespace Nevron.UI.WinForm.Controls
                     newComm.m_Properties.m_Style = CommandStyle.ImageAndText;
                     newComm.m_Properties.m_DropDownBehaviour= DropDownBehaviour.NeverDropDown;
                     newComm.m_Properties.m_bShowCheck = true;
-                    newComm.m_Properties.m_MdiButtons.SetAll(false);
-                    newComm.m_Properties.m_MdiButtons.detach= true;
+                    newComm.m_Properties.m_EventPermissions.SetAll(false);
+                    newComm.m_Properties.m_EventPermissions.m_bFireClick= true;
                     newComm.m_Properties.m_eShowArrowStyle = ShowArrowStyle.Default; 
                     newComm.m_State.m_CurrStyle = CommandStyle.ImageAndText;
                     newComm.m_Properties.m_bAltPaint = false;
@@ -969,7 +969,7 @@ namespace Nevron.UI.WinForm.Controls
                     // is no caption.
                     int w = m_Parent.m_iNonClientRegion - 1;
                     int x =  rt.Width-w;
-                    NCommand caption = m_Parent.m_CommandCollection[CommandType.Caption];
+                    NCommand caption = m_Parent.m_CommandCollection[CommandMeaning.Caption];
                     if (caption != null)
                         x -= caption.m_State.m_rcActualBounds.Width;
                     else x--;
@@ -1095,7 +1095,7 @@ namespace Nevron.UI.WinForm.Controls
         #region UpdateVertical
         internal void UpdateVertical()
         {
-            ArrayList arr = m_Parent.m_CommandCollection.GetCommands(CommandType.Default, true);
+            ArrayList arr = m_Parent.m_CommandCollection.GetCommands(CommandMeaning.Default, true);
             int cnt = arr.Count;
             m_bHasHiddenCommands = false;
             int u = 1;
@@ -1147,7 +1147,7 @@ namespace Nevron.UI.WinForm.Controls
 
         internal void UpdateHorizontal()
         {
-            ArrayList arr = m_Parent.m_CommandCollection.GetCommands(CommandType.Default, true);
+            ArrayList arr = m_Parent.m_CommandCollection.GetCommands(CommandMeaning.Default, true);
             int cnt = arr.Count;
             m_bHasHiddenCommands = false;
             int u = 1;

@@ -11,6 +11,8 @@ namespace Nevron.UI.WinForm.Controls
 	class NMenuLoopHookProvider : l1Ill11I
 	{
 		#region Constructors and Destructor
+		internal System.Collections.ArrayList m_aDestinationHandles = new System.Collections.ArrayList();
+
 		internal NMenuLoopHookProvider(NCommandParent parent)
 		{
 			this.m_Parent = parent;
@@ -100,10 +102,14 @@ namespace Nevron.UI.WinForm.Controls
 			if (!base.PreFilterMessage (ref m))
 				return false;
 
+			// Messages to the windows the owner listed pass through without closing the menu.
+			if (m_aDestinationHandles.Contains(m.HWnd))
+				return false;
+
 			Control target = Control.FromHandle(m.HWnd);
 			
 			// filter out input messages intended for popup windows - ex: DropdownForm in NComboBox
-			if (target is l111II11I)
+			if (target is NPopupWindowBase)
 				return false;
 		
 			if (target == null)

@@ -13,7 +13,7 @@ namespace Nevron.UI.WinForm.Controls
 	//		Holds information about an NMenu's options
 	[Serializable]
 	[TypeConverter(typeof(ExpandableObjectConverter))]
-	public class NMenuOptions : INPropertyPageProvider
+	public partial class NMenuOptions : INPropertyPageProvider
 	{
 		#region Constructors
 		public NMenuOptions()
@@ -175,10 +175,10 @@ namespace Nevron.UI.WinForm.Controls
 			
 				// Recalc the owners primitive
 				if(m_Properties != null && 
-						m_Properties.m_Item != null)
+						m_Properties.m_Owner != null)
 				{
 					// Relayout
-					m_Properties.m_Item.Layout(true, NCommandUpdateInfo.Total);
+					m_Properties.m_Owner.UpdateParent(true, CommandUpdateType.Total);
 				}
 			}
 		}
@@ -205,10 +205,10 @@ namespace Nevron.UI.WinForm.Controls
 			
 				// Recalc the owners primitive
 				if(m_Properties != null && 
-						m_Properties.m_Item != null)
+						m_Properties.m_Owner != null)
 				{
 					// Relayout
-					m_Properties.m_Item.Layout(true, NCommandUpdateInfo.Total);
+					m_Properties.m_Owner.UpdateParent(true, CommandUpdateType.Total);
 				}
 			}
 		}
@@ -235,10 +235,10 @@ namespace Nevron.UI.WinForm.Controls
 			
 				// Recalc the owners primitive
 				if(m_Properties != null && 
-						m_Properties.m_Item != null)
+						m_Properties.m_Owner != null)
 				{
 					// Relayout
-					m_Properties.m_Item.Layout(true, NCommandUpdateInfo.Total);
+					m_Properties.m_Owner.UpdateParent(true, CommandUpdateType.Total);
 				}
 			}
 		}
@@ -345,10 +345,10 @@ namespace Nevron.UI.WinForm.Controls
 
 				// Relayout owner
 				if(m_Properties != null && 
-					m_Properties.m_Item != null)
+					m_Properties.m_Owner != null)
 				{
 					// Relayout
-					m_Properties.m_Item.Layout(true, NCommandUpdateInfo.Total);
+					m_Properties.m_Owner.UpdateParent(true, CommandUpdateType.Total);
 				}
 			}
 		}
@@ -386,10 +386,10 @@ namespace Nevron.UI.WinForm.Controls
 			
 				// Relayout owner
 				if(m_Properties != null && 
-					m_Properties.m_Item != null)
+					m_Properties.m_Owner != null)
 				{
 					// Relayout
-					m_Properties.m_Item.Layout(true, NCommandUpdateInfo.Total);
+					m_Properties.m_Owner.UpdateParent(true, CommandUpdateType.Total);
 				}	
 			}
 		}

@@ -49,7 +49,7 @@ namespace Nevron.UI.WinForm.Controls
 
 		protected override void CreatePaletteCore()
 		{
-			m_Palette = new NMenuPalette();
+			m_Palette = new NUIPalette();
 		}
 
 		protected internal override Rectangle GetImageRect(NCommand comm)

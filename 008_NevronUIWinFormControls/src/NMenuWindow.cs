@@ -10,7 +10,7 @@ namespace Nevron.UI.WinForm.Controls
 {
 	//	Class - NMenuWindow	(client area menu - a popup window with commands inside)
 	[ToolboxItem(false), LicenseProvider(typeof(NLicenseProvider))]
-	public class NMenuWindow : NCommandParent
+	public partial class NMenuWindow : NCommandParent
 	{
 		#region Fields
 
@@ -304,7 +304,7 @@ namespace Nevron.UI.WinForm.Controls
 			}
 
 			// get the biggest command which height that is
-			szMenu.Height = m_Layout.GetBiggerHeight() + 4;
+			szMenu.Height = m_Layout.GetPrefferedSize().Height + 4;
 			Size = szMenu;
 
 			AddTitleBar();

@@ -35,7 +35,7 @@ namespace Nevron.UI.WinForm.Controls
 			borderLight	= Color.FromArgb(185, 201, 239);
 			// The sunken border follows the body element's bounds, so it moves with the layout and
 			// not with the window edge.
-			Rectangle bodyBounds = this.m_Element.l11IlII1ll.Bounds;
+			Rectangle bodyBounds = this.m_Element.m_Content.Bounds;
 			NBorderRenderer.DrawLightSunkenBorder( g, bodyBounds, borderLight, borderDark );
 		}
 		#endregion
@@ -53,22 +53,22 @@ namespace Nevron.UI.WinForm.Controls
 			base.InitializeDefault ();
 
 			// Set after the base defaults so these messenger values replace them.
-			this.lI111111l.All = 2;
-			this.l1lIIIllII.SmoothingMode = System.Drawing.Drawing2D.SmoothingMode.Default;
-			this.l1lI1llIII.l11lIIllI1 = this.lIlllIl1I1.l11lIIllI1 = Color.FromArgb ( 207, 215, 236 );
-			this.l1lI1llIII.l11lI1I111 = this.lIlllIl1I1.l11lI1I111 = Color.FromArgb ( 255, 255, 255 );
-			this.l1lI1llIII.l1lII111lI = this.lIlllIl1I1.l1lII111lI = GradientStyle.Vertical;
-			this.l11llll1ll.l11l1lIII1 = false;
+			this.m_DisplayRectPadding.All = 2;
+			this.m_GraphicsOptions.SmoothingMode = System.Drawing.Drawing2D.SmoothingMode.Default;
+			this.CaptionFill.m_Gradient1 = this.FillSettings.m_Gradient1 = Color.FromArgb ( 207, 215, 236 );
+			this.CaptionFill.m_Gradient2 = this.FillSettings.m_Gradient2 = Color.FromArgb ( 255, 255, 255 );
+			this.CaptionFill.m_GradientStyle = this.FillSettings.m_GradientStyle = GradientStyle.Vertical;
+			this.StrokeSettings.m_Enabled = false;
 
-			this.m_Element.l11II1I.ButtonSize		= new Size(12,12);
-			this.m_Element.l11II1I.Content.TreatAsOneEntity = true;
-			this.m_Element.l11II1I.Content.ContentAlign = ContentAlignment.MiddleLeft;
+			this.m_Element.CaptionBar.ButtonSize		= new Size(12,12);
+			this.m_Element.CaptionBar.Content.TreatAsOneEntity = true;
+			this.m_Element.CaptionBar.Content.ContentAlign = ContentAlignment.MiddleLeft;
 
 			System.Type type			= typeof(NMessengerPopupNotifyWindow);
 			string ResourceNameSpace	= "Nevron.UI.WinForm.Controls.PopupNotify.Images.Messenger";
 			// Child index 1 is cast straight to a caption button; a different child order would
 			// throw here.
-			NCaptionButtonItem button	= (NCaptionButtonItem) this.m_Element.l11II1I.GetChildAt (1);
+			NCaptionButtonItem button	= (NCaptionButtonItem) this.m_Element.CaptionBar.GetChildAt (1);
 			Bitmap image				= NResourceHelper.BitmapFromResource (type, "CloseNormal.PNG", ResourceNameSpace);
 			// Magenta in the resource bitmaps is the transparency key, so each state image is
 			// keyed before use.

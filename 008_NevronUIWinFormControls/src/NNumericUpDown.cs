@@ -83,7 +83,8 @@ namespace Nevron.UI.WinForm.Controls
 		/// </summary>
 		internal void LayoutButtons()
 		{
-			if (Controls.Count == 0)
+			// Mono lays the control out from the base constructor, before the buttons exist.
+			if (Controls.Count == 0 || m_IncButton == null)
 				return;
 
 			Size size = Controls[0].ClientSize;

@@ -257,6 +257,8 @@ namespace Nevron.UI.WinForm.Controls
 				// A new CreateParams is built instead of taking base.CreateParams, so no base
 				// style or extended style carries over.
 				CreateParams createParams = new CreateParams();
+				// Mono's window creation needs a caption where Windows takes none.
+				createParams.Caption = string.Empty;
 				// Set popup window
 				createParams.Style = unchecked((int)0x80000000);
 				int iExStyle = (int)ExtendedWindowStyles.WS_EX_TOOLWINDOW;
@@ -902,7 +904,7 @@ namespace Nevron.UI.WinForm.Controls
 				if(TargetOpacity < 255 && ContainsMouse())
 					SetOpacity(255);
 			}
-			if(!StateFlags[IsVisible])
+			if(StateFlags[IsVisible])
 				OnDisplayed(EventArgs.Empty);
 			// Start the wait timer
 			if(StateFlags[AutoHideEnabled])

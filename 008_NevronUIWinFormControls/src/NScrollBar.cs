@@ -631,6 +631,10 @@ namespace Nevron.UI.WinForm.Controls
 			// Call the base class
 			base.SetBoundsCore (x, y, width, height, specified);
 
+			// Mono calls this from the constructor's Size assignment, before the buttons exist.
+			if (m_FirstBtn == null)
+				return;
+
 			// Update the internal rectangles and the thumb
 			UpdateButtons();
 			UpdateThumb();

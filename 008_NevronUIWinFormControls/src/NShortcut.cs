@@ -18,7 +18,7 @@ namespace Nevron.UI.WinForm.Controls
 	[
 	Serializable,
 	Editor(typeof(NPropertyPageEditor), typeof(UITypeEditor))]
-	public class NShortcut : INPropertyPageProvider, ICloneable
+	public partial class NShortcut : INPropertyPageProvider, ICloneable
 	{
 		#region Constructors & Destructors
 		public NShortcut(Keys key, Keys modifiers)

@@ -5,7 +5,7 @@ namespace Nevron.UI.WinForm.Controls
 	/// sections of the tabcontrol.
 	/// </summary>
 	[System.Serializable]
-	public class NTab : System.IDisposable, System.Runtime.Serialization.ISerializable
+	public partial class NTab : System.IDisposable, System.Runtime.Serialization.ISerializable
 	{
 		#region Fields
 

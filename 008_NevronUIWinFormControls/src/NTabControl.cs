@@ -22,7 +22,7 @@ internal int contentInset;
 internal bool isPainted;
 internal bool useThemeBackground;
 internal bool isDisposing;
-internal TabControlHost tabHost;
+internal NTabStripPanel tabHost;
 internal NTabPageCollection tabPages;
 private static object EventSelectedTabChanged;
 
@@ -44,9 +44,9 @@ contentInset = 1;
 useThemeBackground = false;
 
 // create the tab strip
-tabHost = new TabControlHost(this);
+tabHost = new NTabStripPanel(this);
 // hook to the selected tab changed event of the tabs control
-tabHost.l1l11IIlI1.SelectedTabChanged += new EventHandler(this.TabStrip_SelectedTabChanged);
+tabHost.m_TabStrip.SelectedTabChanged += new EventHandler(this.TabStrip_SelectedTabChanged);
 
 this.Init();
 // create the collection of tab pages
@@ -80,7 +80,7 @@ protected override void OnVisibleChanged(EventArgs e)
 
 	if (this.Visible)
 	{
-		this.tabHost.l1l11IIlI1.Init();
+		this.tabHost.m_TabStrip.Init();
 	}
 	return;
 }
@@ -94,7 +94,7 @@ protected override void InitLayout()
 
 protected override void OnEnabledChanged(EventArgs e)
 {
-	this.tabHost.lII1I1Il();
+	this.tabHost.UpdateLayout();
 	base.OnEnabledChanged(e);
 	return;
 }
@@ -147,7 +147,7 @@ protected override void OnControlAdded(ControlEventArgs e)
 {
 	Control control = e.Control;
 
-	if (control is TabControlHost) return;
+	if (control is NTabStripPanel) return;
 
 	// only NTabPage controls can be added to the control
 	if (!(control is NTabPage))
@@ -205,7 +205,7 @@ protected override void OnPaintBackground(PaintEventArgs e)
 	int part = 10;
 	int state = 1;
 
-	if (tabHost.l1l11IIlI1.l1llll1lIl == TabAlign.Top)
+	if (tabHost.m_TabStrip.TabAlign == TabAlign.Top)
 	{
 		// do not rotate the graphics
 		Nevron.Utility.NUxTheme.DrawThemeBackground(Nevron.Utility.WindowClass.TAB, grfx, part, state, rect);
@@ -221,7 +221,7 @@ protected override void OnPaintBackground(PaintEventArgs e)
 		// save old transform matrix
 		Matrix oldTransform = grfx.Transform;
 		// if TabAlign left then rotate counterclockwise
-		if (tabHost.l1l11IIlI1.l1llll1lIl == TabAlign.Left)
+		if (tabHost.m_TabStrip.TabAlign == TabAlign.Left)
 		{
 			// special translation rect for NO ROTATION
 			rctNoTransRotation = new Rectangle(0, 0, rect.Height, rect.Width);
@@ -233,7 +233,7 @@ protected override void OnPaintBackground(PaintEventArgs e)
 			rotationAndTranslation.Rotate(-90, MatrixOrder.Prepend);
 			// new origin lays to LEFT BOTTOM corner of the rectangle
 		}
-		else if (tabHost.l1l11IIlI1.l1llll1lIl == TabAlign.Right)
+		else if (tabHost.m_TabStrip.TabAlign == TabAlign.Right)
 		{
 			// special translation rect for NO ROTATION
 			rctNoTransRotation = new Rectangle(0, 1, rect.Height, rect.Width);
@@ -245,7 +245,7 @@ protected override void OnPaintBackground(PaintEventArgs e)
 			rotationAndTranslation.Rotate(90, MatrixOrder.Prepend);
 			// new origin lays to RIGHT TOP corner of the rect.
 		}
-		else if (tabHost.l1l11IIlI1.l1llll1lIl == TabAlign.Bottom)
+		else if (tabHost.m_TabStrip.TabAlign == TabAlign.Bottom)
 		{
 			// special translation rect for NO ROTATION
 			rctNoTransRotation = new Rectangle(0, 0, rect.Width, rect.Height);
@@ -285,7 +285,7 @@ protected override void OnPaintBackground(PaintEventArgs e)
 
 protected override void SetBoundsCore(int x, int y, int width, int height, BoundsSpecified specified)
 {
-	int minSize = this.tabHost.l1l11IIlI1.lIl1ll11;
+	int minSize = this.tabHost.m_TabStrip.m_iHeight;
 
 	width = Math.Max(minSize + 20, width);
 	height = Math.Max(minSize + 20, height);
@@ -396,16 +396,16 @@ public void UpdateFrom(object from)
 	NTabControl from_control = from as NTabControl;
 	NControlHelper.CopyControlValues(from_control, this);
 
-	tabHost.l1l11IIlI1.lIlll11I = from_control.TextOrientation;
-	tabHost.l11l1l1 = from_control.HasArrows;
-	tabHost.lIlllI1II = from_control.HasClose;
-	tabHost.l1l11IIlI1.lIIl1I11l = from_control.TabCurveWidth;
+	tabHost.m_TabStrip.TextOrientation = from_control.TextOrientation;
+	tabHost.m_bShowScroll = from_control.HasArrows;
+	tabHost.m_bShowClose = from_control.HasClose;
+	tabHost.m_TabStrip.TabCurveWidth = from_control.TabCurveWidth;
 	
-	tabHost.l1l11IIlI1.lI11l1I1I = from_control.ShowToolTips;
-	tabHost.l1l11IIlI1.l1lI1I11I = from_control.AllowTabReorder;
-	tabHost.l1l11IIlI1.lII1llllI = from_control.HotTrack;
+	tabHost.m_TabStrip.ShowToolTips = from_control.ShowToolTips;
+	tabHost.m_TabStrip.AllowTabReorder = from_control.AllowTabReorder;
+	tabHost.m_TabStrip.HotTrack = from_control.HotTrack;
 
-	tabHost.l1l11IIlI1.lIllIlllI = from_control.ShowFocusRect;
+	tabHost.m_TabStrip.ShowFocusRect = from_control.ShowFocusRect;
 
 	for (int i = 0; i < tabPages.Count; i++)
 	{
@@ -431,7 +431,7 @@ public void UpdateFrom(object from)
 // Virtuals
 protected virtual void OnSelectedTabChanged()
 {
-	NTab currentTab = this.tabHost.l1l11IIlI1.lIlIl11I;
+	NTab currentTab = this.tabHost.m_TabStrip.SelectedTab;
 		
 	if (currentTab == null)
 		return;
@@ -485,13 +485,13 @@ protected internal virtual void Init()
 	contentInset = borderThickness;
 
 	// initialize the tabs
-	this.tabHost.l1l11IIlI1.Init();
+	this.tabHost.m_TabStrip.Init();
 	// redock the tabs strip
-	Size tabStripSize = this.tabHost.l1l11IIlI1.Size;
+	Size tabStripSize = this.tabHost.m_TabStrip.Size;
 
 	this.DockPadding.All = contentInset + 4;
 
-	switch (tabHost.l1l11IIlI1.l1llll1lIl)
+	switch (tabHost.m_TabStrip.TabAlign)
 	{
 	case TabAlign.Top:
 		DockPadding.Top += tabStripSize.Height;
@@ -511,7 +511,7 @@ protected internal virtual void Init()
 		break;
 	}
 
-	tabHost.l1l11IIlI1.Location = new Point(0, 0);
+	tabHost.m_TabStrip.Location = new Point(0, 0);
 
 	this.LayoutTabStrip();
 
@@ -558,11 +558,11 @@ internal void LayoutTabStrip()
 	(!m_Renderer.m_Palette.m_ThemeEnabled);
 
 	// if Multi document offset the strip by the border thickness
-	int effectiveBorder = tabHost.l1l11IIlI1.l1lIIl1I1 == TabStyle.MultiDocument ? contentInset : 0;
+	int effectiveBorder = tabHost.m_TabStrip.TabStyle == TabStyle.MultiDocument ? contentInset : 0;
 
-	Size tabStripSize = tabHost.l1l11IIlI1.Size;
+	Size tabStripSize = tabHost.m_TabStrip.Size;
 
-	switch (tabHost.l1l11IIlI1.l1llll1lIl)
+	switch (tabHost.m_TabStrip.TabAlign)
 	{
 		case TabAlign.Top:
 		{				
@@ -631,7 +631,7 @@ internal void LayoutTabStrip()
 		break;
 	}
 
-	this.tabHost.lII1I1Il();
+	this.tabHost.UpdateLayout();
 	return;
 }
 
@@ -643,11 +643,11 @@ internal void UpdateTabStripColors()
 	Color parentColor;
 	parentColor = this.Parent.BackColor;
 
-	if (tabHost.l1l11IIlI1.l1lIIl1I1 != TabStyle.MultiDocument)
+	if (tabHost.m_TabStrip.TabStyle != TabStyle.MultiDocument)
 	{
 		tabHost.BackColor = parentColor;
-		tabHost.l1l11IIlI1.BackColor = parentColor;
-		tabHost.l1l1Il11ll.BackColor = parentColor;
+		tabHost.m_TabStrip.BackColor = parentColor;
+		tabHost.m_ButtonPanel.BackColor = parentColor;
 	}
 	else
 	{
@@ -657,8 +657,8 @@ internal void UpdateTabStripColors()
 		backgroundColor = System.Windows.Forms.ControlPaint.Light(backgroundColor);
 
 		tabHost.BackColor = backgroundColor;
-		tabHost.l1l11IIlI1.BackColor = backgroundColor;
-		tabHost.l1l1Il11ll.BackColor = backgroundColor;
+		tabHost.m_TabStrip.BackColor = backgroundColor;
+		tabHost.m_ButtonPanel.BackColor = backgroundColor;
 	}
 
 	return;
@@ -682,7 +682,7 @@ internal Rectangle GetContentRectangle()
 
 	// just do not remove the pages because we want to inflate
 	// the -1  in order to redraw the thin border
-	if (tabHost.l1l11IIlI1.l1lIIl1I1 == TabStyle.MultiDocument)
+	if (tabHost.m_TabStrip.TabStyle == TabStyle.MultiDocument)
 	{
 		rect.Width -= 1;
 		rect.Height -= 1;
@@ -694,7 +694,7 @@ internal Rectangle GetContentRectangle()
 
 	int minBorderThickness = (windowsDefaultMode) ? contentInset : contentInset;
 
-	switch (tabHost.l1l11IIlI1.l1llll1lIl)
+	switch (tabHost.m_TabStrip.TabAlign)
 	{
 	case TabAlign.Top:	
 		rect = new Rectangle(0 , tabHost.Bottom - minBorderThickness , Width - 1 , Height - tabHost.Height);
@@ -735,7 +735,7 @@ internal void RemoveTabPage(NTabPage page)
 	if (pageTab == null)
 		return;
 
-	tabHost.l1l11IIlI1.lI11II1l1.Remove(pageTab);
+	tabHost.m_TabStrip.Tabs.Remove(pageTab);
 	page.m_Tab = null;
 
 	// dispose the pageTab
@@ -750,9 +750,9 @@ internal void AddTabPage(NTabPage page)
 	// create NTab for the Page
 	NTab pageTab = new NTab(page);
 	page.m_Tab = pageTab;
-	page.l1IIII1l();
+	page.InitTab();
 
-	tabHost.l1l11IIlI1.lI11II1l1.Add(pageTab);
+	tabHost.m_TabStrip.Tabs.Add(pageTab);
 	this.Init();
 }
 #endregion
@@ -795,15 +795,15 @@ public TabAlign TabAlign
 {
 	get
 	{
-		return tabHost.l1l11IIlI1.l1llll1lIl;
+		return tabHost.m_TabStrip.TabAlign;
 	}
 	set
 	{
-		if (tabHost.l1l11IIlI1.l1llll1lIl == value)
+		if (tabHost.m_TabStrip.TabAlign == value)
 			return;
 			
 		// change the tab align
-		tabHost.l1l11IIlI1.l1llll1lIl = value;
+		tabHost.m_TabStrip.TabAlign = value;
 		this.Init();
 		this.Refresh();
 	}
@@ -817,14 +817,14 @@ public TabStyle TabStyle
 {
 	get
 	{
-		return this.tabHost.l1l11IIlI1.l1lIIl1I1;
+		return this.tabHost.m_TabStrip.TabStyle;
 	}
 	set
 	{
-		if (tabHost.l1l11IIlI1.l1lIIl1I1 == value)
+		if (tabHost.m_TabStrip.TabStyle == value)
 			return;
 
-		this.tabHost.l1l11IIlI1.l1lIIl1I1 = value;
+		this.tabHost.m_TabStrip.TabStyle = value;
 
 		this.Init();
 		UpdateTabStripColors();
@@ -839,15 +839,15 @@ public Nevron.UI.TextOrientation TextOrientation
 {
 	get
 	{
-		return this.tabHost.l1l11IIlI1.lIlll11I;
+		return this.tabHost.m_TabStrip.TextOrientation;
 	}
 	set
 	{
-		if (tabHost.l1l11IIlI1.lIlll11I == value)
+		if (tabHost.m_TabStrip.TextOrientation == value)
 			return;
 		
 		// change the mode
-		tabHost.l1l11IIlI1.lIlll11I = value;
+		tabHost.m_TabStrip.TextOrientation = value;
 		this.Init();
 	}
 }
@@ -860,22 +860,22 @@ public bool HasArrows
 {
 	get
 	{
-		return this.tabHost.l11l1l1;
+		return this.tabHost.m_bShowScroll;
 	}
 	set
 	{
-		if (value == tabHost.l11l1l1)
+		if (value == tabHost.m_bShowScroll)
 			return;
 
-		this.tabHost.l11l1l1 = value;
+		this.tabHost.m_bShowScroll = value;
 
 		// remove the arrow buttons if not needed
 		if (!value)
 		{
-			tabHost.l1l1Il11ll.Controls.Remove(tabHost.lIll1IIII);
-			tabHost.l1l1Il11ll.Controls.Remove(tabHost.lI11l11I);
+			tabHost.m_ButtonPanel.Controls.Remove(tabHost.m_ButtonScrollLeft);
+			tabHost.m_ButtonPanel.Controls.Remove(tabHost.m_ButtonScrollRight);
 		}
-		this.tabHost.lII1I1Il();
+		this.tabHost.UpdateLayout();
 	}
 }
 [
@@ -887,21 +887,21 @@ public bool HasClose
 {
 	get
 	{
-		return this.tabHost.lIlllI1II;
+		return this.tabHost.m_bShowClose;
 	}
 	set
 	{
-		if (value == tabHost.lIlllI1II)
+		if (value == tabHost.m_bShowClose)
 			return;
 
-		this.tabHost.lIlllI1II = value;
+		this.tabHost.m_bShowClose = value;
 
 		// remove the close button if not needed
 		if (!value)
 		{
-			tabHost.l1l1Il11ll.Controls.Remove(tabHost.l11II1I1);
+			tabHost.m_ButtonPanel.Controls.Remove(tabHost.m_ButtonClose);
 		}
-		this.tabHost.lII1I1Il();
+		this.tabHost.UpdateLayout();
 	}
 }
 [
@@ -913,18 +913,18 @@ public int TabHeight
 {
 	get
 	{
-		return tabHost.l1l11IIlI1.lIl1ll11;
+		return tabHost.m_TabStrip.m_iHeight;
 	}
 	set
 	{
-		if (value == tabHost.l1l11IIlI1.lIl1ll11)
+		if (value == tabHost.m_TabStrip.m_iHeight)
 			return;
 
 		if (value < 10)
 			throw new ArgumentException("Minimum tab height is 10 pixels.");
 
-		tabHost.l1l11IIlI1.lIl1ll11 = value;
-		this.tabHost.lI1lllII1 = new Size(value - 4, value - 4);
+		tabHost.m_TabStrip.m_iHeight = value;
+		this.tabHost.m_ButtonSize = new Size(value - 4, value - 4);
 		this.Init();
 		this.tabHost.Refresh();
 	}
@@ -938,17 +938,17 @@ public int TabCurveWidth
 {
 	get
 	{
-		return tabHost.l1l11IIlI1.lIIl1I11l;
+		return tabHost.m_TabStrip.TabCurveWidth;
 	}
 	set
 	{
-		if (value == tabHost.l1l11IIlI1.lIIl1I11l)
+		if (value == tabHost.m_TabStrip.TabCurveWidth)
 			return;
 
-		tabHost.l1l11IIlI1.lIIl1I11l = value;
+		tabHost.m_TabStrip.TabCurveWidth = value;
 
-		if (tabHost.l1l11IIlI1.lI11II1l1.Count > 0)
-			tabHost.l1l11IIlI1.Init();
+		if (tabHost.m_TabStrip.Tabs.Count > 0)
+			tabHost.m_TabStrip.Init();
 
 		tabHost.Refresh();
 	}
@@ -962,11 +962,11 @@ public bool ShowToolTips
 {
 	get
 	{
-		return tabHost.l1l11IIlI1.lI11l1I1I;
+		return tabHost.m_TabStrip.ShowToolTips;
 	}
 	set
 	{
-		tabHost.l1l11IIlI1.lI11l1I1I = value;
+		tabHost.m_TabStrip.ShowToolTips = value;
 	}
 }
 [
@@ -978,12 +978,12 @@ public ImageList ImageList
 {
 	get
 	{
-		return tabHost.l1l11IIlI1.l1Illl1II;
+		return tabHost.m_TabStrip.ImageList;
 	}
 	set
 	{
-		tabHost.l1l11IIlI1.l1Illl1II = value;
-		tabHost.l1l11IIlI1.Init();
+		tabHost.m_TabStrip.ImageList = value;
+		tabHost.m_TabStrip.Init();
 	}
 }
 [Browsable(false),
@@ -992,7 +992,7 @@ public NTabPage SelectedTab
 {
 	get
 	{
-		NTab currentTab = this.tabHost.l1l11IIlI1.lIlIl11I;
+		NTab currentTab = this.tabHost.m_TabStrip.SelectedTab;
 		if (currentTab == null)
 			return null;
 
@@ -1003,7 +1003,7 @@ public NTabPage SelectedTab
 		NTab tabPage = tabPages.FindTab(value);
 
 		if (tabPage != null)
-			this.tabHost.l1l11IIlI1.SetSelected(tabPage);
+			this.tabHost.m_TabStrip.SetSelected(tabPage);
 	}
 }
 [Browsable(false)]
@@ -1011,15 +1011,15 @@ public int SelectedIndex
 {
 	get
 	{
-		return this.tabHost.l1l11IIlI1.lI11II1l1.IndexOf(this.tabHost.l1l11IIlI1.lIlIl11I);
+		return this.tabHost.m_TabStrip.Tabs.IndexOf(this.tabHost.m_TabStrip.SelectedTab);
 	}
 	set
 	{
-		if (value < 0 || value > tabHost.l1l11IIlI1.lI11II1l1.Count - 1)
+		if (value < 0 || value > tabHost.m_TabStrip.Tabs.Count - 1)
 			return;
 
-		NTab pageTab = this.tabHost.l1l11IIlI1.lI11II1l1[value];
-		this.tabHost.l1l11IIlI1.SetSelected(pageTab);
+		NTab pageTab = this.tabHost.m_TabStrip.Tabs[value];
+		this.tabHost.m_TabStrip.SetSelected(pageTab);
 	}
 }
 [
@@ -1031,11 +1031,11 @@ public bool AllowTabReorder
 {
 	get
 	{
-		return tabHost.l1l11IIlI1.l1lI1I11I;
+		return tabHost.m_TabStrip.AllowTabReorder;
 	}
 	set
 	{
-		tabHost.l1l11IIlI1.l1lI1I11I = value;
+		tabHost.m_TabStrip.AllowTabReorder = value;
 	}
 }
 [
@@ -1047,11 +1047,11 @@ public bool HotTrack
 {
 	get
 	{
-		return tabHost.l1l11IIlI1.lII1llllI;
+		return tabHost.m_TabStrip.HotTrack;
 	}
 	set
 	{
-		tabHost.l1l11IIlI1.lII1llllI = value;
+		tabHost.m_TabStrip.HotTrack = value;
 	}
 }
 [
@@ -1063,11 +1063,11 @@ public bool ShowFocusRect
 {
 	get
 	{
-		return tabHost.l1l11IIlI1.lIllIlllI;
+		return tabHost.m_TabStrip.ShowFocusRect;
 	}
 	set
 	{
-		tabHost.l1l11IIlI1.lIllIlllI = value;
+		tabHost.m_TabStrip.ShowFocusRect = value;
 		this.Refresh();
 	}
 }
@@ -1117,11 +1117,11 @@ public bool Selectable
 {
 	get
 	{
-		return this.tabHost.l1l11IIlI1.l111IIIll;
+		return this.tabHost.m_TabStrip.Selectable;
 	}
 	set
 	{
-		this.tabHost.l1l11IIlI1.Selectable = value;
+		this.tabHost.m_TabStrip.Selectable = value;
 	}
 }
 [

@@ -32,7 +32,7 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			NTabControl tab = m_Parent as NTabControl;
 
-			Rectangle borderRect = tab.GetParentBorderRect();
+			Rectangle borderRect = tab.GetContentRectangle();
 
 			g.SetClip(tab.ClientRectangle);
 
@@ -65,7 +65,7 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			get
 			{
-				return ((NTabControl)m_Parent).GetParentBorderRect();
+				return ((NTabControl)m_Parent).GetContentRectangle();
 			}
 		}
 

@@ -127,7 +127,7 @@ namespace Nevron.UI.WinForm.Controls
 				}
 				// This cast assumes the parent is an NTabControl; any other parent throws
 				// InvalidCastException here.
-				return ((NTabControl)Parent).m_TabPageManager.m_NTabControlImageList.m_Images;
+				return ((NTabControl)Parent).ImageList;
 			}
 			set
 			{
@@ -148,7 +148,7 @@ namespace Nevron.UI.WinForm.Controls
 			}
 
 			// only if xp themes are enabled and the tab control asks for it
-			if (!tabControl.m_Renderer.m_Palette.IsXPThemeEnabled || !tabControl.RenderTabAfterPage)
+			if (!tabControl.m_Renderer.m_Palette.IsXPThemeEnabled || !tabControl.DrawThemeBackground)
 			{
 				base.OnPaintBackground (e);
 				return;

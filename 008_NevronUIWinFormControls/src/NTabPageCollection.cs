@@ -114,10 +114,10 @@ namespace Nevron.UI.WinForm.Controls
 		/// </summary>
 		internal NTab FindTab(NTabPage page)
 		{
-			int nCount = OwnerTabControl.tabHost._Tabs.List.Count;
+			int nCount = OwnerTabControl.tabHost.m_TabStrip.Tabs.Count;
 			for (int i = 0; i < nCount; i++)
 			{
-				NTab tab = OwnerTabControl.tabHost._Tabs.List[i];
+				NTab tab = OwnerTabControl.tabHost.m_TabStrip.Tabs[i];
 				NTabPage pageFromTab = (NTabPage)tab.m_Object;
 				if (pageFromTab == page)
 				{

@@ -19,7 +19,7 @@ namespace Nevron.UI.WinForm.Controls
 	[ToolboxBitmap (typeof(NTabStrip), "Resources.ToolboxBitmaps.NTabStrip.bmp")]
 	[Designer(typeof(TabStripDesigner))]
 	[LicenseProvider(typeof(NControlLP))]
-	public class NTabStrip: System.Windows.Forms.Control, INRendererProvider, INPaletteProvider, INSuspendable
+	public partial class NTabStrip: System.Windows.Forms.Control, INRendererProvider, INPaletteProvider, INSuspendable
 	{	
 		#region Constuctors
 
@@ -81,7 +81,7 @@ namespace Nevron.UI.WinForm.Controls
 		}
 
 		// constructor
-		public NTabStrip(NTabStripHost ctrl) : this()
+		public NTabStrip(NTabStripPanel ctrl) : this()
 		{
 			Parent = ctrl;
 		}
@@ -782,7 +782,7 @@ namespace Nevron.UI.WinForm.Controls
 				else
 					strip.Width = current.Width;
 				
-				strip.Height = m_Layout.m_iHeight + totalWidth;
+				strip.Height = m_Layout.m_iMaxTabHeight + totalWidth;
 				break;
 		
 				case TabAlign.Bottom:
@@ -794,11 +794,11 @@ namespace Nevron.UI.WinForm.Controls
 				else
 					strip.Width = current.Width;
 				
-				strip.Height = m_Layout.m_iHeight + totalWidth + 1;
+				strip.Height = m_Layout.m_iMaxTabHeight + totalWidth + 1;
 				break;
 		
 				case TabAlign.Left:
-				strip.Width = m_Layout.m_iMaxWidth + totalWidth;
+				strip.Width = m_Layout.m_iMaxTabWidth + totalWidth;
 				
 				if (m_bAutoSize)
 				{
@@ -811,7 +811,7 @@ namespace Nevron.UI.WinForm.Controls
 				break;
 		
 				case TabAlign.Right:
-				strip.Width = m_Layout.m_iMaxWidth + totalWidth + 1;
+				strip.Width = m_Layout.m_iMaxTabWidth + totalWidth + 1;
 				if (m_bAutoSize)
 				{
 					Size size = m_Layout.GetPrefferedTabsSize();
@@ -881,7 +881,7 @@ namespace Nevron.UI.WinForm.Controls
 			{
 				Measure();
 				if (m_FitMode == TabFitMode.Shrink)
-					m_Layout.ResetShrinkMode();
+					m_Layout.ShrinkTabs();
 				m_Layout.Layout();
 			}
 
@@ -920,7 +920,7 @@ namespace Nevron.UI.WinForm.Controls
 			if (m_bHotTrack)
 				m_Tabs.SetHovered(tab);
 			
-			if (tab.m_ToolTip == null || tab.m_ToolTip.Length == 0)
+			if (!m_bShowToolTips || tab.m_ToolTip == null || tab.m_ToolTip.Length == 0)
 				return;
 			
 			// A visible tooltip is not replaced, so its text changes only after it is removed.
@@ -1091,7 +1091,7 @@ namespace Nevron.UI.WinForm.Controls
 			{
 				case TabAlign.Top:
 				case TabAlign.Bottom:
-				iTabsRectWidth = m_Layout.m_iHeight;
+				iTabsRectWidth = m_Layout.m_iMaxTabHeight;
 				height = iTabsRectWidth + totalWidth;
 
 				height = Math.Max(height, s_iMinSize);
@@ -1100,7 +1100,7 @@ namespace Nevron.UI.WinForm.Controls
 				
 				case TabAlign.Left:
 				case TabAlign.Right:
-				iTabsRectWidth = m_Layout.m_iMaxWidth;
+				iTabsRectWidth = m_Layout.m_iMaxTabWidth;
 				width = iTabsRectWidth + totalWidth;
 
 				width = Math.Max(width, s_iMinSize);
@@ -1401,7 +1401,7 @@ namespace Nevron.UI.WinForm.Controls
 		/// </summary>
 		internal Rectangle GetClientRectangle()
 		{
-			NTabStripHost ctrl = Parent as NTabStripHost;
+			NTabStripPanel ctrl = Parent as NTabStripPanel;
 			int x = 0;
 			int y = 0;
 			int cx = 0;
@@ -1412,9 +1412,9 @@ namespace Nevron.UI.WinForm.Controls
 
 			// The host's button area width is taken off the visible width. A negative Left,
 			// meaning the strip is scrolled, is added back so the rectangle stays in the visible
-			// area. This assumes Parent is an NTabStripHost.
-			int scrollCX = ctrl.m_VerScroll.Visible == true ? ctrl.m_VerScroll.Width : 0;
-			int scrollCY = ctrl.m_VerScroll.Visible == true ? ctrl.m_VerScroll.Height : 0;
+			// area. This assumes Parent is an NTabStripPanel.
+			int scrollCX = ctrl.m_ButtonPanel.Visible == true ? ctrl.m_ButtonPanel.Width : 0;
+			int scrollCY = ctrl.m_ButtonPanel.Visible == true ? ctrl.m_ButtonPanel.Height : 0;
 
 			switch (m_TabAlign)
 			{
@@ -1449,7 +1449,7 @@ namespace Nevron.UI.WinForm.Controls
 		#region PreferredSizeWithScrol
 		internal Size PreferredSizeWithScrol()
 		{
-			Size psize = m_Layout.m_PreferredSize;
+			Size psize = m_Layout.m_Size;
 			int count = m_Tabs.Count;
 
 			switch (m_TabAlign)
@@ -1492,7 +1492,7 @@ namespace Nevron.UI.WinForm.Controls
 			g.Dispose();
 
 			if (m_FitMode == TabFitMode.Shrink)
-				m_Layout.ResetShrinkMode();
+				m_Layout.ShrinkTabs();
 
 			m_Layout.Layout();
 
@@ -1507,8 +1507,8 @@ namespace Nevron.UI.WinForm.Controls
 
 			// The host is told so that it can refresh its own state after the strip has been
 			// rebuilt.
-			if (Parent is NTabStripHost)
-				((NTabStripHost)Parent).UpdateState ();
+			if (Parent is NTabStripPanel)
+				((NTabStripPanel)Parent).UpdateButtonStates ();
 		}
 		#endregion
 
@@ -1535,8 +1535,8 @@ namespace Nevron.UI.WinForm.Controls
 
 			// Text is always measured horizontally, whatever direction flag an earlier draw left
 			// on the shared format.
-			renderer.m_DefaultStringFormat.FormatFlags &= ~StringFormatFlags.DirectionVertical;
-			NMeasureStringInfo info = new NMeasureStringInfo(g, Font, renderer.m_DefaultStringFormat);
+			renderer.m_StringFormat.FormatFlags &= ~StringFormatFlags.DirectionVertical;
+			NMeasureStringInfo info = new NMeasureStringInfo(g, Font, renderer.m_StringFormat);
             
 			if (m_SelectedFont != null && ShouldUseSelectedFont(true))
 				info.SelectedFont = m_SelectedFont;
@@ -1581,7 +1581,7 @@ namespace Nevron.UI.WinForm.Controls
 			ti.TextVisibility = m_iTextVisibility;
 
 			m_Layout.SetTabInfo (ti);
-			m_Layout.m_VerScrollInfo.NewSize = Size;
+			m_Layout.m_ResizeInfo.NewSize = Size;
 		}
 		#endregion
 

@@ -9,10 +9,10 @@ namespace Nevron.UI.WinForm.Controls
 	[System.ComponentModel.EditorBrowsable(System.ComponentModel.EditorBrowsableState.Never)]
 	public class NTabStripPanel : System.Windows.Forms.Panel
 	{
-		internal lI1lIIlI m_TabStrip;
-		internal l111l1II m_ButtonClose;
-		internal l111l1II m_ButtonScrollLeft;
-		internal l111l1II m_ButtonScrollRight;
+		internal NTabStrip m_TabStrip;
+		internal NTabArrowButton m_ButtonClose;
+		internal NTabArrowButton m_ButtonScrollLeft;
+		internal NTabArrowButton m_ButtonScrollRight;
 		internal NContainerPanel m_ButtonPanel;
 		internal bool m_bShowClose;		
 		internal bool m_bShowScroll;
@@ -52,7 +52,7 @@ namespace Nevron.UI.WinForm.Controls
 		/// </summary>
 		protected override void SetBoundsCore(int x, int y, int width, int height, System.Windows.Forms.BoundsSpecified specified)
 		{
-			TabAlign tabAlign	= m_TabStrip.l1llll1lIl;
+			TabAlign tabAlign	= m_TabStrip.TabAlign;
 
 			switch(tabAlign)
 			{
@@ -122,7 +122,7 @@ namespace Nevron.UI.WinForm.Controls
 				// it after this paint sees the last color set here.
 				System.Drawing.Pen			pen				= renderer.m_Pen;
 
-				switch(m_TabStrip.l1llll1lIl)
+				switch(m_TabStrip.TabAlign)
 				{
 					case TabAlign.Top:
 						pen.Color = ControlDark;
@@ -179,7 +179,7 @@ namespace Nevron.UI.WinForm.Controls
 				return;
 			}
 
-			switch(m_TabStrip.l1llll1lIl)
+			switch(m_TabStrip.TabAlign)
 			{
 				case TabAlign.Top:
 				case TabAlign.Bottom:
@@ -205,7 +205,7 @@ namespace Nevron.UI.WinForm.Controls
 
 		internal void CreateTabStrip()
 		{
-			m_TabStrip				= new lI1lIIlI();
+			m_TabStrip				= new NTabStrip();
 			m_TabStrip.Location	= new System.Drawing.Point(0, 0);
 			m_TabStrip.BackColor	= System.Drawing.Color.Transparent;
 			m_TabStrip.Parent=this;
@@ -235,10 +235,10 @@ namespace Nevron.UI.WinForm.Controls
 			m_ButtonPanel.Dock						= System.Windows.Forms.DockStyle.None;
 			m_ButtonPanel.BringToFront();
 			
-			m_ButtonClose			= new l111l1II(l1l1111I.Close);
-			m_ButtonScrollLeft			= new l111l1II(l1l1111I.LeftScroll);
+			m_ButtonClose			= new NTabArrowButton(TabArrowbuttonType.Close);
+			m_ButtonScrollLeft			= new NTabArrowButton(TabArrowbuttonType.LeftScroll);
 			m_ButtonScrollLeft.Parent	= m_ButtonPanel ;
-			m_ButtonScrollRight			= new l111l1II(l1l1111I.RightScroll);
+			m_ButtonScrollRight			= new NTabArrowButton(TabArrowbuttonType.RightScroll);
 			m_ButtonScrollRight.Parent	= m_ButtonPanel;
 			
 			m_ButtonClose.Click	+= new System.EventHandler(ButtonClose_Click);
@@ -253,7 +253,7 @@ namespace Nevron.UI.WinForm.Controls
 		/// </summary>
 		internal void UpdateButtonPanel()
 		{
-			TabAlign tabAlign					= m_TabStrip.l1llll1lIl;
+			TabAlign tabAlign					= m_TabStrip.TabAlign;
 
 			int buttonCount						= 0;			
 			// A button, once attached, is never detached here, so turning a flag off later changes
@@ -347,7 +347,7 @@ namespace Nevron.UI.WinForm.Controls
 		/// </summary>
 		internal void UpdateButtons()
 		{
-			TabAlign tabAlign					= m_TabStrip.l1llll1lIl;
+			TabAlign tabAlign					= m_TabStrip.TabAlign;
 			System.Drawing.Point	location;
 			int centerX;
 			int centerY;
@@ -394,7 +394,7 @@ namespace Nevron.UI.WinForm.Controls
 		}
 		internal void UpdateButtonStates()
 		{
-			TabAlign tabAlign					= m_TabStrip.l1llll1lIl;
+			TabAlign tabAlign					= m_TabStrip.TabAlign;
 			switch(tabAlign)
 			{
 				case TabAlign.Top:
@@ -415,13 +415,13 @@ namespace Nevron.UI.WinForm.Controls
 
 			// Close is disabled when the strip has no tabs, so the click handler is never reached
 			// with an empty list.
-			m_ButtonClose.Enabled			= (m_TabStrip.lI11II1l1.Count > 0);
+			m_ButtonClose.Enabled			= (m_TabStrip.Tabs.Count > 0);
 			
 			m_ButtonPanel.Visible		= ShouldShowButtons();
 		}
 		internal void UpdateTabStripSize()
 		{
-			TabAlign tabAlign					= m_TabStrip.l1llll1lIl;
+			TabAlign tabAlign					= m_TabStrip.TabAlign;
 
 			switch(tabAlign)
 			{
@@ -449,7 +449,7 @@ namespace Nevron.UI.WinForm.Controls
 				return false;
 			}
 
-			switch(m_TabStrip.l1lIIl1I1)
+			switch(m_TabStrip.TabStyle)
 			{
 				case TabStyle.MultiDocument:
 					return true;
@@ -467,7 +467,7 @@ namespace Nevron.UI.WinForm.Controls
 					return false;
 				}
 
-				switch(m_TabStrip.l1llll1lIl)
+				switch(m_TabStrip.TabAlign)
 				{
 					case TabAlign.Top:
 					case TabAlign.Bottom:
@@ -512,14 +512,14 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			System.Drawing.Rectangle		rect = tab.m_Bounds;
 
-			System.Drawing.Rectangle		screen = m_TabStrip.l111ll();
+			System.Drawing.Rectangle		screen = m_TabStrip.GetClientRectangle();
 			if(screen.Contains(rect))
 			{
 				return;
 			}
 
 			int first = m_TabStrip.m_iFirstTabOffset + 2;
-			switch(m_TabStrip.l1llll1lIl)
+			switch(m_TabStrip.TabAlign)
 			{
 				case TabAlign.Top:
 				case TabAlign.Bottom:
@@ -556,18 +556,18 @@ namespace Nevron.UI.WinForm.Controls
 		/// </summary>
 		protected virtual void ButtonClose_Click(object sender, System.EventArgs e)
 		{
-			NTab tab				= m_TabStrip.lIlIl11I;
+			NTab tab				= m_TabStrip.SelectedTab;
 			NTabControl tabControl	= Parent as NTabControl;
 
-			int index				= m_TabStrip.lI11II1l1.IndexOf(tab);
+			int index				= m_TabStrip.Tabs.IndexOf(tab);
 			NTabPage page			= tab.m_Param as NTabPage;
 
 			tabControl.Controls.Remove(page);
 			
-			index = System.Math.Min(m_TabStrip.lI11II1l1.Count - 1, index);
-			if(m_TabStrip.lI11II1l1.Count > 0)
+			index = System.Math.Min(m_TabStrip.Tabs.Count - 1, index);
+			if(m_TabStrip.Tabs.Count > 0)
 			{
-				m_TabStrip.SetSelected(m_TabStrip.lI11II1l1[index]);
+				m_TabStrip.SetSelected(m_TabStrip.Tabs[index]);
 			}
 		}
         /// <summary>
@@ -577,7 +577,7 @@ namespace Nevron.UI.WinForm.Controls
         protected virtual void ButtonScrollLeft_Click(object sender, System.EventArgs e)
 		{
 			int offset = m_iScrollStep;
-			TabAlign tabAlign = m_TabStrip.l1llll1lIl;
+			TabAlign tabAlign = m_TabStrip.TabAlign;
 
 			switch(tabAlign)
 			{
@@ -610,7 +610,7 @@ namespace Nevron.UI.WinForm.Controls
 		protected virtual void ButtonScrollRight_Click(object sender, System.EventArgs e)
 		{			
 			int offset = m_iScrollStep;
-			TabAlign tabAlign = m_TabStrip.l1llll1lIl;
+			TabAlign tabAlign = m_TabStrip.TabAlign;
 
 			switch(tabAlign)
 			{

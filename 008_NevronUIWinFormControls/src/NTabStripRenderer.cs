@@ -25,10 +25,10 @@ namespace Nevron.UI.WinForm.Controls
 		static int c_TextMinSize = 1;
 		public NTabStripRenderer()
 		{
-			this.m_TabTextFormat.Alignment = StringAlignment.Center;
-			this.m_TabTextFormat.LineAlignment = StringAlignment.Center;
-			this.m_TabTextFormat.Trimming = StringTrimming.EllipsisCharacter;
-			this.m_TabTextFormat.FormatFlags = StringFormatFlags.NoWrap;
+			this.m_StringFormat.Alignment = StringAlignment.Center;
+			this.m_StringFormat.LineAlignment = StringAlignment.Center;
+			this.m_StringFormat.Trimming = StringTrimming.EllipsisCharacter;
+			this.m_StringFormat.FormatFlags = StringFormatFlags.NoWrap;
 
 			m_fBrushAngle			= 0;
 			m_TabBounds				= Rectangle.Empty;
@@ -40,7 +40,7 @@ namespace Nevron.UI.WinForm.Controls
 		/// </summary>
 		protected override void CreatePaletteCore()
 		{
-			m_Palette = new NTabControlPalette();
+			m_Palette = new NUIPalette();
 		}
 
 		/// <summary>
@@ -73,11 +73,11 @@ namespace Nevron.UI.WinForm.Controls
 							// For top and bottom tabs, Auto means horizontal text, so the vertical
 							// flag is cleared; otherwise it would linger from a tab drawn earlier
 							// on a side edge.
-							this.m_TabTextFormat.FormatFlags&= ~StringFormatFlags.DirectionVertical; 
+							this.m_StringFormat.FormatFlags&= ~StringFormatFlags.DirectionVertical; 
 							break;
 						case TextOrientation.Vertical90:
 						case TextOrientation.Vertical270:
-							this.m_TabTextFormat.FormatFlags |= StringFormatFlags.DirectionVertical; 
+							this.m_StringFormat.FormatFlags |= StringFormatFlags.DirectionVertical; 
 							break;
 					}
 					// The gradient angle follows the strip edge so the gradient runs toward the
@@ -95,10 +95,10 @@ namespace Nevron.UI.WinForm.Controls
 						case TextOrientation.Automatic:
 						case TextOrientation.Vertical90:
 						case TextOrientation.Vertical270:
-							this.m_TabTextFormat.FormatFlags |= StringFormatFlags.DirectionVertical; 
+							this.m_StringFormat.FormatFlags |= StringFormatFlags.DirectionVertical; 
 							break;
 						case TextOrientation.Horizontal:
-							this.m_TabTextFormat.FormatFlags &= ~StringFormatFlags.DirectionVertical; 
+							this.m_StringFormat.FormatFlags &= ~StringFormatFlags.DirectionVertical; 
 							break;
 					}
 					this.m_fBrushAngle = 
@@ -1527,7 +1527,7 @@ namespace Nevron.UI.WinForm.Controls
 				if(oTabCtrl == null)
 					return;
 
-				nAlign			= oTabCtrl.m_TabStrip.m_TabStripInfo.m_TabAlign;
+				nAlign			= oTabCtrl.tabHost.m_TabStrip.m_TabAlign;
 			}
 
 

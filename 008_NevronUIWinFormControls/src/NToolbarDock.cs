@@ -14,9 +14,9 @@ namespace Nevron.UI.WinForm.Controls
 		/// total extent.
 		/// </summary>
 		[ToolboxItem( false )]
-	[DesignerSerializer(typeof(NDummySerializer), typeof(System.ComponentModel.Design.Serialization.CodeDomSerializer))]
+	[System.ComponentModel.Design.Serialization.DesignerSerializer(typeof(NDummySerializer), typeof(System.ComponentModel.Design.Serialization.CodeDomSerializer))]
 	[LicenseProvider(typeof(l11IIIII))]
-	public class NToolbarDock : NDockBase
+	public partial class NToolbarDock : NDockBase
 	{
 				#region Constructors
 		public NToolbarDock( NCommandBarsManager manager ) : this()
@@ -47,7 +47,7 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			// Unless the manager's flag is set, only the child controls are cleared; timer and
 			// rows stay undisposed.
-			if( !lI1l1IlII.l11l11lllI )
+			if( !lI1l1IlII.m_bDisposing )
 			{
 				Controls.Clear();
 				base.Dispose( disposing );
@@ -66,7 +66,7 @@ namespace Nevron.UI.WinForm.Controls
 				// indices.
 				for( int i = lIII1lIl.Count - 1 ; i >= 0 ; i-- )
 				{
-					l1llIl11Il tr = (l1llIl11Il)lIII1lIl[i];
+					DockingToolbarRow tr = (DockingToolbarRow)lIII1lIl[i];
 					tr.Dispose();
 				}				
 			}
@@ -309,28 +309,28 @@ namespace Nevron.UI.WinForm.Controls
 		internal void lI11lllI1()
 		{
 			int count   = lIII1lIl.Count;
-			l1llIl11Il tr  = null;
+			DockingToolbarRow tr  = null;
 
 			for( int i = 0 ; i < count ; i++ )
 			{
-				tr = (l1llIl11Il)lIII1lIl[i];
+				tr = (DockingToolbarRow)lIII1lIl[i];
 				tr.m_Layout.PerformLayout();
 			}
 		}
 		internal void l1l1llll()
 		{
 			int count   = lIII1lIl.Count;
-			l1llIl11Il tr  = null;
+			DockingToolbarRow tr  = null;
 
 			// Walks backward so removing empty rows does not skip the next one.
 			for( int i = count - 1 ; i >= 0 ; i-- )
 			{
-				tr = (l1llIl11Il)lIII1lIl[i];
+				tr = (DockingToolbarRow)lIII1lIl[i];
 				if ( tr.l1ll1l11II.Count == 0 )
 					lIII1lIl.Remove( tr );
 			}
 		}
-		protected virtual void ArrangeRows( bool layoutRows )
+		protected internal virtual void ArrangeRows( bool layoutRows )
 		{
 			if ( l1IllII1l != 0 )
 				return;
@@ -339,20 +339,20 @@ namespace Nevron.UI.WinForm.Controls
 			int totalWidth  = 0;
 			int totalHeight = 0;
 
-			l1llIl11Il row		= null;
-			l1llIl11Il prevRow	= null;
+			DockingToolbarRow row		= null;
+			DockingToolbarRow prevRow	= null;
 
 			int count             = lIII1lIl.Count;
 	
 			for(int i = 0 ; i < count ; i++ )
 			{
-				row = lIII1lIl[i] as l1llIl11Il;
+				row = lIII1lIl[i] as DockingToolbarRow;
 				if ( row.l11l11lllI )
 					continue;
 				// Each row starts where the previous one ends: below it when docked top or bottom,
 				// to its right when docked left or right.
 				if ( i > 0 )
-					prevRow = lIII1lIl[i - 1] as l1llIl11Il;
+					prevRow = lIII1lIl[i - 1] as DockingToolbarRow;
 
 				if(layoutRows)
 				{
@@ -447,14 +447,14 @@ namespace Nevron.UI.WinForm.Controls
 
 		protected internal virtual Size GetPrefferedSize( Size newSize )
 		{
-			l1llIl11Il tr;
+			DockingToolbarRow tr;
 			Size prefferedSize	= Size.Empty;
 
 			int count = lIII1lIl.Count;
 	
 			for(int i = 0 ; i < count ; i++ )
 			{
-				tr = (l1llIl11Il)lIII1lIl[i];
+				tr = (DockingToolbarRow)lIII1lIl[i];
 				tr.SetSize( newSize );
 
 				switch( Dock  )
@@ -479,7 +479,7 @@ namespace Nevron.UI.WinForm.Controls
 			}
 			return prefferedSize;
 		}
-		internal void l1I1I1l1l( l1llIl11Il index, l1llIl11Il with )
+		internal void l1I1I1l1l( DockingToolbarRow index, DockingToolbarRow with )
 		{
 			if ( index == null || with == null )
 				return;
@@ -494,9 +494,9 @@ namespace Nevron.UI.WinForm.Controls
 
 			ArrangeRows( false );
 		}
-		internal l1llIl11Il lI1l1IIII( Point pt ) 
+		internal DockingToolbarRow lI1l1IIII( Point pt ) 
 		{
-			foreach( l1llIl11Il row in lIII1lIl )
+			foreach( DockingToolbarRow row in lIII1lIl )
 			{
 				if ( row.l11lllIl1l.Contains(pt) )
 					return row;
@@ -504,20 +504,20 @@ namespace Nevron.UI.WinForm.Controls
 
 			return null;
 		}
-		internal l1llIl11Il lIl11llI1( int y, bool createNew )
+		internal DockingToolbarRow lIl11llI1( int y, bool createNew )
 		{
-			l1llIl11Il row;
-			l1llIl11Il last;
+			DockingToolbarRow row;
+			DockingToolbarRow last;
 			// A point below the area makes a new last row, above it a new first one, each starting
 			// at its neighbour's location; otherwise the covering row or null.
 			if ( y > Height )
 			{
 				if ( createNew )
 				{
-					row = new l1llIl11Il( this );
+					row = new DockingToolbarRow( this );
 					if ( lIII1lIl.Count > 0 )
 					{
-						last = (l1llIl11Il) lIII1lIl[lIII1lIl.Count - 1];
+						last = (DockingToolbarRow) lIII1lIl[lIII1lIl.Count - 1];
 						row.l11lllIl1l.Location = last.l11lllIl1l.Location;
 					}
 					AddRow( row );
@@ -525,15 +525,15 @@ namespace Nevron.UI.WinForm.Controls
 				}
 			}
 
-			l1llIl11Il first;
+			DockingToolbarRow first;
 			if ( y < 0 )
 			{
 				if ( createNew )
 				{
-					row = new l1llIl11Il( this );
+					row = new DockingToolbarRow( this );
 					if ( lIII1lIl.Count > 0 )
 					{
-						first = (l1llIl11Il) lIII1lIl[0];
+						first = (DockingToolbarRow) lIII1lIl[0];
 						row.l11lllIl1l.Location = first.l11lllIl1l.Location;
 					}
 					AddRow( row, 0 );
@@ -541,7 +541,7 @@ namespace Nevron.UI.WinForm.Controls
 				}			
 			}
 
-			foreach( l1llIl11Il tr in lIII1lIl )
+			foreach( DockingToolbarRow tr in lIII1lIl )
 			{
 				Rectangle r = tr.l11lllIl1l;
 				// Bounds are inclusive, so on a shared edge the earlier row wins.
@@ -551,17 +551,17 @@ namespace Nevron.UI.WinForm.Controls
 
 			return null;
 		}
-		internal l1llIl11Il lI11Il1lI( int x, bool createNew )
+		internal DockingToolbarRow lI11Il1lI( int x, bool createNew )
 		{
-			l1llIl11Il row;
+			DockingToolbarRow row;
 			if ( x > Width )
 			{
 				if ( createNew )
 				{
-					row = new l1llIl11Il(this);
+					row = new DockingToolbarRow(this);
 					if ( lIII1lIl.Count > 0 )
 					{
-						l1llIl11Il last = lIII1lIl[lIII1lIl.Count - 1] as l1llIl11Il;
+						DockingToolbarRow last = lIII1lIl[lIII1lIl.Count - 1] as DockingToolbarRow;
 						row.l11lllIl1l.Location = last.l11lllIl1l.Location;
 					}
 					AddRow( row );
@@ -573,10 +573,10 @@ namespace Nevron.UI.WinForm.Controls
 			{
 				if ( createNew )
 				{
-					row = new l1llIl11Il(this);
+					row = new DockingToolbarRow(this);
 					if ( lIII1lIl.Count > 0 )
 					{
-						l1llIl11Il first = lIII1lIl[0] as l1llIl11Il;
+						DockingToolbarRow first = lIII1lIl[0] as DockingToolbarRow;
 						row.l11lllIl1l.Location = first.l11lllIl1l.Location;
 					}
 					AddRow( row , 0);
@@ -587,7 +587,7 @@ namespace Nevron.UI.WinForm.Controls
 			Rectangle r;
 			for( int i = 0 ; i < lIII1lIl.Count ; i++ )
 			{
-				row = lIII1lIl[i] as l1llIl11Il;
+				row = lIII1lIl[i] as DockingToolbarRow;
 				r	= row.l11lllIl1l;
 				if ( r.Left <= x && r.Right >= x )
 					return row;
@@ -595,7 +595,7 @@ namespace Nevron.UI.WinForm.Controls
 
 			return null;
 		}
-		protected internal virtual int AddRow( l1llIl11Il row )
+		protected internal virtual int AddRow( DockingToolbarRow row )
 		{
 			if ( row == null )
 				return -1;
@@ -608,7 +608,7 @@ namespace Nevron.UI.WinForm.Controls
 
 			return row.l1Il1llll;
 		}
-		protected internal virtual void AddRow( l1llIl11Il row, int index )
+		protected internal virtual void AddRow( DockingToolbarRow row, int index )
 		{
 			try
 			{
@@ -617,7 +617,7 @@ namespace Nevron.UI.WinForm.Controls
 			}
 			catch{}
 		}
-		protected internal virtual void RemoveRow( l1llIl11Il row )
+		protected internal virtual void RemoveRow( DockingToolbarRow row )
 		{
 			if ( !lIII1lIl.Contains( row ) )
 				return;
@@ -630,7 +630,7 @@ namespace Nevron.UI.WinForm.Controls
 			int count = lIII1lIl.Count;
 			for( int i = 0 ; i < count ; i++ )
 			{
-				l1llIl11Il row = (l1llIl11Il)lIII1lIl[i];
+				DockingToolbarRow row = (DockingToolbarRow)lIII1lIl[i];
 				// The first flagged row's first toolbar is returned, or null if it is not a menu
 				// bar.
 				if( !row.lIIlII11I )
@@ -650,14 +650,14 @@ namespace Nevron.UI.WinForm.Controls
 			NDockingToolbar tb = sender as NDockingToolbar;
 			// Saves the press in this area's client coordinates for the drag that may follow.
 			Point p	= PointToClient(Control.MousePosition);
-			tb.l1I1IlI1.lIIl1I11I.l1l1l11I1I = p;
+			tb.m_Row.DragState.m_LastPoint = p;
 		}
 		private void OnToolbarMouseMove( object sender, MouseEventArgs e )
 		{
 			NDockingToolbar tb = sender as NDockingToolbar;
 			if(!tb.l111IIl1l)
 				return;
-			tb.l1I1IlI1.lIIl1I11I.l1lI1lIl1( tb );
+			tb.m_Row.DragState.MoveToolbar( tb );
 			l11lIll = true;
 		}
 		private void OnToolbarMouseUp( object sender, MouseEventArgs e )

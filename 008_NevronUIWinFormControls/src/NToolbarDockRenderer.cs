@@ -113,15 +113,15 @@ namespace Nevron.UI.WinForm.Controls
 
             // draw the separators
             NToolbarDock toolBarDock = (NToolbarDock)m_Parent;
-            int count = toolBarDock.m_PositionsInfos.Count;
-            NToolbarPositionInfo positionInfo;
+            int count = toolBarDock.Rows.Count;
+            DockingToolbarRow positionInfo;
             DockStyle curDock = toolBarDock.Dock;
 
             // Stops one short of the last row, so separators fall only between rows, never after
             // the final one.
             for(int i = 0; i < count - 1; i++)
             {
-                positionInfo = (NToolbarPositionInfo)toolBarDock.m_PositionsInfos[i];
+                positionInfo = (DockingToolbarRow)toolBarDock.Rows[i];
                 
                 rect = positionInfo.m_Bounds;
 

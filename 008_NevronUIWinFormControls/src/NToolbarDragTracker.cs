@@ -12,7 +12,7 @@ namespace Nevron.UI.WinForm.Controls
 		#region Fields
 
 		[NonSerialized]
-		internal NDockRow m_Row;
+		internal DockingToolbarRow m_Row;
 		[NonSerialized]
 		internal NToolbarDock m_Dock;
 		[NonSerialized]
@@ -28,7 +28,7 @@ namespace Nevron.UI.WinForm.Controls
 
 		#endregion
 
-		internal NToolbarDragTracker(NDockRow row)
+		internal NToolbarDragTracker(DockingToolbarRow row)
 		{
 			m_Row = row;
 			m_Dock = row.m_Dock;
@@ -63,7 +63,7 @@ namespace Nevron.UI.WinForm.Controls
 						m_Row.ChangeRow(tb, false);
 						break;
 				}
-				m_Dock.ArrangeRows();
+				m_Dock.ArrangeRows(false);
 				m_Dock.m_SuspendCount--;
 				oldSize = m_Dock.Size;
 				m_Dock.UpdateRows(false);
@@ -78,7 +78,7 @@ namespace Nevron.UI.WinForm.Controls
 				return;
 			if( !tb.m_CanMove )
 				return;
-			m_Row.m_Layout.UpdateState();
+			m_Row.m_Layout.GatherMeasureInfo();
 			switch( m_Dock.Dock )
 			{
 				case DockStyle.Top:
@@ -131,7 +131,7 @@ namespace Nevron.UI.WinForm.Controls
 				return;
 			tb.m_DockLocation = pt;
 			tb.Location = pt;
-			m_Row.m_Layout.LayoutHorizontal(tb);
+			m_Row.m_Layout.RearrangeHorizontally(tb);
 		}
 
 		internal void MoveVertical(NDockingToolbar tb)
@@ -167,7 +167,7 @@ namespace Nevron.UI.WinForm.Controls
 				return;
 			tb.m_DockLocation = pt;
 			tb.Location = pt;
-			m_Row.m_Layout.LayoutVertical(tb);
+			m_Row.m_Layout.RearrangeVertically(tb);
 		}
 
 		internal void UpdateState()

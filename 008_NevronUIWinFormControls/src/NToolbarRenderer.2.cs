@@ -195,12 +195,12 @@ namespace Nevron.UI.WinForm.Controls
 			bool draw = (m_Parent.m_CommandLayout == CommandLayout.HorizontalWrapping) && toolbar;
 			// The banded background is drawn only for wrapping toolbars that are docked and have
 			// at least one row.
-			if(!draw  || m_Parent.m_CommandLayout == CommandLayout.HorizontalWrapping && m_Parent.m_Layout.m_LayoutData.m_Rows.Count == 0)
+			if(!draw  || m_Parent.m_CommandLayout == CommandLayout.HorizontalWrapping && m_Parent.m_Layout.m_CommandGroups.List.Count == 0)
 			{
 				base.DrawParentBackground (g);
 				return;
 			}
-			NRow r;
+			NGroupCommandData r;
 			Size s = m_Parent.Size;
 			Rectangle rec;
 			Rectangle rb;
@@ -208,9 +208,9 @@ namespace Nevron.UI.WinForm.Controls
 			Drawing2D.LinearGradientMode m = Drawing2D.LinearGradientMode.Vertical;
 			int count;
 			int i;
-			for( count = m_Parent.m_Layout.m_LayoutData.m_Rows.Count,i = 0; i < count; i++)
+			for( count = m_Parent.m_Layout.m_CommandGroups.List.Count,i = 0; i < count; i++)
 			{
-				r = (m_Parent.m_Layout.m_LayoutData.m_Rows[i]) as NRow;
+				r = (m_Parent.m_Layout.m_CommandGroups.List[i]) as NGroupCommandData;
 				rec = new Rectangle(0,r.m_Location.Y,s.Width,r.m_Size.Height);
 				// LinearGradientBrush throws on a zero-size rectangle, so each side is kept at
 				// least 1.

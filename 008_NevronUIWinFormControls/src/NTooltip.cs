@@ -10,7 +10,7 @@ namespace Nevron.UI.WinForm.Controls
 	/// Represents a floating window which shows NUIItem controls. This component allows you to use UIItems as tooltip content.
 	/// </summary>
 	[ToolboxBitmap(typeof(NTooltip), "Resources.ToolboxBitmaps.NTooltip.bmp")]
-	public class NTooltip : System.ComponentModel.Component
+	public partial class NTooltip : System.ComponentModel.Component
 	{
 		#region Construction and Destruction
 

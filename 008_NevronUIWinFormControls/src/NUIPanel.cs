@@ -485,7 +485,7 @@ namespace Nevron.UI.WinForm.Controls
 				// Without auto scroll, or before the host exists, the display area is just the
 				// client area minus the padding.
 				if (m_UIHost == null || !m_bAutoScroll)
-					return NLayoutHelper.DeflateRect(r, m_ClientPadding);
+					return NLayoutHelper.ApplyPadding(r, m_ClientPadding);
 
 				// UpdateScrollSize may move the scroll position as a side effect, so it must run
 				// before the offsets below are read.
@@ -496,7 +496,7 @@ namespace Nevron.UI.WinForm.Controls
                 r.Width = Math.Max(m_ScrollSize.Width, r.Width);
                 r.Height = Math.Max(m_ScrollSize.Height, r.Height);
 
-				r =	NLayoutHelper.DeflateRect(r, m_ClientPadding);
+				r =	NLayoutHelper.ApplyPadding(r, m_ClientPadding);
 
 				// m_ScrollPosition is always zero or negative, so adding it moves the origin up or
 				// left by the amount scrolled.
@@ -740,14 +740,14 @@ namespace Nevron.UI.WinForm.Controls
 				case WM_NCCALCSIZE:
 					// The border shrinks the client rectangle first, then base applies the
 					// standard scroll bar space.
-					m_UIHost.m_Border.OnCalcNCSize(ref m);
+					m_UIHost.m_Border.AdjustNonClientArea(ref m);
 					base.WndProc(ref m);
 					break;
 
 				case WM_NCPAINT:
 					// The non-client area is painted entirely by the border and the host; base
 					// never sees WM_NCPAINT.
-					m_UIHost.m_Border.OnNCPaint((Control)this, this.Palette, m);
+					m_UIHost.m_Border.PaintWindowBorder((Control)this, this.Palette, m);
 					m_UIHost.OnInvalidateRequested();
 					break;
 

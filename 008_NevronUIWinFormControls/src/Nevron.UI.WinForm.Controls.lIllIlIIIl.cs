@@ -33,9 +33,9 @@ namespace Nevron.UI.WinForm.Controls
 			// screen points. Child element bounds are relative to the panel.
 			Rectangle rect = this.m_Panel.Parent.RectangleToScreen(this.m_Panel.Bounds);
 
-			if(this.m_Panel.lIllllIlII.lIl1IlII1l.Visible)
+			if(this.m_Panel.m_UIHost.m_HScrollBar.Visible)
 			{
-				Rectangle watermarkRect = this.m_Panel.lIllllIlII.lIl1IlII1l.Bounds;
+				Rectangle watermarkRect = this.m_Panel.m_UIHost.m_HScrollBar.Bounds;
 				watermarkRect.X += rect.Left;
 				watermarkRect.Y += rect.Top;
 				// Visible child elements receive mouse input at design time instead of the
@@ -44,9 +44,9 @@ namespace Nevron.UI.WinForm.Controls
 					return true;
 			}
 
-			if(this.m_Panel.lIllllIlII.lIl11I1111.Visible)
+			if(this.m_Panel.m_UIHost.m_VScrollBar.Visible)
 			{
-				Rectangle watermarkRect = this.m_Panel.lIllllIlII.lIl11I1111.Bounds;
+				Rectangle watermarkRect = this.m_Panel.m_UIHost.m_VScrollBar.Bounds;
 				watermarkRect.X += rect.Left;
 				watermarkRect.Y += rect.Top;
 				if (watermarkRect.Contains(point))

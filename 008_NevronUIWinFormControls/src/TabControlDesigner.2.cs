@@ -30,8 +30,8 @@ namespace Nevron.UI.WinForm.Controls
 			tabControl.Init();
 
 			// Pressing a tab in the designer selects its NTabPage.
-			tabControl.tabHost.m_TabPanel.MouseDown += new MouseEventHandler(OnTabMouseDown); 
-			tabControl.tabHost.m_TabPanel.m_TabControlForDesign = true;
+			tabControl.tabHost.m_TabStrip.MouseDown += new MouseEventHandler(OnTabMouseDown); 
+			tabControl.tabHost.m_TabStrip.m_bDesignMode = true;
 
 			selectionService = (ISelectionService)GetService(typeof(ISelectionService));
 			selectionService.SelectionChanged += new EventHandler(OnSelectionChanged);
@@ -71,23 +71,23 @@ namespace Nevron.UI.WinForm.Controls
 		/// </summary>
 		protected override bool GetHitTest(Point point)
 		{
-			foreach (NTab t in tabControl.tabHost.m_TabPanel.m_Tabs)
+			foreach (NTab t in tabControl.tabHost.m_TabStrip.m_Tabs)
 			{
-				Rectangle c = tabControl.tabHost.m_TabPanel.RectangleToScreen(t.m_Bounds);
+				Rectangle c = tabControl.tabHost.m_TabStrip.RectangleToScreen(t.m_Bounds);
 
 				if (c.Contains(point))
 					return true;
 			}
 
-			Rectangle ar = tabControl.tabHost.m_ArrowPanel.RectangleToScreen(tabControl.tabHost.m_ArrowBackward.Bounds);
+			Rectangle ar = tabControl.tabHost.m_ButtonPanel.RectangleToScreen(tabControl.tabHost.m_ButtonScrollLeft.Bounds);
 			if (ar.Contains(point))
 				return true;
 
-			ar = tabControl.tabHost.m_ArrowPanel.RectangleToScreen(tabControl.tabHost.m_ArrowForward.Bounds);
+			ar = tabControl.tabHost.m_ButtonPanel.RectangleToScreen(tabControl.tabHost.m_ButtonScrollRight.Bounds);
 			if (ar.Contains(point))
 				return true;
 
-			ar = tabControl.tabHost.m_ArrowPanel.RectangleToScreen(tabControl.tabHost.m_ArrowList.Bounds);
+			ar = tabControl.tabHost.m_ButtonPanel.RectangleToScreen(tabControl.tabHost.m_ButtonClose.Bounds);
 			if (ar.Contains(point))
 				return true;
 
@@ -197,8 +197,8 @@ namespace Nevron.UI.WinForm.Controls
 		private void OnTabMouseDown(object sender, MouseEventArgs e)
 		{			
 			NTabStrip tabStrip = sender as NTabStrip;
-			NTab clickedTab = tabStrip.m_PressedTab;
-			NTabPage page = clickedTab.m_Parent as NTabPage;
+			NTab clickedTab = tabStrip.Tabs.TabFromPoint(new Point(e.X, e.Y));
+			NTabPage page = clickedTab.m_Param as NTabPage;
 
 			System.Collections.ArrayList components = new System.Collections.ArrayList();
 			components.Add(page);

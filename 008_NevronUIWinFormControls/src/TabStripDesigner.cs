@@ -57,12 +57,12 @@ namespace Nevron.UI.WinForm.Controls
 				{
 					case TabAlign.Left:
 					case TabAlign.Right:
-						if (!tabStrip.ShrinkTabs)
+						if (tabStrip.TabFitMode != TabFitMode.Shrink)
 							rules |= SelectionRules.TopSizeable | SelectionRules.BottomSizeable;
 						break;
 
 					default:
-						if (!tabStrip.ShrinkTabs)
+						if (tabStrip.TabFitMode != TabFitMode.Shrink)
 							rules |= SelectionRules.LeftSizeable | SelectionRules.RightSizeable;
 						break;
 				}

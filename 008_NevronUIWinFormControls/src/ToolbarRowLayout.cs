@@ -12,7 +12,7 @@ internal class ToolbarRowLayout
 {
 	#region Constructors
 
-	internal ToolbarRowLayout( l1llIl11Il row)
+	internal ToolbarRowLayout( DockingToolbarRow row)
 	{
 		m_Row = row;
 		m_Dock = row.l1l11111;
@@ -450,7 +450,7 @@ internal class ToolbarRowLayout
 	#region Fields
 
 	[NonSerialized]
-	internal l1llIl11Il m_Row;
+	internal DockingToolbarRow m_Row;
 	[NonSerialized]
 	internal NToolbarDock m_Dock;
 

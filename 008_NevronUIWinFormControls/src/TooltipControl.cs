@@ -14,7 +14,7 @@ namespace Nevron.UI.WinForm.Controls
 	/// delay and hides either at once or after HideDelayTimer's 150 ms. A mouse hook is active
 	/// while it is shown.
 	/// </summary>
-	internal class TooltipControl : Control
+	internal partial class TooltipControl : Control
 	{
 		internal NTooltip		Owner;
 		internal NUIItem		HeaderItem;
@@ -113,6 +113,8 @@ namespace Nevron.UI.WinForm.Controls
 			get
 			{
 				CreateParams createParams = new CreateParams();
+				// Mono's window creation needs a caption where Windows takes none.
+				createParams.Caption = string.Empty;
 				// A zero parent makes this a top-level window rather than a child of a form.
 				createParams.Parent = new IntPtr();
 				createParams.Style |= (int)int.MinValue; 

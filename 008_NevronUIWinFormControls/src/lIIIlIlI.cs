@@ -4,13 +4,13 @@ namespace Nevron.UI.WinForm.Controls
 	/// Mouse handling for a command parent: turns raw mouse events into hover, drop-down and click
 	/// state changes, returning the command that should act or null.
 	/// </summary>
-	internal class lIIIlIlI : l1IIIl111
+	internal class NMenuWindowMouseTool : CommandParentBehavior
 	{
-				internal lIIIlIlI(NCommandParent parent) : base(parent)
+				internal NMenuWindowMouseTool(NCommandParent parent) : base(parent)
 		{
 		}
 
-				internal override bool lIllIII1l()
+				internal override bool CanProcessMouse()
 		{
 			return true;
 		}
@@ -19,7 +19,7 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			// While this check holds, only left-button moves are forwarded to the parent's handler
 			// and no hover state changes.
-			if (this.lIllII1II())
+			if (this.IsDesignMode())
 			{
 				if (e.Button == System.Windows.Forms.MouseButtons.Left)
 				{

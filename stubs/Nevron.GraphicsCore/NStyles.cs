@@ -6,7 +6,7 @@ namespace Nevron.GraphicsCore
 {
 	public enum GradientStyle { Horizontal, Vertical }
 	public enum GradientVariant { Variant1, Variant2 }
-	public enum ShadowType { None, Solid }
+	public enum ShadowType { None, Solid, LinearBlur, RadialBlur, GaussianBlur }
 	public enum CursorType { Default, Hand }
 
 	public abstract partial class NFillStyle

@@ -320,12 +320,16 @@ namespace Nevron.Utility
 			return ScrollWindowEx(hwnd, dx, dy, scrollRect, IntPtr.Zero, updateRegion, IntPtr.Zero, flags);
 		}
 
-		/// <summary>The window's content is not moved pixel by pixel here: the window is repainted whole.</summary>
+		/// <summary>The window's content is not moved pixel by pixel here: the window is repainted whole.
+		/// With SW_SCROLLCHILDREN (1) the child windows move by the scroll amount.</summary>
 		public static bool ScrollWindowEx(IntPtr hwnd, int dx, int dy, IntPtr scrollRect, IntPtr clipRect, IntPtr updateRegion, IntPtr updateRect, int flags)
 		{
 			Control c = Control.FromHandle(hwnd);
 			if (c == null)
 				return false;
+			if ((flags & 0x0001) != 0)
+				foreach (Control child in c.Controls)
+					child.Location = new Point(child.Left + dx, child.Top + dy);
 			c.Invalidate(true);
 			return true;
 		}

@@ -1,0 +1,379 @@
+using System;
+using System.Collections;
+using System.Data;
+using System.Drawing;
+using System.IO;
+using System.Windows.Forms;
+using Nevron.UI.WinForm.Controls;
+using Xunit;
+
+namespace Nevron.UI.WinForm.Controls.Tests
+{
+	// Closes the licence warning (and any other modal box of the given type) that a call here
+	// opens, and counts how often one came up.
+	internal sealed class ModalCloser : IDisposable
+	{
+		readonly Timer m_Timer = new Timer();
+		internal int Warnings;
+		internal Form Closed;
+
+		internal ModalCloser() : this(null) { }
+
+		internal ModalCloser(Type other)
+		{
+			m_Timer.Interval = 50;
+			m_Timer.Tick += delegate
+			{
+				foreach (Form f in Application.OpenForms)
+				{
+					if (f is lIl1lIlll) { Warnings++; f.Close(); break; }
+					if (other != null && other.IsInstanceOfType(f) && f.Visible) { Closed = f; f.Close(); break; }
+				}
+			};
+			m_Timer.Start();
+		}
+
+		public void Dispose()
+		{
+			m_Timer.Dispose();
+		}
+	}
+
+	public class ControlsJobTests
+	{
+		static void Pump(int ms)
+		{
+			DateTime end = DateTime.Now.AddMilliseconds(ms);
+			while (DateTime.Now < end) { Application.DoEvents(); System.Threading.Thread.Sleep(10); }
+		}
+
+		[Fact]
+		public void ButtonOnAFormClicks()
+		{
+			using (new ModalCloser())
+			using (Form form = new Form())
+			using (NButton button = new NButton())
+			{
+				int clicks = 0;
+				button.Click += delegate { clicks++; };
+				form.Controls.Add(button);
+				form.Show();
+				button.PerformClick();
+				Assert.Equal(1, clicks);
+			}
+		}
+
+		[Fact]
+		public void ComboBoxShowsTheSelectedItem()
+		{
+			using (new ModalCloser())
+			using (Form form = new Form())
+			using (NComboBox combo = new NComboBox())
+			{
+				form.Controls.Add(combo);
+				form.Show();
+				combo.Items.Add("red");
+				combo.Items.Add("green");
+				combo.SelectedIndex = 1;
+				Assert.Equal("green", combo.Text);
+			}
+		}
+
+		[Fact]
+		public void ColorDialogGivesBackTheColorItGot()
+		{
+			using (new ModalCloser())
+			using (NColorDialog dialog = new NColorDialog(Color.FromArgb(10, 20, 30)))
+				Assert.Equal(Color.FromArgb(10, 20, 30).ToArgb(), dialog.Color.ToArgb());
+		}
+
+		[Fact]
+		public void ScrollBarValueStaysInTheUsableRange()
+		{
+			using (new ModalCloser())
+			using (NHScrollBar bar = new NHScrollBar())
+			{
+				int changes = 0;
+				bar.ValueChanged += delegate { changes++; };
+				bar.Value = 95;
+				// Maximum 100 less LargeChange 10
+				Assert.Equal(90, bar.Value);
+				bar.Value = -3;
+				Assert.Equal(0, bar.Value);
+				Assert.Equal(2, changes);
+			}
+		}
+
+		[Fact]
+		public void PanelAndGroupBoxHoldTheirControls()
+		{
+			using (new ModalCloser())
+			using (Form form = new Form())
+			{
+				NUIPanel panel = new NUIPanel();
+				NGroupBox group = new NGroupBox();
+				Button inner = new Button();
+				group.Controls.Add(inner);
+				panel.Controls.Add(group);
+				form.Controls.Add(panel);
+				form.Show();
+				Pump(100);
+				Assert.Same(panel, group.Parent);
+				Assert.True(panel.DisplayRectangle.Width > 0);
+			}
+		}
+
+		[Fact]
+		public void PanelScrollsItsContentThroughItsScrollBars()
+		{
+			using (new ModalCloser())
+			using (Form form = new Form())
+			using (NUIPanel panel = new NUIPanel())
+			{
+				panel.Bounds = new Rectangle(0, 0, 100, 100);
+				Button big = new Button();
+				big.Bounds = new Rectangle(0, 0, 80, 300);
+				panel.Controls.Add(big);
+				panel.AutoScroll = true;
+				form.Controls.Add(panel);
+				form.Show();
+				Pump(50);
+
+				Assert.True(panel.m_VScroll.IsVisible());
+				Assert.True(panel.m_UIHost.m_VScrollBar.Visible);
+				Assert.Equal(panel.ClientRectangle.Right, panel.m_UIHost.m_VScrollBar.Bounds.Left);
+				panel.OnScroll(panel.m_VScroll, 50);
+				Assert.Equal(50, panel.m_VScroll.m_nPos);
+				Assert.Equal(-50, big.Top);
+
+				// past the end: the last full page
+				panel.OnScroll(panel.m_VScroll, 1000);
+				Assert.Equal(panel.m_VScroll.m_nMax - panel.m_VScroll.m_nPage + 1, panel.m_VScroll.m_nPos);
+			}
+		}
+
+		[Fact]
+		public void StatusBarShowsItsPanels()
+		{
+			using (new ModalCloser())
+			using (Form form = new Form())
+			using (NStatusBar bar = new NStatusBar())
+			{
+				bar.Panels.Add(new NStatusBarPanel("Ready"));
+				form.Controls.Add(bar);
+				form.Show();
+				Pump(50);
+				Assert.Single(bar.Panels);
+				Assert.Equal("Ready", bar.Panels[0].Text);
+			}
+		}
+
+		[Fact]
+		public void TooltipShowsOnlyWhileThePointerIsOverItsControl()
+		{
+			using (new ModalCloser())
+			using (Form form = new Form())
+			using (NTooltip tip = new NTooltip())
+			{
+				Button b = new Button();
+				b.Dock = DockStyle.Fill;
+				form.Controls.Add(b);
+				form.Show();
+				tip.Content.Text = "Hello";
+				tip.ShowDelay = 50;
+
+				Cursor.Position = new Point(form.Right + 50, form.Bottom + 50);
+				tip.SetTooltip(b);
+				Pump(300);
+				Assert.False(tip.Visible);
+
+				Cursor.Position = b.PointToScreen(new Point(b.Width / 2, b.Height / 2));
+				Pump(100);
+				tip.SetTooltip(b);
+				Pump(300);
+				Assert.True(tip.Visible);
+				tip.RemoveTooltip();
+				Assert.False(tip.Visible);
+			}
+		}
+
+		[Fact]
+		public void PopupNotifyShows()
+		{
+			using (new ModalCloser())
+			using (NPopupNotify popup = new NPopupNotify())
+			{
+				bool shown = false;
+				popup.Displayed += delegate { shown = true; };
+				popup.Content.Text = "Done";
+				popup.Show();
+				Pump(1500);
+				Assert.True(shown);
+			}
+		}
+
+		[Fact]
+		public void ApplyPaletteRestylesTheControlsOfAForm()
+		{
+			using (new ModalCloser())
+			using (Form form = new Form())
+			{
+				NButton button = new NButton();
+				form.Controls.Add(button);
+				NUIPalette palette = new NUIPalette();
+				palette.Scheme = ColorScheme.Office2003;
+				NUIManager.ApplyPalette(form, palette);
+				Assert.Equal(ColorScheme.Office2003, button.Palette.Scheme);
+				Assert.Equal(palette.m_ColorTable.m_Control.Color, form.BackColor);
+			}
+		}
+
+		[Fact]
+		public void PaletteSavesToXmlAndLoadsBack()
+		{
+			string path = Path.Combine(Path.GetTempPath(), "k008palette.xml");
+			NUIPalette palette = new NUIPalette();
+			palette.Scheme = ColorScheme.Office2003;
+			palette.SaveToFile(path);
+			NPalette back = NPalette.FromFile(path, typeof(NUIPalette));
+			File.Delete(path);
+			Assert.NotNull(back);
+			Assert.Equal(ColorScheme.Office2003, back.Scheme);
+			Assert.Equal(palette.m_ColorTable.m_Control.Color, back.m_ColorTable.m_Control.Color);
+			Assert.Throws<ArgumentException>(() => palette.SaveToFile(Path.ChangeExtension(path, ".txt")));
+		}
+
+		[Fact]
+		public void PaletteEditorLeavesThePaletteAsItWasWhenClosed()
+		{
+			NUIPalette palette = new NUIPalette();
+			palette.Scheme = ColorScheme.LunaOlive;
+			using (ModalCloser closer = new ModalCloser(typeof(PropertyPageForm)))
+			{
+				Assert.NotEqual(DialogResult.OK, palette.ShowEditor());
+				Assert.NotNull(closer.Closed);
+			}
+			Assert.Equal(ColorScheme.LunaOlive, palette.Scheme);
+		}
+
+		[Fact]
+		public void AboutBoxShowsAndCloses()
+		{
+			using (ModalCloser closer = new ModalCloser(typeof(NAboutBox)))
+			{
+				NUIManager.ShowAbout();
+				Assert.NotNull(closer.Closed);
+				Assert.Equal("Nevron UI for .NET", ((NAboutBox)closer.Closed).ProductText);
+			}
+		}
+
+		[Fact]
+		public void ComboBoxColumnStylePutsTheCellValueInItsControl()
+		{
+			using (Form form = new Form())
+			{
+				DataTable table = new DataTable("t");
+				table.Columns.Add("fruit", typeof(string));
+				table.Rows.Add("Apple");
+				DataGrid grid = new DataGrid();
+				DataGridTableStyle tableStyle = new DataGridTableStyle();
+				tableStyle.MappingName = "t";
+				NDataGridComboBoxColumnStyle column = new NDataGridComboBoxColumnStyle(new ArrayList(new string[] { "Pear", "Apple" }), false);
+				column.MappingName = "fruit";
+				tableStyle.GridColumnStyles.Add(column);
+				grid.TableStyles.Add(tableStyle);
+				grid.DataSource = table;
+				form.Controls.Add(grid);
+				form.Show();
+
+				column.SetControlObject("ap");
+				Assert.Equal("Apple", column.GetControlObject());
+			}
+		}
+			[Fact]
+		public void ColorComboBoxSelectsTheColorAskedFor()
+		{
+			using (new ModalCloser())
+			using (Form form = new Form())
+			using (NColorComboBox combo = new NColorComboBox())
+			{
+				form.Controls.Add(combo);
+				form.Show();
+				Assert.Equal(Color.Transparent, combo.Color);
+				combo.PopulateWebColors();
+				combo.Color = Color.Red;
+				Assert.Equal(Color.Red.ToArgb(), combo.Color.ToArgb());
+			}
+		}
+
+		[Fact]
+		public void TrackBarValueStaysBetweenItsBounds()
+		{
+			using (new ModalCloser())
+			using (NTrackBar bar = new NTrackBar())
+			{
+				bar.TrackBarElement.Maximum = 50;
+				bar.TrackBarElement.Value = 80;
+				Assert.Equal(50, bar.TrackBarElement.Value);
+			}
+		}
+
+		[Fact]
+		public void EntryBoxPutsItsControlBesideOrBelowTheLabel()
+		{
+			using (new ModalCloser())
+			using (Form form = new Form())
+			using (NEntryBox box = new NEntryBox())
+			{
+				box.Text = "Name:";
+				box.Bounds = new Rectangle(0, 0, 200, 50);
+				form.Controls.Add(box);
+				form.Show();
+
+				box.LabelControlRelation = LabelControlRelation.LabelBeforeControl;
+				box.PerformLayout();
+				Rectangle beside = box.EditControl.Bounds;
+				Assert.True(beside.Left > 0);
+				Assert.True(beside.Right <= 200);
+
+				box.LabelControlRelation = LabelControlRelation.LabelAboveControl;
+				box.PerformLayout();
+				Rectangle below = box.EditControl.Bounds;
+				Assert.True(below.Top > 0);
+				Assert.True(below.Width > beside.Width);
+			}
+		}
+
+		[Fact]
+		public void RichTextLabelAndLineControlTakeTheirText()
+		{
+			using (new ModalCloser())
+			using (Form form = new Form())
+			{
+				NRichTextLabel label = new NRichTextLabel();
+				NLineControl line = new NLineControl();
+				label.Text = "<b>bold</b>";
+				form.Controls.Add(label);
+				form.Controls.Add(line);
+				form.Show();
+				Pump(50);
+				Assert.Equal("<b>bold</b>", label.Text);
+			}
+		}
+
+		[Fact]
+		public void TrialWarningComesOncePerEdition()
+		{
+			System.Collections.Hashtable warned = (System.Collections.Hashtable)typeof(NUIManager)
+				.GetField("m_WarnedEditions", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Static).GetValue(null);
+			warned.Remove(Nevron.Utility.EditionType.Full);
+			using (ModalCloser closer = new ModalCloser())
+			{
+				using (NColorBar first = new NColorBar()) { }
+				Assert.Equal(1, closer.Warnings);
+				using (NColorBar second = new NColorBar()) { }
+				Assert.Equal(1, closer.Warnings);
+			}
+		}
+	}
+}

@@ -1,0 +1,2 @@
+// WinForms runs on one thread: the tests of this assembly run one after another.
+[assembly: Xunit.CollectionBehavior(DisableTestParallelization = true)]

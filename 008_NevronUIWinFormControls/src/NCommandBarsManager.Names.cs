@@ -1,0 +1,64 @@
+using System.Collections;
+using System.Windows.Forms;
+
+namespace Nevron.UI.WinForm.Controls
+{
+	/// <summary>
+	/// The other names the toolbars, docks, data classes and message filter use for the command
+	/// bars manager's own members.
+	/// </summary>
+	public partial class NCommandBarsManager
+	{
+		internal ref NDockingToolbarCollection m_Toolbars { get { return ref m_arrToolbars; } }
+		internal ref NDockingToolbarCollection m_ToolBars { get { return ref m_arrToolbars; } }
+		internal ref NDockingToolbarCollection l1ll1l11II { get { return ref m_arrToolbars; } }
+		internal ref ArrayList m_BarDocks { get { return ref m_arrDocks; } }
+
+		internal ref NCommandManager m_Contexts { get { return ref m_CommandManager; } }
+		internal ref NCommandManager m_CommandBars { get { return ref m_CommandManager; } }
+		internal ref NCommandManager m_Repository { get { return ref m_CommandManager; } }
+		internal ref NCommandManager lIlII1l1I { get { return ref m_CommandManager; } }
+
+		internal ref ScrollableControl m_Parent { get { return ref m_ParentControl; } }
+		internal ref ScrollableControl m_HostControl { get { return ref m_ParentControl; } }
+		internal ref ScrollableControl SchemaBasedControl { get { return ref m_ParentControl; } }
+		internal ref ScrollableControl lI1lIIIII { get { return ref m_ParentControl; } }
+
+		internal bool IsDesignMode { get { return IsInDesignMode; } }
+		internal ref bool lI1lIl1I1 { get { return ref m_bAlwaysExpandMenus; } }
+		internal ref bool IsInitialized { get { return ref m_bInitialized; } }
+		internal ref bool m_bIsCommandBars { get { return ref m_bInDesignMode; } }
+		/// <summary>The command picked up for dragging while customizing.</summary>
+		internal ref NCommand DraggedCommand { get { return ref m_oCurrentCommand; } }
+
+		/// <summary>
+		/// Takes a disposed toolbar out of the manager's toolbars.
+		/// </summary>
+		internal void OnToolbarDisposed(NDockingToolbar tb)
+		{
+			RemoveToolbar(tb);
+		}
+		/// <summary>
+		/// Closes the menus dropped down from the toolbars; with clearEditable also deselects the
+		/// command being edited.
+		/// </summary>
+		internal void HidePopup(bool clearEditable)
+		{
+			ClearSubmenues(clearEditable);
+		}
+		/// <summary>
+		/// The 2007 look, where toolbars run no menu loop of their own; this version draws the
+		/// earlier look.
+		/// </summary>
+		internal static bool m_bUse2007Style;
+		internal static ref bool lIIII11Il { get { return ref s_bCustomizing; } }
+		internal ref bool l1I11IIll { get { return ref m_bEditing; } }
+		internal void l11l11lII(bool clearEditable)
+		{
+			HidePopup(clearEditable);
+		}
+		/// <summary>Bars and menus accept dropped commands while the bars are customized.</summary>
+		internal static bool c_AllowDrop { get { return s_bCustomizing; } }
+		internal static bool s_bAllowDragUndockBars { get { return s_bCustomizing; } }
+	}
+}

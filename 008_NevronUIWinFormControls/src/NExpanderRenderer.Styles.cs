@@ -1,0 +1,48 @@
+using System.Drawing;
+using System.Drawing.Drawing2D;
+
+namespace Nevron.UI.WinForm.Controls
+{
+	public partial class NExpanderRenderer
+	{
+		// The renderers NExpander.Renderer picks for the Windows default scheme.
+		internal static NExpanderRenderer StyleXPRenderer { get { return Alternate; } }
+		internal static NExpanderRenderer StyleClassicRenderer { get { return Extended; } }
+	}
+
+	/// <summary>Default renderer: window-coloured body, gradient header with a border.</summary>
+	internal class l1lI1IlI11 : NExpanderRenderer
+	{
+		protected internal override void DrawBackground(Graphics g)
+		{
+			using (SolidBrush brush = new SolidBrush(m_Palette.m_ColorTable.m_Window.Color))
+				g.FillRectangle(brush, GetClientRect());
+		}
+
+		protected internal override void DrawHeaderBackground(Graphics g)
+		{
+			Rectangle bounds = m_Expander.ElementBounds;
+			if (bounds.Width <= 0 || bounds.Height <= 0)
+				return;
+			using (LinearGradientBrush brush = new LinearGradientBrush(bounds, m_Palette.m_ColorTable.m_ControlGradientBegin.Color, m_Palette.m_ColorTable.m_ControlGradientEnd.Color, LinearGradientMode.Vertical))
+				g.FillPath(brush, m_HeaderPath);
+			using (Pen pen = new Pen(m_Palette.m_ColorTable.m_Border.Color))
+				g.DrawPath(pen, m_HeaderPath);
+		}
+	}
+
+	/// <summary>Renderer for the Windows scheme with visual styles on.</summary>
+	internal class l1lI11Ill1 : l1lI1IlI11
+	{
+	}
+
+	/// <summary>Renderer for the classic Windows scheme: flat control-coloured header.</summary>
+	internal class l1lIII111l : l1lI1IlI11
+	{
+		protected internal override void DrawHeaderBackground(Graphics g)
+		{
+			using (SolidBrush brush = new SolidBrush(m_Palette.m_ColorTable.m_Control.Color))
+				g.FillPath(brush, m_HeaderPath);
+		}
+	}
+}
