@@ -68,7 +68,7 @@ Partial Class TC_Control
         '
         Me.lblProcess.BackColor = System.Drawing.Color.White
         Me.lblProcess.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
-        Me.lblProcess.Font = New System.Drawing.Font("Microsoft Sans Serif", 18.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblProcess.Font = New System.Drawing.Font("Microsoft Sans Serif", 15.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.lblProcess.Location = New System.Drawing.Point(15, 83)
         Me.lblProcess.Name = "lblProcess"
         Me.lblProcess.Size = New System.Drawing.Size(185, 28)

@@ -213,7 +213,7 @@ Public Class TC_Control
                 ' This mutates _processUnits. None becomes the device default, and on a device
                 ' without custom units, a unit missing from ProcessUnitsList is replaced by the
                 ' default.
-                If Me._processUnits = Wireless.Units.None Then
+                If Me._processUnits Is Wireless.Units.None Then
                     Me._processUnits = device.DefaultProcessUnits
                 Else
                     ' If it supports custom units, then do nothing as we are guaranteed the units are set
@@ -292,7 +292,7 @@ Public Class TC_Control
             If Not device Is Nothing Then
                 ' Ambient units only fall back when None. Unlike process units, they are not
                 ' checked against a list.
-                If Me._ambientUnits = Wireless.Units.None Then
+                If Me._ambientUnits Is Wireless.Units.None Then
                     Me._ambientUnits = device.DefaultAmbientUnits
                 End If
                 Dim tempDecimal As Decimal = 0
@@ -331,7 +331,7 @@ Public Class TC_Control
                     aTwC = 243.12 * aLam / (17.62 - aLam)
                     aTwF = aTwC * 1.8 + 32
                     ' Dewpoint based on configuration
-                    If Me._ambientUnits = Wireless.Units.Celsius Then
+                    If Me._ambientUnits Is Wireless.Units.Celsius Then
                         ' The dewpoint follows the ambient display units: Celsius only when those
                         ' are Celsius, otherwise Fahrenheit, including when they are None.
                         strDewpoint = String.Format(str, aTwC, Wireless.Units.Celsius.ToString())

@@ -33,7 +33,7 @@ Friend Class UpdatesChecker
 
         Dim xml As XmlReader = Nothing
         Try
-            xml = XmlReader.Create(_XmlPath)
+            xml = XmlReader.Create(My.Settings.UpdatesFeedUrl)
         Catch se As SecurityException
             RaiseEvent ErrorHappened("Security exception when accessing update server.")
             Exit Sub

@@ -77,7 +77,9 @@ Friend Class UpdatesForm
 
     Private Function LatestIsNewer(ByVal currentVersion As String, ByVal latestVersion As String) As Boolean
         Dim cv As Version = New Version(currentVersion)
-        Dim lv As Version = New Version(latestVersion)
+        Dim lv As Version = Nothing
+        ' An empty or non-numeric feed title is no newer version.
+        If Not Version.TryParse(latestVersion, lv) Then Return False
 
         Return (lv > cv)
     End Function

@@ -52,7 +52,7 @@ Public Class dlgLines
                 ChannelAmbient(A) = ChartDS(i).Ambient
                 ProcColor(A) = Color.FromArgb(ChartDS(i).ProcColor)
                 AmbColor(A) = Color.FromArgb(ChartDS(i).AmbColor)
-                lstChannel.Items.Add(My.Forms.frmMain.tcc(i).Description)
+                lstChannel.Items.Add(frmMain.tcc(i).Description)
                 A = A + 1
             End If
         Next

@@ -4,7 +4,7 @@ Partial Class dlgRec4
 
     Friend WithEvents Panel1 As System.Windows.Forms.Panel
     Friend WithEvents lblVersion As System.Windows.Forms.Label
-    Friend WithEvents lblOmega As System.Windows.Forms.Label
+    Friend WithEvents lblPeldenor As System.Windows.Forms.Label
     Friend WithEvents TableLayoutPanel1 As System.Windows.Forms.TableLayoutPanel
     Friend WithEvents btnCopy As System.Windows.Forms.Button
     Friend WithEvents Cancel_Button As System.Windows.Forms.Button

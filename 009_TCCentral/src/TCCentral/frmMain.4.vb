@@ -17,7 +17,7 @@ Partial Public Class frmMain
 
         'Instantiate the datagridview and datatable
         tblData = New DataTable
-        Dim autoSaveFile As String = My.Computer.FileSystem.SpecialDirectories.MyDocuments.ToString() & "\Untitled.csv"
+        Dim autoSaveFile As String = System.IO.Path.Combine(My.Computer.FileSystem.SpecialDirectories.MyDocuments.ToString(), "Untitled.csv")
 
         dataTextFile = New DataTextFile(autoSaveFile, Lookup(0), tblData)
         ' The saved path and its delimiter replace the My Documents default only when a path was
@@ -78,12 +78,20 @@ Partial Public Class frmMain
             .ReadBufferSize = 4096
             .RtsEnable = False
             .DtrEnable = False
-            .DiscardNull = False
+            Try
+                .DiscardNull = False
+            Catch ex As NotImplementedException
+            End Try
             .Handshake = IO.Ports.Handshake.None
             .BaudRate = 9600
             ' DataReceived is raised only once at least 16 bytes are in the buffer, not for every
             ' byte.
-            .ReceivedBytesThreshold = 16
+            ' Mono has neither DiscardNull nor ReceivedBytesThreshold (nor DataReceived): tmrSpPoll
+            ' calls the receive handler instead.
+            Try
+                .ReceivedBytesThreshold = 16
+            Catch ex As NotImplementedException
+            End Try
             ' ISO-8859-1 maps each byte 0 to 255 to exactly one character, so received bytes reach
             ' the string unchanged.
             .Encoding = System.Text.Encoding.GetEncoding("ISO-8859-1")

@@ -96,9 +96,9 @@ Partial Public Class frmMain
             sp.Dispose()
         End If
 
-        cWatcher.Stop()
+        If cWatcher IsNot Nothing Then cWatcher.Stop()
 
-        dWatcher.Stop()
+        If dWatcher IsNot Nothing Then dWatcher.Stop()
 
         My.Settings.Save()
 
@@ -252,7 +252,7 @@ Partial Public Class frmMain
             result = MsgBox("Do you want to save existing channel configuration?", MsgBoxStyle.YesNoCancel Or MsgBoxStyle.Exclamation)
             Select Case result
                 Case MsgBoxResult.Yes
-                    Me.mtsSave.PerformClick()
+                    Me.mtsSaveCCFAs.PerformClick()
                 Case MsgBoxResult.No
                 Case MsgBoxResult.Cancel
                     Exit Sub
@@ -849,7 +849,7 @@ Partial Public Class frmMain
         Dim ExePath As String
         ' The configurator is expected beside the running executable. Any failure from
         ' Process.Start is reported as the file not being found.
-        ExePath = AppDomain.CurrentDomain.BaseDirectory & "UWTC Configurator.exe"
+        ExePath = System.IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "UWTC Configurator.exe")
         Try
             Process.Start(ExePath)
         Catch ex As Exception

@@ -142,7 +142,7 @@ Partial Public Class frmMain
 
         ' The output file name goes back to Untitled.csv in My Documents before any save choice is
         ' made.
-        Dim strFN As String = My.Computer.FileSystem.SpecialDirectories.MyDocuments.ToString() & "\" & "Untitled" & ".csv"
+        Dim strFN As String = System.IO.Path.Combine(My.Computer.FileSystem.SpecialDirectories.MyDocuments.ToString(), "Untitled" & ".csv")
         dataTextFile.FileName = strFN
         HeaderFileName = strFN
         Me.Text = "TC Central - Example Instruments Co. [Untitled.csv]"

@@ -145,7 +145,7 @@ Partial Public Class frmMain
                         .Values.ValueFormatter = New NNumericValueFormatter("0.0")
                         .BorderStyle.Width = New NLength(2.0F, NGraphicsUnit.Pixel)
                         .BorderStyle.Color = Color.FromArgb(modRegistry.ChartDS(i).AmbColor)
-                        .FillStyle = New NColorFillStyle(Color.FromArgb(modRegistry.ChartDS(i).ProcColor))
+                        .FillStyle = New NColorFillStyle(Color.FromArgb(modRegistry.ChartDS(i).AmbColor))
                         .InteractivityStyle.Cursor.Type = CursorType.Hand
                         .Id = lineIndex
                         If modRegistry.ChartDS(i).PlotAmbLeftAxis Then

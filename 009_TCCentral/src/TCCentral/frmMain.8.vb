@@ -387,7 +387,10 @@ Partial Public Class frmMain
         SpEventsOk = False
 
         ' configure serial port object
-        sp.ReceivedBytesThreshold = 2048
+        Try
+            sp.ReceivedBytesThreshold = 2048
+        Catch ex As NotImplementedException
+        End Try
 
         'Close com port if necessary
         Try
@@ -558,7 +561,10 @@ Partial Public Class frmMain
         SpEventsOk = True 'functions that rely on serial port activity may now proceed
         ' Back to 16 bytes per DataReceived event. The 2048 set at the start keeps that event from
         ' firing on the short command replies read directly while probing.
-        sp.ReceivedBytesThreshold = 16
+        Try
+            sp.ReceivedBytesThreshold = 16
+        Catch ex As NotImplementedException
+        End Try
 
         ' True whenever ATMY got a non-empty reply, even if "enq" identified nothing and
         ' Receiver.Type is 0.

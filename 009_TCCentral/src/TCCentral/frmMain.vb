@@ -52,15 +52,15 @@ Partial Public Class frmMain
     Private WithEvents ToolTip1 As System.Windows.Forms.ToolTip
     Private WithEvents StatusStrip1 As System.Windows.Forms.StatusStrip
     Private WithEvents lblStatus As System.Windows.Forms.ToolStripStatusLabel
-    Private WithEvents lblCursorX As System.Windows.Forms.ToolStripStatusLabel
-    Private WithEvents lblCursorY As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents lblCursorX As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents lblCursorY As System.Windows.Forms.ToolStripStatusLabel
     Private WithEvents lblStatusLog As System.Windows.Forms.ToolStripStatusLabel
-    Private WithEvents cmsChart As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents cmsChart As System.Windows.Forms.ContextMenuStrip
     Private WithEvents cmsZoomIn As System.Windows.Forms.ToolStripMenuItem
     Private WithEvents cmsZoomOut As System.Windows.Forms.ToolStripMenuItem
-    Private WithEvents lblCursorPoint As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents lblCursorPoint As System.Windows.Forms.ToolStripStatusLabel
     Private WithEvents mtsAutoConnect As System.Windows.Forms.ToolStripMenuItem
-    Private WithEvents lblChannel As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents lblChannel As System.Windows.Forms.ToolStripStatusLabel
     Private WithEvents ToolStripSeparator1 As System.Windows.Forms.ToolStripSeparator
     Private WithEvents mtsStartDataLog As System.Windows.Forms.ToolStripMenuItem
     Private WithEvents mtsStopDataLog As System.Windows.Forms.ToolStripMenuItem
@@ -73,13 +73,13 @@ Partial Public Class frmMain
     Private WithEvents mtsPrintPreview As System.Windows.Forms.ToolStripMenuItem
     Private WithEvents mtsPageSetup As System.Windows.Forms.ToolStripMenuItem
     Private WithEvents mtsPrint As System.Windows.Forms.ToolStripMenuItem
-    Private WithEvents dlgPrintPreview As System.Windows.Forms.PrintPreviewDialog
+    Friend WithEvents dlgPrintPreview As System.Windows.Forms.PrintPreviewDialog
     Private WithEvents cmsDataZoom As System.Windows.Forms.ToolStripMenuItem
     Private WithEvents cmsResetAxis As System.Windows.Forms.ToolStripMenuItem
     Private WithEvents mtsFloatCursor As System.Windows.Forms.ToolStripMenuItem
     Private WithEvents mtsTrackCursor As System.Windows.Forms.ToolStripMenuItem
-    Private WithEvents cmsFloatCursor As System.Windows.Forms.ToolStripMenuItem
-    Private WithEvents cmsTrackCursor As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cmsFloatCursor As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cmsTrackCursor As System.Windows.Forms.ToolStripMenuItem
     Private WithEvents ToolStripSeparator4 As System.Windows.Forms.ToolStripSeparator
     Private WithEvents mtsPan As System.Windows.Forms.ToolStripMenuItem
     Private WithEvents ToolStripSeparator6 As System.Windows.Forms.ToolStripSeparator
@@ -90,7 +90,7 @@ Partial Public Class frmMain
     Private WithEvents mtsResetChartSize As System.Windows.Forms.ToolStripMenuItem
     Private WithEvents cmsResetChartSize As System.Windows.Forms.ToolStripMenuItem
     Private WithEvents cmsMouseZoom As System.Windows.Forms.ToolStripMenuItem
-    Private WithEvents mtsMouseZoom As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mtsMouseZoom As System.Windows.Forms.ToolStripMenuItem
     Private WithEvents cbocmsTrackCursor As System.Windows.Forms.ToolStripComboBox
     Private WithEvents cbomtsConfigure As System.Windows.Forms.ToolStripComboBox
     Private WithEvents mtsManualConnect As System.Windows.Forms.ToolStripMenuItem
@@ -106,7 +106,7 @@ Partial Public Class frmMain
     Private WithEvents cmsLineOptions As System.Windows.Forms.ToolStripMenuItem
     Private WithEvents ToolStripSeparator15 As System.Windows.Forms.ToolStripSeparator
     Private WithEvents ToolStripSeparator16 As System.Windows.Forms.ToolStripSeparator
-    Private WithEvents dlgPrint As System.Windows.Forms.PrintDialog
+    Friend WithEvents dlgPrint As System.Windows.Forms.PrintDialog
     Private WithEvents ToolStripSeparator17 As System.Windows.Forms.ToolStripSeparator
     Private WithEvents mtsManual As System.Windows.Forms.ToolStripMenuItem
     Private WithEvents mtsTechSupport As System.Windows.Forms.ToolStripMenuItem
@@ -117,7 +117,7 @@ Partial Public Class frmMain
     Private WithEvents cbomtsTrackCursor As System.Windows.Forms.ToolStripComboBox
     Private WithEvents ApplyChannelNumberToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Private WithEvents ApplyChangesToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Private WithEvents lblPercent As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents lblPercent As System.Windows.Forms.ToolStripStatusLabel
     Private WithEvents mtsColorJAPAN As System.Windows.Forms.ToolStripMenuItem
     Private WithEvents mtsUWTCManual As System.Windows.Forms.ToolStripMenuItem
     Private WithEvents mtsMWTCManual As System.Windows.Forms.ToolStripMenuItem
@@ -145,10 +145,10 @@ Partial Public Class frmMain
     Private WithEvents btnLogSS As System.Windows.Forms.Button
     Private WithEvents btnLogClear As System.Windows.Forms.Button
     Private WithEvents Panel3 As System.Windows.Forms.Panel
-    Private WithEvents DataGridView1 As System.Windows.Forms.DataGridView
+    Friend WithEvents DataGridView1 As System.Windows.Forms.DataGridView
     Private WithEvents TabP9 As System.Windows.Forms.TabPage
     Private WithEvents TableLayoutPanel3 As System.Windows.Forms.TableLayoutPanel
-    Private WithEvents Panel4 As System.Windows.Forms.Panel
+    Friend WithEvents Panel4 As System.Windows.Forms.Panel
     Private WithEvents Panel5 As System.Windows.Forms.Panel
     Private WithEvents txtCLegend As System.Windows.Forms.TextBox
     Private WithEvents lblCLegend As System.Windows.Forms.Label
@@ -162,7 +162,7 @@ Partial Public Class frmMain
     Private WithEvents TLP2 As System.Windows.Forms.TableLayoutPanel
     Private WithEvents TabP1 As System.Windows.Forms.TabPage
     Private WithEvents TLP1 As System.Windows.Forms.TableLayoutPanel
-    Private WithEvents TabControl1 As System.Windows.Forms.TabControl
+    Friend WithEvents TabControl1 As System.Windows.Forms.TabControl
     Private WithEvents btnChartAxes As System.Windows.Forms.Button
     Private WithEvents CheckForUpdatesToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Private WithEvents CopyToClipboardToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem

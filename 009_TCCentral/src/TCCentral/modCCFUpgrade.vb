@@ -37,7 +37,7 @@ Module modCCFUpgrade
         Else
             BackFile = BackFile & "(1.5).ccf"
         End If
-        BackFile = My.Settings.CCPath & "\" & BackFile
+        BackFile = System.IO.Path.Combine(My.Settings.CCPath, BackFile)
         ' The backup is made before the message and before SaveCCFile. A FileCopy error is not
         ' caught here and reaches the caller.
         FileCopy(FileName, BackFile)
@@ -124,7 +124,7 @@ Module modCCFUpgrade
         Else
             BackFile = BackFile & "(1.6).ccf"
         End If
-        BackFile = My.Settings.CCPath & "\" & BackFile
+        BackFile = System.IO.Path.Combine(My.Settings.CCPath, BackFile)
         FileCopy(FileName, BackFile)
 
         s = "A channel configuration file '" & FileName & "'," & vbCrLf & _
@@ -206,7 +206,7 @@ Module modCCFUpgrade
         Else
             BackFile = BackFile & "(1.7).ccf"
         End If
-        BackFile = My.Settings.CCPath & "\" & BackFile
+        BackFile = System.IO.Path.Combine(My.Settings.CCPath, BackFile)
         FileCopy(FileName, BackFile)
 
         s = "A channel configuration file '" & FileName & "'," & vbCrLf & _

@@ -160,8 +160,7 @@ Module modPrint
     End Sub
 
     ''' <summary>
-    ''' Copies the pixels currently on screen over the tab control's client area. Anything covering
-    ''' it on screen is captured too.
+    ''' Captures the tab control's client area as the control draws it.
     ''' </summary>
     Public Function GetFormImage() As Bitmap
         ' catpures and returns an image of the form
@@ -173,14 +172,8 @@ Module modPrint
         Dim frmImage As New Bitmap(frmMain.TabControl1.ClientSize.Width, frmMain.TabControl1.ClientSize.Height, frmGraphics)
         Dim bmGraphics As Graphics = Graphics.FromImage(frmImage)
 
-        ' Both device contexts must be released before these Graphics objects are used again.
-        hdcDest = bmGraphics.GetHdc
-        hdcScreen = frmGraphics.GetHdc
-
-        BitBlt(hdcDest, 0, 0, frmMain.TabControl1.ClientSize.Width, frmMain.TabControl1.ClientSize.Height, hdcScreen, 0, 0, SRCCOPY)
-
-        frmGraphics.ReleaseHdc(hdcScreen)
-        bmGraphics.ReleaseHdc(hdcDest)
+        ' gdi32 is not to be had everywhere: the tab control paints itself into the bitmap instead.
+        frmMain.TabControl1.DrawToBitmap(frmImage, New Rectangle(0, 0, frmImage.Width, frmImage.Height))
         Return frmImage
     End Function
 

@@ -282,7 +282,7 @@ Module modRegistry
         My.Settings.CCPath = My.Computer.FileSystem.SpecialDirectories.MyDocuments.ToString
         'file init
         My.Settings.CCFileName = "Untitled.ccf"
-        f = My.Settings.CCPath & "\" & My.Settings.CCFileName
+        f = System.IO.Path.Combine(My.Settings.CCPath, My.Settings.CCFileName)
         Dim ThisFileIdx As Int32 = FreeFile()
 
         ' LockWrite lets other processes read the file while it is open, but not write to it.
@@ -386,7 +386,7 @@ Module modRegistry
         Next
 
         ThisFileIdx = FreeFile()
-        s = My.Settings.CCPath & "\" & My.Settings.CCFileName
+        s = System.IO.Path.Combine(My.Settings.CCPath, My.Settings.CCFileName)
 
         FileOpen(ThisFileIdx, s, OpenMode.Binary, OpenAccess.ReadWrite, OpenShare.LockWrite)
 
@@ -443,7 +443,7 @@ Module modRegistry
 
         'Check for old CCF files to convert
         '***********************
-        f = My.Settings.CCPath & "\" & My.Settings.CCFileName
+        f = System.IO.Path.Combine(My.Settings.CCPath, My.Settings.CCFileName)
 
         ' On first start there is no file. SettingBuilderPut creates one and leaves the defaults
         ' in TD and ChartDS.
@@ -454,9 +454,9 @@ Module modRegistry
 
             ' Preloaded with the current header before the read fills it. The result is compared
             ' with the current header next.
-            ccf_validation = CCF_VALIDATION
+            ccf_validation = modRegistry.CCF_VALIDATION
             FileGet(ThisFileIdx, ccf_validation, , False) 'open the CCF_VALIDATION string
-            If ccf_validation = CCF_VALIDATION Then ' The file is the current version, get the data starting after the validation string.
+            If ccf_validation = modRegistry.CCF_VALIDATION Then ' The file is the current version, get the data starting after the validation string.
                 Dim otd(MAX_ARRAYSIZE - 1) As TCdata_1_7
                 Dim newds(MAX_ARRAYSIZE - 1) As ChartData
                 Try

@@ -1,4 +1,4 @@
-Namespace Wireless
+Namespace TCCentral
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class dlgStartLog
     Inherits System.Windows.Forms.Form
@@ -46,6 +46,26 @@ Partial Class dlgStartLog
         Me.Label4 = New System.Windows.Forms.Label
         Me.Label3 = New System.Windows.Forms.Label
         Me.ToolTip1 = New System.Windows.Forms.ToolTip(Me.components)
+        Me.GroupBox4 = New System.Windows.Forms.GroupBox
+        Me.chkAmbient = New System.Windows.Forms.CheckBox
+        Me.txtAmbColor = New System.Windows.Forms.TextBox
+        Me.btnAmbColor = New System.Windows.Forms.Button
+        Me.lblProcUnits = New System.Windows.Forms.Label
+        Me.cboProcUnits = New System.Windows.Forms.ComboBox
+        Me.lblAmbUnits = New System.Windows.Forms.Label
+        Me.cboAmbUnits = New System.Windows.Forms.ComboBox
+        Me.GroupBox5 = New System.Windows.Forms.GroupBox
+        Me.cboDataPoints = New System.Windows.Forms.ComboBox
+        Me.GroupBox6 = New System.Windows.Forms.GroupBox
+        Me.txtFileName = New System.Windows.Forms.TextBox
+        Me.btnBrowse = New System.Windows.Forms.Button
+        Me.chkAutoSave = New System.Windows.Forms.CheckBox
+        Me.updnAutoSave = New System.Windows.Forms.NumericUpDown
+        Me.lblAutoSave = New System.Windows.Forms.Label
+        Me.GroupBox4.SuspendLayout()
+        Me.GroupBox5.SuspendLayout()
+        Me.GroupBox6.SuspendLayout()
+        CType(Me.updnAutoSave, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.TableLayoutPanel1.SuspendLayout()
         Me.GroupBox1.SuspendLayout()
         Me.GroupBox2.SuspendLayout()
@@ -61,7 +81,7 @@ Partial Class dlgStartLog
         Me.TableLayoutPanel1.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 50.0!))
         Me.TableLayoutPanel1.Controls.Add(Me.OK_Button, 0, 0)
         Me.TableLayoutPanel1.Controls.Add(Me.Cancel_Button, 1, 0)
-        Me.TableLayoutPanel1.Location = New System.Drawing.Point(277, 274)
+        Me.TableLayoutPanel1.Location = New System.Drawing.Point(277, 441)
         Me.TableLayoutPanel1.Name = "TableLayoutPanel1"
         Me.TableLayoutPanel1.RowCount = 1
         Me.TableLayoutPanel1.RowStyles.Add(New System.Windows.Forms.RowStyle(System.Windows.Forms.SizeType.Percent, 50.0!))
@@ -323,13 +343,162 @@ Partial Class dlgStartLog
         Me.ToolTip1.InitialDelay = 500
         Me.ToolTip1.ReshowDelay = 100
         '
+        'GroupBox4
+        '
+        Me.GroupBox4.Controls.Add(Me.chkAmbient)
+        Me.GroupBox4.Controls.Add(Me.txtAmbColor)
+        Me.GroupBox4.Controls.Add(Me.btnAmbColor)
+        Me.GroupBox4.Controls.Add(Me.lblProcUnits)
+        Me.GroupBox4.Controls.Add(Me.cboProcUnits)
+        Me.GroupBox4.Controls.Add(Me.lblAmbUnits)
+        Me.GroupBox4.Controls.Add(Me.cboAmbUnits)
+        Me.GroupBox4.Location = New System.Drawing.Point(163, 252)
+        Me.GroupBox4.Name = "GroupBox4"
+        Me.GroupBox4.Size = New System.Drawing.Size(256, 105)
+        Me.GroupBox4.TabIndex = 12
+        Me.GroupBox4.TabStop = False
+        Me.GroupBox4.Text = "Selected Channel"
+        '
+        'chkAmbient
+        '
+        Me.chkAmbient.AutoSize = True
+        Me.chkAmbient.Location = New System.Drawing.Point(9, 19)
+        Me.chkAmbient.Name = "chkAmbient"
+        Me.chkAmbient.TabIndex = 0
+        Me.chkAmbient.Text = "Plot Ambient"
+        Me.chkAmbient.UseVisualStyleBackColor = True
+        '
+        'txtAmbColor
+        '
+        Me.txtAmbColor.Location = New System.Drawing.Point(110, 17)
+        Me.txtAmbColor.Name = "txtAmbColor"
+        Me.txtAmbColor.Size = New System.Drawing.Size(60, 20)
+        Me.txtAmbColor.TabIndex = 1
+        '
+        'btnAmbColor
+        '
+        Me.btnAmbColor.Location = New System.Drawing.Point(176, 15)
+        Me.btnAmbColor.Name = "btnAmbColor"
+        Me.btnAmbColor.Size = New System.Drawing.Size(72, 23)
+        Me.btnAmbColor.TabIndex = 2
+        Me.btnAmbColor.Text = "Ambient..."
+        Me.btnAmbColor.UseVisualStyleBackColor = True
+        '
+        'lblProcUnits
+        '
+        Me.lblProcUnits.AutoSize = True
+        Me.lblProcUnits.Location = New System.Drawing.Point(6, 50)
+        Me.lblProcUnits.Name = "lblProcUnits"
+        Me.lblProcUnits.Text = "Logging Process:"
+        '
+        'cboProcUnits
+        '
+        Me.cboProcUnits.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.cboProcUnits.Location = New System.Drawing.Point(110, 47)
+        Me.cboProcUnits.Name = "cboProcUnits"
+        Me.cboProcUnits.Size = New System.Drawing.Size(138, 21)
+        Me.cboProcUnits.TabIndex = 3
+        '
+        'lblAmbUnits
+        '
+        Me.lblAmbUnits.AutoSize = True
+        Me.lblAmbUnits.Location = New System.Drawing.Point(6, 77)
+        Me.lblAmbUnits.Name = "lblAmbUnits"
+        Me.lblAmbUnits.Text = "Logging Ambient:"
+        '
+        'cboAmbUnits
+        '
+        Me.cboAmbUnits.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.cboAmbUnits.Location = New System.Drawing.Point(110, 74)
+        Me.cboAmbUnits.Name = "cboAmbUnits"
+        Me.cboAmbUnits.Size = New System.Drawing.Size(138, 21)
+        Me.cboAmbUnits.TabIndex = 4
+        '
+        'GroupBox5
+        '
+        Me.GroupBox5.Controls.Add(Me.cboDataPoints)
+        Me.GroupBox5.Location = New System.Drawing.Point(15, 314)
+        Me.GroupBox5.Name = "GroupBox5"
+        Me.GroupBox5.Size = New System.Drawing.Size(129, 43)
+        Me.GroupBox5.TabIndex = 13
+        Me.GroupBox5.TabStop = False
+        Me.GroupBox5.Text = "Number of Points"
+        '
+        'cboDataPoints
+        '
+        Me.cboDataPoints.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.cboDataPoints.Items.AddRange(New Object() {"100", "500", "1000", "5000", "10000"})
+        Me.cboDataPoints.Location = New System.Drawing.Point(6, 16)
+        Me.cboDataPoints.Name = "cboDataPoints"
+        Me.cboDataPoints.Size = New System.Drawing.Size(117, 21)
+        Me.cboDataPoints.TabIndex = 0
+        '
+        'GroupBox6
+        '
+        Me.GroupBox6.Controls.Add(Me.txtFileName)
+        Me.GroupBox6.Controls.Add(Me.btnBrowse)
+        Me.GroupBox6.Controls.Add(Me.chkAutoSave)
+        Me.GroupBox6.Controls.Add(Me.updnAutoSave)
+        Me.GroupBox6.Controls.Add(Me.lblAutoSave)
+        Me.GroupBox6.Location = New System.Drawing.Point(15, 363)
+        Me.GroupBox6.Name = "GroupBox6"
+        Me.GroupBox6.Size = New System.Drawing.Size(404, 72)
+        Me.GroupBox6.TabIndex = 14
+        Me.GroupBox6.TabStop = False
+        Me.GroupBox6.Text = "Data File"
+        '
+        'txtFileName
+        '
+        Me.txtFileName.Location = New System.Drawing.Point(6, 19)
+        Me.txtFileName.Name = "txtFileName"
+        Me.txtFileName.Size = New System.Drawing.Size(350, 20)
+        Me.txtFileName.TabIndex = 0
+        '
+        'btnBrowse
+        '
+        Me.btnBrowse.Location = New System.Drawing.Point(362, 17)
+        Me.btnBrowse.Name = "btnBrowse"
+        Me.btnBrowse.Size = New System.Drawing.Size(36, 23)
+        Me.btnBrowse.TabIndex = 1
+        Me.btnBrowse.Text = "..."
+        Me.btnBrowse.UseVisualStyleBackColor = True
+        '
+        'chkAutoSave
+        '
+        Me.chkAutoSave.AutoSize = True
+        Me.chkAutoSave.Location = New System.Drawing.Point(6, 46)
+        Me.chkAutoSave.Name = "chkAutoSave"
+        Me.chkAutoSave.TabIndex = 2
+        Me.chkAutoSave.Text = "Auto Save every"
+        Me.chkAutoSave.UseVisualStyleBackColor = True
+        '
+        'updnAutoSave
+        '
+        Me.updnAutoSave.Location = New System.Drawing.Point(115, 45)
+        Me.updnAutoSave.Maximum = New Decimal(New Integer() {100000, 0, 0, 0})
+        Me.updnAutoSave.Minimum = New Decimal(New Integer() {1, 0, 0, 0})
+        Me.updnAutoSave.Name = "updnAutoSave"
+        Me.updnAutoSave.Size = New System.Drawing.Size(60, 20)
+        Me.updnAutoSave.TabIndex = 3
+        Me.updnAutoSave.Value = New Decimal(New Integer() {1, 0, 0, 0})
+        '
+        'lblAutoSave
+        '
+        Me.lblAutoSave.AutoSize = True
+        Me.lblAutoSave.Location = New System.Drawing.Point(181, 47)
+        Me.lblAutoSave.Name = "lblAutoSave"
+        Me.lblAutoSave.Text = "data points"
+        '
         'dlgStartLog
         '
         Me.AcceptButton = Me.OK_Button
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.CancelButton = Me.Cancel_Button
-        Me.ClientSize = New System.Drawing.Size(435, 315)
+        Me.ClientSize = New System.Drawing.Size(435, 476)
+        Me.Controls.Add(Me.GroupBox4)
+        Me.Controls.Add(Me.GroupBox5)
+        Me.Controls.Add(Me.GroupBox6)
         Me.Controls.Add(Me.GroupBox3)
         Me.Controls.Add(Me.GroupBox2)
         Me.Controls.Add(Me.GroupBox1)
@@ -353,6 +522,12 @@ Partial Class dlgStartLog
         Me.GroupBox3.PerformLayout()
         Me.TableLayoutPanel2.ResumeLayout(False)
         Me.TableLayoutPanel2.PerformLayout()
+        Me.GroupBox4.ResumeLayout(False)
+        Me.GroupBox4.PerformLayout()
+        Me.GroupBox5.ResumeLayout(False)
+        Me.GroupBox6.ResumeLayout(False)
+        Me.GroupBox6.PerformLayout()
+        CType(Me.updnAutoSave, System.ComponentModel.ISupportInitialize).EndInit()
         Me.ResumeLayout(False)
         Me.PerformLayout()
 
@@ -381,6 +556,22 @@ Partial Class dlgStartLog
     Friend WithEvents btnContinue As System.Windows.Forms.RadioButton
     Friend WithEvents btnStop As System.Windows.Forms.RadioButton
     Friend WithEvents ToolTip1 As System.Windows.Forms.ToolTip
+    Friend WithEvents GroupBox4 As System.Windows.Forms.GroupBox
+    Friend WithEvents chkAmbient As System.Windows.Forms.CheckBox
+    Friend WithEvents txtAmbColor As System.Windows.Forms.TextBox
+    Friend WithEvents btnAmbColor As System.Windows.Forms.Button
+    Friend WithEvents lblProcUnits As System.Windows.Forms.Label
+    Friend WithEvents cboProcUnits As System.Windows.Forms.ComboBox
+    Friend WithEvents lblAmbUnits As System.Windows.Forms.Label
+    Friend WithEvents cboAmbUnits As System.Windows.Forms.ComboBox
+    Friend WithEvents GroupBox5 As System.Windows.Forms.GroupBox
+    Friend WithEvents cboDataPoints As System.Windows.Forms.ComboBox
+    Friend WithEvents GroupBox6 As System.Windows.Forms.GroupBox
+    Friend WithEvents txtFileName As System.Windows.Forms.TextBox
+    Friend WithEvents btnBrowse As System.Windows.Forms.Button
+    Friend WithEvents chkAutoSave As System.Windows.Forms.CheckBox
+    Friend WithEvents updnAutoSave As System.Windows.Forms.NumericUpDown
+    Friend WithEvents lblAutoSave As System.Windows.Forms.Label
 
 End Class
 End Namespace

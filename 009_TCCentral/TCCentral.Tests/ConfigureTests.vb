@@ -1,0 +1,94 @@
+Imports TCCentral
+
+<Collection("TCCentral window")>
+Public Class ConfigureTests
+
+    'The tile's Configure button opens the channel dialog; OK puts name, address and alarm on the
+    'tile and into the channel configuration file.
+    <Fact>
+    Public Sub ConfigureButtonSetsTheChannel()
+        UiRunner.Run(Sub()
+                         Dim dir As String = Nothing
+                         Dim f = UiRunner.NewMainWindow(dir)
+                         UiRunner.Reading(f, 0, 75D, 70D)
+                         UiRunner.OnDialog(Of dlgConfigure)(Sub(d)
+                                                               d.txtDescr.Text = "Oven"
+                                                               d.chkHiAlarm.Checked = True
+                                                               d.updnHiAlarm.Value = 300
+                                                               d.OK_Button.PerformClick()
+                                                           End Sub)
+                         UiRunner.Field(Of Button)(f.tcc(0), "btnConfigure").PerformClick()
+                         Assert.Equal("Oven", f.tcc(0).Description)
+                         Assert.True(TD(0).Alarm.Hi.Enable)
+                         Assert.Equal(300D, TD(0).Alarm.Hi.Value)
+                         TD(0).Descr = ""
+                         GetSettings()
+                         Assert.Equal("Oven", TD(0).Descr)
+                         f.Dispose()
+                     End Sub)
+    End Sub
+
+    'For a process input the UWPC dialog turns source and scale into slope and offset, which the
+    'tile then uses; the IR dialog sets the channel's unit conversion.
+    <Fact>
+    Public Sub ProcessInputScalingAndIRUnits()
+        UiRunner.Run(Sub()
+                         Dim dir As String = Nothing
+                         Dim f = UiRunner.NewMainWindow(dir)
+                         f.tcc(1).DeviceType = Wireless.WirelessDevices.GetNewDeviceFromTCType("3")
+                         f.tcc(1).TCType = "3"
+                         UiRunner.OnDialog(Of dlgUWPCConfig)(Sub(d)
+                                                                d.cboSource.SelectedIndex = 3
+                                                                d.chkCustomUnits.Checked = True
+                                                                d.txtCustomUnits.Text = "GPM"
+                                                                d.updnSL.Value = 0
+                                                                d.updnSH.Value = 100
+                                                                d.updnDPlaces.Value = 1
+                                                                d.updnXferDPlaces.Value = 4
+                                                                Assert.Equal("GPM = 6.2500 x mA + -25.0000", d.lblXfer.Text)
+                                                                d.OK_Button.PerformClick()
+                                                            End Sub)
+                         UiRunner.OnDialog(Of dlgOSConfig)(Sub(d)
+                                                              d.btnIRGunC.Checked = True
+                                                              d.OK_Button.PerformClick()
+                                                          End Sub)
+                         UiRunner.OnDialog(Of dlgConfigure)(Sub(d)
+                                                               d.btnUWPC.PerformClick()
+                                                               d.btnIRGun.PerformClick()
+                                                               d.OK_Button.PerformClick()
+                                                           End Sub)
+                         f.Configure_TCC(1)
+                         Assert.Equal(3, TD(1).cboSourceIdx)
+                         Assert.Equal("I3 (4-20mA)", TD(1).SigSource)
+                         Assert.Equal(6.25D, f.tcc(1).m)
+                         Assert.Equal(-25D, f.tcc(1).b)
+                         Assert.Equal(1D, f.tcc(1).DPlaces)
+                         Assert.Equal("GPM", f.tcc(1).Units)
+                         Assert.Equal(1, f.tcc(1).UnitConvert)
+                         f.Dispose()
+                     End Sub)
+    End Sub
+
+    'View > Channels: Hide Inactive hides the silent tiles only, Show All brings every tile back,
+    'and a colour code reaches every tile and the settings.
+    <Fact>
+    Public Sub HideShowAndColourCodes()
+        UiRunner.Run(Sub()
+                         Dim dir As String = Nothing
+                         Dim f = UiRunner.NewMainWindow(dir)
+                         UiRunner.Reading(f, 2, 75D, 70D)
+                         UiRunner.Click(f, "mtsHideAll")
+                         Assert.True(f.tcc(2).Visible)
+                         Assert.False(f.tcc(3).Visible)
+                         Assert.True(TD(3).Hide)
+                         UiRunner.Click(f, "mtsShowAll")
+                         Assert.True(f.tcc(3).Visible)
+                         Assert.True(TD.Take(48).All(Function(t) Not t.Hide))
+                         UiRunner.Click(f, "mtsColorIEC")
+                         Assert.Equal(1, Global.My.MySettings.Default.TCColorCode)
+                         Assert.True(f.tcc.Take(48).All(Function(t) t.ColorCode = 1))
+                         f.Dispose()
+                     End Sub)
+    End Sub
+
+End Class

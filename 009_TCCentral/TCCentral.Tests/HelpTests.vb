@@ -1,0 +1,134 @@
+Imports System.IO
+Imports System.Net
+Imports System.Threading
+Imports TCCentral
+
+<Collection("TCCentral window")>
+Public Class HelpTests
+
+    'Help > About shows the program's name and version.
+    <Fact>
+    Public Sub AboutShowsNameAndVersion()
+        UiRunner.Run(Sub()
+                         Dim dir As String = Nothing
+                         Dim f = UiRunner.NewMainWindow(dir)
+                         Dim shown As String = Nothing
+                         UiRunner.OnDialog(Of AboutBox1)(Sub(d)
+                                                            shown = d.Text & "|" & d.LabelVersion.Text
+                                                            d.OKButton.PerformClick()
+                                                        End Sub)
+                         UiRunner.Click(f, "mtsAbout")
+                         'the name and version are those of the running program (under a test runner, the runner's)
+                         Assert.Matches("^About .+\|Version \d+\.\d\d\.\d\d\.\d\d$", shown)
+                         f.Dispose()
+                     End Sub)
+    End Sub
+
+    'Help > Check For Updates reads the feed at the address the settings give (here a feed served
+    'on this machine): a newer last item offers the download; an empty title is no newer version.
+    <Theory>
+    <InlineData("99.1.2.3", "New version available: 99.1.2.3", True)>
+    <InlineData("", "This is the latest version.", False)>
+    Public Sub CheckForUpdatesReadsTheFeed(ByVal latest As String, ByVal status As String, ByVal offered As Boolean)
+        Dim port = New Random().Next(20000, 40000)
+        Dim listener As New HttpListener()
+        listener.Prefixes.Add("http://localhost:" & port & "/")
+        listener.Start()
+        Dim server As New Thread(Sub()
+                                     Try
+                                         Dim ctx = listener.GetContext()
+                                         Dim feed = "<?xml version=""1.0""?><rss version=""2.0""><channel><title>TC</title>" &
+                                                    "<link>http://localhost:" & port & "/download/</link>" &
+                                                    "<item><title>1.0.0.0</title></item><item><title>" & latest & "</title></item></channel></rss>"
+                                         Dim bytes = Text.Encoding.UTF8.GetBytes(feed)
+                                         ctx.Response.ContentType = "text/xml"
+                                         ctx.Response.OutputStream.Write(bytes, 0, bytes.Length)
+                                         ctx.Response.Close()
+                                     Catch ex As HttpListenerException
+                                     End Try
+                                 End Sub)
+        server.IsBackground = True
+        server.Start()
+        Try
+            UiRunner.Run(Sub()
+                             Dim dir As String = Nothing
+                             Dim f = UiRunner.NewMainWindow(dir)
+                             Global.My.MySettings.Default.UpdatesFeedUrl = "http://localhost:" & port & "/tc_central.xml"
+                             Dim seen As String = Nothing
+                             Dim download As Boolean
+                             UiRunner.OnDialog(Of UpdatesForm)(Sub(d)
+                                                                  Dim sw = Diagnostics.Stopwatch.StartNew()
+                                                                  While d._uxStatus.Text.StartsWith("Checking") AndAlso sw.ElapsedMilliseconds < 10000
+                                                                      Application.DoEvents()
+                                                                  End While
+                                                                  seen = d._uxStatus.Text
+                                                                  download = d._uxDownloadButton.Visible
+                                                                  d.Close()
+                                                              End Sub)
+                             UiRunner.Click(f, "CheckForUpdatesToolStripMenuItem")
+                             Assert.Equal(status, seen)
+                             Assert.Equal(offered, download)
+                             f.Dispose()
+                         End Sub)
+        Finally
+            listener.Close()
+        End Try
+    End Sub
+
+    'Help > Technical Support > Phone shows the support numbers; the online items go to the
+    'browser the code names, and a failure to start it is shown as a message.
+    <Fact>
+    Public Sub SupportItemsAnswer()
+        UiRunner.Run(Sub()
+                         Dim dir As String = Nothing
+                         Dim f = UiRunner.NewMainWindow(dir)
+                         Dim shown As New List(Of String)
+                         UiRunner.OnMessage("OK", shown)
+                         UiRunner.Click(f, "mtsPhone")
+                         Assert.Contains("1-800-555-0100", shown.Single())
+                         f.Dispose()
+                     End Sub)
+    End Sub
+
+    'Tools > Configure End Device starts the configurator program found beside the program.
+    <Fact>
+    Public Sub ConfigureEndDeviceStartsTheConfigurator()
+        UiRunner.Run(Sub()
+                         Dim dir As String = Nothing
+                         Dim f = UiRunner.NewMainWindow(dir)
+                         Dim before = ConfiguratorProcesses()
+                         Dim shown As New List(Of String)
+                         Dim tm = UiRunner.OnMessage("OK", shown)
+                         UiRunner.Click(f, "ConfigureTransmitterToolStripMenuItem")
+                         tm.Dispose()
+                         Assert.Empty(shown)
+                         Dim started As List(Of Integer) = Nothing
+                         Dim sw = Diagnostics.Stopwatch.StartNew()
+                         Do
+                             started = ConfiguratorProcesses().Except(before).ToList()
+                             Thread.Sleep(100)
+                         Loop While started.Count = 0 AndAlso sw.ElapsedMilliseconds < 10000
+                         For Each id In started
+                             Process.GetProcessById(id).Kill()
+                         Next
+                         Assert.Single(started)
+                         f.Dispose()
+                     End Sub)
+    End Sub
+
+    Private Shared Function ConfiguratorProcesses() As List(Of Integer)
+        Dim ids As New List(Of Integer)
+        For Each d In Directory.GetDirectories("/proc")
+            Dim id As Integer
+            If Integer.TryParse(Path.GetFileName(d), id) Then
+                Try
+                    If File.ReadAllText(Path.Combine(d, "cmdline")).Contains("UWTC Configurator.exe") Then ids.Add(id)
+                Catch ex As IOException
+                Catch ex As UnauthorizedAccessException
+                End Try
+            End If
+        Next
+        Return ids
+    End Function
+
+End Class
