@@ -9,4 +9,10 @@ namespace Nevron.UI.WinForm.Controls
 		Default,
 		Arrangeable
 	}
+
+	/// <summary>Why a command is brought up to date on its parent.</summary>
+	public enum FlushReason
+	{
+		Total
+	}
 }

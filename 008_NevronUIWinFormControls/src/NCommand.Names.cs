@@ -16,6 +16,7 @@ namespace Nevron.UI.WinForm.Controls
 
 		internal ref CommandMeaning m_CommandType { get { return ref m_Meaning; } }
 		internal ref CommandMeaning m_eCommandType { get { return ref m_Meaning; } }
+		internal ref bool m_AutoExpand { get { return ref m_State.m_bIsExpanded; } }
 		internal ref NCommandCollection m_arrCommands { get { return ref m_Commands; } }
 		internal ref NCommandCollection m_arrMenuCommands { get { return ref m_Commands; } }
 		internal ref bool m_bCustomMeasure { get { return ref m_bOwnMeasure; } }
@@ -33,6 +34,18 @@ namespace Nevron.UI.WinForm.Controls
 		/// <summary>Whether the command may be dragged to another place while customizing.</summary>
 		internal bool m_bCanBeMoved;
 
+		/// <summary>Measures (when asked) and repaints the commands of the parent after a change.</summary>
+		internal void FlushCommand(bool measure, FlushReason reason)
+		{
+			if (m_Parent != null)
+				m_Parent.UpdateCommands(measure, true);
+		}
+		/// <summary>Repaints the command on its parent.</summary>
+		internal void Update()
+		{
+			if (m_Parent != null)
+				m_Parent.InvalidateCommand(this);
+		}
 		internal bool HasItems()
 		{
 			return m_Commands.Count > 0;

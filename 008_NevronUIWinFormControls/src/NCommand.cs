@@ -797,7 +797,7 @@ namespace Nevron.UI.WinForm.Controls
 
 			/// <summary>
 			/// The menu type comes from the command's properties, or from
-			/// NUIManager.Settings.MenuType when none is set, and must be an NMenuWindow with a
+			/// NUIManager.m_MenuOptions.DefaultMenuType when none is set, and must be an NMenuWindow with a
 			/// public parameterless constructor. Any failure, including an invalid cast, is
 			/// rethrown as ArgumentException carrying only the original message.
 			/// </summary>
@@ -806,7 +806,7 @@ namespace Nevron.UI.WinForm.Controls
 				try
 				{
 					Type menuType = m_Properties.m_MenuType != null ? 
-						m_Properties.m_MenuType : NUIManager.Settings.MenuType;
+						m_Properties.m_MenuType : NUIManager.m_MenuOptions.DefaultMenuType;
 
 					NMenuWindow menu = (NMenuWindow)System.Activator.CreateInstance(menuType);
 					menu.m_Manager = m_Parent.m_Manager;
@@ -846,7 +846,7 @@ namespace Nevron.UI.WinForm.Controls
 				get
 				{
 					NCommandPropertyPage b = new NCommandPropertyPage();
-					b.SetCommand(this);
+					b.ShowCommand(this);
 					return b;
 				}
 			}

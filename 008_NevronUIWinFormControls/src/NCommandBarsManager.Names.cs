@@ -51,6 +51,14 @@ namespace Nevron.UI.WinForm.Controls
 		/// earlier look.
 		/// </summary>
 		internal static bool m_bUse2007Style;
+		/// <summary>Turns the menu animations of every manager off.</summary>
+		internal static bool DisableAnimations;
+		/// <summary>Set while a designer edits hosted controls in place; nothing sets it at run time.</summary>
+		internal static bool MiniDesignerActive;
+		/// <summary>Set while the bars run a menu loop started from the keyboard.</summary>
+		internal static bool IsMenuMode;
+		/// <summary>The shortcut list the command contexts of the manager share.</summary>
+		internal System.Collections.ArrayList m_ShortcutList = new System.Collections.ArrayList();
 		internal static ref bool lIIII11Il { get { return ref s_bCustomizing; } }
 		internal ref bool l1I11IIll { get { return ref m_bEditing; } }
 		internal void l11l11lII(bool clearEditable)
@@ -59,6 +67,12 @@ namespace Nevron.UI.WinForm.Controls
 		}
 		/// <summary>Bars and menus accept dropped commands while the bars are customized.</summary>
 		internal static bool c_AllowDrop { get { return s_bCustomizing; } }
+		/// <summary>Brings the open customize editor up to date with the toolbars.</summary>
+		internal void UpdateToolbarsState()
+		{
+			if (m_Form != null)
+				m_Form.FillToolbars();
+		}
 		internal static bool s_bAllowDragUndockBars { get { return s_bCustomizing; } }
 	}
 }

@@ -646,7 +646,7 @@ namespace Nevron.UI.WinForm.Controls
 
 			if (disposing)        
 			{   
-				if (!NUIManager.UnloadUI)
+				if (!NUIManager.ApplicationExitted)
 				{
 					NUIManager.UnregisterComponent (this);
 				}
@@ -667,7 +667,7 @@ namespace Nevron.UI.WinForm.Controls
 
 				// While the whole UI is unloading, the toolbars and docks are neither disposed nor
 				// unregistered here.
-				if (!NUIManager.UnloadUI)
+				if (!NUIManager.ApplicationExitted)
 				{
 					m_arrToolbars.Dispose ();
 					DisposeDocks ();

@@ -8,6 +8,11 @@ namespace Nevron.UI.WinForm.Controls
 	{
 		internal ref NCommandBarsManager m_Manager { get { return ref lI1l1IlII; } }
 		internal ref NCommandBarsManager m_Owner { get { return ref lI1l1IlII; } }
+		/// <summary>Gives the combo box contexts' lists the bars manager's palette.</summary>
+		internal void RealizeCommandsPalette()
+		{
+			l1llI1IIIl();
+		}
 	}
 
 	public partial class NCommandContextCollection

@@ -209,7 +209,7 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			get
 			{
-				l1IlIll page = new l1IlIll( this );
+				NCommandManagerPropertyPage page = new NCommandManagerPropertyPage( this );
 				return page;
 			}
 		}

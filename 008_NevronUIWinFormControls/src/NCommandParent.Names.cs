@@ -40,6 +40,7 @@ namespace Nevron.UI.WinForm.Controls
 		internal ref int m_GripperSize { get { return ref m_iGripperSize; } }
 		internal ref int GripperLength { get { return ref m_iGripperSize; } }
 		internal ref int l11I1l1I { get { return ref m_iGripperSize; } }
+		internal ref int m_GripTicketSize { get { return ref m_iGripperSize; } }
 
 		internal ref int lI1I1IlI1 { get { return ref m_iCaptionHeight; } }
 		internal ref bool l1II11 { get { return ref m_bShowCaption; } }
@@ -60,6 +61,12 @@ namespace Nevron.UI.WinForm.Controls
 		/// The handler that gets the mouse input at design time; only a designer sets it.
 		/// </summary>
 		internal CommandParentBehavior m_DesignHandler;
+		/// <summary>Set by a designer that edits the parent's commands on a design surface; null at run time.</summary>
+		internal NDesignCommands m_DesignCommands;
+		/// <summary>Set while the parent takes its hosted controls away, so they ignore the mouse.</summary>
+		internal bool m_ClearingControllers;
+		/// <summary>Queues the events raised for the parent's commands; null when nothing listens.</summary>
+		internal NCommandActions m_CommandActions;
 		/// <summary>Clears the dropped and the hovered command of the parent.</summary>
 		internal void ClearActiveCommands()
 		{
@@ -102,5 +109,24 @@ namespace Nevron.UI.WinForm.Controls
 		internal bool m_bIsNew;
 		/// <summary>Whether the pendant menu offers to reset the bar.</summary>
 		internal bool m_bCanChangeLayout;
+	}
+
+	/// <summary>The design surface a designer edits a command parent's commands on.</summary>
+	internal class NDesignCommands
+	{
+		internal System.Windows.Forms.Control m_DesignSurface;
+	}
+
+	/// <summary>
+	/// The tooltip requests of a parent's commands, kept until the parent asks for them.
+	/// </summary>
+	internal class NCommandActions
+	{
+		internal void EnqueueTooltipNeededEvent(NCommand command, string text)
+		{
+			m_TooltipRequests.Enqueue(new System.Collections.DictionaryEntry(command, text));
+		}
+
+		internal System.Collections.Queue m_TooltipRequests = new System.Collections.Queue();
 	}
 }

@@ -60,7 +60,7 @@ namespace Nevron.UI.WinForm.Controls
 			m_Timer = new Timer();
 			// The timer drives the delayed automatic drop-down of a hovered command; its interval
 			// is reloaded from the same shared delay each time a command becomes hovered.
-			m_Timer.Interval = NUIManager.s_TimerDelays.m_iPopupDelay;
+			m_Timer.Interval = NUIManager.m_MenuOptions.m_nDropDownDelay;
 			m_Timer.Tick += new EventHandler(OnTimer);
 			// The dirty counter starts at zero; InitDefault has already run at this point.
 			m_iDirty = 0;
@@ -717,7 +717,7 @@ namespace Nevron.UI.WinForm.Controls
 
 					// The interval is reset on every hover because other code may change the
 					// shared timer interval.
-					m_Timer.Interval = NUIManager.s_TimerDelays.m_iPopupDelay;
+					m_Timer.Interval = NUIManager.m_MenuOptions.m_nDropDownDelay;
 
 					SetHovered(comm);
 
@@ -961,7 +961,7 @@ namespace Nevron.UI.WinForm.Controls
 		}
 		internal virtual void CreateDropTargetTool ()
 		{
-			m_DropTargetTool = new NCommandDropTarget (this);
+			m_DropTargetTool = new NDragDropTool (this);
 		}
 		internal virtual void CreateKeyboardTool()
 		{
@@ -1794,7 +1794,7 @@ namespace Nevron.UI.WinForm.Controls
 		/// The IDropTarget tool
 		/// </summary>
 		[NonSerialized]
-		internal NCommandDropTarget m_DropTargetTool;
+		internal NDragDropTool m_DropTargetTool;
 		/// <summary>
 		/// The keyboard tool
 		/// </summary>
@@ -1809,7 +1809,7 @@ namespace Nevron.UI.WinForm.Controls
 		/// The customize command, removed when the parent is reset.
 		/// </summary>
 		[NonSerialized]
-		internal NCustomizeCommand m_CustomizeCommand;
+		internal NMenuBarPendant m_CustomizeCommand;
 		/// <summary>
 		/// A value indicating whether the control has been shown.
 		/// </summary>

@@ -83,6 +83,13 @@ namespace Nevron.UI.WinForm.Controls
 		internal bool m_bAltPaint;
 		internal bool m_bLargeBitmap;
 		internal bool m_bIsOnQuickAccessGroup;
+		/// <summary>The shortcut list a command context shares with its manager or owner context.</summary>
+		internal System.Collections.ArrayList m_ShortcutList;
+		/// <summary>Whether the command drops its menu down when a dragged command is held over it.</summary>
+		internal bool DropDownOnDragOver
+		{
+			get { return m_DropDownBehaviour != DropDownBehaviour.NeverDropDown; }
+		}
 		internal bool m_bIsSubCommand;
 		internal bool m_bShouldPendOpeningSubCommands;
 		internal bool DrawOpeningGroupLine { get { return m_bBeginGroup; } }

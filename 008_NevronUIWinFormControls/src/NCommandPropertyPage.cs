@@ -316,7 +316,7 @@ namespace Nevron.UI.WinForm.Controls
 			// when the command has no renderer.
 			NPalette palette = m_SelectedCommand.Renderer == null ? NUIManager.m_Palette : m_SelectedCommand.Renderer.Palette;
 			
-			m_SelectedCommand.m_Properties.m_MenuOptionsEditor.ShowEditor(palette);
+			m_SelectedCommand.m_Properties.m_MenuOptions.ShowEditor(palette);
 		}
 		#endregion
 

@@ -986,7 +986,7 @@ namespace Nevron.UI.WinForm.Controls
                 // The extra pairs of small arrows (4x2 or 2x4) are drawn near both ends of the
                 // chevron only when this flag is set. Each pair uses the same white-then-black
                 // shadow order.
-                if (comm.lIll1l1ll)
+                if (comm.m_bHasHiddenCommands)
                 {
                     if (vertical)
                     {

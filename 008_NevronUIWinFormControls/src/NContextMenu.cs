@@ -85,6 +85,7 @@ namespace Nevron.UI.WinForm.Controls
 		#region Initialization
 		protected override void PreInit()
 		{
+			base.PreInit();
 			m_bShowAlways = true;
 		}
 		#endregion

@@ -19,6 +19,17 @@ namespace Nevron.UI.WinForm.Controls
 		/// <summary>Set while the hosted control is laid out in a column.</summary>
 		internal bool m_bVerticalLayout;
 		internal bool m_Default;
+		/// <summary>Flags a command group sets on itself; nothing in this version reads them.</summary>
+		internal bool l1ll1IlI, l11II1ll, l1lIll1l1;
+		/// <summary>How the command is drawn by default.</summary>
+		internal eCommandRenderer m_DefaultRenderer;
+	}
+
+	/// <summary>The kinds of drawing a command takes by default.</summary>
+	internal enum eCommandRenderer
+	{
+		Default,
+		ControlHost
 	}
 
 	public partial class NCommandData

@@ -738,8 +738,8 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			get
 			{
-				NControlHostCommandPage page = new NControlHostCommandPage();
-				page.SetCommand(this);
+				NControlHostCommandPropertyPage page = new NControlHostCommandPropertyPage();
+				page.InspectProperites(this);
 				return page;
 			}
 		}

@@ -320,7 +320,7 @@ namespace Nevron.UI.WinForm.Controls
 						Update ();
 					}
 				}
-				if (m_Manager != null && !NCustomizeHelper.IsCustomizing())
+				if (m_Manager != null && !NCommandBarsManager.Customizing)
 					m_Manager.Toolbars.ShowContextMenu();
 			}
 			else

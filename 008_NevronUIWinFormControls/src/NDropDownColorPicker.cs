@@ -15,7 +15,7 @@ namespace Nevron.UI.WinForm.Controls
 	/// color selection drop down capabilities.
 	/// </remarks> 
 	[ToolboxItem(false)]
-	internal class NDropDownColorPicker : l1l1lIIlIl
+	internal class NDropDownColorPicker : NPopupMenuWindow
 	{
 		#region Constructors
 		internal NDropDownColorPicker()
@@ -26,16 +26,16 @@ namespace Nevron.UI.WinForm.Controls
 			// add a color pane item
 			NColorPaneGroup pane = new NColorPaneGroup();
 			((NColorPane)pane.m_Control).ColorChanged += new EventHandler(OnColorPickerChanged);
-			m_DropDownBar.Add(pane);
+			m_items.Add(pane);
 			// add a more item
 			NCommand more = new NCommand();
 			more.Click += new CommandEventHandler(OnMoreClick);
 			more.m_Properties.m_sText = "&More Colors...";
 			more.m_Properties.m_bIsSubCommand = true;
 			more.m_Properties.m_bShouldPendOpeningSubCommands = false;
-			m_DropDownBar.Add(more);
+			m_items.Add(more);
 
-			this.m_Settings.AnimatePointer = false;
+			this.m_bAnimatePointer = false;
 		}
 		#endregion
 
@@ -64,7 +64,7 @@ namespace Nevron.UI.WinForm.Controls
 
 		public override void Show(Point pt)
 		{
-			NColorPaneGroup colorPane = (NColorPaneGroup)m_DropDownBar[0];
+			NColorPaneGroup colorPane = (NColorPaneGroup)m_items[0];
 			NColorPane pane = colorPane.m_Control as NColorPane;
 			// Loading the current colour into the pane on each open keeps it in step with changes
 			// made through Color.
@@ -137,6 +137,8 @@ namespace Nevron.UI.WinForm.Controls
 		#region Members
 		internal Color m_Color;
 		internal Color m_PrevColor;
+		internal bool m_DropAnimation;
+		internal bool m_bAnimatePointer;
 		#endregion
 
 		#region Events Constants

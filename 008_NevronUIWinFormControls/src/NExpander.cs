@@ -186,12 +186,12 @@ namespace Nevron.UI.WinForm.Controls
 		public void ApplyPalette(NPalette palette)
 		{
 			// The copy runs inside this counter, so it is raised before Copy and lowered after it.
-			m_Palette.m_WizProtFlag++;
+			m_Palette.m_SuspendEvents++;
 			if(palette != null)
 			{
 				m_Palette.Copy(palette);
 			}
-			m_Palette.m_WizProtFlag--;
+			m_Palette.m_SuspendEvents--;
 
 			// Update the arrow images
 			if(m_Palette.Scheme == ColorScheme.WindowsDefault)

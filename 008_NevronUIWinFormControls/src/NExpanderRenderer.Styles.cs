@@ -6,7 +6,7 @@ namespace Nevron.UI.WinForm.Controls
 	public partial class NExpanderRenderer
 	{
 		// The renderers NExpander.Renderer picks for the Windows default scheme.
-		internal static NExpanderRenderer StyleXPRenderer { get { return Alternate; } }
+		internal static readonly NExpanderRenderer StyleXPRenderer = new NThemedExpanderRenderer();
 		internal static NExpanderRenderer StyleClassicRenderer { get { return Extended; } }
 	}
 
@@ -31,7 +31,7 @@ namespace Nevron.UI.WinForm.Controls
 		}
 	}
 
-	/// <summary>Renderer for the Windows scheme with visual styles on.</summary>
+	/// <summary>Renderer of the Office-like schemes.</summary>
 	internal class l1lI11Ill1 : l1lI1IlI11
 	{
 	}

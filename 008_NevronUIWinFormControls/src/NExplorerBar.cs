@@ -145,7 +145,7 @@ namespace Nevron.UI.WinForm.Controls
 					throw new ArgumentException("You may not assign null as Palette.");
 
 				// 2. use the current inheritance flags (instead of the ones in the new palette)
-				value.UsedPaletteElements = m_Palette.UsedPaletteElements;
+				value.PaletteInheritance = m_Palette.PaletteInheritance;
 
 				// 3. assign the palette
 				m_Palette = value;
@@ -171,11 +171,11 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			get
 			{
-				return m_Palette.UsedPaletteElements;
+				return m_Palette.PaletteInheritance;
 			}
 			set
 			{
-				m_Palette.UsedPaletteElements = value;
+				m_Palette.PaletteInheritance = value;
 			}
 		}
 		/// <summary>
@@ -222,13 +222,13 @@ namespace Nevron.UI.WinForm.Controls
 		public void ApplyPalette(NPalette palette)
 		{            
 			// Apply the new one
-			m_Palette.LockEvents++;
+			m_Palette.m_SuspendEvents++;
 
 			// Use the new palette
 			if (palette != null)
 				m_Palette.Copy(palette);
 
-			m_Palette.LockEvents--;
+			m_Palette.m_SuspendEvents--;
         
 			// Update the width of the scrollbar according to the current UI style
 			m_Scroll.Width = System.Windows.Forms.SystemInformation.VerticalScrollBarWidth;

@@ -205,7 +205,7 @@ namespace Nevron.UI.WinForm.Controls
 			m_bMdiEnabled = true;
 
 			InitSystemCommands();
-			NUIManager.s_MenuBars.Add(this);
+			NUIManager.m_MdiMenuTargets.Add(this);
 
 			m_eBackgroundType = BackgroundType.Transparent;
 			m_bRegion = true;
@@ -424,7 +424,7 @@ namespace Nevron.UI.WinForm.Controls
 		protected override void PerformDispose()
 		{
 			base.PerformDispose();
-			NUIManager.s_MenuBars.Remove(this);
+			NUIManager.m_MdiMenuTargets.Remove(this);
 			m_MdiForm = null;
 			// Commands already being disposed together with the command bars are skipped to avoid
 			// disposing them twice.

@@ -6,6 +6,8 @@ namespace Nevron.UI.WinForm.Controls
 	/// </summary>
 	public partial class NMenuOptions
 	{
+		/// <summary>The animation a menu with these options opens with.</summary>
+		internal MenuAnimation m_Animation;
 		internal ref NDrawImageInfo lI1IIl1Il { get { return ref m_BackgroundImageInfo; } }
 		internal ref NDrawImageInfo Image { get { return ref m_BackgroundImageInfo; } }
 		internal ref bool l1llIl1Il1 { get { return ref m_ImageSpace; } }

@@ -23,6 +23,7 @@ namespace Nevron.UI.WinForm.Controls
 	public class NMenuRenderer : NCommandRenderer
 	{
 		internal int m_LeftColumnWidth;
+		internal bool m_bUseTextSelected;
 
 		public NMenuRenderer(NMenuWindow parent)
 			: base(parent)
@@ -428,7 +429,7 @@ namespace Nevron.UI.WinForm.Controls
 		protected internal virtual void DrawShortcut(NCommand comm, Graphics g)
 		{
 			Rectangle rect = GetShortcutRect(comm);
-			g.DrawString(comm.m_Properties.m_Shortcut.ToString(), m_Parent.Font, m_Brush, rect, m_szShortcut);
+			g.DrawString(comm.m_Properties.m_Shortcut.ToString(), m_Parent.Font, m_Brush, rect, m_StringFormat);
 		}
 
 		protected internal virtual void DrawCheckMark(NCommand comm, Graphics g)

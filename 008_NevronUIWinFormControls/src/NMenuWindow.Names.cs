@@ -30,7 +30,37 @@ namespace Nevron.UI.WinForm.Controls
 		internal bool m_extendedSize;
 		internal bool m_bDropDownToolbar;
 		internal bool m_bActive;
+		/// <summary>Whether the menu joins its parent toolbar button with a line in the menu colour.</summary>
+		internal bool DrawWhiteLine = true;
+		/// <summary>Cleared when the menu's loop ends.</summary>
+		internal bool m_bPopped;
+		/// <summary>The animation of this menu, taken from its command's menu options.</summary>
+		internal MenuAnimation m_Animation;
+		/// <summary>The scroll helper CreateScroller makes for the menu.</summary>
+		internal NScrollHelper m_ScrollHelper;
+		/// <summary>
+		/// The tool the presses go to while a command holds the capture: the design-time handler
+		/// when there is one, else the mouse tool.
+		/// </summary>
+		internal CommandParentBehavior m_DragTool
+		{
+			get { return m_DesignHandler != null ? m_DesignHandler : m_MouseTool; }
+		}
 		/// <summary>The working area of the screen the last menu was opened on.</summary>
 		internal static ref System.Drawing.Rectangle m_CurrentScreenSize { get { return ref s_WorkingArea; } }
+	}
+
+	/// <summary>
+	/// The scrolling state of a menu window too long for the screen; the menu's scroll buttons
+	/// scroll it through NMenuWindow.ScrollCommands.
+	/// </summary>
+	internal class NScrollHelper
+	{
+		internal NScrollHelper(NMenuWindow menu)
+		{
+			m_Menu = menu;
+		}
+
+		internal NMenuWindow m_Menu;
 	}
 }

@@ -73,6 +73,8 @@ namespace Nevron.UI.WinForm.Controls
 					return base.CreateParams;
 
 				CreateParams cp = new CreateParams();
+				// Mono's X11 driver reads the caption, so it must not be null.
+				cp.Caption = string.Empty;
 				// A popup style window has no caption or border, so the client area covers the
 				// whole bounds set later by SetSize.
 				cp.Style = unchecked((int)0x80000000); // WS_POPUP
@@ -182,7 +184,7 @@ namespace Nevron.UI.WinForm.Controls
 				// The tab and one extra character leave a gap between the item text and the
 				// shortcut column.
 				string szShorcut = comm.m_Properties.m_Shortcut.ToString() + "\t1";
-				args.m_shortcutSize = NUIRenderer.MeasureText(args.m_Graphics, szShorcut, Font, m_Renderer.m_formatOneChar);
+				args.m_shortcutSize = NUIRenderer.MeasureText(args.m_Graphics, szShorcut, Font, m_Renderer.m_StringFormat);
 			}
 			
 			// calculate text size + shortcut size
@@ -231,6 +233,7 @@ namespace Nevron.UI.WinForm.Controls
 		#region Initialization
 		protected override void PreInit()
 		{
+			base.PreInit();
 			m_bShowAlways = false;
 		}
 		protected override void InitDefault()
@@ -508,7 +511,7 @@ namespace Nevron.UI.WinForm.Controls
 				m_MouseTool.HasCapture())
 				return false;
 
-			return NUIManager.m_MenuAnimationOptions.m_Animation != MenuAnimation.None;
+			return NUIManager.m_MenuOptions.m_eAnimation != MenuAnimation.None;
 		}
 
 		protected internal virtual void ShowWindow(bool animate)
@@ -536,9 +539,9 @@ namespace Nevron.UI.WinForm.Controls
 
 			if (animate && ShouldAnimate())
 			{
-				int time = NUIManager.m_MenuAnimationOptions.m_time;
+				int time = NUIManager.m_MenuOptions.m_nAnimationLength;
 
-				switch(NUIManager.m_MenuAnimationOptions.m_Animation)
+				switch(NUIManager.m_MenuOptions.m_eAnimation)
 				{
 					case MenuAnimation.Fade:
 						Nevron.Utility.NUser32.AnimateWindow(Handle, time, Nevron.Utility.NUser32.AW_BLEND);
@@ -573,7 +576,7 @@ namespace Nevron.UI.WinForm.Controls
 				return;
 
 			// only draw a shadow if menu shadows are enabled
-			if(!NUIManager.m_MenuAnimationOptions.m_DrawShadows)
+			if(!NUIManager.m_MenuOptions.m_bShowShadow)
 				return;
 
 			m_Shadow = new NShadowControl(this);
@@ -675,7 +678,7 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			// With m_bAdjustLocation the working area of the calling screen is used; otherwise the
 			// usable desktop.
-			Rectangle screenRect = m_menuOptions.m_bAdjustLocation ? s_WorkingArea : NUIManager.m_rcUsableDesktop;
+			Rectangle screenRect = m_menuOptions.m_bAdjustLocation ? s_WorkingArea : SystemInformation.WorkingArea;
 			int height = Height;
 			int width = Width;
 
@@ -767,7 +770,7 @@ namespace Nevron.UI.WinForm.Controls
 			if(m_parentCommand == null)
 				return;
 
-			Rectangle screenRect = m_menuOptions.m_bAdjustLocation ? s_WorkingArea : NUIManager.m_rcUsableDesktop;
+			Rectangle screenRect = m_menuOptions.m_bAdjustLocation ? s_WorkingArea : SystemInformation.WorkingArea;
 			
 			Rectangle rcRoot = m_parentCommand.m_State.m_measuredRect;
 			rcRoot = m_parentCommand.m_Parent.RectangleToScreen(rcRoot);
@@ -824,7 +827,7 @@ namespace Nevron.UI.WinForm.Controls
 
 		protected internal virtual void FitWindowInScreen()
 		{
-			Rectangle rcScreen = m_menuOptions.m_bAdjustLocation ? s_WorkingArea : NUIManager.m_rcUsableDesktop;
+			Rectangle rcScreen = m_menuOptions.m_bAdjustLocation ? s_WorkingArea : SystemInformation.WorkingArea;
 
 			Point pt = this.Bounds.Location;
 

@@ -17,7 +17,7 @@ namespace Nevron.UI.WinForm.Controls
 {
 	[Serializable]
 	[Editor(typeof(NPaletteUITypeEditor), typeof(UITypeEditor))]
-	public abstract class NPalette : INPropertyPageProvider, INUpdateable, System.ICloneable, System.IDisposable
+	public abstract partial class NPalette : INPropertyPageProvider, INUpdateable, System.ICloneable, System.IDisposable
 	{
 		#region Constructor
 

@@ -13,7 +13,7 @@ namespace Nevron.UI.WinForm.Controls
 	/// <summary>
 	/// This class is responsible for laying out the tabs in NTabStrip
 	/// </summary>
-	public class NTabLayout
+	public partial class NTabLayout
 	{ 
 		internal NTabCollection m_Tabs;
 		internal NTabInfo m_TabInfo;

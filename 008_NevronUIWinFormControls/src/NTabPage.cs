@@ -299,7 +299,7 @@ namespace Nevron.UI.WinForm.Controls
 				{
 					return;	
 				}
-				((NTabControl)Parent).m_TabPageManager.m_NTabControlImageList.Init();
+				((NTabControl)Parent).Init();
 			}
 		}
 		#endregion

@@ -28,6 +28,8 @@ namespace Nevron.UI.WinForm.Controls
 		/// <summary>The TextRenderingHint the tab texts are drawn with (0, the system default).</summary>
 		internal int m_nTextRenderingHint;
 		internal bool m_bShowControlBox;
+		/// <summary>How far the tab texts turned by -90 degrees are moved right; nothing sets it.</summary>
+		internal int TotalTabsOffset;
 
 		internal ref int m_iHPadding { get { return ref m_iTabWidthPadding; } }
 		internal ref int m_iVPadding { get { return ref m_iTabHeightPadding; } }

@@ -1299,7 +1299,7 @@ namespace Nevron.UI.WinForm.Controls
 				return;
 
 			// A second click while the menu is already dropped down is ignored.
-			if (m_ContextMenu.m_Menu.m_bIsDropDown)
+			if (m_ContextMenu.m_Menu.LoopEntered)
 				return;
 
 			// The menu is rebuilt on each opening. Each command carries its tab in the tag, which
@@ -1308,7 +1308,7 @@ namespace Nevron.UI.WinForm.Controls
 			m_ContextMenu.Palette.Copy(this.Palette);
 			// The drop-down button's handle is registered with the menu container so that clicking
 			// the button does not count as clicking outside the open menu.
-			m_ContextMenu.m_Menu.m_Container.ControlClasses.Add(m_VerScroll.dropDownButton.Handle);
+			m_ContextMenu.m_Menu.m_Hook.m_aDestinationHandles.Add(m_VerScroll.dropDownButton.Handle);
 
 			for (int i = 0; i < count; i++)
 			{

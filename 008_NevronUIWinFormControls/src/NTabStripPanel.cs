@@ -38,10 +38,12 @@ namespace Nevron.UI.WinForm.Controls
 			m_bShowScroll		= true;
 			m_bShowClose		= false;
 			
-			Parent					= ctrl;
-
+			// The strip exists before the panel joins its parent: the parent's layout sets the
+			// panel's bounds, and SetBoundsCore reads the strip.
 			CreateTabStrip();
 			CreateButtons();
+
+			Parent					= ctrl;
 
 		}
 		
@@ -165,7 +167,7 @@ namespace Nevron.UI.WinForm.Controls
 			}
 			else
 			{
-				renderer.RenderScroller(g, clientRect, m_TabStrip.m_Layout.l1lllI11lI);
+				renderer.RenderScroller(g, clientRect, m_TabStrip.m_Layout.m_Rect);
 			}
 		}
 

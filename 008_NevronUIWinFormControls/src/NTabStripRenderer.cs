@@ -11,7 +11,7 @@ namespace Nevron.UI.WinForm.Controls
 	/// m_TabBounds, and every other Draw method reads those fields, so they are only meaningful
 	/// after UpdateFromTab has run for the same tab.
 	/// </summary>
-	public class NTabStripRenderer : NControlRenderer
+	public partial class NTabStripRenderer : NControlRenderer
 	{
 		protected float		m_fBrushAngle;
 		protected NTab		m_Tab;

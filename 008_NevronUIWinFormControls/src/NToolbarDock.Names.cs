@@ -28,6 +28,18 @@ namespace Nevron.UI.WinForm.Controls
 		internal ref int m_iSuspendCount { get { return ref lIIIIIlI1; } }
 		internal ref int m_ChangesPending { get { return ref lIIIIIlI1; } }
 
+		/// <summary>Takes the drop marks off the toolbars of the dock.</summary>
+		internal void UnmarkAll()
+		{
+			foreach (System.Windows.Forms.Control control in Controls)
+			{
+				NCommandParent parent = control as NCommandParent;
+				if (parent == null || parent.m_DragDropTool == null || parent.m_DragDropTool.m_DragMarkBounds == Rectangle.Empty)
+					continue;
+				parent.m_DragDropTool.m_DragMarkBounds = Rectangle.Empty;
+				parent.Invalidate();
+			}
+		}
 		internal DockingToolbarRow GetRowFromPoint(Point pt)
 		{
 			return lI1l1IIII(pt);

@@ -386,7 +386,7 @@ namespace Nevron.UI.WinForm.Controls
 			l1IllII1l--;
 
 			if ( lI1l1IlII != null && lI1l1IlII.l1I11IIll )
-				lI1l1IlII.lI1ll1I();
+				lI1l1IlII.UpdateToolbarsState();
 		}
 		
 		protected internal virtual void SetSize()

@@ -36,19 +36,19 @@ namespace Nevron.UI.WinForm.Controls
                 return;
             }
 
-            if(m_Palette.m_RenderingMode == NUIRenderingMode.UseNativeToolkit)
+            if(m_Palette.m_Scheme == ColorScheme.WindowsDefault)
             {
                 g.Clear(m_Palette.m_ColorTable.m_Control.Color);
 
-                if(m_Palette.m_UseNativeToolkit)
+                if(m_Palette.IsXPThemeEnabled)
                     DrawXPBackground(g);
 
                 return;
             }
 
-            // The gradient spans a copy of the shared invalid rect, given the dock's height and
+            // The gradient spans the width of the virtual screen, given the dock's height and
             // widened by 10 pixels.
-            Rectangle bgRect = NUIManager.s_InvalidRect;
+            Rectangle bgRect = NUIManager.m_VirtualScreen;
 
             bgRect.Height = toolbarDock.Height;
             bgRect.Width  += 10;
@@ -83,7 +83,7 @@ namespace Nevron.UI.WinForm.Controls
 		#region Virtual Methods
 		protected internal virtual Color GetGradientBeginColor(System.Drawing.Graphics g)
 		{
-			if(m_Palette.m_RenderingMode == NUIRenderingMode.UseNativeToolkit)
+			if(m_Palette.m_Scheme == ColorScheme.WindowsDefault)
 			{
 				// Native mode begins from a blend 20% of the way from ControlLightLight to
 				// ControlDark.
@@ -93,7 +93,7 @@ namespace Nevron.UI.WinForm.Controls
 		}
 		protected internal virtual Color GetGradientEndColor(System.Drawing.Graphics g)
 		{
-			if(m_Palette.m_RenderingMode == NUIRenderingMode.UseNativeToolkit)
+			if(m_Palette.m_Scheme == ColorScheme.WindowsDefault)
 			{
 				return SystemColors.Control;
 			}

@@ -13,7 +13,13 @@ namespace Nevron.UI.WinForm.Controls
 	{
 		public NToolbarRenderer(NCommandParent parent):base( parent )
 		{
+			m_ArrowFormat = new StringFormat();
+			m_ArrowFormat.Alignment = StringAlignment.Center;
+			m_ArrowFormat.LineAlignment = StringAlignment.Center;
 		}
+		/// <summary>The arrow glyph font ("6" in Marlett is the down arrow) and its centred format.</summary>
+		internal static Font m_ArrowFont = new Font("Marlett", 8f);
+		internal StringFormat m_ArrowFormat;
 		#region Overriden Methods
 		protected internal override Rectangle GetTextRect (NCommand comm)
 		{
@@ -191,7 +197,7 @@ namespace Nevron.UI.WinForm.Controls
 				base.DrawParentBackground (g);
 				return;
 			}
-			bool toolbar = ((m_Parent.Parent as IDockControl) != null);
+			bool toolbar = ((m_Parent.Parent as NToolbarDock) != null);
 			bool draw = (m_Parent.m_CommandLayout == CommandLayout.HorizontalWrapping) && toolbar;
 			// The banded background is drawn only for wrapping toolbars that are docked and have
 			// at least one row.

@@ -42,7 +42,7 @@ namespace Nevron.UI.WinForm.Controls
                     comboBox.m_List.m_Renderer.Update();
                     comboBox.m_bDrawInToolstrip = true;
                     // get the size of the header
-                    Size hdrSize = NUIRenderer.MeasureText(g, context.m_Properties.m_sText, this.m_Parent.Font, m_stringFormat);
+                    Size hdrSize = NUIRenderer.MeasureText(g, context.m_Properties.m_sText, this.m_Parent.Font, m_StringFormat);
                     hdrSize.Width += (iItemHeight + 8);
                     // The label takes at most the item width minus 50, so the combo box is at
                     // least about 48 pixels wide.
@@ -150,8 +150,8 @@ namespace Nevron.UI.WinForm.Controls
         }
         protected internal override void DrawBackground(Graphics g)
         {
-            Rectangle body = expander.ElementBounds;
-            Rectangle rectClient = expander.ClientRectangle;
+            Rectangle body = m_Expander.ElementBounds;
+            Rectangle rectClient = m_Expander.ClientRectangle;
             // The body covers the area from just above the bottom of the header to the bottom of
             // the client area, so it overlaps the header by 1 pixel.
             body = new Rectangle(0, body.Bottom - 1, body.Width, rectClient.Height - body.Bottom);
@@ -160,17 +160,17 @@ namespace Nevron.UI.WinForm.Controls
         }
         protected internal override void DrawHeaderBackground(Graphics g)
         {
-            Rectangle rect = expander.ElementBounds;
+            Rectangle rect = m_Expander.ElementBounds;
 
             NUxTheme.DrawThemeBackground(WindowClass.ExplorerBar, g, 8, 1, rect);
         }
         protected override void DrawHeaderText(Graphics g)
         {
-            NUIItemRenderCache renderCache = expander.renderInfo.GetRenderCache (g);
+            NUIItemRenderCache renderCache = m_Expander.m_HeaderTextItem.GetRenderCache (g);
 
 			Rectangle textRect = renderCache.TextBounds;
 			Color textColor = NUxTheme.GetThemeColor(WindowClass.ExplorerBar, 8, 2, TMT_TEXTCOLOR);
-			switch(expander.renderInfo.ItemState)
+			switch(m_Expander.m_HeaderTextItem.ItemState)
 			{
 				case UI.ItemState.Hot:
 				case UI.ItemState.Pressed:

@@ -823,5 +823,8 @@ namespace Nevron.UI.WinForm.Controls
 		#region Static Fields
 		public static readonly string AllImageFilesFilter = "All Image Files (*.jpg;*.jpeg;*.bmp;*.gif;*.png;*.ico)|*.jpg;*.jpeg;*.bmp;*.gif;*.png;*.ico";
 		#endregion
+
+		/// <summary>The licence provider the context menu and the font list name; it refuses, as NLicenseProvider does.</summary>
+		public class NUIProvider : NLicenseProvider { }
 	}
 }

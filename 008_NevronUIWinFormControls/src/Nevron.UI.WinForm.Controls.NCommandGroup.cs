@@ -89,7 +89,7 @@ namespace Nevron.UI.WinForm.Controls
 					if (dd != null)
 						m_Parent.ClearDropped(dd);
 
-					if (!m_Parent.l1llI1l.lIllII1II())
+					if (!m_Parent.l1llI1l.IsDesignMode())
 						return false;
 
 					// Mouse moves and left presses are passed on to the parent in its own
@@ -103,7 +103,7 @@ namespace Nevron.UI.WinForm.Controls
 
 				case 0x201: // WM_LBUTTONDOWN
 				{
-					if (!m_Parent.l1llI1l.lIllII1II())
+					if (!m_Parent.l1llI1l.IsDesignMode())
 						return false;
 
 					Point ptControl = m_Parent.PointToClient(Control.MousePosition);
@@ -222,8 +222,8 @@ namespace Nevron.UI.WinForm.Controls
 
             //minimum size
             Size minSize = pane.GetMinSize();
-            lIIl1I = minSize.Width;
-            lIIlllIlI = minSize.Height;
+            m_PrefferedWidth = minSize.Width;
+            m_PrefferedHeight = minSize.Height;
 
             return pane;
         }

@@ -1,0 +1,411 @@
+using System;
+using System.Linq;
+using System.Drawing;
+using System.Windows.Forms;
+using Nevron.UI.WinForm.Controls;
+using Xunit;
+
+namespace Nevron.UI.WinForm.Controls.Tests
+{
+	// Issue 11's jobs: MDI, expander and explorer bar, the customize editor, the context menu.
+	public class CommandBarsJobTests
+	{
+		static void Pump(int ms)
+		{
+			DateTime end = DateTime.Now.AddMilliseconds(ms);
+			while (DateTime.Now < end) { Application.DoEvents(); System.Threading.Thread.Sleep(10); }
+		}
+
+		[Fact]
+		public void MdiHostShowsDocumentsAndTheSystemCommandsActOnTheActiveOne()
+		{
+			using (new ModalCloser())
+			using (Form form = new Form())
+			{
+				NMdiChildHost host = new NMdiChildHost();
+				host.Dock = DockStyle.Fill;
+				form.Controls.Add(host);
+				form.Show();
+
+				NUIDocument first = new NUIDocument("First", new TextBox());
+				NUIDocument second = new NUIDocument("Second", new TextBox());
+				host.AddDocument(first);
+				host.AddDocument(second);
+				Pump(50);
+
+				Assert.Equal(2, host.m_DocumentContainer.MdiChildren.Length);
+				NMdiChild active = host.ActiveChild;
+				Assert.Same(second, active.Document);
+				Assert.Equal("Second", active.Text);
+
+				// Maximize fills the client area; restore gives the old bounds back.
+				Rectangle bounds = active.Bounds;
+				active.OnMaximized();
+				Assert.Same(active, host.m_DocumentContainer.MaximizedChild);
+				Assert.Equal(host.m_DocumentContainer.ClientSize, active.Size);
+				NSystemCommand restore = new NSystemCommand(NMenuBar.s_Resources.Restore);
+				restore.m_Document = second;
+				restore.PerformClick();
+				Assert.Equal(FormWindowState.Normal, active.m_State);
+				Assert.Equal(bounds, active.Bounds);
+
+				// Close removes the window; the other document becomes the active one.
+				NSystemCommand close = new NSystemCommand(NMenuBar.s_Resources.Close);
+				close.m_Document = second;
+				close.PerformClick();
+				Pump(50);
+				Assert.Single(host.m_DocumentContainer.MdiChildren);
+				Assert.Same(first, host.ActiveChild.Document);
+				Assert.Null(second.Host);
+			}
+		}
+
+		[Fact]
+		public void ExpanderCollapsesToItsHeaderAndExpandsBackInAnExplorerBar()
+		{
+			using (new ModalCloser())
+			using (Form form = new Form())
+			{
+				NExplorerBar bar = new NExplorerBar();
+				bar.Dock = DockStyle.Fill;
+				NExpander expander = new NExpander();
+				expander.Text = "Tasks";
+				expander.Height = 150;
+				bar.Controls.Add(expander);
+				form.Controls.Add(bar);
+				form.Show();
+				Pump(50);
+
+				int header = expander.ElementBounds.Bottom;
+				expander.State = ExpanderState.Collapsed;
+				Pump(1000);
+				Assert.Equal(header, expander.Height);
+
+				expander.State = ExpanderState.Expanded;
+				Pump(1000);
+				Assert.Equal(150, expander.Height);
+			}
+		}
+
+		[Fact]
+		public void CustomizeEditorListsTheToolbarsAndClosingItEndsCustomizing()
+		{
+			using (new ModalCloser())
+			using (Form form = new Form())
+			{
+				NCommandBarsManager manager = new NCommandBarsManager(form);
+				NDockingToolbar toolbar = new NDockingToolbar(manager);
+				toolbar.Text = "Standard";
+				manager.Toolbars.Add(toolbar);
+				form.Show();
+				Pump(50);
+
+				manager.ShowEditor();
+				Assert.True(NCommandBarsManager.Customizing);
+				EditorForm editor = manager.m_Form;
+				Assert.NotNull(editor);
+				Assert.Contains("Standard", editor.m_ToolbarList.Items.Cast<object>().Select(o => o.ToString()));
+
+				// Unchecking a toolbar in the list hides it.
+				editor.m_ToolbarList.SetItemChecked(editor.m_ToolbarList.Items.IndexOf("Standard"), false);
+				Assert.False(toolbar.Visible);
+
+				editor.Close();
+				Assert.False(NCommandBarsManager.Customizing);
+				Assert.Null(manager.m_Form);
+			}
+		}
+	
+		[Fact]
+		public void ContextMenuShowsItsCommandsAndRaisesCommandClick()
+		{
+			using (new ModalCloser())
+			using (NContextMenu menu = new NContextMenu())
+			{
+				NCommand open = new NCommand();
+				open.Properties.Text = "&Open";
+				menu.Commands.Add(open);
+				NCommand clicked = null;
+				menu.CommandClick += delegate(object sender, CommandEventArgs e) { clicked = e.Command; };
+
+				// Show runs the menu loop; the timer clicks the command and ends the loop.
+				bool shown = false;
+				Timer timer = new Timer();
+				timer.Interval = 100;
+				timer.Tick += delegate
+				{
+					timer.Stop();
+					shown = menu.m_Menu.Visible && menu.m_Menu.LoopEntered;
+					open.PerformClick();
+					menu.m_Menu.ExitLoop();
+				};
+				timer.Start();
+				menu.Show(new Point(100, 100));
+				timer.Dispose();
+
+				Assert.True(shown);
+				Assert.Same(open, clicked);
+				Assert.False(menu.m_Menu.LoopEntered);
+			}
+		}
+
+		[Fact]
+		public void ToolbarOnAFormDocksAndItsCommandsRaiseCommandClicked()
+		{
+			using (new ModalCloser())
+			using (Form form = new Form())
+			{
+				NCommandBarsManager manager = new NCommandBarsManager(form);
+				NDockingToolbar toolbar = new NDockingToolbar(manager);
+				toolbar.Text = "Standard";
+				NCommand save = new NCommand();
+				save.Properties.Text = "Save";
+				toolbar.Commands.Add(save);
+				manager.Toolbars.Add(toolbar);
+				NCommand clicked = null;
+				manager.CommandClicked += delegate(object sender, CommandEventArgs e) { clicked = e.Command; };
+				form.Show();
+				Pump(100);
+
+				Assert.IsType<NToolbarDock>(toolbar.Parent);
+				Assert.Equal(DockStyle.Top, toolbar.Parent.Dock);
+				Assert.False(save.m_State.m_Bounds.IsEmpty);
+
+				save.PerformClick();
+				Assert.Same(save, clicked);
+			}
+		}
+
+		[Fact]
+		public void ToolbarLayoutIsSavedToAFileAndRestored()
+		{
+			using (new ModalCloser())
+			using (Form form = new Form())
+			{
+				NCommandBarsManager manager = new NCommandBarsManager(form);
+				NDockingToolbar toolbar = new NDockingToolbar(manager);
+				toolbar.Text = "Standard";
+				manager.Toolbars.Add(toolbar);
+				form.Show();
+				Pump(100);
+
+				string path = System.IO.Path.GetTempFileName();
+				try
+				{
+					NCommandBarsState state = new NCommandBarsState(manager);
+					Assert.True(state.Save(path, NCommandBarsState.Flags.Toolbars));
+
+					// Loading builds the toolbars again from the file, shown and docked as saved.
+					toolbar.Visible = false;
+					Assert.True(state.Load(path, NCommandBarsState.Flags.Toolbars));
+					Assert.Equal(1, manager.Toolbars.Count);
+					NDockingToolbar restored = manager.Toolbars[0];
+					Assert.Equal("Standard", restored.Text);
+					Assert.True(restored.Visible);
+					Assert.Equal(DockStyle.Top, restored.m_DockStyle);
+				}
+				finally
+				{
+					System.IO.File.Delete(path);
+				}
+			}
+		}
+	
+		[Fact]
+		public void TabControlSelectsThePageWhoseTabIsPressed()
+		{
+			using (new ModalCloser())
+			using (Form form = new Form())
+			{
+				NTabControl tabs = new NTabControl();
+				tabs.Dock = DockStyle.Fill;
+				NTabPage first = new NTabPage();
+				first.Text = "First";
+				NTabPage second = new NTabPage();
+				second.Text = "Second";
+				tabs.TabPages.Add(first);
+				tabs.TabPages.Add(second);
+				form.Controls.Add(tabs);
+				form.Show();
+				Pump(100);
+
+				Assert.Same(first, tabs.SelectedTab);
+				NTabStrip strip = tabs.tabHost.m_TabStrip;
+				NTab tab = strip.m_Tabs[1];
+				Assert.False(tab.m_Bounds.IsEmpty);
+				// The strip hit-tests the press against the tab bounds.
+				Point inside = new Point(tab.m_Bounds.Left + tab.m_Bounds.Width / 2, tab.m_Bounds.Top + tab.m_Bounds.Height / 2);
+				Assert.Same(tab, strip.m_Tabs.TabFromPoint(inside));
+				Assert.Null(strip.m_Tabs.TabFromPoint(new Point(-5, -5)));
+
+				strip.GetType().GetMethod("OnMouseDown", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic)
+					.Invoke(strip, new object[] { new MouseEventArgs(MouseButtons.Left, 1, inside.X, inside.Y, 0) });
+				Pump(50);
+				Assert.Same(second, tabs.SelectedTab);
+				Assert.True(second.Visible);
+				Assert.False(first.Visible);
+			}
+		}
+
+		[Fact]
+		public void ColorPaneTakesAColourFromItsSwatchesAndRaisesColorChanged()
+		{
+			using (new ModalCloser())
+			using (Form form = new Form())
+			{
+				NColorPane pane = new NColorPane();
+				form.Controls.Add(pane);
+				form.Show();
+				Pump(50);
+
+				int changes = 0;
+				pane.ColorChanged += delegate { changes++; };
+				pane.Color = Color.Red;
+				Assert.Equal(Color.Red.ToArgb(), pane.Color.ToArgb());
+				Assert.Equal(1, changes);
+
+				// Setting the same colour again changes nothing.
+				pane.Color = Color.Red;
+				Assert.Equal(1, changes);
+			}
+		}
+	
+		[Fact]
+		public void ToolbarCommandRunsOnItsShortcutAndShowsItInModifierOrder()
+		{
+			Assert.Equal("Ctrl+Shift+Alt+F5", new NShortcut(Keys.F5, Keys.Alt | Keys.Shift | Keys.Control).ToString());
+			Assert.Equal("None", new NShortcut(Keys.None, Keys.Control).ToString());
+
+			using (new ModalCloser())
+			using (Form form = new Form())
+			{
+				NCommandBarsManager manager = new NCommandBarsManager(form);
+				NDockingToolbar toolbar = new NDockingToolbar(manager);
+				NCommand save = new NCommand();
+				save.Properties.Text = "Save";
+				save.Properties.Shortcut = new NShortcut(Keys.S, Keys.Control);
+				toolbar.Commands.Add(save);
+				manager.Toolbars.Add(toolbar);
+				int clicks = 0;
+				save.Click += delegate { clicks++; };
+				form.Show();
+				Pump(50);
+
+				Assert.False(manager.Toolbars.ProcessShortcut(new KeyEventArgs(Keys.S)));
+				Assert.True(manager.Toolbars.ProcessShortcut(new KeyEventArgs(Keys.S | Keys.Control)));
+				Assert.Equal(1, clicks);
+			}
+		}
+	
+		static object Field(object o, string name)
+		{
+			return o.GetType().GetField(name, System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).GetValue(o);
+		}
+
+		[Fact]
+		public void NewToolbarDialogAddsANamedToolbarAndRenameChangesItsName()
+		{
+			using (new ModalCloser())
+			using (Form form = new Form())
+			{
+				NCommandBarsManager manager = new NCommandBarsManager(form);
+				NDockingToolbar custom = new NDockingToolbar(manager);
+				custom.Text = "My Custom";
+				manager.Toolbars.Add(custom);
+				form.Show();
+				Pump(50);
+
+				using (NewToolbarDialog dialog = new NewToolbarDialog(manager.Toolbars))
+				{
+					// One toolbar already has "Custom" in its name, so the next proposed name is "Custom 2".
+					Assert.Equal("Custom 2", dialog.CreateName());
+					((Control)Field(dialog, "m_tbName")).Text = "Drawing";
+					((NComboBox)Field(dialog, "m_cbDock")).SelectedIndex = 1;
+					dialog.CreateToolbar();
+				}
+				Assert.Equal(2, manager.Toolbars.Count);
+				NDockingToolbar added = manager.Toolbars[1];
+				Assert.Equal("Drawing", added.Text);
+				Assert.Equal(DockStyle.Left, added.m_DockStyle);
+
+				using (RenameToolbarForm rename = new RenameToolbarForm(added))
+				{
+					((Control)Field(rename, "m_Name")).Text = "Shapes";
+					rename.GetType().GetMethod("ButtonOKClick", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic)
+						.Invoke(rename, new object[] { null, EventArgs.Empty });
+					Assert.Equal(DialogResult.OK, rename.DialogResult);
+				}
+				Assert.Equal("Shapes", added.Text);
+			}
+		}
+	
+		[Fact]
+		public void ToolbarFloatsInItsOwnWindowAndDocksOnAnotherEdge()
+		{
+			using (new ModalCloser())
+			using (Form form = new Form())
+			{
+				// Set up the way designer code does it: floating needs an initialized manager.
+				NCommandBarsManager manager = new NCommandBarsManager(form);
+				manager.BeginInit();
+				NDockingToolbar toolbar = new NDockingToolbar(manager);
+				toolbar.Text = "Standard";
+				NCommand save = new NCommand();
+				save.Properties.Text = "Save";
+				toolbar.Commands.Add(save);
+				manager.Toolbars.Add(toolbar);
+				manager.EndInit();
+				form.Show();
+				Pump(100);
+
+				toolbar.Dock = DockStyle.None;
+				Pump(50);
+				Form window = toolbar.Parent as Form;
+				Assert.NotNull(window);
+				Assert.True(window.Visible);
+				Assert.Null(toolbar.m_Row);
+
+				toolbar.Dock = DockStyle.Left;
+				Pump(50);
+				Assert.IsType<NToolbarDock>(toolbar.Parent);
+				Assert.Equal(DockStyle.Left, toolbar.Parent.Dock);
+				Assert.NotNull(toolbar.m_Row);
+			}
+		}
+
+		[Fact]
+		public void MenuBarTakesTheMdiButtonsOfTheDocumentAndGivesThemBack()
+		{
+			using (new ModalCloser())
+			using (Form form = new Form())
+			{
+				NCommandBarsManager manager = new NCommandBarsManager(form);
+				NMenuBar menu = new NMenuBar(manager);
+				NCommand file = new NCommand();
+				file.Properties.Text = "&File";
+				menu.Commands.Add(file);
+				manager.Toolbars.Add(menu);
+				form.Text = "App";
+				form.Show();
+				Pump(50);
+
+				NUIDocument doc = new NUIDocument("Report", new TextBox());
+				INMdiMenuTarget target = menu;
+				target.SetMenu(doc);
+				System.Collections.ArrayList mdi = menu.Commands.GetCommands(CommandMeaning.Mdi, false);
+				Assert.Equal(4, mdi.Count);
+				foreach (NSystemCommand command in mdi)
+					Assert.Same(doc, command.m_Document);
+				// The icon goes in front of the menu commands, the window buttons after them.
+				Assert.Same(mdi[0], menu.Commands[0]);
+				int fileIndex = menu.Commands.IndexOf(file);
+				Assert.True(fileIndex > 0 && fileIndex < menu.Commands.IndexOf((NCommand)mdi[1]));
+
+				target.SetMenu(null);
+				Assert.Empty(menu.Commands.GetCommands(CommandMeaning.Mdi, false));
+				Assert.Contains(file, menu.Commands.GetCommands(CommandMeaning.Default, false).ToArray());
+				Assert.Equal("App", form.Text);
+			}
+		}
+	}
+}
