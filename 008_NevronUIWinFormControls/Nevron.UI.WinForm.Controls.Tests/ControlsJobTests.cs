@@ -80,11 +80,102 @@ namespace Nevron.UI.WinForm.Controls.Tests
 		}
 
 		[Fact]
-		public void ColorDialogGivesBackTheColorItGot()
+		public void OptionButtonClicksOnItsFaceAndItsArrowOpensTheMenuToPickFrom()
+		{
+			using (new ModalCloser())
+			using (Form form = new Form())
+			using (NOptionButton button = new NOptionButton())
+			{
+				button.Bounds = new Rectangle(10, 10, 100, 30);
+				NCommand copy = new NCommand();
+				copy.Properties.Text = "&Copy";
+				button.Commands.Add(copy);
+				int clicks = 0, closes = 0;
+				NCommand picked = null;
+				button.Click += delegate { clicks++; };
+				button.CommandClick += delegate(object sender, CommandEventArgs e) { picked = e.Command; };
+				button.CloseDropDown += delegate { closes++; };
+				form.Controls.Add(button);
+				form.Show();
+				Pump(50);
+
+				Cursor.Position = button.PointToScreen(new Point(20, 15));
+				button.PerformClick();
+				Assert.Equal(1, clicks);
+
+				// On the arrow the click opens the menu; the timer picks the item, which closes it.
+				bool open = false, stillOpen = false;
+				Timer timer = new Timer();
+				timer.Interval = 100;
+				timer.Tick += delegate
+				{
+					timer.Stop();
+					open = button.m_ContextMenu.m_Menu.LoopEntered;
+					copy.PerformClick();
+					stillOpen = button.m_ContextMenu.m_Menu.LoopEntered;
+					if (stillOpen) button.HideOptions();
+				};
+				timer.Start();
+				Cursor.Position = button.PointToScreen(new Point(button.ArrowRect.Left + 5, 15));
+				button.PerformClick();
+				timer.Dispose();
+
+				Assert.True(open);
+				Assert.Same(copy, picked);
+				Assert.False(stillOpen);
+				Assert.Equal(1, clicks);
+				Assert.Equal(1, closes);
+			}
+		}
+
+		[Fact]
+		public void ColorDialogAndDropDownPickerGiveBackTheChosenColor()
 		{
 			using (new ModalCloser())
 			using (NColorDialog dialog = new NColorDialog(Color.FromArgb(10, 20, 30)))
+			{
 				Assert.Equal(Color.FromArgb(10, 20, 30).ToArgb(), dialog.Color.ToArgb());
+				// The user picks red in the dialog's picker and presses OK.
+				Timer timer = new Timer();
+				timer.Interval = 100;
+				timer.Tick += delegate
+				{
+					if (!dialog.Visible) return;
+					timer.Stop();
+					dialog.nColorPicker1.ColorPane.Color = Color.Red;
+					((NButton)dialog.AcceptButton).PerformClick();
+				};
+				timer.Start();
+				Assert.Equal(DialogResult.OK, dialog.ShowDialog());
+				timer.Dispose();
+				Assert.Equal(Color.Red.ToArgb(), dialog.Color.ToArgb());
+			}
+
+			using (new ModalCloser())
+			using (NDropDownColorPicker picker = new NDropDownColorPicker())
+			{
+				picker.Color = Color.Blue;
+				int changes = 0;
+				picker.ColorChanged += delegate { changes++; };
+				// Picking a swatch in the dropped pane ends the picker's loop.
+				bool open = false;
+				Timer timer = new Timer();
+				timer.Interval = 100;
+				timer.Tick += delegate
+				{
+					timer.Stop();
+					open = picker.LoopEntered;
+					((NColorPane)((NColorPaneGroup)picker.m_items[0]).m_Control).Color = Color.Red;
+				};
+				timer.Start();
+				picker.Show(new Point(100, 100));
+				timer.Dispose();
+
+				Assert.True(open);
+				Assert.False(picker.LoopEntered);
+				Assert.Equal(Color.Red.ToArgb(), picker.Color.ToArgb());
+				Assert.Equal(1, changes);
+			}
 		}
 
 		[Fact]

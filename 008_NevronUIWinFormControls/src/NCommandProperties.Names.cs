@@ -65,7 +65,7 @@ namespace Nevron.UI.WinForm.Controls
 		/// <summary>Set on a command marked in the customize editor.</summary>
 		internal bool m_bMarked;
 
-		internal bool m_bKeepContextMenuOpen { get { return !m_bCloseMenuOnClick; } }
+		internal bool m_bKeepContextMenuOpen { get { return m_bCloseMenuOnClick; } }
 		internal bool m_bHasOwnImageList { get { return !m_bUseParentImageList; } }
 		internal ref bool m_bInheritImage { get { return ref m_bUseParentImageList; } }
 		internal ref bool m_fManualSetImageList { get { return ref m_bComponentHasImageList; } }

@@ -51,7 +51,7 @@ namespace Nevron.UI.WinForm.Controls
 
 		protected internal override void OnCommandClick(CommandEventArgs args)
 		{
-			// Items flagged to keep the menu open end the loop here as well before the base click
+			// Items that close the menu on click end the loop here as well before the base click
 			// handling.
 			if(args.m_command.m_Properties.m_bKeepContextMenuOpen)
 				ExitLoop();

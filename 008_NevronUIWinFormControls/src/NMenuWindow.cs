@@ -383,7 +383,7 @@ namespace Nevron.UI.WinForm.Controls
 			if(pressed == null)
 				return;
 
-			// Items flagged to keep the context menu open end the menu loop before their click
+			// Items that close the context menu on click end the menu loop before their click
 			// runs.
 			if(pressed.m_Properties.m_bKeepContextMenuOpen)
 				ExitMenuLoop();
