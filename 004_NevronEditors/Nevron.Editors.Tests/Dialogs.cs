@@ -13,6 +13,25 @@ namespace Nevron.Editors.Tests
 	{
 		Exception m_Fault;
 
+		// The trial warning of 008's controls (an internal form of that library) is shown modally when a
+		// control of an unlicensed edition is first made; this timer closes it in the warning's own loop.
+		static readonly Type s_TrialWarning = typeof(Nevron.UI.WinForm.Controls.NUIManager).Assembly.GetType("Nevron.UI.WinForm.Controls.lIl1lIlll");
+		static Timer s_WarningCloser;
+
+		public Dialogs()
+		{
+			if (s_WarningCloser != null)
+				return;
+			s_WarningCloser = new Timer();
+			s_WarningCloser.Interval = 50;
+			s_WarningCloser.Tick += delegate
+			{
+				foreach (Form form in Application.OpenForms)
+					if (s_TrialWarning.IsInstanceOfType(form) && form.Visible) { form.Close(); break; }
+			};
+			s_WarningCloser.Start();
+		}
+
 		public void On<T>(Action<T> action) where T : Form
 		{
 			m_Fault = null;

@@ -30,7 +30,7 @@ namespace Nevron.Editors
 		{
 			get
 			{
-				string name = m_FontNameComboBox.SelectedItem != null ? (string)m_FontNameComboBox.SelectedItem : m_FontNameComboBox.Text;
+				string name = m_FontNameComboBox.SelectedItem != null ? m_FontNameComboBox.SelectedItem.ToString() : m_FontNameComboBox.Text;
 				return new NFontStyle(name, (float)m_SizeNumericUpDown.Value);
 			}
 			set

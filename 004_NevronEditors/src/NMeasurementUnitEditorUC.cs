@@ -156,9 +156,9 @@ namespace Nevron.Editors
 		private void OnMeasurementUnitChanged(object sender, System.EventArgs e)
 		{			
 			string strMeasurementSystem = 
-				(string)m_MeasurementSystemCombo.SelectedItem ;
+				m_MeasurementSystemCombo.SelectedItem.ToString() ;
 			string strMeasurementUnit	= 
-				(string)m_MeasurementUnitCombo.SelectedItem ;
+				m_MeasurementUnitCombo.SelectedItem.ToString() ;
 
 			NMeasurementSystem system = 
 				m_MeasurementSystemManager.GetMeasurementSystemFromName(
@@ -192,7 +192,7 @@ namespace Nevron.Editors
 	        {
 		        // Init the m_MeasurementUnitCombo edit box
 		        string strMeasurementSystem = 
-			        (string)m_MeasurementSystemCombo.SelectedItem ;			
+			        m_MeasurementSystemCombo.SelectedItem.ToString() ;			
 		        NMeasurementSystem pMeasurementSystem	= 
 			        m_MeasurementSystemManager.GetMeasurementSystemFromName(
 			        ref strMeasurementSystem) ;
