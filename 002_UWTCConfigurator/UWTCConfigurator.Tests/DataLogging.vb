@@ -44,7 +44,9 @@ Public Class DataLogging
                     Download(options, csv)
                     downloaded = options._uxDownloadFileStatus.Text
                     options._uxDeleteFilesButton.PerformClick()
-                    WizardRun.WaitFor(Function() options._uxDeleteFilesStatus.Text = "Complete")
+                    'The status and the emptied list come from two callbacks: wait for both.
+                    WizardRun.WaitFor(Function() options._uxDeleteFilesStatus.Text = "Complete" AndAlso
+                                          options._uxFilesListBox.Items.Count = 1 AndAlso options._uxFilesListBox.Items(0).ToString() = "No Files")
                     afterDelete = String.Join(",", options._uxFilesListBox.Items.Cast(Of Object))
                     options._uxCloseButton.PerformClick()
                 End Sub)

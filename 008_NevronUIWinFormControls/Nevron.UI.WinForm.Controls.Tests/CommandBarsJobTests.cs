@@ -88,6 +88,70 @@ namespace Nevron.UI.WinForm.Controls.Tests
 		}
 
 		[Fact]
+		public void PanelBarGivesTheExpandedBandTheHeightTheOtherCaptionsLeave()
+		{
+			using (new ModalCloser())
+			using (Form form = new Form())
+			{
+				NPanelBar bar = new NPanelBar();
+				bar.Bounds = new Rectangle(0, 0, 200, 300);
+				NBand mail = new NBand();
+				NBand notes = new NBand();
+				bar.Controls.Add(mail);
+				bar.Controls.Add(notes);
+				form.Controls.Add(bar);
+				form.Show();
+				Pump(50);
+
+				notes.State = BandState.Expanded;
+				Pump(50);
+				Assert.Equal(BandState.Collapsed, mail.State);
+				Assert.Equal(22, mail.Height);
+				Assert.Equal(mail.Bottom, notes.Top);
+				Assert.Equal(300 - 44 + 22 - 2, notes.Height);
+			}
+		}
+
+		[Fact]
+		public void NavigationPaneShowsOneBandAndItsOptionsDialogListsTheBands()
+		{
+			using (new ModalCloser())
+			using (Form form = new Form())
+			{
+				NNavigationPane pane = new NNavigationPane();
+				pane.Bounds = new Rectangle(0, 0, 200, 300);
+				NNavigationPaneBand mail = new NNavigationPaneBand();
+				mail.Text = "Mail";
+				NNavigationPaneBand calendar = new NNavigationPaneBand();
+				calendar.Text = "Calendar";
+				pane.Controls.Add(mail);
+				pane.Controls.Add(calendar);
+				form.Controls.Add(pane);
+				form.Show();
+				Pump(50);
+
+				Assert.True(mail.Visible);
+				Assert.False(calendar.Visible);
+				Assert.Equal(mail.Bottom, pane.l11lI1lIII.Top);
+
+				// Hiding a band's button takes it off the strip; the other band is shown.
+				mail.lIlllIIll1.Visible = false;
+				pane.PerformLayout();
+				Assert.True(calendar.Visible);
+				Assert.Equal(pane.m_iItemHeight, pane.l11lI1lIII.Height);
+
+				using (NavigationPaneOptionsDialog dialog = new NavigationPaneOptionsDialog(pane))
+				{
+					dialog.PopulateBandList();
+					Assert.Equal(2, dialog.BandList.Items.Count);
+					Assert.Equal("Mail", dialog.BandList.Items[0].Text);
+					Assert.False(dialog.BandList.Items[0].Checked);
+					Assert.True(dialog.BandList.Items[1].Checked);
+				}
+			}
+		}
+
+		[Fact]
 		public void CustomizeEditorListsTheToolbarsAndClosingItEndsCustomizing()
 		{
 			using (new ModalCloser())

@@ -687,7 +687,7 @@ namespace Nevron.UI.WinForm.Controls
 
 			Rectangle rImageSource = new Rectangle(0, 0, image.Width, image.Height);
 
-            NImageRenderer.DrawImage(g, image, rImageSource, rImage, System.Drawing.Drawing2D.WrapMode.Clamp, !comm.m_bDrawDisabledToolbarIcon, 1f);
+            NImageRenderer.DrawImage(g, image, rImageSource, rImage, System.Drawing.Drawing2D.WrapMode.Clamp, !comm.m_bEnabled, 1f);
 		}
 
 		// DRAW CONFIGURE IMAGE
