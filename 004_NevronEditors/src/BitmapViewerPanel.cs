@@ -6,15 +6,15 @@ namespace Nevron.Editors
 {
 	#region Internal Class BitmapViewerPanel
 
-	internal class BitmapViewerPanel : l1ll1IllI, IDisposable
+	internal class BitmapViewerPanel : NImagePanel, IDisposable
 	{
 		#region Constructors
 
-		public BitmapViewerPanel(l11l1I1Il imageSelector, int nDistanceFromBorder) : base(imageSelector, nDistanceFromBorder)
+		public BitmapViewerPanel(NImageSelector imageSelector, int nDistanceFromBorder) : base(imageSelector, nDistanceFromBorder)
 		{
 		}
 
-		public BitmapViewerPanel(l11l1I1Il imageSelector, 
+		public BitmapViewerPanel(NImageSelector imageSelector, 
 						  int nDistanceFromBorder, 
 						  Bitmap bitmap) : base(imageSelector, nDistanceFromBorder)
 		{

@@ -48,6 +48,7 @@ namespace Nevron.Editors
 			//fix the CurrentPointNumericUpDown
 			this.CurrentPointNumericUpDown.Maximum = this.nAGEditorUC.AdvancedGradientDescription.Points.Count - 1;
 			this.CurrentPointNumericUpDown.Minimum = 0;
+			this.CurrentPointNumericUpDown.Value = Math.Max( 0, this.nAGEditorUC.ActivePointIndex );
 			
 			//update the UI
 			this.SyncPointData( false );
@@ -335,7 +336,7 @@ namespace Nevron.Editors
 			this.ButtonCancel = new Nevron.UI.WinForm.Controls.NButton();
 			this.PreviewGroupBox = new Nevron.UI.WinForm.Controls.NGroupBox();
 			this.nBackgroundColorButton = new Nevron.UI.WinForm.Controls.NColorButton();
-			this.nAGEditorUC = new NAdvancedGradientEditorUC();
+			this.nAGEditorUC = new NAGEditorUC();
 			this.label8 = new System.Windows.Forms.Label();
 			this.PointPropertiesGroupBox = new Nevron.UI.WinForm.Controls.NGroupBox();
 			this.nPointColorButton = new Nevron.UI.WinForm.Controls.NColorButton();
@@ -670,7 +671,7 @@ namespace Nevron.Editors
 		private Nevron.UI.WinForm.Controls.NNumericUpDown PointXNumericUpDown;
 		private Nevron.UI.WinForm.Controls.NNumericUpDown PointYNumericUpDown;
 		private NAdvancedGradientFillStyle m_AdvancedGradientDescription;
-		private NAdvancedGradientEditorUC nAGEditorUC;
+		private NAGEditorUC nAGEditorUC;
 		private Nevron.UI.WinForm.Controls.NNumericUpDown CurrentPointNumericUpDown;
 		private Nevron.UI.WinForm.Controls.NNumericUpDown IntensityNumericUpDown;
 		private bool m_bUpdating;

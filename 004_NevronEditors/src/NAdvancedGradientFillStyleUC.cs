@@ -9,6 +9,7 @@ using Nevron.UI;
 using Nevron.UI.WinForm.Controls;
 using Nevron.Utility;
 using Nevron.Dom;
+using NCommand = Nevron.UI.WinForm.Controls.NCommand;
 
 namespace Nevron.Editors
 {
@@ -26,7 +27,7 @@ namespace Nevron.Editors
 			InitializeToolbar();
 
 			// Create the image selector
-			m_ImageSelector = new AdvancedGradientImageSelector();
+			m_ImageSelector = new NAdvancedGradientSelector();
 
 			// Construct the schemes combobox
 			string[]	schemes = 
@@ -41,7 +42,7 @@ namespace Nevron.Editors
 			foreach (string scheme in schemes)
 				m_PredefinedAGComboBox.Items.Add(scheme);
 
-			m_ImageSelector = new AdvancedGradientImageSelector();
+			m_ImageSelector = new NAdvancedGradientSelector();
 			m_ImageSelector.SelectedItemChanged += new EventHandler(OnChangeAdvancedGradient);
 			m_ScrollableImageSelector.ImageSelector = m_ImageSelector;
 
@@ -56,7 +57,7 @@ namespace Nevron.Editors
 		public override void SaveRegistryInformation()
 		{
 			// Save the user defined advanced gradients
-			((AdvancedGradientImageSelector)m_ImageSelector).SaveUserDefinedAdvancedGradients();
+			((NAdvancedGradientSelector)m_ImageSelector).SaveCustomGradients();
 
 			// Call on the base class
 			base.SaveRegistryInformation();
@@ -139,7 +140,7 @@ namespace Nevron.Editors
 		{
 			this.m_AGAliasLabel = new Nevron.UI.WinForm.Controls.NTextBox();
 			this.m_AGPreviewGroupBox = new Nevron.UI.WinForm.Controls.NGroupBox();
-			this.m_ScrollableImageSelector = new ScrollableImageSelectorUC();
+			this.m_ScrollableImageSelector = new NImageViewer();
 			this.m_PredefinedAGComboBox = new Nevron.UI.WinForm.Controls.NComboBox();
 			this.m_AGPredefinedLabel = new System.Windows.Forms.Label();
 			this.label1 = new System.Windows.Forms.Label();
@@ -263,7 +264,7 @@ namespace Nevron.Editors
 		private void OnAGAliasLabelChanged(object sender, EventArgs e)
 		{
 			// Get the selected panel		
-			NAdvancedGradientImageSelectorPanel selectedPanel = (NAdvancedGradientImageSelectorPanel)((AdvancedGradientImageSelector)m_ImageSelector).SelectedPanel;
+			NAdvancedGradientImageItem selectedPanel = (NAdvancedGradientImageItem)((NAdvancedGradientSelector)m_ImageSelector).SelectedPanel;
 
 			if (selectedPanel != null)
 				selectedPanel.Alias = m_AGAliasLabel.Text;
@@ -283,13 +284,13 @@ namespace Nevron.Editors
 			// Delete
 			if (e.Command == m_Command_Delete)
 			{
-				int selectedPanelIndex = ((AdvancedGradientImageSelector)m_ImageSelector).SelectedPanelIndex;
+				int selectedPanelIndex = ((NAdvancedGradientSelector)m_ImageSelector).SelectedPanelIndex;
 
 				// -1 means no panel is selected.
 				if (selectedPanelIndex != -1)
 				{
-					((AdvancedGradientImageSelector)m_ImageSelector).DeletePanel(selectedPanelIndex);
-					((AdvancedGradientImageSelector)m_ImageSelector).CustomAdvancedGradients.RemoveAt(selectedPanelIndex);
+					((NAdvancedGradientSelector)m_ImageSelector).DeletePanel(selectedPanelIndex);
+					((NAdvancedGradientSelector)m_ImageSelector).CustomAdvancedGradients.RemoveAt(selectedPanelIndex);
 				}
 			}
 			// New
@@ -298,16 +299,16 @@ namespace Nevron.Editors
 				// a predefined scheme is selected: add a copy of the selected gradient to the custom ones
 				if (m_PredefinedAGComboBox.SelectedIndex != 0)
 				{
-					NAdvancedGradientImageSelectorPanel selectedPanel =  (NAdvancedGradientImageSelectorPanel)((AdvancedGradientImageSelector)m_ImageSelector).SelectedPanel;
+					NAdvancedGradientImageItem selectedPanel =  (NAdvancedGradientImageItem)((NAdvancedGradientSelector)m_ImageSelector).SelectedPanel;
 
 					if (selectedPanel != null)
 					{
 						// While a predefined scheme is shown, the copy goes only into the custom
 						// list and not into the visible panels. It appears once the custom list is
 						// loaded again.
-						NAdvancedGradientImageSelectorPanel custom = new NAdvancedGradientImageSelectorPanel((AdvancedGradientImageSelector)m_ImageSelector,4,(NAdvancedGradientFillStyle)selectedPanel.AdvancedGradientDescription);
+						NAdvancedGradientImageItem custom = new NAdvancedGradientImageItem((NAdvancedGradientSelector)m_ImageSelector,4,(NAdvancedGradientFillStyle)selectedPanel.AdvancedGradientDescription);
 						custom.StoreInGallery = true;
-						((AdvancedGradientImageSelector)m_ImageSelector).CustomAdvancedGradients.Add(custom);
+						((NAdvancedGradientSelector)m_ImageSelector).CustomAdvancedGradients.Add(custom);
 					}
 				}
 				// add a new default gradient to the custom ones and select it
@@ -315,15 +316,15 @@ namespace Nevron.Editors
 				{
 					// The new panel must be in Panels and arranged before its index is selected,
 					// because the index given is Panels.Count - 1.
-					NAdvancedGradientImageSelectorPanel selectedPanel = new NAdvancedGradientImageSelectorPanel((AdvancedGradientImageSelector)m_ImageSelector,4,new NAdvancedGradientFillStyle());
+					NAdvancedGradientImageItem selectedPanel = new NAdvancedGradientImageItem((NAdvancedGradientSelector)m_ImageSelector,4,new NAdvancedGradientFillStyle());
 					selectedPanel.StoreInGallery = true;
-					((AdvancedGradientImageSelector)m_ImageSelector).CustomAdvancedGradients.Add(selectedPanel);
-					((AdvancedGradientImageSelector)m_ImageSelector).Panels.Add(selectedPanel);
-					((AdvancedGradientImageSelector)m_ImageSelector).RearrangePanels();
-					((AdvancedGradientImageSelector)m_ImageSelector).SelectedPanelIndex = ((AdvancedGradientImageSelector)m_ImageSelector).Panels.Count - 1;
+					((NAdvancedGradientSelector)m_ImageSelector).CustomAdvancedGradients.Add(selectedPanel);
+					((NAdvancedGradientSelector)m_ImageSelector).Panels.Add(selectedPanel);
+					((NAdvancedGradientSelector)m_ImageSelector).RearrangePanels();
+					((NAdvancedGradientSelector)m_ImageSelector).SelectedPanelIndex = ((NAdvancedGradientSelector)m_ImageSelector).Panels.Count - 1;
 					// Refreshes the alias box and raises the style change for the new selection.
 					OnChangeAdvancedGradient(null,null);
-					((AdvancedGradientImageSelector)m_ImageSelector).SmartInvalidate();
+					((NAdvancedGradientSelector)m_ImageSelector).SmartInvalidate();
 				}
 			}
 
@@ -331,10 +332,10 @@ namespace Nevron.Editors
 			if (e.Command == m_Command_Edit)
 			{
 				// Create the dialog
-				NAdvancedGradientImageSelectorPanelEditDialog dlge = new NAdvancedGradientImageSelectorPanelEditDialog();
+				NAdvancedGradientEditor dlge = new NAdvancedGradientEditor();
 
 				// Get the selected panel
-				NAdvancedGradientImageSelectorPanel selectedPanel =  (NAdvancedGradientImageSelectorPanel)((AdvancedGradientImageSelector)m_ImageSelector).SelectedPanel;
+				NAdvancedGradientImageItem selectedPanel =  (NAdvancedGradientImageItem)((NAdvancedGradientSelector)m_ImageSelector).SelectedPanel;
 				// The dialog works on a clone, so the panel keeps its gradient unless the dialog
 				// ends with OK.
 				dlge.AdvancedGradientDescription = (NAdvancedGradientFillStyle)selectedPanel.AdvancedGradientDescription.Clone();
@@ -354,7 +355,7 @@ namespace Nevron.Editors
 					m_AGAliasLabel.Text = dlge.Alias;
 					// Update the panels
 					OnChangeAdvancedGradient(null, null);
-					((AdvancedGradientImageSelector)m_ImageSelector).SmartInvalidate();
+					((NAdvancedGradientSelector)m_ImageSelector).SmartInvalidate();
 				}
 			}
 
@@ -370,7 +371,7 @@ namespace Nevron.Editors
 		private void UpdateCommandsState()
 		{
 			// This boolean holds whether a selected panel exists
-			bool selectedState = (((AdvancedGradientImageSelector)m_ImageSelector).SelectedPanel != null);
+			bool selectedState = (((NAdvancedGradientSelector)m_ImageSelector).SelectedPanel != null);
 
 			// Enable or disable the edit button, depends on the selected index
 			m_Command_Edit.Enabled = selectedState && m_PredefinedAGComboBox.SelectedIndex == 0;
@@ -403,7 +404,7 @@ namespace Nevron.Editors
 		private void OnChangeAdvancedGradient(object sender, EventArgs e)
 		{
 			// Get the selected panel
-			NAdvancedGradientImageSelectorPanel selectedPanel = (NAdvancedGradientImageSelectorPanel)((AdvancedGradientImageSelector)m_ImageSelector).SelectedPanel;
+			NAdvancedGradientImageItem selectedPanel = (NAdvancedGradientImageItem)((NAdvancedGradientSelector)m_ImageSelector).SelectedPanel;
 
 			if(selectedPanel != null)
 			{
@@ -427,7 +428,7 @@ namespace Nevron.Editors
 		{
 			// The old selection position is read before the reload, so the same slot can be
 			// selected again in the newly loaded set.
-			int index =  ((AdvancedGradientImageSelector)m_ImageSelector).SelectedPanelIndex;
+			int index =  ((NAdvancedGradientSelector)m_ImageSelector).SelectedPanelIndex;
 
 			int selectedIndex = m_PredefinedAGComboBox.SelectedIndex;
 					
@@ -436,26 +437,26 @@ namespace Nevron.Editors
 			// must keep the enum's order.
 			if (selectedIndex == 0)
 			{
-				((AdvancedGradientImageSelector)m_ImageSelector).LoadGradientsInSelector(true, (AdvancedGradientScheme)0);
+				((NAdvancedGradientSelector)m_ImageSelector).LoadGradientsInSelector(true, (AdvancedGradientScheme)0);
 				m_Command_New.Properties.TooltipText = "New";
 			}					
 			else
 			{
-				((AdvancedGradientImageSelector)m_ImageSelector).LoadGradientsInSelector(false, (AdvancedGradientScheme)(selectedIndex - 1));
+				((NAdvancedGradientSelector)m_ImageSelector).LoadGradientsInSelector(false, (AdvancedGradientScheme)(selectedIndex - 1));
 				m_Command_New.Properties.TooltipText = "Add to Custom";
 			}
 					
 			// the current scheme has fewer gradients than the previous one
-			if (index >=((AdvancedGradientImageSelector)m_ImageSelector).Panels.Count)
-				index = ((AdvancedGradientImageSelector)m_ImageSelector).Panels.Count - 1;
+			if (index >=((NAdvancedGradientSelector)m_ImageSelector).Panels.Count)
+				index = ((NAdvancedGradientSelector)m_ImageSelector).Panels.Count - 1;
 
 			// select the last one, that's it
 			if (index >= 0)
-				((AdvancedGradientImageSelector)m_ImageSelector).SelectedPanelIndex = index;
+				((NAdvancedGradientSelector)m_ImageSelector).SelectedPanelIndex = index;
 
 			UpdateCommandsState();
 
-			((AdvancedGradientImageSelector)m_ImageSelector).Invalidate(); 
+			((NAdvancedGradientSelector)m_ImageSelector).Invalidate(); 
 			// Called after the reload so the alias box and the style change notification follow
 			// the new selection.
 			OnChangeAdvancedGradient(null,null);
@@ -496,7 +497,7 @@ namespace Nevron.Editors
 			Assembly assembly = this.GetType().Assembly;
 			
 			// Create the image list
-			NIconInfoArray	iconsInfo = new NIconInfoArray();
+			NIconInfoList	iconsInfo = new NIconInfoList();
 
 			// The order of the icons sets the ImageIndex values 0 to 4 that the commands use
 			// below.
@@ -563,7 +564,7 @@ namespace Nevron.Editors
 		#region Controls
 		private Nevron.UI.WinForm.Controls.NTextBox				m_AGAliasLabel;
 		private Nevron.UI.WinForm.Controls.NGroupBox			m_AGPreviewGroupBox;
-		private ScrollableImageSelectorUC		m_ScrollableImageSelector;
+		private NImageViewer		m_ScrollableImageSelector;
 		private Nevron.UI.WinForm.Controls.NComboBox				m_PredefinedAGComboBox;
 		private System.Windows.Forms.Label		m_AGPredefinedLabel;
 		private System.Windows.Forms.Label label1;
@@ -572,7 +573,7 @@ namespace Nevron.Editors
 		private Nevron.UI.WinForm.Controls.NButton	m_ImageFiltersButton;
 		#endregion
 		#region Fields
-		AdvancedGradientImageSelector		m_ImageSelector;
+		NAdvancedGradientSelector		m_ImageSelector;
 		#endregion
 		// Clean up any resources being used.
 		private System.ComponentModel.Container components = null;

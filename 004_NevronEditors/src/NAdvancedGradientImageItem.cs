@@ -5,9 +5,9 @@ using Nevron.Utility;
 
 namespace Nevron.Editors
 {
-	internal class NAdvancedGradientImageItem : NStyleImageItem
+	internal class NAdvancedGradientImageItem : BitmapViewerPanel
 	{
-		public NAdvancedGradientImageItem( NStyleImageSelector imageSelector, 
+		public NAdvancedGradientImageItem( NImageSelector imageSelector, 
 			int nDistanceFromBorder, 
 			NAdvancedGradientFillStyle advancedGradientDescription
 			  ) : base( imageSelector, nDistanceFromBorder )

@@ -9,7 +9,7 @@ namespace Nevron.Editors
 	/// Shows either the 15 built-in gradients of a scheme or the custom gradients, loaded from and
 	/// saved to a store.
 	/// </summary>
-	internal class NAdvancedGradientSelector : l11l1I1Il
+	internal class NAdvancedGradientSelector : NImageSelector
 	{
 		protected bool m_bUseCustomGradients;
 		protected System.Collections.ArrayList m_arrCustomAdvancedGradients;
@@ -38,7 +38,7 @@ namespace Nevron.Editors
 		{
 			get
 			{
-				lIllI1I panel = (lIllI1I)this.SelectedPanel;
+				NAdvancedGradientImageItem panel = (NAdvancedGradientImageItem)this.SelectedPanel;
 				if (panel == null) 
 					return null;
 				else
@@ -51,7 +51,7 @@ namespace Nevron.Editors
 				//First remove all custom panels
 				for(int i = m_arrPanels.Count - 1; i >= 0; i --)
 				{
-					lIllI1I lpanel = (lIllI1I)m_arrPanels[i];
+					NAdvancedGradientImageItem lpanel = (NAdvancedGradientImageItem)m_arrPanels[i];
 					
 					if(!lpanel.StoreInGallery)
 						m_arrPanels.RemoveAt(i);					
@@ -61,7 +61,7 @@ namespace Nevron.Editors
 				int index = 0;
 				for(; index < m_arrPanels.Count; index ++)
 				{
-					lIllI1I lpanel = (lIllI1I)m_arrPanels[index];
+					NAdvancedGradientImageItem lpanel = (NAdvancedGradientImageItem)m_arrPanels[index];
 					
 					// Equality is by value, so an equal gradient reuses its existing panel instead
 					// of adding a duplicate.
@@ -74,7 +74,7 @@ namespace Nevron.Editors
 					this.SelectedPanelIndex = index;					
 				else //new one
 				{
-					lIllI1I lpanel = new lIllI1I(this, 4, value);
+					NAdvancedGradientImageItem lpanel = new NAdvancedGradientImageItem(this, 4, value);
 					m_arrPanels.Add(lpanel);
 					// New panels are also kept in the custom list so they survive a reload of the
 					// custom view.
@@ -110,7 +110,7 @@ namespace Nevron.Editors
 				for (int i = 0; i < 15; i ++)
 				{
 					NAdvancedGradientFillStyle component = new NAdvancedGradientFillStyle(nAdvancedGradientScheme, i);
-					lIllI1I panel = new lIllI1I(this, 4, component);	
+					NAdvancedGradientImageItem panel = new NAdvancedGradientImageItem(this, 4, component);	
 					m_arrPanels.Add(panel);
 				}		
 			}
@@ -126,37 +126,37 @@ namespace Nevron.Editors
 		internal void SaveCustomGradients()
 		{
 			// clear the store
-			lII1Il11I store = new lII1Il11I();
+			NAdvancedGradientGallery store = new NAdvancedGradientGallery();
 
 			store.Clear();
 
-			lIllI1I panel;
+			NAdvancedGradientImageItem panel;
 
 			for (int i = 0; i < m_arrCustomAdvancedGradients.Count; i ++)
 			{	
-				panel = (lIllI1I)m_arrCustomAdvancedGradients[i];
+				panel = (NAdvancedGradientImageItem)m_arrCustomAdvancedGradients[i];
 	
 				// Only panels marked StoreInGallery are written; others are dropped when the store
 				// is rebuilt.
 				if(panel.StoreInGallery)
-					store.Add(new lI11IlI(panel.AdvancedGradientDescription, panel.Alias));				
+					store.Add(new NAdvancedGradientStyleItem(panel.AdvancedGradientDescription, panel.Alias));				
 			}			
-			store.lI11IlllIl();
+			store.RegisterAsRoot();
 		}  
 		protected void Init()
 		{
 			ClearPanels();
 			m_arrCustomAdvancedGradients.Clear();
 
-			lIllI1I panel;
+			NAdvancedGradientImageItem panel;
 
 			//Load custom gradients
-			lII1Il11I store = new lII1Il11I();
+			NAdvancedGradientGallery store = new NAdvancedGradientGallery();
 			// Every loaded panel is marked StoreInGallery so a later save keeps it.
 			for (int i = 0; i < store.Count; i ++)
 			{
-				lI11IlI advGenStoreElement = (lI11IlI)store[i];
-				panel = new lIllI1I(this, 4, advGenStoreElement.AdvancedGradientDescription);
+				NAdvancedGradientStyleItem advGenStoreElement = (NAdvancedGradientStyleItem)store[i];
+				panel = new NAdvancedGradientImageItem(this, 4, advGenStoreElement.AdvancedGradientDescription);
 								
 				panel.Alias    = advGenStoreElement.Alias;
 				panel.StoreInGallery   = true;
@@ -172,7 +172,7 @@ namespace Nevron.Editors
 		{
 			for(int i = 0; i < m_arrPanels.Count; i ++)
 			{
-				lIllI1I panel = (lIllI1I)m_arrPanels[i];
+				NAdvancedGradientImageItem panel = (NAdvancedGradientImageItem)m_arrPanels[i];
 
 				panel.Dispose();
 			}

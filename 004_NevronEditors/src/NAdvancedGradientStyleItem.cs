@@ -10,7 +10,7 @@ namespace Nevron.Editors
 	/// <summary>
 	/// Custom advanced gradient style description
 	/// </summary>
-	internal class  NAdvancedGradientStyleItem : NCustomStyleItem
+	internal class  NAdvancedGradientStyleItem : NGalleryItem
 	{
 		///////////////////////////////////////////////////////////////////////
 		protected NAdvancedGradientFillStyle m_AdvancedGradientDescription;
@@ -69,7 +69,7 @@ namespace Nevron.Editors
 			}
 
 			// The extra ';' adds an empty field; the reader takes the base part from the field
-			// that follows the points, so this layout must match FromDescriptionString.
+			// after it, so this layout must match FromDescriptionString.
 			return output.ToString() + ";" + base.ToDescriptionString();
 		}
 
@@ -112,9 +112,9 @@ namespace Nevron.Editors
 					m_AdvancedGradientDescription.Points.Add(gradPoint);
 				}
 
-				// This is the field after the last point, the empty one written by the extra ';'
-				// in ToDescriptionString.
-				return base.FromDescriptionString(strData[nDataIndex]);
+				// The base part follows the empty field written by the extra ';' in
+				// ToDescriptionString.
+				return base.FromDescriptionString(strData[nDataIndex + 1]);
  			}
 			catch(Exception)
 			{

@@ -6,7 +6,7 @@ namespace Nevron.Editors
 	/// <summary>
 	/// Summary description for NCheckedColorImagePanel.
 	/// </summary>
-	internal class NCheckedColorImagePanel : NColorImagePanel
+	internal class NCheckedColorImagePanel : NColorPanel
 	{
 		#region Fields
 		private Color m_ColorChecked;

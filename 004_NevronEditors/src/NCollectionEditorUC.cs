@@ -11,7 +11,7 @@ namespace Nevron.Editors
 {
 	/// <summary>
 	/// Lists a collection's items on the left and edits the selected one on the right, either in a
-	/// PropertyGrid or in the item's own NStyleUserControl.
+	/// PropertyGrid or in the item's own NObjectUserControl.
 	/// </summary>
 	public class NCollectionEditorUC : UserControl
 	{
@@ -42,7 +42,7 @@ namespace Nevron.Editors
 			// The designer-created buttons are dropped and rebuilt so their image indices match
 			// the two-icon list built below: 0 is New, 1 is Delete.
 			ToolBar.Buttons.Clear();
-			NIconList iconList		= new NIconList();
+			NIconInfoList iconList		= new NIconInfoList();
 			System.Reflection.Assembly assembly	= this.GetType().Assembly;
 			iconList.Add( new NIconInfo( "Framework.New.ico", assembly ) );
 			iconList.Add( new NIconInfo( "Framework.Delete.ico", assembly ) );
@@ -124,7 +124,7 @@ namespace Nevron.Editors
 				foreach ( ICloneable obj in value )
 				{
 					// parse the class name and put add it to the view
-					ListViewItem item = this.ObjView.Items.Add( NTextParser.TypeNameToName( obj.GetType().ToString(), false, false ), 0 );
+					ListViewItem item = this.ObjView.Items.Add( NStringHelpers.TypeNameToName( obj.GetType().ToString(), false, false ), 0 );
 					// clone the object
 					item.Tag = obj.Clone();
 					nCount++;
@@ -327,11 +327,11 @@ namespace Nevron.Editors
 			else
 			{
 				// check if the selected object provides its own user control
-				if ( objSelected is NUserControlProvider )
+				if ( objSelected is INUserControlProvider )
 				{
 					// The control is requested twice and only the second result is kept.
-					NStyleUserControl userControl	= ((NUserControlProvider)objSelected).GetUserControl();
-					userControl				= ((NUserControlProvider)objSelected).GetUserControl();
+					NObjectUserControl userControl	= ((INUserControlProvider)objSelected).GetUserControl();
+					userControl				= ((INUserControlProvider)objSelected).GetUserControl();
 					userControl.UpdateFromObject( objSelected );
 					userControl.Dock		= DockStyle.Fill;				
 					m_ObjectPanel.Controls.Clear();
@@ -370,7 +370,7 @@ namespace Nevron.Editors
 				return;
 
 			// we use a user control - so convert
-			NStyleUserControl userControl = m_ObjectPanel.Controls[0] as NStyleUserControl;
+			NObjectUserControl userControl = m_ObjectPanel.Controls[0] as NObjectUserControl;
 
 			// if the user control is null return
 			if ( userControl == null )
@@ -450,7 +450,7 @@ namespace Nevron.Editors
 				// present, Add does nothing.
 				if ( m_AllowedTypes.Count == 1 )
 				{
-					string			strName		= NTextParser.TypeNameToName( m_AllowedTypes[0].ToString(), false, false );
+					string			strName		= NStringHelpers.TypeNameToName( m_AllowedTypes[0].ToString(), false, false );
 					ListViewItem	item		= ObjView.Items.Add( strName, 0 );
 					// The allowed type needs a public parameterless constructor for Activator to
 					// create it.

@@ -14,7 +14,7 @@ namespace Nevron.Editors
 		/// <summary>
 		/// Constructor, takes as argument the color it is representing
 		/// </summary>
-		public NColorPanel(l11l1I1Il imageSelector, Color color, int nDistanceFromBorder) : base(imageSelector, nDistanceFromBorder)
+		public NColorPanel(NImageSelector imageSelector, Color color, int nDistanceFromBorder) : base(imageSelector, nDistanceFromBorder)
 		{
 			// The color keeps its alpha here; whether it shows depends on EnableAlphaChannel when
 			// painting.

@@ -8,7 +8,7 @@ namespace Nevron.Editors
     public class NCreateObjectInstanceForm : Nevron.UI.WinForm.Controls.NForm
 	{		
 		#region Constructors
-		public NCreateObjectInstanceForm(NTypeInstanceInfoCollection typeInstanceInfoCollection)
+		public NCreateObjectInstanceForm(NInstanceList typeInstanceInfoCollection)
 		{
 			InitializeComponent();
 			// Escape triggers the Cancel button.

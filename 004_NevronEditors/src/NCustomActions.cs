@@ -15,7 +15,7 @@ namespace Nevron.Editors
 		{
 			AddCommand( new NDeleteNodeCommand	() );
 			AddCommand( new NMoveUpCommand		() );
-			AddCommand( new NMoveDownCommand	() );
+			AddCommand( new NMoveNodeDownCommand() );
 		}
 	}
 

@@ -15,7 +15,7 @@ namespace Nevron.Editors
 	{
 		#region Fields
 		private NInteractivityStyle m_DefaultInteractivityStyle;
-		private NImageListBuilder m_ImageListBuilder;
+		private NStudioBase m_ImageListBuilder;
 		#endregion
 		#region Constructor
 		/// <summary>
@@ -27,7 +27,7 @@ namespace Nevron.Editors
 			this.m_Control = new NGridInteractivityStyleButton();
 			this.m_Control.Visible = false;
 
-			this.m_ImageListBuilder = new NImageListBuilder();
+			this.m_ImageListBuilder = new NStudioBase();
 
 		}
 		#endregion

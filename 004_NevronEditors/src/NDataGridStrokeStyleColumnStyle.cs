@@ -26,13 +26,13 @@ namespace Nevron.Editors
 		public NDataGridStrokeStyleColumnStyle() : base()
 		{
 			// create the line control
-			m_Control = new l11lI1I1I();
+			m_Control = new NGridStrokeStyleButton();
 			
 			m_Control.Visible = false;
 
-			((l11lI1I1I)m_Control).m_nEditingMethod = l1IlIllI1.Editor;
+			((NGridStrokeStyleButton)m_Control).m_nEditingMethod = NStrokeEditingMethod.Editor;
 			
-			((l11lI1I1I)m_Control).LineChanged += new EventHandler(this.OnEditedObjectChanged);
+			((NGridStrokeStyleButton)m_Control).LineChanged += new EventHandler(this.OnEditedObjectChanged);
 		}
 
 		#endregion
@@ -46,7 +46,7 @@ namespace Nevron.Editors
 		{
 			// A null style is reported as DBNull.Value, the standard marker data sources use for
 			// an empty cell.
-			NStrokeStyle strokeStyle = ((l11lI1I1I)m_Control).StrokeStyle;
+			NStrokeStyle strokeStyle = ((NGridStrokeStyleButton)m_Control).StrokeStyle;
 			
 			if (strokeStyle == null)
 			{
@@ -63,8 +63,8 @@ namespace Nevron.Editors
 		/// </summary>
 		public override void SetControlObject(object obj)
 		{
-			((l11lI1I1I)m_Control).m_DefaultStrokeStyle = this.m_DefaultStrokeStyle;
-			((l11lI1I1I)m_Control).StrokeStyle = obj as NStrokeStyle;
+			((NGridStrokeStyleButton)m_Control).m_DefaultStrokeStyle = this.m_DefaultStrokeStyle;
+			((NGridStrokeStyleButton)m_Control).StrokeStyle = obj as NStrokeStyle;
 		}
 
 		/// <summary>
@@ -90,7 +90,7 @@ namespace Nevron.Editors
 			
 			g.FillRectangle(Brushes.White, bounds);
 
-			l1ll11IIl1 lineDrawer = new l1ll11IIl1();
+			NLineDrawer lineDrawer = new NLineDrawer();
 
 			lineDrawer.m_cLineColor = strokeStyle.Color;
 			lineDrawer.m_nLineFactor = strokeStyle.Factor;

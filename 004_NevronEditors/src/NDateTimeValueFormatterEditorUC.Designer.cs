@@ -38,8 +38,8 @@ namespace Nevron.Editors
 			get
 			{
 				NDateTimeValueFormatter formatter = new NDateTimeValueFormatter();
-				formatter.CultureInfo = (CultureInfo)this.DisplayCultureInfo.Clone();
-				formatter.FormatSpecifier = this.DisplayFormatSpecifier;
+				formatter.CultureInfo = (CultureInfo)this.GetCulture().Clone();
+				formatter.FormatSpecifier = this.GetFormatSpecifier();
 
 				return formatter;
 			}
@@ -52,8 +52,8 @@ namespace Nevron.Editors
 
 				NValueFormatter formatter = value as NValueFormatter;
 				
-				this.DisplayCultureInfo = formatter.CultureInfo;
-				this.DisplayFormatSpecifier = formatter.FormatSpecifier;
+				this.SetCulture(formatter.CultureInfo);
+				this.SetFormatSpecifier(formatter.FormatSpecifier);
 			}
 		}
 

@@ -26,13 +26,13 @@ namespace Nevron.Editors
 		/// Replaces any previously hosted browser and unhooks its double-click handler first, so an
 		/// old browser never closes this form.
 		/// </summary>
-		public void HostBrowser(IDomBrowser browser)
+		public void HostBrowser(INDomNodeBrowser browser)
 		{
 			if(this.m_Panel.Controls.Count > 0)
 			{
 				// Assumes the panel's first control is the previous browser; a control that is not
-				// an IDomBrowser would cause a NullReferenceException here.
-				IDomBrowser oldBrowser = this.m_Panel.Controls[0] as IDomBrowser;
+				// an INDomNodeBrowser would cause a NullReferenceException here.
+				INDomNodeBrowser oldBrowser = this.m_Panel.Controls[0] as INDomNodeBrowser;
 				oldBrowser.SelectedObjectDoubleClicked -= new EventHandler(this.m_Browser_SelectedObjectDoubleClicked);
 				this.m_Panel.Controls.Clear();
 			}
@@ -159,7 +159,7 @@ namespace Nevron.Editors
 		#endregion
 
 		#region Fields
-		private IDomBrowser			m_Browser;
+		private INDomNodeBrowser			m_Browser;
 		private Panel				panel1;
 		private NButton				OKButton;
 		private NButton				CloseButton;

@@ -129,7 +129,7 @@ namespace Nevron.Editors
 		{
 			// Node is passed as INNodeComposite, which is null when the browsed node is not a
 			// composite; commands receive that null.
-			NListBoxCommandContext context = new NListBoxCommandContext(DomListBoxBrowserUC.ListBox, DomListBoxBrowserUC.Node as INNodeComposite, DomListBoxBrowserUC.ListBoxItemBuilder);
+			NListBoxCommandInfo context = new NListBoxCommandInfo(DomListBoxBrowserUC.ListBox, DomListBoxBrowserUC.Node as INNodeComposite, DomListBoxBrowserUC.ListBoxItemBuilder);
 			
 			// call CanExecute 
 			for(int i = 0; i < m_Commands.Count; i++)
@@ -143,7 +143,7 @@ namespace Nevron.Editors
 		// command click
 		private void OnToolbarCommandClick(object sender, CommandEventArgs e)
 		{
-			NListBoxCommandContext context = new NListBoxCommandContext(DomListBoxBrowserUC.ListBox, DomListBoxBrowserUC.Node as INNodeComposite, DomListBoxBrowserUC.ListBoxItemBuilder);
+			NListBoxCommandInfo context = new NListBoxCommandInfo(DomListBoxBrowserUC.ListBox, DomListBoxBrowserUC.Node as INNodeComposite, DomListBoxBrowserUC.ListBoxItemBuilder);
 
 			for(int i = 0; i < m_Commands.Count; i++)
 			{

@@ -21,9 +21,9 @@ namespace Nevron.Editors
 			// This call is required by the Windows.Forms Designer.
 			InitializeComponent();
 
-			// The click handler below casts each entry of m_Commands to NTreeViewCommand, so this
+			// The click handler below casts each entry of m_Commands to NTreeCommand, so this
 			// builder must produce tree view commands.
-			DomEditorCommandBuilder = new NTreeViewCommandBuilder();
+			DomEditorCommandBuilder = new NNodeCommandList();
 
 			// register command click handler
 			DomCommandToolbar.CommandClick += new CommandEventHandler(OnToolbarCommandClick);
@@ -123,12 +123,12 @@ namespace Nevron.Editors
 		{
 			// A fresh context is built on every refresh so each command sees the current tree view
 			// and node builder state.
-			NTreeViewCommandContext context = new NTreeViewCommandContext(DomTreeBrowserUC.DomTreeNodeBuilder, DomTreeBrowserUC.DomTreeView);
+			NTreeEventInfo context = new NTreeEventInfo(DomTreeBrowserUC.DomTreeNodeBuilder, DomTreeBrowserUC.DomTreeView);
 			
 			// call CanExecute 
 			for(int i = 0; i < m_Commands.Count; i++)
 			{
-				NTreeViewCommand command = (NTreeViewCommand)m_Commands[i];
+				NTreeCommand command = (NTreeCommand)m_Commands[i];
 
 				// set enabled state
 				m_ToolbarCommands[i].Enabled = command.CanExecute(ref context);
@@ -139,13 +139,13 @@ namespace Nevron.Editors
 		{
 			// Unlike the list editor this loop does not break after a match, so every toolbar
 			// entry equal to the clicked command is executed.
-			NTreeViewCommandContext context = new NTreeViewCommandContext(DomTreeBrowserUC.DomTreeNodeBuilder, DomTreeBrowserUC.DomTreeView);
+			NTreeEventInfo context = new NTreeEventInfo(DomTreeBrowserUC.DomTreeNodeBuilder, DomTreeBrowserUC.DomTreeView);
 
 			for(int i = 0; i < m_Commands.Count; i++)
 			{
 				if(m_ToolbarCommands[i] == e.Command)
 				{
-					NTreeViewCommand command = (NTreeViewCommand)m_Commands[i];
+					NTreeCommand command = (NTreeCommand)m_Commands[i];
 					
 					// CanExecute is checked again because the state may have changed since the
 					// toolbar was last refreshed.

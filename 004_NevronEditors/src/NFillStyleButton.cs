@@ -8,7 +8,7 @@ using System.Runtime.CompilerServices;namespace Nevron.Editors{
 internal class NAdvancedGradientGallery:NGallery{public NAdvancedGradientGallery():base("AdvancedGradientGallery")
 {}
 
-protected override NGalleryItem CreateNewGalleryItem(){return new NAdvancedGradientGalleryItem();}}
+protected override NGalleryItem CreateNewGalleryItem(){return new NAdvancedGradientStyleItem();}}
 
 /// <summary>
 /// Shows a preview image of its fill style; a click opens the fill editor and raises

@@ -10,14 +10,14 @@ namespace Nevron.Editors
 	/// NFillStyle Editor
 	/// </summary>
 	[EditorBrowsable(EditorBrowsableState.Never)]
-	public class NFillStyleEditorUC : NStyleEditorUC
+	public class NFillStyleEditorBaseUC : NStyleEditorUC
 	{
 		#region Constructors and Destructor
 		
 		/// <summary>
 		/// Constructor.
 		/// </summary>
-		public NFillStyleEditorUC()
+		public NFillStyleEditorBaseUC()
 		{
 			// This call is required by the Windows.Forms Form Designer.
 			InitializeComponent();
@@ -118,7 +118,7 @@ namespace Nevron.Editors
 
 		private System.ComponentModel.Container components;
 		protected NImageFiltersStyle m_ImageFiltersStyle;
-		protected lI1lIII11 m_MaterialStyle;
+		protected NMaterialStyle m_MaterialStyle;
 
 		#endregion
 	}

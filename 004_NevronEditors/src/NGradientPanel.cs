@@ -1,20 +1,21 @@
 using System.Drawing;
 using Nevron.GraphicsCore;
 using Nevron.UI.WinForm.Controls;
+using GradientStyle = Nevron.GraphicsCore.GradientStyle;
 
 namespace Nevron.Editors
 {
 	/// <summary>
 	/// Gradient panel
 	/// </summary>
-	internal class NGradientPanel : l1lll111l
+	internal class NGradientPanel : BitmapViewerPanel
 	{
 		#region Constructors
 
 		/// <summary>
 		/// Constructor
 		/// </summary>
-		public NGradientPanel(l11l1I1Il imageSelector, int nDistanceFromBorder, GradientStyle gradientStyle, GradientVariant gradientVariant, Color beginColor, Color endColor)
+		public NGradientPanel(NImageSelector imageSelector, int nDistanceFromBorder, GradientStyle gradientStyle, GradientVariant gradientVariant, Color beginColor, Color endColor)
 			: base(imageSelector, nDistanceFromBorder)
 		{
 			m_nGradientStyle = gradientStyle;

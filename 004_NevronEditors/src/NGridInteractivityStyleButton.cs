@@ -16,17 +16,17 @@ namespace Nevron.Editors
 		private   EventHandler		m_InteractivityStyleChanged;
 
 		// Data
-		protected NInteractivityStyle	m_InteractivityStyle;
+		protected internal NInteractivityStyle	m_InteractivityStyle;
 		internal NInteractivityStyle     m_DefaultInteractivityStyle;
 
-		protected l1lIlll1Il	m_ImageListBuilder;
+		protected NStudioBase	m_ImageListBuilder;
 		//---------------------------------------------------------------------
 		public NGridInteractivityStyleButton()
 		{
 			m_InteractivityStyle		= new NInteractivityStyle();
 			m_DefaultInteractivityStyle = null;
 
-            m_ImageListBuilder			= new l1lIlll1Il();
+            m_ImageListBuilder			= new NStudioBase();
 		}
 
 		/// <summary>

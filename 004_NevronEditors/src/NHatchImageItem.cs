@@ -13,7 +13,7 @@ namespace Nevron.Editors
 	/// Image item whose bitmap is a hatch pattern preview drawn from a pattern style and two
 	/// colors.
 	/// </summary>
-	internal class NHatchImageItem : NImageItem
+	internal class NHatchImageItem : BitmapViewerPanel
 	{
 		#region Constructors
 		public NHatchImageItem(NImageSelector imageSelector, int nDistanceFromBorder, 

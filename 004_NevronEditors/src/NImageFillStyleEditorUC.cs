@@ -13,7 +13,7 @@ namespace Nevron.Editors
 			// This call is required by the Windows.Forms Designer.
 			InitializeComponent();
 
-			m_ImageSelector	= new NImageSelector();
+			m_ImageSelector	= new NFileImageSelector();
 		}
 		#endregion
 
@@ -24,7 +24,7 @@ namespace Nevron.Editors
 		/// </summary>
 		public override void  SaveRegistryInformation()
 		{
-			m_ImageSelector.SaveRegistryInformation();
+			m_ImageSelector.StoreGallery();
 			
 			base.SaveRegistryInformation();
 		}
@@ -44,9 +44,9 @@ namespace Nevron.Editors
 				{
 					oFillStyle = new Nevron.GraphicsCore.NImageFillStyle(m_ImageSelector.SelectedFileName);
 				}
-				else if(m_ImageSelector.CustomBitmap != null)
+				else if(m_ImageSelector.SelectedBitmap != null)
 				{
-					oFillStyle = new Nevron.GraphicsCore.NImageFillStyle(m_ImageSelector.CustomBitmap);
+					oFillStyle = new Nevron.GraphicsCore.NImageFillStyle(m_ImageSelector.SelectedBitmap);
 				}
 				else
 				{
@@ -73,7 +73,7 @@ namespace Nevron.Editors
 				}
 				else if(oFillStyle.Bitmap != null)
 				{
-					m_ImageSelector.CustomBitmap = oFillStyle.Bitmap;
+					m_ImageSelector.SelectedBitmap = oFillStyle.Bitmap;
 				}
 
 				base.DecomposeFillStyle(oFillStyle);
@@ -106,7 +106,7 @@ namespace Nevron.Editors
 			this.SelectImageButton = new Nevron.UI.WinForm.Controls.NButton();
 			this.ImageFileNameTextBox = new Nevron.UI.WinForm.Controls.NTextBox();
 			this.ImagePreviewGroup = new Nevron.UI.WinForm.Controls.NGroupBox();
-			this.ScrollableImageSelector = new NScrollableImageSelector();
+			this.ScrollableImageSelector = new NImageViewer();
 			this.label1 = new System.Windows.Forms.Label();
 			this.TransparencyScrollBar = new Nevron.UI.WinForm.Controls.NHScrollBar();
 			this.TransparencyLabel = new System.Windows.Forms.Label();
@@ -364,7 +364,7 @@ namespace Nevron.Editors
 		/// </summary>
 		private void m_ImageSelector_SelectedItemChanged(object sender, System.EventArgs e)
 		{
-			NImageSelectorPanel oItem = m_ImageSelector.SelectedPanel as NImageSelectorPanel;
+			NFileImagePanel oItem = m_ImageSelector.SelectedPanel as NFileImagePanel;
 			if(oItem == null)
 			{
 				ImageFileNameTextBox.Text					= "";
@@ -394,7 +394,7 @@ namespace Nevron.Editors
 				dlg.Filter = "Image Files |*.bmp; *.jpg; *.png; *.gif; *.wmf; *.tif|Bitmap Files (*.bmp)|*.bmp|JPEG Files (*.jpg)|*.jpg|Tiff Files (*.tif)|*.tif|Targa Files (*.tga)|*.tga|Windows Metafiles (*.wmf)|*.wmf|Gif Files (.gif)|*.gif|PNG Files (.png)|*.png|All Files (*.*)|*.*";
 				if(dlg.ShowDialog() == System.Windows.Forms.DialogResult.OK)
 				{
-					m_ImageSelector.AddPanel(new NImageSelectorPanel(m_ImageSelector, 4, dlg.FileName, "", true));
+					m_ImageSelector.AddPanel(new NFileImagePanel(m_ImageSelector, 4, dlg.FileName, "", true));
 
 					m_ImageSelector_SelectedItemChanged(null, null);
 				}
@@ -428,11 +428,11 @@ namespace Nevron.Editors
 		}
 		/// <summary>
 		/// Replaces the file of the selected panel. It does nothing when no panel is selected. The
-		/// cast throws if the selected panel is not an NImageSelectorPanel.
+		/// cast throws if the selected panel is not an NFileImagePanel.
 		/// </summary>
 		private void SelectImageButton_Click(object sender, System.EventArgs e)
 		{
-			NImageSelectorPanel oItem = (NImageSelectorPanel)m_ImageSelector.SelectedPanel;
+			NFileImagePanel oItem = (NFileImagePanel)m_ImageSelector.SelectedPanel;
 			if(oItem == null)
 			{
 				return;
@@ -465,7 +465,7 @@ namespace Nevron.Editors
 		}				
 		private void StoreInGalleryCheckBox_CheckedChanged(object sender, System.EventArgs e)
 		{
-			NImageSelectorPanel oItem = (NImageSelectorPanel)m_ImageSelector.SelectedPanel;
+			NFileImagePanel oItem = (NFileImagePanel)m_ImageSelector.SelectedPanel;
 			if(oItem != null)
 			{
 				oItem.StoreInGallery = StoreInGalleryCheckBox.Checked;
@@ -505,9 +505,9 @@ namespace Nevron.Editors
 		private Nevron.UI.WinForm.Controls.NButton SelectImageButton;
 		private Nevron.UI.WinForm.Controls.NTextBox ImageFileNameTextBox;
 		private Nevron.UI.WinForm.Controls.NGroupBox ImagePreviewGroup;
-		private NScrollableImageSelector ScrollableImageSelector;
+		private NImageViewer ScrollableImageSelector;
 		private Nevron.UI.WinForm.Controls.NToolbar ImageManagerToolBar;
-		private NImageSelector m_ImageSelector;
+		private NFileImageSelector m_ImageSelector;
 		private Nevron.UI.WinForm.Controls.NCommand AddTool;
 		private System.Windows.Forms.Label label1;
 		private Nevron.UI.WinForm.Controls.NHScrollBar TransparencyScrollBar;

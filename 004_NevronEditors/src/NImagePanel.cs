@@ -20,7 +20,7 @@ namespace Nevron.Editors
 		/// <summary>
 		/// Constructor, takes NImageSelector pointer outer, when it was created
 		/// </summary>
-		public NImagePanel(l11l1I1Il imageSelector, int nDistanceFromBorder)
+		public NImagePanel(NImageSelector imageSelector, int nDistanceFromBorder)
 		{
 			m_nDistanceFromBorder = nDistanceFromBorder;
 
@@ -113,7 +113,7 @@ namespace Nevron.Editors
 		protected int m_nDistanceFromBorder;
 		protected PanelState m_nPanelState;
 		
-		protected l11l1I1Il m_imageSelector;
+		protected NImageSelector m_imageSelector;
 		protected Rectangle m_Position;
 
 		// needs redraw

@@ -16,7 +16,7 @@ namespace Nevron.Editors
 		{
 		}
 
-		protected l11l1I1Il m_ImageSelector;
+		protected NImageSelector m_ImageSelector;
 		
 		#endregion
 
@@ -34,7 +34,7 @@ namespace Nevron.Editors
 
 		#region Properties
 
-		public l11l1I1Il ImageSelector
+		public NImageSelector ImageSelector
 		{
 			get
 			{

@@ -28,7 +28,7 @@ namespace Nevron.Editors
         /// </summary>
         public void FillListBox(NListBox listBox)
         {
-            l1lIlll1Il helper = new l1lIlll1Il();
+            NStudioBase helper = new NStudioBase();
 
             listBox.Items.Clear();
             listBox.ImageList = helper.ImageList;
@@ -36,7 +36,7 @@ namespace Nevron.Editors
 			for(int nIndex = 0; nIndex < m_TypeInstanceInfos.Count; nIndex++)
             {
                 NListBoxItem item = new NListBoxItem();
-                l1ll1l1I11 infoInstance = (l1ll1l1I11)m_TypeInstanceInfos[nIndex];
+                NTypeNamePair infoInstance = (NTypeNamePair)m_TypeInstanceInfos[nIndex];
 
                 item.Text = infoInstance.TypeName;
 				item.ImageIndex = helper.GetImageIndexForType(infoInstance.Type);
@@ -52,7 +52,7 @@ namespace Nevron.Editors
                 ((System.Windows.Forms.ListControl)listBox).SelectedIndex = 0;
             }
         }
-		public void Add(l1ll1l1I11 info)
+		public void Add(NTypeNamePair info)
 		{
 			m_TypeInstanceInfos.Add(info);
 		}
@@ -61,7 +61,7 @@ namespace Nevron.Editors
 		/// </summary>
 		public void Add(System.Type type)
 		{
-			l1ll1l1I11 infoInstance = new l1ll1l1I11(type);
+			NTypeNamePair infoInstance = new NTypeNamePair(type);
 
 			m_TypeInstanceInfos.Add(infoInstance);
 		}

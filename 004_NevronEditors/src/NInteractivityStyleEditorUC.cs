@@ -33,7 +33,7 @@ namespace Nevron.Editors
 		private IContainer components;
 		private NInteractivityAttributeCollection m_InteractivityAttributes = null;
 
-        private ImageListBuilder m_ImageListBuilder;
+        private NStudioBase m_ImageListBuilder;
 		
 		#endregion
 
@@ -41,7 +41,7 @@ namespace Nevron.Editors
 
 		public NInteractivityStyleEditorUC()
 		{
-            m_ImageListBuilder = new ImageListBuilder();
+            m_ImageListBuilder = new NStudioBase();
 
 			InitializeComponent();
 
@@ -62,7 +62,7 @@ namespace Nevron.Editors
             // Init images
 			Assembly Assembly = GetType().Assembly;
 
-			NIconInfoCollection IconInfoList = new NIconInfoCollection();
+			NIconInfoList IconInfoList = new NIconInfoList();
 			// Order matters: each command's ImageIndex below refers to a position in this list.
 			IconInfoList.Add(new NIconInfo("Framework.New.ico", Assembly) );			// 0
             IconInfoList.Add(new NIconInfo("Framework.Delete.ico", Assembly));		// 1
@@ -323,7 +323,7 @@ namespace Nevron.Editors
 		{
 			if(e.Command == m_AddCommand)
 			{
-				NTypeCollection TypeList = new NTypeCollection();
+				NInstanceList TypeList = new NInstanceList();
 				TypeList.Add(typeof(NUrlLinkAttribute));
 				TypeList.Add(typeof(NCursorAttribute));
 				TypeList.Add(typeof(NTooltipAttribute));
@@ -349,7 +349,7 @@ namespace Nevron.Editors
 						
 				// New items are named from the type name, while loaded items use GetFriendlyName,
 				// so the same attribute can show different text before and after a reload.
-				oItem.Text = NStringUtilities.TypeNameToName(oInteractivityAttribute.GetType().ToString(), false, false); 
+				oItem.Text = NStringHelpers.TypeNameToName(oInteractivityAttribute.GetType().ToString(), false, false); 
 				oItem.ImageIndex = m_ImageListBuilder.GetImageIndexForType(oFrm.NewObject.GetType());
 				
 				InteractivityAttributesListBox.Items.Add(oItem);

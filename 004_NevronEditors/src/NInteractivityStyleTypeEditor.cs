@@ -19,7 +19,7 @@ namespace Nevron.Editors
 
 		public NInteractivityStyleTypeEditor() : base(typeof(NInteractivityStyle), typeof(NStyleEditor))
 		{
-			m_ImageListBuilder = new NImageListBuilder();
+			m_ImageListBuilder = new NStudioBase();
 		}
 		#endregion
 
@@ -84,7 +84,7 @@ namespace Nevron.Editors
 			return retVal;
 		}
 		// paint attribute list stripe
-		public static void PaintAttributeStripe(NInteractivityStyle interactivityStyle, Graphics g, NImageListBuilder imageListBuilder, RectangleF bounds)
+		public static void PaintAttributeStripe(NInteractivityStyle interactivityStyle, Graphics g, NStudioBase imageListBuilder, RectangleF bounds)
 		{
 			NInteractivityAttributeCollection attributes = interactivityStyle.InteractivityAttributes;
 
@@ -141,7 +141,7 @@ namespace Nevron.Editors
 		#endregion
 
 		#region Fields
-		private NImageListBuilder m_ImageListBuilder;
+		private NStudioBase m_ImageListBuilder;
 		#endregion
 	}
 }

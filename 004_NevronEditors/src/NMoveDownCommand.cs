@@ -26,7 +26,7 @@ namespace Nevron.Editors
 		/// <summary>
 		/// Check if the command can execute
 		/// </summary>
-		public override bool CanExecute(ref lI1IIl1I info)
+		public override bool CanExecute(ref NListBoxCommandInfo info)
 		{
 			// check if there is a selected item
 			NListBox listBox = info.ListBox;
@@ -46,7 +46,7 @@ namespace Nevron.Editors
 		/// <summary>
 		/// Execute the command
 		/// </summary>
-		public override void Execute(ref lI1IIl1I info)
+		public override void Execute(ref NListBoxCommandInfo info)
 		{
 			// execute the command
 			NListBox listBox = info.ListBox;

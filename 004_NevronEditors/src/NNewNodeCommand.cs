@@ -8,18 +8,18 @@ namespace Nevron.Editors
 	// Summary:
 	// A command that creates a new node for a collection
 	[EditorBrowsable(EditorBrowsableState.Never)]
-	public class NNewNodeCommand : NContainerNodeCommand
+	public class NNewCollectionNodeCommand : NContainerNodeCommand
 	{
-		protected IDomNodeCollection m_Collection;
+		protected NInstanceList m_Collection;
 
 		// Summary:
 		// Constructor
-		public NNewNodeCommand(string tooltipText) : base(tooltipText)
+		public NNewCollectionNodeCommand(string tooltipText) : base(tooltipText)
 		{
 		}
 		// Summary:
 		// Constructor
-		public NNewNodeCommand(string tooltipText, IDomNodeCollection collection) : base(tooltipText)
+		public NNewCollectionNodeCommand(string tooltipText, NInstanceList collection) : base(tooltipText)
 		{
 			m_Collection = collection;
 		}

@@ -69,7 +69,7 @@ namespace Nevron.Editors
 						if(domEditableNode != null)
 						{
 							NTabPage tabPage = new NTabPage();
-							tabPage.Text = NDomHelpers.GetNodeName(node);
+							tabPage.Text = NDomHelpers.GetDefaultNodeName(node);
 							INDomNodeEditor editor = domEditableNode.DomNodeEditor;
 							// The editor must be a Control; otherwise setting Dock throws.
 							Control control = editor as Control;

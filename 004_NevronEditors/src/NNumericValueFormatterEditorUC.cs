@@ -69,7 +69,7 @@ namespace Nevron.Editors
 				
 				// The culture is cloned so that changing the returned formatter's culture does not
 				// touch the culture held by the editor.
-				style.CultureInfo = (CultureInfo)this.GetCultureInfo().Clone();
+				style.CultureInfo = (CultureInfo)this.GetCulture().Clone();
 				style.FormatSpecifier = this.GetFormatSpecifier();
 
 				return style;
@@ -83,7 +83,7 @@ namespace Nevron.Editors
 
 				NValueFormatter valueFormatter = value as NValueFormatter;
 
-				this.SelectCultureInfo(valueFormatter.CultureInfo);
+				this.SetCulture(valueFormatter.CultureInfo);
 				this.SetFormatSpecifier(valueFormatter.FormatSpecifier);
 			}
 		}

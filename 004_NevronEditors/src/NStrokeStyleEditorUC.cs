@@ -21,7 +21,7 @@ namespace Nevron.Editors
 		private NColorButton ColorButton;
 		private NRadioButton PredefinedRadioButton;
 		private NRadioButton CustomRadioButton;
-		private lI1l111II LinePatternSelector;
+		private NLinePatternImageSelector LinePatternSelector;
 		private NNumericUpDown FactorUpDown;
 		private System.Windows.Forms.Label label4;
 		private NComboBox LineJoinComboBox;
@@ -33,7 +33,7 @@ namespace Nevron.Editors
 		private NGroupBox CapAndJoinGroupBox;
 		private NDashStyleButton PredefinedDashStyleButton;
 		private NStrokeStyle m_LastValidStyle;
-		private lI1l1l1l m_LengthConverter;
+		private NLengthConverter m_LengthConverter;
 	    public NStrokeStyleEditorUC()
 		{
 			InitializeComponent();
@@ -51,7 +51,7 @@ namespace Nevron.Editors
 			LengthEditorUC.LengthLabel.Text = "Width:";
 			m_LastValidStyle = new NStrokeStyle();
 			// Lengths are converted at 96 by 96 resolution when the trial pen is built.
-			m_LengthConverter = new lI1l1l1l(new NResolution(96, 96));
+			m_LengthConverter = new NLengthConverter(new NResolution(96, 96));
 		}
 		[DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)]
 		public override INAttribute Style
@@ -59,22 +59,22 @@ namespace Nevron.Editors
 			get
 			{
 					NStrokeStyle style = new NStrokeStyle();
-					style.m_Color = ColorButton.Color;
+					style.Color = ColorButton.Color;
 					// Width is read straight from the length editor, whose minimum was set to 0 in
 					// the constructor.
-					style.l11IIIIIII = LengthEditorUC.Length;
+					style.Width = LengthEditorUC.Length;
 					// The factor control is limited to 1..256, so the cast to ushort never
 					// overflows.
-					style.l11llIll = (ushort)FactorUpDown.Value;
+					style.Factor = (ushort)FactorUpDown.Value;
 					// An empty selection leaves the join at the new style's default.
-					if(((string)LineJoinComboBox.SelectedItem).Length > 0)
-					    style.lI1II1Il = (LineJoin)NSystem.EnumStringToValue(typeof(LineJoin),(string)LineJoinComboBox.SelectedItem);
-					if(((string)DashCapComboBox.SelectedItem).Length > 0)
-					    style.lIlll11lI = (DashCap)NSystem.EnumStringToValue(typeof(DashCap),(string)DashCapComboBox.SelectedItem);
+					if(LineJoinComboBox.Text.Length > 0)
+					    style.LineJoin = (LineJoin)NSystem.EnumStringToValue(typeof(LineJoin),LineJoinComboBox.Text);
+					if(DashCapComboBox.Text.Length > 0)
+					    style.DashCap = (DashCap)NSystem.EnumStringToValue(typeof(DashCap),DashCapComboBox.Text);
 					if(PredefinedRadioButton.Checked)
-						style.l1l11l1111 = (int)PredefinedDashStyleButton.LinePattern;
+						style.Pattern = PredefinedDashStyleButton.LinePattern;
 					else
-						style.l1l11l1111 = LinePatternSelector.LinePattern;
+						style.Pattern = (LinePattern)LinePatternSelector.LinePattern;
 			
 					// A pen is built only as a trial: if the combination cannot make a pen, the
 					// last style that could is written back into the controls and returned
@@ -105,11 +105,11 @@ namespace Nevron.Editors
 						style = new NStrokeStyle();
 					else
 						style = (NStrokeStyle)((NStrokeStyle)value).Clone();
-					LineJoinComboBox.SelectedItem = NSystem.EnumValueToString(typeof( LineJoin ),(int)style.lI1II1Il);
-					DashCapComboBox.SelectedItem = NSystem.EnumValueToString(typeof( DashCap ),(int)style.lIlll11lI);
-					ColorButton.Color = style.m_Color;
-					LengthEditorUC.Length = style.l11IIIIIII;
-					FactorUpDown.Value = style.l11llIll;
+					LineJoinComboBox.SelectedIndex = Array.IndexOf(System.Enum.GetValues(typeof( LineJoin )), style.LineJoin);
+					DashCapComboBox.SelectedIndex = Array.IndexOf(System.Enum.GetValues(typeof( DashCap )), style.DashCap);
+					ColorButton.Color = style.Color;
+					LengthEditorUC.Length = style.Width;
+					FactorUpDown.Value = style.Factor;
 					LinePatternSelector.AllowMultipleSelection = true;
 					
 					// A pattern counts as predefined only if it equals one of the public static
@@ -118,7 +118,7 @@ namespace Nevron.Editors
 					System.Reflection.FieldInfo[] fields = typeof( LinePattern ).GetFields(System.Reflection.BindingFlags.Static | System.Reflection.BindingFlags.Public);
 					foreach (System.Reflection.FieldInfo fieldInfo in fields)
 					{
-						if ((int)fieldInfo.GetValue(null) == style.l1l11l1111) 
+						if ((int)fieldInfo.GetValue(null) == (int)style.Pattern) 
 						{
 							match = true;
 							break;
@@ -126,11 +126,11 @@ namespace Nevron.Editors
 					}			    
 						// The selector always gets the pattern, so switching to Custom starts from
 						// the current value.
-						LinePatternSelector.LinePattern = (ushort)style.l1l11l1111;
+						LinePatternSelector.LinePattern = (ushort)style.Pattern;
 					if(match)
 					{
 						PredefinedRadioButton.Checked = true;
-						PredefinedDashStyleButton.LinePattern = (LinePattern)style.l1l11l1111;
+						PredefinedDashStyleButton.LinePattern = style.Pattern;
 					}
 					else
 					{
@@ -159,7 +159,7 @@ namespace Nevron.Editors
 			this.FactorUpDown = new NNumericUpDown();
 			this.PredefinedRadioButton = new NRadioButton();
 			this.CustomRadioButton = new NRadioButton();
-			this.LinePatternSelector = new lI1l111II();
+			this.LinePatternSelector = new NLinePatternImageSelector();
 			this.DashAndStyleGroupBox = new NGroupBox();
 			this.PredefinedDashStyleButton = new NDashStyleButton();
 			this.label4 = new System.Windows.Forms.Label();

@@ -12,7 +12,7 @@ namespace Nevron.Editors
 	/// <summary>
 	/// Editor control for texture fill styles.
 	/// </summary>
-	public class NTextureFillStyleEditorUC : NFillStyleEditorUC
+	public class NTextureFillStyleEditorUC : NFillStyleEditorBaseUC
 	{
 		#region Constructors
 

@@ -5,7 +5,7 @@ using System.ComponentModel;
 using System.Drawing;
 using System.Drawing.Imaging;
 using System.Windows.Forms;
-using MaterialStyle = Nevron.GraphicsCore.lI1lIII11;
+using MaterialStyle = Nevron.GraphicsCore.NMaterialStyle;
 
 namespace Nevron.Editors
 {

@@ -846,7 +846,7 @@ namespace Nevron.Editors
 		{
 			Type = type;
 			// Derives the display name from the full type name; type must not be null.
-			TypeName = Nevron.Utility.NTypeHelper.TypeNameToName(type.ToString(), false, false);
+			TypeName = Nevron.Utility.NStringHelpers.TypeNameToName(type.ToString(), false, false);
 		}
 
 		#endregion

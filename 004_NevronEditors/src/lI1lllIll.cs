@@ -23,7 +23,7 @@ namespace Nevron.Editors
 		private ToolBarButton m_MoveDownButton;
 		private System.Windows.Forms.Panel m_FiltersPanel;
 		private System.Windows.Forms.Panel m_PropertyGridPanel;
-		private l1lIlll1Il m_ImageListBuilder;
+		private NStudioBase m_ImageListBuilder;
 		private System.ComponentModel.Container components;
 		[ns0.DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)]
 		public override Nevron.Dom.INAttribute Style
@@ -60,10 +60,10 @@ namespace Nevron.Editors
 				ColumnHeader columnHeader = new ColumnHeader();
 				columnHeader.Width = m_FiltersListView.Width - 4;
 				m_FiltersListView.Columns.Add(columnHeader);
-				foreach (Nevron.GraphicsCore.NImageFilter filter in (ArrayList)nImageFiltersStyle.l1lIIllll)
+				foreach (Nevron.GraphicsCore.NImageFilter filter in (ArrayList)nImageFiltersStyle.Filters)
 				{
 					Type type = filter.GetType();
-					ListViewItem listViewItem = m_FiltersListView.Items.Add(l1ll1I1lI.TypeNameToName(type.ToString(), false, false), this.m_ImageListBuilder.GetImageIndexForType(type));
+					ListViewItem listViewItem = m_FiltersListView.Items.Add(NStringHelpers.TypeNameToName(type.ToString(), false, false), this.m_ImageListBuilder.GetImageIndexForType(type));
 					// Each item's Tag holds its own clone of the filter; the property grid edits
 					// this object directly.
 					listViewItem.Tag = filter.Clone();
@@ -79,7 +79,7 @@ namespace Nevron.Editors
 		{
 			// The image-list builder must exist before InitializeToolBar, which reads its
 			// ImageList.
-			this.m_ImageListBuilder = new l1lIlll1Il();
+			this.m_ImageListBuilder = new NStudioBase();
 			this.InitializeComponent();
 			this.InitializeToolBar();
 		}
@@ -187,7 +187,7 @@ namespace Nevron.Editors
 		{
 			this.m_FiltersListView.SmallImageList = this.m_ImageListBuilder.ImageList;
 			Assembly assemblyByType = base.GetType().Assembly;
-			lIII11lll iIconInfos = new lIII11lll();
+			NIconInfoList iIconInfos = new NIconInfoList();
 			iIconInfos.Add(new NIconInfo("Framework.New.ico", assemblyByType));
 			iIconInfos.Add(new NIconInfo("Framework.Delete.ico", assemblyByType));
 			iIconInfos.Add(new NIconInfo("Framework.UpArrow.ico", assemblyByType));
@@ -230,7 +230,7 @@ namespace Nevron.Editors
 		{
 			if (e.Button == this.m_AddButton)
 			{
-				l1IIlI1I1 filterTypes = new l1IIlI1I1();
+				NInstanceList filterTypes = new NInstanceList();
 				filterTypes.Add(typeof(Nevron.GraphicsCore.NBlurImageFilter));
 				filterTypes.Add(typeof(Nevron.GraphicsCore.NGlowImageFilter));
 				filterTypes.Add(typeof(Nevron.GraphicsCore.NLightingImageFilter));
@@ -242,7 +242,7 @@ namespace Nevron.Editors
 					return;
 				}
 				Nevron.GraphicsCore.NImageFilter nImageFilter = (Nevron.GraphicsCore.NImageFilter)nCreateObjectInstanceForm.NewObject;
-				ListViewItem listViewItem = this.m_FiltersListView.Items.Add(l1ll1I1lI.TypeNameToName(nImageFilter.GetType().ToString(), false, false), this.m_ImageListBuilder.GetImageIndexForType(nCreateObjectInstanceForm.NewObject.GetType()));
+				ListViewItem listViewItem = this.m_FiltersListView.Items.Add(NStringHelpers.TypeNameToName(nImageFilter.GetType().ToString(), false, false), this.m_ImageListBuilder.GetImageIndexForType(nCreateObjectInstanceForm.NewObject.GetType()));
 				listViewItem.Tag = nImageFilter;
 				// A new filter is appended at the end and selected, which also shows it in the
 				// property grid.

@@ -15,7 +15,7 @@ using Nevron.UI.WinForm.Controls;
 namespace Nevron.Editors
 {
 	// helper class
-	internal class NFileImagePanel : NBitmapPanel
+	internal class NFileImagePanel : BitmapViewerPanel
 	{
 		protected string	m_sFileName;
 		protected string	m_sAlias;
@@ -240,7 +240,7 @@ namespace Nevron.Editors
 			// helper property - used in serialization
 			get
 			{
-				NBitmapPanel disposablePreview = SelectedPanel as NBitmapPanel;
+				BitmapViewerPanel disposablePreview = SelectedPanel as BitmapViewerPanel;
 
 				if ( disposablePreview == null )
 				{
@@ -259,7 +259,7 @@ namespace Nevron.Editors
 				}
 
 				// A bitmap set here always adds a new panel, with no check for duplicates.
-				AddPanel( new NBitmapPanel(this, 4, value) );
+				AddPanel( new BitmapViewerPanel(this, 4, value) );
 				RearrangePanels();
 
 				// select added panel
@@ -335,7 +335,7 @@ namespace Nevron.Editors
 		{
 			NFileImagePanel defaultPanel;
 
-			NImageFileGallery fileGallery = new NImageFileGallery();
+			NImageGallery fileGallery = new NImageGallery();
             
 			// The gallery is rebuilt from scratch, so panels not marked for storage are dropped
 			// from it.
@@ -348,7 +348,7 @@ namespace Nevron.Editors
 				// add file paths to image gallery
 				if ( defaultPanel != null && defaultPanel.StoreInGallery )
 				{
-					fileGallery.Add( new NImageFilePath(defaultPanel.FileName, defaultPanel.Alias) );
+					fileGallery.Add( new NImageGalleryItem(defaultPanel.FileName, defaultPanel.Alias) );
 				}
 			}
 
@@ -358,7 +358,7 @@ namespace Nevron.Editors
 
 		protected void Init()
 		{
-			NImageFileGallery fileGallery = new NImageFileGallery();
+			NImageGallery fileGallery = new NImageGallery();
 
 			m_arrPanels.Clear();
 
@@ -366,7 +366,7 @@ namespace Nevron.Editors
 			{
 				NFileImagePanel newPanel = null;
 
-				NImageFilePath imagePath = (NImageFilePath)fileGallery[i];
+				NImageGalleryItem imagePath = (NImageGalleryItem)fileGallery[i];
 
 				// Gallery entries whose files are missing or whose paths are invalid are skipped
 				// without error.

@@ -38,7 +38,7 @@ namespace Nevron.UI.WinForm.Controls
 		}
 
 		internal ref Rectangle m_Bounds { get { return ref m_CommandRect; } }
-		internal ref Rectangle Bounds { get { return ref m_CommandRect; } }
+		public ref Rectangle Bounds { get { return ref m_CommandRect; } }
 		internal ref Rectangle Region { get { return ref m_CommandRect; } }
 		internal ref Rectangle DisplayState { get { return ref m_CommandRect; } }
 		internal ref Rectangle AbsoluteBounds { get { return ref m_CommandRect; } }

@@ -18,7 +18,7 @@ namespace Nevron.GraphicsCore
 
 		public Pen CreatePen()
 		{
-			return new Pen(Color, Width.ToPixels(0));
+			return CreatePen(new NLengthConverter());
 		}
 	}
 
