@@ -131,7 +131,6 @@ namespace Nevron.GraphicsCore
 	public partial class NUrlLinkAttribute : NInteractivityAttribute
 	{
 		public string Url { get; set; } = "";
-		public bool OpenInNewWindow { get; set; }
 		public override InteractivityAttributeType AttributeType { get { return InteractivityAttributeType.UrlLink; } }
 	}
 
