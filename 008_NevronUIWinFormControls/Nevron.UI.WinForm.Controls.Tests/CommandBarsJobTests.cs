@@ -16,6 +16,24 @@ namespace Nevron.UI.WinForm.Controls.Tests
 			while (DateTime.Now < end) { Application.DoEvents(); System.Threading.Thread.Sleep(10); }
 		}
 
+		static NCommand Command(string text)
+		{
+			NCommand command = new NCommand();
+			command.Properties.Text = text;
+			return command;
+		}
+
+		// A toolbar of the manager with this name and these commands.
+		static NDockingToolbar AddToolbar(NCommandBarsManager manager, string text, params NCommand[] commands)
+		{
+			NDockingToolbar toolbar = new NDockingToolbar(manager);
+			toolbar.Text = text;
+			foreach (NCommand command in commands)
+				toolbar.Commands.Add(command);
+			manager.Toolbars.Add(toolbar);
+			return toolbar;
+		}
+
 		[Fact]
 		public void MdiHostShowsDocumentsAndTheSystemCommandsActOnTheActiveOne()
 		{
@@ -158,9 +176,7 @@ namespace Nevron.UI.WinForm.Controls.Tests
 			using (Form form = new Form())
 			{
 				NCommandBarsManager manager = new NCommandBarsManager(form);
-				NDockingToolbar toolbar = new NDockingToolbar(manager);
-				toolbar.Text = "Standard";
-				manager.Toolbars.Add(toolbar);
+				NDockingToolbar toolbar = AddToolbar(manager, "Standard");
 				form.Show();
 				Pump(50);
 
@@ -186,8 +202,7 @@ namespace Nevron.UI.WinForm.Controls.Tests
 			using (new ModalCloser())
 			using (NContextMenu menu = new NContextMenu())
 			{
-				NCommand open = new NCommand();
-				open.Properties.Text = "&Open";
+				NCommand open = Command("&Open");
 				menu.Commands.Add(open);
 				NCommand clicked = null;
 				menu.CommandClick += delegate(object sender, CommandEventArgs e) { clicked = e.Command; };
@@ -220,12 +235,8 @@ namespace Nevron.UI.WinForm.Controls.Tests
 			using (Form form = new Form())
 			{
 				NCommandBarsManager manager = new NCommandBarsManager(form);
-				NDockingToolbar toolbar = new NDockingToolbar(manager);
-				toolbar.Text = "Standard";
-				NCommand save = new NCommand();
-				save.Properties.Text = "Save";
-				toolbar.Commands.Add(save);
-				manager.Toolbars.Add(toolbar);
+				NCommand save = Command("Save");
+				NDockingToolbar toolbar = AddToolbar(manager, "Standard", save);
 				NCommand clicked = null;
 				manager.CommandClicked += delegate(object sender, CommandEventArgs e) { clicked = e.Command; };
 				form.Show();
@@ -247,9 +258,7 @@ namespace Nevron.UI.WinForm.Controls.Tests
 			using (Form form = new Form())
 			{
 				NCommandBarsManager manager = new NCommandBarsManager(form);
-				NDockingToolbar toolbar = new NDockingToolbar(manager);
-				toolbar.Text = "Standard";
-				manager.Toolbars.Add(toolbar);
+				NDockingToolbar toolbar = AddToolbar(manager, "Standard");
 				form.Show();
 				Pump(100);
 
@@ -345,8 +354,7 @@ namespace Nevron.UI.WinForm.Controls.Tests
 			{
 				NCommandBarsManager manager = new NCommandBarsManager(form);
 				NDockingToolbar toolbar = new NDockingToolbar(manager);
-				NCommand save = new NCommand();
-				save.Properties.Text = "Save";
+				NCommand save = Command("Save");
 				save.Properties.Shortcut = new NShortcut(Keys.S, Keys.Control);
 				toolbar.Commands.Add(save);
 				manager.Toolbars.Add(toolbar);
@@ -373,9 +381,7 @@ namespace Nevron.UI.WinForm.Controls.Tests
 			using (Form form = new Form())
 			{
 				NCommandBarsManager manager = new NCommandBarsManager(form);
-				NDockingToolbar custom = new NDockingToolbar(manager);
-				custom.Text = "My Custom";
-				manager.Toolbars.Add(custom);
+				NDockingToolbar custom = AddToolbar(manager, "My Custom");
 				form.Show();
 				Pump(50);
 
@@ -412,12 +418,8 @@ namespace Nevron.UI.WinForm.Controls.Tests
 				// Set up the way designer code does it: floating needs an initialized manager.
 				NCommandBarsManager manager = new NCommandBarsManager(form);
 				manager.BeginInit();
-				NDockingToolbar toolbar = new NDockingToolbar(manager);
-				toolbar.Text = "Standard";
-				NCommand save = new NCommand();
-				save.Properties.Text = "Save";
-				toolbar.Commands.Add(save);
-				manager.Toolbars.Add(toolbar);
+				NCommand save = Command("Save");
+				NDockingToolbar toolbar = AddToolbar(manager, "Standard", save);
 				manager.EndInit();
 				form.Show();
 				Pump(100);
@@ -445,8 +447,7 @@ namespace Nevron.UI.WinForm.Controls.Tests
 			{
 				NCommandBarsManager manager = new NCommandBarsManager(form);
 				NMenuBar menu = new NMenuBar(manager);
-				NCommand file = new NCommand();
-				file.Properties.Text = "&File";
+				NCommand file = Command("&File");
 				menu.Commands.Add(file);
 				manager.Toolbars.Add(menu);
 				form.Text = "App";
