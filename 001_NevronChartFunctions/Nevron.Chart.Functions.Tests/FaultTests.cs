@@ -31,5 +31,14 @@ namespace Nevron.Chart.Functions.Tests
 			NDataSeries h = Calc.Series("h", 3, 4, 6, 7), l = Calc.Series("l", 1, 1, 1, 1);
 			Calc.Equal(new double?[] { null, null, 150, 100 }, Calc.Run("CHV(h;l;2;1)", h, l));
 		}
+
+		[Fact]
+		public void CovarianceNestsAsTheKindItGives()
+		{
+			// CORRELATION(a;c;2) = 1 1 is a vector; COVARIANCE(a;c) = 2.75 is a number (window 2).
+			NDataSeries a = Calc.Series("a", 1, 2, 3, 4), c = Calc.Series("c", 2, 4, 5, 9);
+			Calc.Equal(new double?[] { null, 1 }, Calc.Run("SMA(CORRELATION(a;c;2);2)", a, c));
+			Calc.Equal(new double?[] { null, 1.5, 2.5, 3.5 }, Calc.Run("SMA(a;COVARIANCE(a;c))", a, c));
+		}
 	}
 }

@@ -39,6 +39,17 @@ namespace Nevron.Chart.Functions
 			}
 			return -1;
 		}
+		public override ResultType ResultType
+		{
+			get
+			{
+				if(Arguments.Count == 3)
+				{
+					return ResultType.Vector;
+				}
+				return ResultType.Number;
+			}
+		}
 		public override void ValidateArguments()
 		{
 			if(Arguments.Count == 2)
