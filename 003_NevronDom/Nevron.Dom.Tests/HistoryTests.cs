@@ -85,6 +85,21 @@ namespace Nevron.Dom.Tests
 		}
 
 		[Fact]
+		public void NestedAttributeStaysAttachedAfterAWholeStateUndo()
+		{
+			TElement e = new TElement("E");
+			THistory h = new TDocument(e).History;
+			h.RecordAttributeStateChange("state", e, "Fill", null);
+			Assert.True(h.Undo());
+
+			Assert.Equal("Fill.Hatch", e.Fill.Hatch.FullAttributeName);
+			e.Fill.Hatch.Style = "dotted";
+			Assert.Equal("changed Fill.Hatch.Style", e.Log[e.Log.Count - 1]);
+			Assert.True(h.Undo());
+			Assert.Equal("solid", e.Fill.Hatch.Style);
+		}
+
+		[Fact]
 		public void UndoStackKeepsOnlyTheNewestLevels()
 		{
 			TElement e = new TElement("E");

@@ -1,7 +1,7 @@
 // Stand-in for the outside Nevron.Utility reflection helpers: deep clone, copy and swap of fields and
 // properties by name, and the refresh of the fields marked [NReferenceField] from a reference provider.
 // Reference fields are never part of an object's state: a clone or a copy leaves them alone (a clone
-// starts detached), and UpdateReferences refills them.
+// starts detached), and UpdateReferences refills them and passes the call on to the holders obj holds.
 using System;
 using System.Collections;
 using System.Collections.Generic;
@@ -227,6 +227,8 @@ namespace Nevron.Utility
 
 		// Refills every [NReferenceField] field of obj: with the provider itself where the field can hold
 		// it, else with what the provider gives for the field's type; with null when there is no provider.
+		// Then passes the call on to the reference holders that obj holds, as CreateNonSerializedObjects
+		// does: obj is their provider where it is one, else they take obj's provider.
 		public static void UpdateReferences(object obj, INReferenceProvider provider)
 		{
 			foreach (FieldInfo field in GetInstanceFields(obj.GetType()))
@@ -238,6 +240,11 @@ namespace Nevron.Utility
 					value = field.FieldType.IsInstanceOfType(provider) ? provider : provider.ProvideReference(field.FieldType);
 				field.SetValue(obj, field.FieldType.IsInstanceOfType(value) ? value : null);
 			}
+
+			INReferenceProvider heldProvider = obj as INReferenceProvider ?? provider;
+			if (s_Updating == null)
+				s_Updating = new Dictionary<object, object>(IdentityComparer.Instance);
+			PassOn(obj, s_Updating, delegate(INReferenceHolder holder) { holder.UpdateReferences(heldProvider); });
 		}
 
 		// Passes the call on to the reference holders that obj holds in its fields, directly or in a
@@ -246,9 +253,16 @@ namespace Nevron.Utility
 		{
 			if (s_InProgress == null)
 				s_InProgress = new Dictionary<object, object>(IdentityComparer.Instance);
-			if (s_InProgress.ContainsKey(obj))
+			PassOn(obj, s_InProgress, delegate(INReferenceHolder holder) { holder.CreateNonSerializedObjects(); });
+		}
+
+		// Calls call on each reference holder in a field of obj (not a reference field), directly or in a
+		// collection; a holder whose walk is in progress is passed over.
+		static void PassOn(object obj, Dictionary<object, object> inProgress, Action<INReferenceHolder> call)
+		{
+			if (inProgress.ContainsKey(obj))
 				return;
-			s_InProgress[obj] = obj;
+			inProgress[obj] = obj;
 			try
 			{
 				foreach (FieldInfo field in GetInstanceFields(obj.GetType()))
@@ -258,28 +272,30 @@ namespace Nevron.Utility
 					object value = field.GetValue(obj);
 					if (value is INReferenceHolder)
 					{
-						if (!s_InProgress.ContainsKey(value))
-							((INReferenceHolder)value).CreateNonSerializedObjects();
+						if (!inProgress.ContainsKey(value))
+							call((INReferenceHolder)value);
 					}
 					else if (value is ICollection)
 					{
 						foreach (object item in (ICollection)value)
 						{
 							INReferenceHolder holder = item as INReferenceHolder;
-							if (holder != null && !s_InProgress.ContainsKey(holder))
-								holder.CreateNonSerializedObjects();
+							if (holder != null && !inProgress.ContainsKey(holder))
+								call(holder);
 						}
 					}
 				}
 			}
 			finally
 			{
-				s_InProgress.Remove(obj);
+				inProgress.Remove(obj);
 			}
 		}
 
 		[ThreadStatic]
 		static Dictionary<object, object> s_InProgress;
+		[ThreadStatic]
+		static Dictionary<object, object> s_Updating;
 
 		#endregion
 
