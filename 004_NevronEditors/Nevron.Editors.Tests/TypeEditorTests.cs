@@ -58,6 +58,30 @@ namespace Nevron.Editors.Tests
 			Assert.Equal("G", original.FormatSpecifier);
 		}
 
+		// A font style is edited in the dialog without a preview: OK gives the new name and size, Cancel the old style.
+		[Fact]
+		public void FontStyleIsEditedInItsDialog()
+		{
+			NFontStyle original = new NFontStyle("Arial", 9);
+			string serif = FontFamily.GenericSerif.Name;
+			m_Dialogs.On<NStyleEditor>(editor =>
+			{
+				NStyleEditorUC control = Field<NStyleEditorUC>(editor, "m_StyleUserControl");
+				Field<NComboBox>(control, "m_FontNameComboBox").SelectedItem = serif;
+				Field<NNumericUpDown>(control, "m_SizeNumericUpDown").Value = 20;
+				Dialogs.Click(editor, "OKButton");
+			});
+			NFontStyle result;
+			Assert.True(NFontStyleTypeEditor.Edit(original, out result));
+			m_Dialogs.Check();
+			Assert.Equal(serif, result.Name);
+			Assert.Equal(20f, result.EmSize.Value);
+
+			m_Dialogs.On<NStyleEditor>(editor => Dialogs.Click(editor, "CloseButton"));
+			Assert.Same(original, new NFontStyleTypeEditor().EditValue(null, null, original));
+			m_Dialogs.Check();
+		}
+
 		// The formatter type is chosen in the dialog: a date/time formatter formats an OLE date in its culture.
 		[Fact]
 		public void DateTimeFormatterIsChosenInTheDialog()

@@ -12,6 +12,9 @@ namespace Nevron.Editors
 
 		public NFontStyleTypeEditor() : base(typeof(NFontStyle))
 		{
+			// A font style has no preview control (NStyleInfoCollection), so it is edited in the
+			// dialog without a preview area.
+			m_StyleEditorType = typeof(NStyleEditor);
 		}
 		#endregion
 		
@@ -21,7 +24,7 @@ namespace Nevron.Editors
 		{
 			object outObj = null;
 
-			bool retVal = NAttributeTypeEditor.Edit(typeof(NStylePreviewEditor), typeof(NFontStyle), false, fontStyle, out outObj); 
+			bool retVal = NAttributeTypeEditor.Edit(typeof(NStyleEditor), typeof(NFontStyle), false, fontStyle, out outObj); 
 
 			fontStyleResult = (NFontStyle)outObj;
 			
@@ -32,7 +35,7 @@ namespace Nevron.Editors
 		{
 			object outObj = null;
 
-			bool retVal = NAttributeTypeEditor.Edit(typeof(NStylePreviewEditor), typeof(NFontStyle), fontStyle, automaticStyle, out outObj); 
+			bool retVal = NAttributeTypeEditor.Edit(typeof(NStyleEditor), typeof(NFontStyle), fontStyle, automaticStyle, out outObj); 
 
 			fontStyleResult = (NFontStyle)outObj;
 			
