@@ -119,6 +119,23 @@ namespace Nevron.Editors.Tests
 			}
 		}
 
+		// The preview of an image fill draws its image with its transparency: half red over the checkered background.
+		[Fact]
+		public void ImageFillPreviewShowsItsImage()
+		{
+			using (Bitmap red = new Bitmap(4, 4))
+			using (NAppearanceStylePreviewUC preview = new NAppearanceStylePreviewUC())
+			using (Bitmap shot = new Bitmap(preview.Width, preview.Height))
+			{
+				using (Graphics g = Graphics.FromImage(red))
+					g.Clear(Color.Red);
+				preview.Style = new NImageFillStyle(red, 128);
+				preview.DrawToBitmap(shot, new Rectangle(0, 0, shot.Width, shot.Height));
+				Color middle = shot.GetPixel(shot.Width / 2, shot.Height / 2);
+				Assert.True(middle.R > middle.G + 50 && middle.G > 30, middle.ToString());
+			}
+		}
+
 		// Setting a style on the fill-type selector shows the editor of its kind, which keeps its values.
 		[Fact]
 		public void TheSelectorShowsTheEditorOfTheStylesKind()

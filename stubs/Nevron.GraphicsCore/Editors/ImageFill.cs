@@ -76,27 +76,29 @@ namespace Nevron.GraphicsCore
 			}
 		}
 
-		protected override void PaintPreview(Graphics g, Rectangle bounds)
+		/// <summary>A brush that paints the image with its alpha over the bounds: stretched to them, or tiled from
+		/// their corner when the mapping tiles. Without an image the fill is clear.</summary>
+		public override Brush CreateBrush(RectangleF bounds)
 		{
 			if (m_Bitmap == null)
-				return;
+				return base.CreateBrush(bounds);
 
+			// the image faded by its alpha first, as a texture brush leaves the colour matrix aside under Mono
+			int w = m_Bitmap.Width, h = m_Bitmap.Height;
+			using (Bitmap faded = new Bitmap(w, h, PixelFormat.Format32bppArgb))
 			using (ImageAttributes attributes = new ImageAttributes())
 			{
 				ColorMatrix matrix = new ColorMatrix();
 				matrix.Matrix33 = m_Alpha / 255f;
 				attributes.SetColorMatrix(matrix);
+				using (Graphics g = Graphics.FromImage(faded))
+					g.DrawImage(m_Bitmap, new Rectangle(0, 0, w, h), 0, 0, w, h, GraphicsUnit.Pixel, attributes);
 
-				if (m_TextureMappingStyle != null && m_TextureMappingStyle.MappingLayout == MapLayout.Tiled)
-				{
-					attributes.SetWrapMode(WrapMode.Tile);
-					using (TextureBrush brush = new TextureBrush(m_Bitmap, new Rectangle(0, 0, m_Bitmap.Width, m_Bitmap.Height), attributes))
-						g.FillRectangle(brush, bounds);
-				}
-				else
-				{
-					g.DrawImage(m_Bitmap, bounds, 0, 0, m_Bitmap.Width, m_Bitmap.Height, GraphicsUnit.Pixel, attributes);
-				}
+				TextureBrush brush = new TextureBrush(faded, WrapMode.Tile);
+				brush.TranslateTransform(bounds.X, bounds.Y);
+				if (m_TextureMappingStyle == null || m_TextureMappingStyle.MappingLayout != MapLayout.Tiled)
+					brush.ScaleTransform(Math.Max(1, bounds.Width) / w, Math.Max(1, bounds.Height) / h);
+				return brush;
 			}
 		}
 
