@@ -51,6 +51,29 @@ namespace Nevron.Grid.Tests
 			Assert.False(grid.GetCellFromPoint(new NPointF(5, 5), ref cell));
 		}
 
+		// A merge on the last rows that starts past column 0 leaves the cells above it as they are.
+		[Fact]
+		public void MergeOnTheLastRowsKeepsTheBordersAboveIt()
+		{
+			GridControl grid = new GridControl();
+			grid.Data = new ArrayGridData(6, 4);
+			grid.MergeCells(new NRange(1, 4, 2, 2));
+
+			using (Bitmap bitmap = new Bitmap(100, 140))
+			using (Graphics g = Graphics.FromImage(bitmap))
+			{
+				g.Clear(Color.White);
+				GraphicsContext context = new GraphicsContext(g);
+				grid.Measure(context);
+				grid.SetBounds(new NRectangleF(10, 10, 80, 120), true);
+				grid.Render(context);
+
+				// the border between columns 1 and 2 (x = 50): drawn in row 2, none inside the merged rows 4-5
+				Assert.NotEqual(Color.White.ToArgb(), bitmap.GetPixel(50, 60).ToArgb());
+				Assert.Equal(Color.White.ToArgb(), bitmap.GetPixel(50, 94).ToArgb());
+			}
+		}
+
 		// A new grid has real sizes before it is measured (the size tables start with scale 1).
 		[Fact]
 		public void NewGridHasDefaultCellRectangles()

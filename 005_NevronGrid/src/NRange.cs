@@ -289,7 +289,7 @@ namespace Nevron.Grid
 							//the source rectangle will be left with 3 rectangles after the substraction
 							result = new NRectangle[3];
 							result[0] = new NRectangle(rectA.X, rectA.Y, rectB.X - rectA.X, rectA.Height);
-							result[1] = new NRectangle(rectB.X, rectB.Y, rectB.Width, rectA.Bottom - rectB.Y);
+							result[1] = new NRectangle(rectB.X, rectA.Y, rectB.Width, rectB.Y - rectA.Y);
 							result[2] = new NRectangle(rectB.Right, rectA.Y, rectA.Right - rectB.Right, rectA.Height);
 							break;
 						//there is a match intersection on the vertical axis
