@@ -83,6 +83,31 @@ namespace Nevron.UI.Tests
 			Assert.IsType<Nevron.UI.Themes.System.NToolStripRenderer>(system.GetRenderer((int)ClassId.ToolStrip));
 		}
 
+		// The theme manager tells its users when the theme or its colour scheme changes; a null theme is refused.
+		[Fact]
+		public void ThemeManagerRaisesCurrentThemeChanged()
+		{
+			NThemeManager manager = NThemeManager.Instance;
+			NOffice2003Theme theme = (NOffice2003Theme)manager.CurrentTheme;
+			ColorScheme scheme = theme.ColorScheme;
+			int changes = 0;
+			EventHandler counter = delegate { changes++; };
+			manager.CurrentThemeChanged += counter;
+			try
+			{
+				manager.CurrentTheme = theme;
+				theme.ColorScheme = scheme == ColorScheme.LunaSilver ? ColorScheme.LunaOlive : ColorScheme.LunaSilver;
+				Assert.Equal(2, changes);
+				Assert.Throws<ArgumentNullException>(() => manager.CurrentTheme = null);
+				Assert.Same(theme, manager.CurrentTheme);
+			}
+			finally
+			{
+				manager.CurrentThemeChanged -= counter;
+				theme.ColorScheme = scheme;
+			}
+		}
+
 		// J5: colour helpers blend and interpolate channel by channel.
 		[Fact]
 		public void ColorHelperBlendsAndInterpolates()

@@ -71,6 +71,9 @@ public class NThemeManager
 	/// </summary>
 	public virtual void NotifyThemeChanged()
 	{
+		EventHandler handler = (EventHandler)m_EventsList[EventCurrentThemeChanged];
+		if(handler != null)
+			handler(this, EventArgs.Empty);
 	}
 	#endregion
 	
@@ -86,7 +89,7 @@ public class NThemeManager
 		}
 		set
 		{
-			if(m_CurrentTheme == null)
+			if(value == null)
 				throw new ArgumentNullException("CurrentTheme");
 
 			m_CurrentTheme = value;
