@@ -93,10 +93,10 @@ Public Class Jobs
 
     <Fact>
     Public Sub ConfiguresTheHHF1000()
-        Using device As New StandIn("HHF1000-PT", "--firmware 1.0.2.5 --set MY=1F --set INT=5"), run As New WizardRun(device.Port)
+        Using device As New StandIn("HHF1000-PT", "--set MY=1F --set INT=5"), run As New WizardRun(device.Port)
             run.NextStep(3)
             Assert.Contains("HHF1000 Transmitter", run.Description)
-            Assert.Contains("1.0.2.5", run.Description)
+            Assert.Contains("Firmware Version:  1.00.0.0", run.Description)
             run.NextStep()
             Dim w = run.Wizard
             Dim interval = w.gbOptions.Controls.OfType(Of NumericUpDown).Single(Function(c) c IsNot w.updnAddress AndAlso c IsNot w.updnEmissivity)

@@ -220,7 +220,11 @@ class Transmitter:
     # ---- layers ------------------------------------------------------------------------------
     def enq(self):
         if self.group == "HHF":
-            self.reply(self.device + "\rV;" + ";".join(self.args.firmware.split(".")) + ";\r")
+            # The HHF1000 gives its version as four fields (V;a;b;c;d;), which the wizard reads:
+            # a shorter --firmware such as the default 1.00 is filled up with zeros.
+            fields = self.args.firmware.split(".")
+            fields += ["0"] * (4 - len(fields))
+            self.reply(self.device + "\rV;" + ";".join(fields) + ";\r")
             return
         third = RANGES[int(self.psoc["RANGE"])] if self.group == "PC" else ""
         self.reply("%s\r\n%s\r\n%s\r\n" % (self.device, self.args.firmware, third))
