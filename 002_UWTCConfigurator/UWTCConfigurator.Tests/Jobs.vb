@@ -91,6 +91,25 @@ Public Class Jobs
         End Using
     End Sub
 
+    ''' <summary>A number typed into a spin box, over what it held, is what the wizard sends.</summary>
+    <Fact>
+    Public Sub SendsTheNumbersTyped()
+        Using device As New StandIn("UWPH2NEMA"), run As New WizardRun(device.Port)
+            run.ToOptions()
+            Dim w = run.Wizard
+            ' One key typed over the selected text: the box's edit field gets the new text.
+            w.updnRFAddress.Controls.OfType(Of TextBox).Single().Text = "7"
+            run.NextStep()
+            w.rbCalProbeOne.Checked = True
+            run.NextStep()
+            w.updnHighPoint.Controls.OfType(Of TextBox).Single().Text = "9"
+            run.NextStep(3)
+            Assert.Contains("successfully configured", run.Description)
+            Assert.Equal("7", device.Setting("modem", "DL"))
+            Assert.Contains("""pH"": ""9""", device.State())
+        End Using
+    End Sub
+
     <Fact>
     Public Sub ConfiguresTheHHF1000()
         Using device As New StandIn("HHF1000-PT", "--set MY=1F --set INT=5"), run As New WizardRun(device.Port)

@@ -159,17 +159,37 @@ Public Class dlgCWiz
     ''' <summary>
     ''' The button is disabled at once so a second click cannot advance twice while a step does
     ''' serial work; ShowStep re-enables it. When the button reads "Finish", set in step 17, the
-    ''' click closes the form.
+    ''' click closes the form. The spin boxes' typed text is validated before the next step reads
+    ''' them.
     ''' </summary>
     Private Sub btnNext_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnNext.Click
         btnNext.Enabled = False
         If btnNext.Text = "Next >" Then
+            ValidateSpinBoxes(Me)
             ProcStep += 1
             ForwardStep = True
             ShowStep(ProcStep)
         Else
             Me.Close()
         End If
+    End Sub
+
+    ''' <summary>
+    ''' Has each NumericUpDown parse the number typed into it (its own ValidateEditText, which is
+    ''' protected), so that its Value, and the Connector field its ValueChanged handler sets, hold
+    ''' what the user typed. Windows does this when the box loses focus. Mono's box does it only for
+    ''' text it has marked as a user edit, and it misses the first key typed after the box set
+    ''' its text to what it already showed (a box holding 0, or one a step has just set up), so a
+    ''' one-key number left with Tab or Next was lost there.
+    ''' </summary>
+    Private Sub ValidateSpinBoxes(ByVal parent As Control)
+        For Each child As Control In parent.Controls
+            If TypeOf child Is NumericUpDown Then
+                GetType(NumericUpDown).GetMethod("ValidateEditText", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(child, Nothing)
+            Else
+                ValidateSpinBoxes(child)
+            End If
+        Next
     End Sub
 
     Private Sub btnBack_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBack.Click
