@@ -252,6 +252,37 @@ namespace Nevron.UI.WinForm.Controls.Tests
 		}
 
 		[Fact]
+		public void TwoToolbarsAndAMenuBarDockedTopAreAllVisible()
+		{
+			using (new ModalCloser())
+			using (Form form = new Form())
+			{
+				NCommandBarsManager manager = new NCommandBarsManager(form);
+				NDockingToolbar standard = AddToolbar(manager, "Standard", Command("Save"));
+				NDockingToolbar drawing = AddToolbar(manager, "Drawing", Command("Line"));
+				NMenuBar menu = new NMenuBar(manager);
+				menu.Commands.Add(Command("&File"));
+				manager.Toolbars.Add(menu);
+				form.Show();
+				Pump(300);
+
+				// The two toolbars share a row side by side, the menu bar has a row of its own, and
+				// the dock holds both rows.
+				Control dock = menu.Parent;
+				Assert.Same(dock, standard.Parent);
+				Assert.Same(dock, drawing.Parent);
+				Assert.NotSame(menu.m_Row, standard.m_Row);
+				Assert.Same(standard.m_Row, drawing.m_Row);
+				Assert.Equal(standard.Top, drawing.Top);
+				Assert.True(standard.Right <= drawing.Left);
+				Assert.Equal(menu.Height + standard.Height + 1, dock.Height);
+				foreach (Control bar in new Control[] { standard, drawing, menu })
+					Assert.True(dock.ClientRectangle.Contains(bar.Bounds), bar.Text + " " + bar.Bounds);
+				Assert.False(menu.Bounds.IntersectsWith(standard.Bounds));
+			}
+		}
+
+		[Fact]
 		public void ToolbarLayoutIsSavedToAFileAndRestored()
 		{
 			using (new ModalCloser())

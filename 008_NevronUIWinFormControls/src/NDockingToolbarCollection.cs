@@ -50,7 +50,8 @@ namespace Nevron.UI.WinForm.Controls
 
 		/// <summary>
 		/// A toolbar added to the manager is docked on the manager's dock of its dock style, at
-		/// the end of the last row (a floating toolbar gets its window when the manager loads).
+		/// the end of the last row, or on a new row when the last one can't take it (a menu bar
+		/// has a row of its own); a floating toolbar gets its window when the manager loads.
 		/// </summary>
 		protected override void OnInsertComplete(int index, object value)
 		{
@@ -65,10 +66,10 @@ namespace Nevron.UI.WinForm.Controls
 			if (dock == null)
 				return;
 
-			DockingToolbarRow row;
+			DockingToolbarRow row = null;
 			if (dock.Rows.Count > 0)
 				row = (DockingToolbarRow)dock.Rows[dock.Rows.Count - 1];
-			else
+			if (row == null || !row.CanAccept(toolbar))
 			{
 				row = new DockingToolbarRow(dock);
 				dock.AddRow(row);

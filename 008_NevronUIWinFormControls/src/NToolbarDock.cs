@@ -135,6 +135,23 @@ namespace Nevron.UI.WinForm.Controls
 
 			base.OnLayout (levent);
 		}
+		/// <summary>
+		/// The rows place the toolbars. A toolbar's Dock tells the edge it is docked on, and Mono's
+		/// layout would dock it by that inside this area (full width, stacked), so the area's own
+		/// layout moves no toolbar.
+		/// </summary>
+		public override System.Windows.Forms.Layout.LayoutEngine LayoutEngine
+		{
+			get { return s_RowsLayout; }
+		}
+		private sealed class RowsLayout : System.Windows.Forms.Layout.LayoutEngine
+		{
+			public override bool Layout( object container, LayoutEventArgs layoutEventArgs )
+			{
+				return false;
+			}
+		}
+		private static readonly RowsLayout s_RowsLayout = new RowsLayout();
 		protected override void OnResize( EventArgs e )
 		{
 			base.OnResize (e);
