@@ -170,25 +170,65 @@ namespace Nevron.UI.WinForm.Controls.Tests
 		}
 
 		[Fact]
-		public void CustomizeEditorListsTheToolbarsAndClosingItEndsCustomizing()
+		public void CustomizeEditorShowsHidesAndRenamesToolbarsAndEditsTheCommandPressedOnABar()
 		{
 			using (new ModalCloser())
 			using (Form form = new Form())
 			{
 				NCommandBarsManager manager = new NCommandBarsManager(form);
-				NDockingToolbar toolbar = AddToolbar(manager, "Standard");
+				NCommand save = Command("Save");
+				NDockingToolbar toolbar = AddToolbar(manager, "Standard", save);
 				form.Show();
-				Pump(50);
+				Pump(100);
 
 				manager.ShowEditor();
 				Assert.True(NCommandBarsManager.Customizing);
 				EditorForm editor = manager.m_Form;
 				Assert.NotNull(editor);
-				Assert.Contains("Standard", editor.m_ToolbarList.Items.Cast<object>().Select(o => o.ToString()));
+				int index = editor.m_ToolbarList.Items.IndexOf("Standard");
+				Assert.True(index >= 0);
 
-				// Unchecking a toolbar in the list hides it.
-				editor.m_ToolbarList.SetItemChecked(editor.m_ToolbarList.Items.IndexOf("Standard"), false);
+				// Unchecking the selected toolbar in the list hides it; it stays selected, so Rename renames it.
+				editor.m_ToolbarList.SelectedIndex = index;
+				editor.m_ToolbarList.SetItemChecked(index, false);
 				Assert.False(toolbar.Visible);
+				editor.m_ToolbarList.SetItemChecked(index, true);
+				Assert.Equal(index, editor.m_ToolbarList.SelectedIndex);
+				Timer timer = new Timer();
+				timer.Interval = 100;
+				timer.Tick += delegate
+				{
+					foreach (Form f in Application.OpenForms)
+						if (f is RenameToolbarForm)
+						{
+							timer.Stop();
+							((Control)Field(f, "m_Name")).Text = "Shapes";
+							((Button)f.AcceptButton).PerformClick();
+							break;
+						}
+				};
+				timer.Start();
+				Control rename = editor.tabControl.TabPages[0].Controls.OfType<FlowLayoutPanel>().Single().Controls[1];
+				((Button)rename).PerformClick();
+				timer.Dispose();
+				Assert.Equal("Shapes", toolbar.Text);
+				Assert.Equal("Shapes", editor.m_ToolbarList.Items[index]);
+
+				// A press on a command of a bar puts it in the Commands page's grid, where its text changes.
+				Rectangle bounds = save.m_State.m_Bounds;
+				toolbar.GetType().GetMethod("OnMouseDown", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic)
+					.Invoke(toolbar, new object[] { new MouseEventArgs(MouseButtons.Left, 1, bounds.X + bounds.Width / 2, bounds.Y + bounds.Height / 2, 0) });
+				editor.tabControl.SelectedIndex = 1;
+				PropertyGrid grid = (PropertyGrid)Field(editor.propertyGrid, "m_PropertyGrid");
+				Assert.Same(save, grid.SelectedObject);
+				GridItem item = grid.SelectedGridItem;
+				while (item.Parent != null)
+					item = item.Parent;
+				// The root's items are the categories.
+				GridItem properties = item.GridItems.Cast<GridItem>().SelectMany(c => c.GridItems.Cast<GridItem>()).First(i => i.Label == "Properties");
+				GridItem text = properties.GridItems.Cast<GridItem>().First(i => i.Label == "Text");
+				text.PropertyDescriptor.SetValue(text.Parent.Value, "Save As");
+				Assert.Equal("Save As", save.Properties.Text);
 
 				editor.Close();
 				Assert.False(NCommandBarsManager.Customizing);

@@ -135,6 +135,19 @@ internal partial class CommandParentBehavior
 		if (e.Button != MouseButtons.Left)
 			return null;
 
+		// While the bars are customized a press selects the command for the customize editor's
+		// property grid and runs nothing; a command with a menu still drops it down.
+		if (NCommandBarsManager.lIIII11Il && m_Parent.lI1l1IlII != null)
+		{
+			Point pt = new Point(e.X, e.Y);
+			NCommand command = m_Parent.l11I1Ill1[pt];
+			if (command == null)
+				return null;
+			m_Parent.lI1l1IlII.SetEditable(command);
+			if (!command.lI111IlIl(pt, true))
+				return command;
+		}
+
 		return ProcessMouseDown(e);
 	}
 

@@ -72,14 +72,24 @@ namespace Nevron.UI.WinForm.Controls
 			return button;
 		}
 
-		/// <summary>Lists the manager's toolbars, checked when visible.</summary>
+		/// <summary>
+		/// Lists the manager's toolbars, checked when visible. The docks call it whenever they
+		/// arrange their rows, so it updates the items in place and the selection stays.
+		/// </summary>
 		internal void FillToolbars()
 		{
 			m_bFilling = true;
-			m_ToolbarList.Items.Clear();
 			NDockingToolbarCollection toolbars = m_Manager.m_arrToolbars;
 			for (int i = 0; i < toolbars.Count; i++)
-				m_ToolbarList.Items.Add(toolbars[i].Text, toolbars[i].Visible);
+			{
+				if (i < m_ToolbarList.Items.Count)
+					m_ToolbarList.Items[i] = toolbars[i].Text;
+				else
+					m_ToolbarList.Items.Add(toolbars[i].Text);
+				m_ToolbarList.SetItemChecked(i, toolbars[i].Visible);
+			}
+			while (m_ToolbarList.Items.Count > toolbars.Count)
+				m_ToolbarList.Items.RemoveAt(toolbars.Count);
 			m_bFilling = false;
 		}
 
