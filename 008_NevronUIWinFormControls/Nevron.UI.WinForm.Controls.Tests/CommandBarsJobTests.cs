@@ -78,6 +78,46 @@ namespace Nevron.UI.WinForm.Controls.Tests
 			}
 		}
 
+		// Issue 16: a host on a shown form with the documents Doc1, Doc2, Doc3 (Doc3 in front).
+		static NMdiChildHost ShowMdiHost(Form form)
+		{
+			NMdiChildHost host = new NMdiChildHost();
+			host.Dock = DockStyle.Fill;
+			form.Size = new Size(800, 600);
+			form.Controls.Add(host);
+			form.Show();
+			for (int i = 1; i <= 3; i++)
+				host.AddDocument(new NUIDocument("Doc" + i, new TextBox()));
+			Pump(50);
+			return host;
+		}
+
+		[Fact]
+		public void CaptionButtonsOfAChildMaximizeRestoreAndCloseIt()
+		{
+			using (new ModalCloser())
+			using (Form form = new Form())
+			{
+				NMdiChildHost host = ShowMdiHost(form);
+				NMdiChild child = host.ActiveChild;
+				Rectangle bounds = child.Bounds;
+
+				// The caption buttons set WindowState, or close the form.
+				child.WindowState = FormWindowState.Maximized;
+				Assert.Same(child, host.m_DocumentContainer.MaximizedChild);
+				Assert.Equal(host.m_DocumentContainer.ClientSize, child.Size);
+				child.WindowState = FormWindowState.Normal;
+				Assert.Null(host.m_DocumentContainer.MaximizedChild);
+				Assert.Equal(bounds, child.Bounds);
+
+				child.Close();
+				Pump(50);
+				Assert.DoesNotContain(child, host.m_DocumentContainer.MdiChildren);
+				Assert.Equal(2, host.m_DocumentContainer.MdiChildren.Length);
+				Assert.Equal("Doc2", host.ActiveChild.Text);
+			}
+		}
+
 		[Fact]
 		public void ExpanderCollapsesToItsHeaderAndExpandsBackInAnExplorerBar()
 		{

@@ -8,7 +8,8 @@ namespace Nevron.UI.WinForm.Controls
 {
 	/// <summary>
 	/// A child window of an NMdiClientArea that hosts one NUIDocument. It is a non-top-level form
-	/// inside the client area; maximize, minimize and restore are done on its bounds.
+	/// inside the client area; maximize, minimize and restore are done on its bounds and kept in its
+	/// WindowState.
 	/// </summary>
 	public class NMdiChild : Form, INUIDocumentHost, INTimerCallBack
 	{
@@ -83,6 +84,7 @@ namespace Nevron.UI.WinForm.Controls
 			if (m_State == FormWindowState.Normal)
 				m_RestoreBounds = Bounds;
 			m_State = FormWindowState.Maximized;
+			WindowState = m_State;
 			Dock = DockStyle.Fill;
 			BringToFront();
 		}
@@ -92,6 +94,7 @@ namespace Nevron.UI.WinForm.Controls
 			if (m_State == FormWindowState.Normal)
 				m_RestoreBounds = Bounds;
 			m_State = FormWindowState.Minimized;
+			WindowState = m_State;
 			Dock = DockStyle.None;
 			int height = SystemInformation.CaptionHeight + 2 * SystemInformation.FrameBorderSize.Height;
 			int top = Parent != null ? Parent.ClientSize.Height - height : Top;
@@ -103,8 +106,26 @@ namespace Nevron.UI.WinForm.Controls
 			if (m_State == FormWindowState.Normal)
 				return;
 			m_State = FormWindowState.Normal;
+			WindowState = m_State;
 			Dock = DockStyle.None;
 			Bounds = m_RestoreBounds;
+		}
+
+		/// <summary>
+		/// The caption buttons WinForms draws on this non-top-level form (and the MDI client) set
+		/// WindowState, which then moves the form to the bounds of that state: the child takes such a
+		/// change as its own maximize, minimize or restore.
+		/// </summary>
+		protected override void SetBoundsCore(int x, int y, int width, int height, BoundsSpecified specified)
+		{
+			if (WindowState == m_State)
+				base.SetBoundsCore(x, y, width, height, specified);
+			else if (WindowState == FormWindowState.Maximized)
+				OnMaximized();
+			else if (WindowState == FormWindowState.Minimized)
+				OnMinimized();
+			else
+				OnRestored();
 		}
 
 		internal void Restore()
@@ -114,13 +135,26 @@ namespace Nevron.UI.WinForm.Controls
 
 		internal void OnClosed()
 		{
+			Leave();
+			Close();
+		}
+
+		/// <summary>The caption's own close button closes the form without OnClosed.</summary>
+		protected override void OnFormClosed(FormClosedEventArgs e)
+		{
+			Leave();
+			base.OnFormClosed(e);
+		}
+
+		/// <summary>Leaves the client area's children and gives the document back.</summary>
+		void Leave()
+		{
 			if (m_MdiClient != null)
 				m_MdiClient.m_arrChildren.Remove(this);
 			NUIDocument doc = m_Document;
 			if (doc != null && doc.m_DocumentManager != null)
 				doc.m_DocumentManager.RemoveDocument(doc);
 			Detach();
-			Close();
 		}
 
 		internal void DrawBorder()
