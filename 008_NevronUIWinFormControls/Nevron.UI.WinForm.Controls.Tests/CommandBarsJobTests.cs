@@ -93,6 +93,56 @@ namespace Nevron.UI.WinForm.Controls.Tests
 		}
 
 		[Fact]
+		public void LayoutMdiTilesAndCascadesTheChildrenAndRestoresAMaximizedOne()
+		{
+			using (new ModalCloser())
+			using (Form form = new Form())
+			{
+				NMdiChildHost host = ShowMdiHost(form);
+				NMdiChild[] children = host.m_DocumentContainer.MdiChildren;
+				Size area = host.m_DocumentContainer.ClientSize;
+				children[2].WindowState = FormWindowState.Maximized;
+
+				// Side by side, the front-most on the left.
+				host.LayoutMdi(MdiLayout.TileVertical);
+				Assert.Null(host.m_DocumentContainer.MaximizedChild);
+				Assert.Equal(new Rectangle(area.Width / 3, 0, area.Width * 2 / 3 - area.Width / 3, area.Height), children[1].Bounds);
+
+				host.LayoutMdi(MdiLayout.TileHorizontal);
+				Assert.Equal(new Rectangle(0, area.Height / 3, area.Width, area.Height * 2 / 3 - area.Height / 3), children[1].Bounds);
+
+				// One caption lower and further right each, the front-most last, all inside the client area.
+				host.LayoutMdi(MdiLayout.Cascade);
+				Assert.Equal(Point.Empty, children[0].Location);
+				Assert.True(children[1].Left > children[0].Left && children[2].Top > children[1].Top);
+				Assert.Equal(area.Width, children[2].Right);
+			}
+		}
+
+		[Fact]
+		public void NextWindowActivatesTheChildrenInTurnAndKeepsThemMaximized()
+		{
+			using (new ModalCloser())
+			using (Form form = new Form())
+			{
+				NMdiChildHost host = ShowMdiHost(form);
+				host.NextWindow(true);
+				Assert.Equal("Doc1", host.ActiveChild.Text);
+				host.NextWindow(true);
+				Assert.Equal("Doc2", host.ActiveChild.Text);
+				host.NextWindow(false);
+				Assert.Equal("Doc1", host.ActiveChild.Text);
+
+				NMdiChild maximized = host.ActiveChild;
+				maximized.WindowState = FormWindowState.Maximized;
+				host.NextWindow(true);
+				Assert.Equal("Doc2", host.ActiveChild.Text);
+				Assert.Same(host.ActiveChild, host.m_DocumentContainer.MaximizedChild);
+				Assert.Equal(FormWindowState.Normal, maximized.m_State);
+			}
+		}
+
+		[Fact]
 		public void CaptionButtonsOfAChildMaximizeRestoreAndCloseIt()
 		{
 			using (new ModalCloser())

@@ -368,10 +368,13 @@ namespace Nevron.Utility
 			return SendMessage(hwnd, msg, new IntPtr(wParam), new IntPtr(lParam)).ToInt32();
 		}
 
-		/// <summary>WM_PRINT draws the window into the Graphics behind the device context; other messages go unanswered.</summary>
+		/// <summary>WM_PRINT draws the window into the Graphics behind the device context; the MDI client's messages are
+		/// done as in Controls/Win32.Mdi.cs; other messages go unanswered.</summary>
 		public static IntPtr SendMessage(IntPtr hwnd, int msg, IntPtr wParam, IntPtr lParam)
 		{
 			Control c = FromHandle(hwnd);
+			if (c != null && IsMdiMessage(msg))
+				return SendMdiMessage(c, msg, wParam, lParam);
 			if (c == null || msg != WM_PRINT)
 				return IntPtr.Zero;
 			NDeviceContext dc = NWin32.Lookup(wParam) as NDeviceContext;
