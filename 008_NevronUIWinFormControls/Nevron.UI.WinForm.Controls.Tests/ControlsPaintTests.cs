@@ -59,5 +59,76 @@ namespace Nevron.UI.WinForm.Controls.Tests
 			foreach (string f in faults) m_Out.WriteLine(f);
 			Assert.Empty(faults);
 		}
+
+		static Bitmap Shot(Control c)
+		{
+			Bitmap bmp = new Bitmap(c.Width, c.Height);
+			c.DrawToBitmap(bmp, new Rectangle(0, 0, c.Width, c.Height));
+			return bmp;
+		}
+
+		// The bounds of the pixels in area that ink picks out.
+		static Rectangle Ink(Bitmap bmp, Rectangle area, Predicate<Color> ink)
+		{
+			Rectangle found = Rectangle.Empty;
+			for (int y = area.Top; y < area.Bottom; y++)
+				for (int x = area.Left; x < area.Right; x++)
+					if (ink(bmp.GetPixel(x, y)))
+						found = found.IsEmpty ? new Rectangle(x, y, 1, 1) : Rectangle.Union(found, new Rectangle(x, y, 1, 1));
+			return found;
+		}
+
+		static Rectangle Ink(Control c, Rectangle area, Predicate<Color> ink)
+		{
+			using (Bitmap bmp = Shot(c))
+				return Ink(bmp, area, ink);
+		}
+
+		// A form away from the pointer, so that no control on it is drawn hovered.
+		static Form FormAwayFromThePointer()
+		{
+			Cursor.Position = Point.Empty;
+			Form form = new Form();
+			form.StartPosition = FormStartPosition.Manual;
+			form.Location = new Point(300, 300);
+			return form;
+		}
+
+		static bool Dark(Color c) { return c.R + c.G + c.B < 450 && !(c.R > 200 && c.G < 60); }
+
+		[Fact]
+		public void ButtonShowsItsImageAndItsTextCentredWithoutTheMnemonicSign()
+		{
+			using (new ModalCloser())
+			using (Form form = FormAwayFromThePointer())
+			using (Bitmap red = new Bitmap(16, 16))
+			{
+				using (Graphics g = Graphics.FromImage(red)) g.Clear(Color.Red);
+				NButton save = new NButton(), plain = new NButton();
+				foreach (NButton button in new NButton[] { save, plain })
+				{
+					button.Size = new Size(140, 40);
+					button.Image = red;
+					button.ImageAlign = ContentAlignment.MiddleLeft;
+					form.Controls.Add(button);
+				}
+				save.Text = "&Save";
+				plain.Text = "Save";
+				form.Show();
+				Application.DoEvents();
+
+				using (Bitmap a = Shot(save), b = Shot(plain))
+				{
+					// Inside the border offset of 4: the image at the middle left, the text in the
+					// middle, drawn as "Save" is (the top half, above any underline of the S).
+					Assert.Equal(new Rectangle(4, 12, 16, 16), Ink(a, new Rectangle(0, 0, 140, 40), c => c.R > 200 && c.G < 60 && c.B < 60));
+					Rectangle text = Ink(a, new Rectangle(5, 5, 130, 30), Dark);
+					Assert.InRange(text.Left + text.Width / 2, 68, 72);
+					for (int y = text.Top; y < text.Top + text.Height / 2; y++)
+						for (int x = text.Left; x < text.Right; x++)
+							Assert.Equal(b.GetPixel(x, y), a.GetPixel(x, y));
+				}
+			}
+		}
 	}
 }

@@ -435,22 +435,11 @@ namespace Nevron.UI.WinForm.Controls
 	#endregion
 
 	#region NPanelBarButtonInfo
-	[EditorBrowsable(EditorBrowsableState.Never)]
-	/// <summary>
-	/// The button info of a plain NButton: the base layout and states as they are.
-	/// </summary>
-	internal class NButtonDefaultInfo : NButtonBaseInfo
-	{
-		internal NButtonDefaultInfo(ButtonBase parent) : base(parent)
-		{
-		}
-	}
-
 	/// <summary>
 	/// The button info of an NOptionButton: the face it lays out its image and text in leaves out
 	/// the drop-down arrow on the right.
 	/// </summary>
-	internal class NOptionButtonInfo : NButtonBaseInfo
+	internal class NOptionButtonInfo : NButtonDefaultInfo
 	{
 		internal NOptionButtonInfo(NOptionButton parent) : base(parent)
 		{
@@ -466,11 +455,23 @@ namespace Nevron.UI.WinForm.Controls
 		}
 	}
 
-	internal class NPanelBarButtonInfo : NButtonBaseInfo
+	[EditorBrowsable(EditorBrowsableState.Never)]
+	internal class NPanelBarButtonInfo : NButtonDefaultInfo
 	{
 		internal NPanelBarButtonInfo(ButtonBase parent) : base(parent)
 		{
 			m_ShowFacus = true;
+		}
+	}
+
+	/// <summary>
+	/// The button info of a plain NButton: the image and the text are each placed in the paint
+	/// rectangle by the button's ImageAlign and TextAlign, at ImageSize and the measured text size.
+	/// </summary>
+	internal class NButtonDefaultInfo : NButtonBaseInfo
+	{
+		internal NButtonDefaultInfo(ButtonBase parent) : base(parent)
+		{
 		}
 		#region Rendering
 		protected internal override Rectangle GetTextRect()

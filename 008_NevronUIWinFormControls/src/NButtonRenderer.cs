@@ -17,13 +17,15 @@ namespace Nevron.UI.WinForm.Controls
 		/// <summary>
 		/// Trimming is off and NoWrap is cleared so a caption wraps across lines instead of being
 		/// cut with an ellipsis; DrawText and DrawButtonDisabled later toggle NoWrap per draw, so
-		/// this is only the starting state.
+		/// this is only the starting state. A mnemonic '&' is drawn as an underline under the next
+		/// letter, as Measure leaves it out of the text size.
 		/// </summary>
 		internal NButtonRenderer(ButtonBase button) : base(button)
 		{
 			m_Format.Trimming = StringTrimming.None;
 			m_Format.FormatFlags |= StringFormatFlags.FitBlackBox;
 			m_Format.FormatFlags &= (~StringFormatFlags.NoWrap);
+			m_Format.HotkeyPrefix = System.Drawing.Text.HotkeyPrefix.Show;
 		}
 		#endregion
 
