@@ -579,6 +579,7 @@ namespace Nevron.UI
 						stringFormat));
 					break;
 				case TextRenderMode.NevronDevice:
+				case TextRenderMode.Present:
 					NGraphicsDevice device = NGdiCache.Device;
 					// The shared device is attached only for this one measurement and detached
 					// right after, so it holds no Graphics between calls.

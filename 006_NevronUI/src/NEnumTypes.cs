@@ -481,6 +481,9 @@ namespace Nevron.UI
 		/// </summary>
 		NevronDevice = 0x0002,
 		ClipText,
+		/// <summary>
+		/// Rich text, as a rich text label presents it: drawn and measured like NevronDevice.
+		/// </summary>
 		Present
 	}
 	#endregion

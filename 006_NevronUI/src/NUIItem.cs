@@ -1710,6 +1710,7 @@ namespace Nevron.UI
 					return;
 				}
 				case TextRenderMode.NevronDevice:
+				case TextRenderMode.Present:
 				{
 					Nevron.GraphicsCore.Text.NStyle style = GetTextStyle();
 
@@ -1900,6 +1901,7 @@ namespace Nevron.UI
 					break;
 				}
 				case TextRenderMode.NevronDevice:
+				case TextRenderMode.Present:
 				{
 					var device = Nevron.UI.NGdiCache.Device;
 					// The shared device must be detached after measuring; an exception in

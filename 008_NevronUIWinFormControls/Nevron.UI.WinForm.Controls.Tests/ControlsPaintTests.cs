@@ -96,6 +96,8 @@ namespace Nevron.UI.WinForm.Controls.Tests
 
 		static bool Dark(Color c) { return c.R + c.G + c.B < 450 && !(c.R > 200 && c.G < 60); }
 
+		static Predicate<Color> Near(Color a) { return c => Math.Abs(c.R - a.R) + Math.Abs(c.G - a.G) + Math.Abs(c.B - a.B) < 60; }
+
 		[Fact]
 		public void ButtonShowsItsImageAndItsTextCentredWithoutTheMnemonicSign()
 		{
@@ -128,6 +130,36 @@ namespace Nevron.UI.WinForm.Controls.Tests
 						for (int x = text.Left; x < text.Right; x++)
 							Assert.Equal(b.GetPixel(x, y), a.GetPixel(x, y));
 				}
+			}
+		}
+
+		[Fact]
+		public void LabelsOfRichTextLabelEntryBoxAndGrouperShowTheirText()
+		{
+			using (new ModalCloser())
+			using (Form form = FormAwayFromThePointer())
+			{
+				NRichTextLabel label = new NRichTextLabel();
+				NEntryBox box = new NEntryBox();
+				NGrouper grouper = new NGrouper();
+				label.Bounds = new Rectangle(0, 0, 150, 40);
+				box.Bounds = new Rectangle(0, 50, 200, 40);
+				grouper.Bounds = new Rectangle(0, 100, 200, 100);
+				label.Text = "Label";
+				box.Text = "Name:";
+				grouper.HeaderItem.Text = "Header";
+				form.Controls.AddRange(new Control[] { label, box, grouper });
+				form.Show();
+				Application.DoEvents();
+
+				Assert.False(Ink(label, label.ClientRectangle, Dark).IsEmpty);
+				Assert.False(Ink(box, new Rectangle(0, 0, box.EditControl.Left, box.Height), Dark).IsEmpty);
+				// The header's text stands out from its band: inside the band's edge only the letters
+				// take its colour.
+				Rectangle header = grouper.HeaderItem.Bounds;
+				header.Inflate(-2, -2);
+				Rectangle text = Ink(grouper, header, Near(grouper.HeaderItem.ForeColor));
+				Assert.True(!text.IsEmpty && text.Width < header.Width / 2);
 			}
 		}
 	}

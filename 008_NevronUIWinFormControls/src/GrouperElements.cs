@@ -35,8 +35,8 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			Rectangle r = Bounds;
 
-			int headerHeight = m_HeaderItem.Visible ? m_HeaderItem.GetPrefferedSize(r.Size).Height : 0;
-			int footerHeight = m_FooterItem.Visible ? m_FooterItem.GetPrefferedSize(r.Size).Height : 0;
+			int headerHeight = m_HeaderItem.Visible ? m_HeaderItem.PrefferedSize.Height : 0;
+			int footerHeight = m_FooterItem.Visible ? m_FooterItem.PrefferedSize.Height : 0;
 
 			m_HeaderItem.SetBounds(new Rectangle(r.X, r.Y, r.Width, headerHeight));
 			m_FooterItem.SetBounds(new Rectangle(r.X, r.Bottom - footerHeight, r.Width, footerHeight));

@@ -59,6 +59,11 @@ namespace Nevron.UI.WinForm.Controls
 			m_SelectedBorder = new NColorInfo();
 			m_Window = new NColorInfo();
 			m_WindowText = new NColorInfo();
+
+			// No colour scheme sets these (a grouper's header is drawn in Caption and
+			// CaptionText), so they start from the system colours.
+			m_Caption.DefaultColor = SystemColors.ActiveCaption;
+			m_CaptionText.DefaultColor = SystemColors.ActiveCaptionText;
 		}
 
 		#endregion
