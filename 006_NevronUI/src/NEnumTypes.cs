@@ -495,10 +495,10 @@ namespace Nevron.UI
 	public enum ThumbStyle
 	{
 		/// <summary>
-		/// The thumb is sized by the ticks.
+		/// The thumb's shape follows the ticks: pointed toward ticks on one side, a rectangle
+		/// with ticks on both sides or none.
 		/// </summary>
 		TickDependent = 0x0000, // TBP_THUMBTIC
-		Image
 	}
 	#endregion
 

@@ -488,7 +488,9 @@ namespace Nevron.UI
 			int iXShaft = 0;
 			int iYShaft = 0;		
 
-			Rectangle available = this.m_Bounds;
+			// The bounds the element is asked to take: a host sets them before it reads the
+			// preferred size, and every bounds change stores them too.
+			Rectangle available = this.m_ProposedBounds;
 			available = NLayoutHelper.ApplyPadding(available, this._Padding);
 
 			switch (m_Orientation)

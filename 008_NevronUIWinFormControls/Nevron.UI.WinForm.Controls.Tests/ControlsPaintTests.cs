@@ -162,5 +162,27 @@ namespace Nevron.UI.WinForm.Controls.Tests
 				Assert.True(!text.IsEmpty && text.Width < header.Width / 2);
 			}
 		}
+
+		[Fact]
+		public void TrackBarKeepsItsLengthAndDrawsItsShaftAndTheThumbWhereTheValueIs()
+		{
+			using (new ModalCloser())
+			using (Form form = FormAwayFromThePointer())
+			using (NTrackBar bar = new NTrackBar())
+			{
+				form.Controls.Add(bar);
+				form.Show();
+				Application.DoEvents();
+				Assert.Equal(new Size(150, 40), bar.Size);
+
+				// The shaft and the thumb's sides are drawn in ControlDark.
+				Predicate<Color> line = Near(SystemColors.ControlDark);
+				Assert.True(Ink(bar, new Rectangle(0, 0, 40, 40), line).Height > 15);
+				bar.TrackBarElement.Value = bar.TrackBarElement.Maximum;
+				Rectangle shaft = Ink(bar, new Rectangle(0, 0, 100, 40), line);
+				Assert.True(shaft.Width > 80 && shaft.Height < 3);
+				Assert.True(Ink(bar, new Rectangle(110, 0, 40, 40), line).Height > 15);
+			}
+		}
 	}
 }

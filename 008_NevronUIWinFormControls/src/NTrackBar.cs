@@ -66,6 +66,17 @@ namespace Nevron.UI.WinForm.Controls
 			this.Element = m_TrackBarElement;
 		}
 		/// <summary>
+		/// The element lies in the display rectangle, whose insets SetBoundsCore takes off the
+		/// size it measures the element with and CalculatePreferredSize adds back.
+		/// </summary>
+		public override Rectangle ElementBounds
+		{
+			get
+			{
+				return DisplayRectangle;
+			}
+		}
+		/// <summary>
 		/// Gets the size of the control.
 		/// </summary>
 		protected override Size DefaultSize

@@ -226,7 +226,7 @@ namespace Nevron.UI.WinForm.Controls
 
 			switch(thumbStyle)
 			{
-				case ThumbStyle.Image:
+				case ThumbStyle.TickDependent:
 					switch(cache.m_TickStyle)
 					{
 						case TickStyle.TopLeft:

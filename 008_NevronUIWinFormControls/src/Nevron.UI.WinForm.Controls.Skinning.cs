@@ -60,8 +60,9 @@ namespace Nevron.UI.WinForm.Controls
 			m_Window = new NColorInfo();
 			m_WindowText = new NColorInfo();
 
-			// No colour scheme sets these (a grouper's header is drawn in Caption and
-			// CaptionText), so they start from the system colours.
+			// No colour scheme sets these (the track bar shaft is drawn in ControlDark, a grouper's
+			// header in Caption and CaptionText), so they start from the system colours.
+			m_ControlDark.DefaultColor = SystemColors.ControlDark;
 			m_Caption.DefaultColor = SystemColors.ActiveCaption;
 			m_CaptionText.DefaultColor = SystemColors.ActiveCaptionText;
 		}
