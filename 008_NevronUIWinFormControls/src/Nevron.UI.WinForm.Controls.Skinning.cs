@@ -59,6 +59,12 @@ namespace Nevron.UI.WinForm.Controls
 			m_SelectedBorder = new NColorInfo();
 			m_Window = new NColorInfo();
 			m_WindowText = new NColorInfo();
+
+			// No colour scheme sets these (the track bar shaft is drawn in ControlDark, a grouper's
+			// header in Caption and CaptionText), so they start from the system colours.
+			m_ControlDark.DefaultColor = SystemColors.ControlDark;
+			m_Caption.DefaultColor = SystemColors.ActiveCaption;
+			m_CaptionText.DefaultColor = SystemColors.ActiveCaptionText;
 		}
 
 		#endregion
