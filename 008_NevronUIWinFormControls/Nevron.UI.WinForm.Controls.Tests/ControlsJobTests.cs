@@ -39,6 +39,29 @@ namespace Nevron.UI.WinForm.Controls.Tests
 		}
 	}
 
+	internal static class OnScreen
+	{
+		// Whether the screen shows, where the control is, mostly what the control itself draws
+		// (Mono draws no child controls into the bitmap).
+		internal static bool Shows(Control c)
+		{
+			Rectangle r = c.RectangleToScreen(c.ClientRectangle);
+			using (Bitmap drawn = new Bitmap(r.Width, r.Height))
+			using (Bitmap shown = new Bitmap(r.Width, r.Height))
+			{
+				c.DrawToBitmap(drawn, new Rectangle(Point.Empty, r.Size));
+				using (Graphics g = Graphics.FromImage(shown))
+					g.CopyFromScreen(r.Location, Point.Empty, r.Size);
+				int same = 0;
+				for (int x = 0; x < r.Width; x++)
+					for (int y = 0; y < r.Height; y++)
+						if (drawn.GetPixel(x, y) == shown.GetPixel(x, y))
+							same++;
+				return same > r.Width * r.Height * 8 / 10;
+			}
+		}
+	}
+
 	public class ControlsJobTests
 	{
 		static void Pump(int ms)
@@ -300,6 +323,7 @@ namespace Nevron.UI.WinForm.Controls.Tests
 				popup.Show();
 				Pump(1500);
 				Assert.True(shown);
+				Assert.True(OnScreen.Shows(popup.Window));
 			}
 		}
 

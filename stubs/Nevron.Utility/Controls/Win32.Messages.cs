@@ -262,7 +262,7 @@ namespace Nevron.Utility
 			Control c = Control.FromHandle(hwnd);
 			if (c == null)
 				return false;
-			c.Visible = (flags & AW_HIDE) == 0;
+			SetVisible(c, (flags & AW_HIDE) == 0);
 			return true;
 		}
 
@@ -273,8 +273,20 @@ namespace Nevron.Utility
 			if (c == null)
 				return false;
 			bool wasVisible = c.Visible;
-			c.Visible = cmd != SW_HIDE;
+			SetVisible(c, cmd != SW_HIDE);
 			return wasVisible;
+		}
+
+		/// <summary>
+		/// A control counts as visible from the start, so a window without a parent control whose
+		/// style leaves out WS_VISIBLE (a popup) would stay off screen: it is hidden first, so that
+		/// showing it puts it on screen.
+		/// </summary>
+		static void SetVisible(Control c, bool visible)
+		{
+			if (visible && c.Visible && c.Parent == null && !(c is Form))
+				c.Visible = false;
+			c.Visible = visible;
 		}
 
 		public static bool IsWindowVisible(IntPtr hwnd)
