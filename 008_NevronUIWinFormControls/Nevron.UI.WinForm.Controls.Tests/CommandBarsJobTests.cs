@@ -7,7 +7,8 @@ using Xunit;
 
 namespace Nevron.UI.WinForm.Controls.Tests
 {
-	// Issue 11's jobs: MDI, expander and explorer bar, the customize editor, the context menu.
+	// Issue 11's jobs: MDI, expander and explorer bar, the customize editor, the context menu;
+	// issue 16's: menus on screen where they are asked for, submenus, the menu bar.
 	public class CommandBarsJobTests
 	{
 		static void Pump(int ms)
@@ -196,35 +197,170 @@ namespace Nevron.UI.WinForm.Controls.Tests
 			}
 		}
 	
+		// A form at (50, 50) with the focus in a text box, as a program's main window is.
+		static Form FocusedForm()
+		{
+			Form form = new Form();
+			form.StartPosition = FormStartPosition.Manual;
+			form.Bounds = new Rectangle(50, 50, 400, 300);
+			TextBox box = new TextBox();
+			form.Controls.Add(box);
+			form.Show();
+			box.Focus();
+			Pump(50);
+			return form;
+		}
+
+		// The pointer moves onto the command; with click, the left button goes down and up there.
+		static void Mouse(Control parent, NCommand command, bool click)
+		{
+			Rectangle r = command.m_State.m_Bounds;
+			Point p = new Point(r.X + r.Width / 2, r.Y + r.Height / 2);
+			Cursor.Position = parent.PointToScreen(p);
+			foreach (string name in click ? new[] { "OnMouseMove", "OnMouseDown", "OnMouseUp" } : new[] { "OnMouseMove" })
+				parent.GetType().GetMethod(name, System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic, null, new[] { typeof(MouseEventArgs) }, null)
+					.Invoke(parent, new object[] { new MouseEventArgs(click ? MouseButtons.Left : MouseButtons.None, 1, p.X, p.Y, 0) });
+		}
+
 		[Fact]
-		public void ContextMenuShowsItsCommandsAndRaisesCommandClick()
+		public void ContextMenuShowsAtTheScreenPointAndAClickedItemRaisesCommandClick()
 		{
 			using (new ModalCloser())
+			using (Form form = FocusedForm())
 			using (NContextMenu menu = new NContextMenu())
 			{
 				NCommand open = Command("&Open");
+				NCommand print = Command("Print the whole document");
 				menu.Commands.Add(open);
+				menu.Commands.Add(print);
 				NCommand clicked = null;
 				menu.CommandClick += delegate(object sender, CommandEventArgs e) { clicked = e.Command; };
 
-				// Show runs the menu loop; the timer clicks the command and ends the loop.
+				// Show runs the menu loop; the timer looks at the menu and clicks an item.
+				Point at = new Point(150, 120), location = Point.Empty;
 				bool shown = false;
+				int textWidth = 0;
 				Timer timer = new Timer();
-				timer.Interval = 100;
+				timer.Interval = 300;
 				timer.Tick += delegate
 				{
 					timer.Stop();
-					shown = menu.m_Menu.Visible && menu.m_Menu.LoopEntered;
-					open.PerformClick();
-					menu.m_Menu.ExitLoop();
+					location = menu.m_Menu.PointToScreen(Point.Empty);
+					shown = OnScreen.Shows(menu.m_Menu);
+					textWidth = TextRenderer.MeasureText(print.Properties.Text, menu.m_Menu.Font).Width;
+					Mouse(menu.m_Menu, print, true);
 				};
 				timer.Start();
-				menu.Show(new Point(100, 100));
+				menu.Show(at);
+				timer.Dispose();
+
+				Assert.Equal(at, location);
+				Assert.True(shown);
+				Assert.True(print.m_State.m_Bounds.Width > textWidth);
+				Assert.Same(print, clicked);
+				Assert.False(menu.m_Menu.LoopEntered);
+			}
+		}
+
+		[Fact]
+		public void SubmenuOpensOverItsItemAndItsItemsAnswerTheMouseAndEnter()
+		{
+			using (new ModalCloser())
+			using (Form form = FocusedForm())
+			using (NContextMenu menu = new NContextMenu())
+			{
+				NCommand more = Command("&More"), one = Command("&One"), two = Command("&Two");
+				more.Commands.Add(one);
+				more.Commands.Add(two);
+				menu.Commands.Add(more);
+				System.Collections.Generic.List<NCommand> clicked = new System.Collections.Generic.List<NCommand>();
+				menu.CommandClick += delegate(object sender, CommandEventArgs e) { clicked.Add(e.Command); };
+
+				// The pointer rests on More till its submenu opens; then Two is clicked (resting on
+				// it opens nothing), or Down and Enter choose One.
+				foreach (bool byMouse in new[] { true, false })
+				{
+					bool shown = false, plain = true;
+					int ticks = 0;
+					Timer timer = new Timer();
+					timer.Interval = 400;
+					timer.Tick += delegate
+					{
+						if (++ticks == 1)
+						{
+							Mouse(menu.m_Menu, more, false);
+							return;
+						}
+						if (ticks == 2)
+						{
+							shown = more.m_Menu != null && OnScreen.Shows(more.m_Menu);
+							if (byMouse)
+								Mouse(more.m_Menu, two, false);
+							return;
+						}
+						timer.Stop();
+						if (byMouse)
+						{
+							plain = two.m_Menu == null;
+							Mouse(more.m_Menu, two, true);
+							return;
+						}
+						IMessageFilter hook = (IMessageFilter)menu.m_Menu.Hook;
+						foreach (Keys key in new[] { Keys.Down, Keys.Enter })
+						{
+							Message m = Message.Create(form.Handle, 0x0100, (IntPtr)key, IntPtr.Zero);
+							hook.PreFilterMessage(ref m);
+						}
+					};
+					timer.Start();
+					menu.Show(new Point(150, 120));
+					timer.Dispose();
+					Assert.True(shown);
+					Assert.True(plain);
+				}
+				Assert.Equal(new[] { two, one }, clicked);
+			}
+		}
+
+		[Fact]
+		public void MenuBarPutsItsMenusSideBySideAndAClickedOneDropsDown()
+		{
+			using (new ModalCloser())
+			using (Form form = FocusedForm())
+			{
+				NCommandBarsManager manager = new NCommandBarsManager(form);
+				NMenuBar bar = new NMenuBar(manager);
+				NCommand file = Command("&File"), edit = Command("&Edit"), copy = Command("&Copy");
+				file.Commands.Add(Command("&New"));
+				edit.Commands.Add(copy);
+				bar.Commands.Add(file);
+				bar.Commands.Add(edit);
+				manager.Toolbars.Add(bar);
+				NCommand clicked = null;
+				manager.CommandClicked += delegate(object sender, CommandEventArgs e) { clicked = e.Command; };
+				Pump(100);
+				Assert.True(file.m_State.m_Bounds.Right <= edit.m_State.m_Bounds.Left);
+
+				// The click runs the menu loop; the timer looks at Edit's menu and clicks Copy.
+				bool shown = false;
+				Point below = Point.Empty, location = Point.Empty;
+				Timer timer = new Timer();
+				timer.Interval = 300;
+				timer.Tick += delegate
+				{
+					timer.Stop();
+					shown = edit.m_Menu != null && OnScreen.Shows(edit.m_Menu);
+					below = bar.PointToScreen(new Point(edit.m_State.m_Bounds.Left, edit.m_State.m_Bounds.Bottom - 1));
+					location = edit.m_Menu.PointToScreen(Point.Empty);
+					Mouse(edit.m_Menu, copy, true);
+				};
+				timer.Start();
+				Mouse(bar, edit, true);
 				timer.Dispose();
 
 				Assert.True(shown);
-				Assert.Same(open, clicked);
-				Assert.False(menu.m_Menu.LoopEntered);
+				Assert.Equal(below, location);
+				Assert.Same(copy, clicked);
 			}
 		}
 

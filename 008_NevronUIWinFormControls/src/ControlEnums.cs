@@ -168,7 +168,11 @@ namespace Nevron.UI.WinForm.Controls
 		Caption = 16,
 		Default = Normal | ControlHost,
 		Arrangeable = Normal | ControlHost | Mdi,
-		ArrangeSupported = Arrangeable
+		/// <summary>
+		/// The commands a wrapping layout sets back after arranging the rest: the pendant, which
+		/// places itself from its bar's dock state.
+		/// </summary>
+		ArrangeSupported = Pendant
 	}
 
 	/// <summary>Whether a command hosts a control.</summary>

@@ -91,11 +91,13 @@ namespace Nevron.UI.WinForm.Controls
 		/// <summary>A command being disposed takes no shortcut.</summary>
 		internal bool m_bAvailable { get { return !m_bDisposing; } }
 		/// <summary>
-		/// Whether the point falls on the command, or with checkArrow on its drop-down arrow.
+		/// Whether the point falls on the command, or with checkArrow on its drop-down arrow, and
+		/// the command drops a menu down there (a menu's timer opens no menu for a plain item).
 		/// </summary>
 		internal bool IsPointInMeasuredArea(System.Drawing.Point pt, bool checkArrow)
 		{
-			return checkArrow ? m_Parent.GetArrowRect(this).Contains(pt) : m_State.m_measuredRect.Contains(pt);
+			bool inside = checkArrow ? m_Parent.GetArrowRect(this).Contains(pt) : m_State.m_measuredRect.Contains(pt);
+			return inside && ShouldDropDown(pt, checkArrow);
 		}
 		/// <summary>Whether the command's parent lays its commands out in columns.</summary>
 		internal bool IsVerticalLayout()

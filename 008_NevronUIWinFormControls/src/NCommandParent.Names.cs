@@ -91,8 +91,11 @@ namespace Nevron.UI.WinForm.Controls
 		internal int ExpandButtonWidth;
 		/// <summary>The command that draws the gripper, where the bar has one.</summary>
 		internal NCommand m_GrippyCommand;
-		/// <summary>The narrowest the commands are stretched to in a column layout.</summary>
-		internal int m_iMinWidth;
+		/// <summary>
+		/// The narrowest the commands are stretched to in a column layout: the widest command that
+		/// MeasureCommands found.
+		/// </summary>
+		internal ref int m_iMinWidth { get { return ref m_iMaxCommandWidth; } }
 		internal ref BackgroundType m_eBackgroundType { get { return ref m_BackgroundType; } }
 		internal ref CommandStyle m_eStyle { get { return ref m_DefaultCommandStyle; } }
 		internal ref bool m_bSupportToolTips { get { return ref m_bShowTooltips; } }

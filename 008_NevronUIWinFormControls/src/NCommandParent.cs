@@ -916,7 +916,8 @@ namespace Nevron.UI.WinForm.Controls
 			}
 			
 
-			if (m_bOwnsCommands)
+			// A submenu's collection is its command's; closing the menu takes it away first.
+			if (m_bOwnsCommands && m_Commands != null)
 				m_Commands.Dispose();
 			if (m_Renderer != null)
 				m_Renderer.Dispose();

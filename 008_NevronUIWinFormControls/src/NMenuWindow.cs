@@ -79,7 +79,10 @@ namespace Nevron.UI.WinForm.Controls
 				// whole bounds set later by SetSize.
 				cp.Style = unchecked((int)0x80000000); // WS_POPUP
 				Control c = NUIManager.MainWindow;
-				if(c != null)
+				// Mono's window system makes a window with a parent that parent's child, placed in
+				// its client coordinates; there the popup stays without an owner, a top-level
+				// window placed in screen coordinates.
+				if(c != null && Type.GetType("Mono.Runtime") == null)
 				{
 					// Owning the popup by the main window keeps it above that window and hides it
 					// when the window is minimized.
