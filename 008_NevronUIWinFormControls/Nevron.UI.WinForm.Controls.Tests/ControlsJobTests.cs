@@ -183,18 +183,27 @@ namespace Nevron.UI.WinForm.Controls.Tests
 				// Picking a swatch in the dropped pane ends the picker's loop.
 				bool open = false;
 				Timer timer = new Timer();
-				timer.Interval = 100;
+				timer.Interval = 300;
+				bool shown = false, fits = true;
 				timer.Tick += delegate
 				{
 					timer.Stop();
 					open = picker.LoopEntered;
-					((NColorPane)((NColorPaneGroup)picker.m_items[0]).m_Control).Color = Color.Red;
+					// The pane holds all its swatches, the menu the pane and its More Colors item.
+					NColorPane pane = (NColorPane)((NColorPaneGroup)picker.m_items[0]).m_Control;
+					shown = OnScreen.Shows(pane);
+					foreach (NCommand swatch in pane.m_Commands)
+						fits &= pane.ClientRectangle.Contains(swatch.m_State.m_Bounds);
+					fits &= picker.ClientRectangle.Contains(picker.m_items[1].m_State.m_Bounds);
+					pane.Color = Color.Red;
 				};
 				timer.Start();
 				picker.Show(new Point(100, 100));
 				timer.Dispose();
 
 				Assert.True(open);
+				Assert.True(shown);
+				Assert.True(fits);
 				Assert.False(picker.LoopEntered);
 				Assert.Equal(Color.Red.ToArgb(), picker.Color.ToArgb());
 				Assert.Equal(1, changes);

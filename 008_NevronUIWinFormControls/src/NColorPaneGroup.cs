@@ -8,7 +8,11 @@ namespace Nevron.UI.WinForm.Controls
 	{
 		protected internal override NCommandPane CreatePaneCore()
 		{
-			return new NColorPane();
+			NColorPane pane = new NColorPane();
+			// The widest row of the hexagon holds 13 swatches: the pane's minimum size, which the
+			// group takes, counts that many to a row.
+			pane.m_nElementsPerStart = 13;
+			return pane;
 		}
 	}
 }

@@ -31,7 +31,7 @@ namespace Nevron.UI.WinForm.Controls
 		internal ref ImageList m_Image { get { return ref m_ImageList; } }
 		internal ref ImageList l1Illl1II { get { return ref m_ImageList; } }
 		internal ref bool m_Selectable { get { return ref m_bSelectable; } }
-		internal ref bool l111IIIll { get { return ref m_bVisible; } }
+		internal ref bool l111IIIll { get { return ref m_bSelectable; } }
 
 		internal ref ShowArrowStyle m_eShowArrowStyle { get { return ref m_ShowArrowStyle; } }
 		internal ref ShowArrowStyle m_ShowArrow { get { return ref m_ShowArrowStyle; } }
