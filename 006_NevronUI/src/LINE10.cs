@@ -555,6 +555,8 @@ namespace Nevron.UI
 		
 			switch(m_TextRenderMode)
 			{
+				// Clipped text is measured and drawn as GDI text (see NUIItem).
+				case TextRenderMode.ClipText:
 				case TextRenderMode.Gdi:
 					m_GdiTextFormat = m_Item.GdiTextFormat;
 					size = NTextRenderer.MeasureText(

@@ -315,6 +315,19 @@ namespace Nevron.UI.WinForm.Controls.Tests
 				tip.SetTooltip(b);
 				Pump(300);
 				Assert.True(tip.Visible);
+				// On screen below the pointer, with its text (darker than its light background).
+				Control window = tip.m_ToolTip;
+				Assert.True(window.Top > Cursor.Position.Y);
+				Assert.True(OnScreen.Shows(window));
+				bool text = false;
+				using (Bitmap drawn = new Bitmap(window.Width, window.Height))
+				{
+					window.DrawToBitmap(drawn, window.ClientRectangle);
+					for (int x = 3; x < window.Width - 3; x++)
+						for (int y = 3; y < window.Height - 3; y++)
+							text |= drawn.GetPixel(x, y).GetBrightness() < 0.5f;
+				}
+				Assert.True(text);
 				tip.RemoveTooltip();
 				Assert.False(tip.Visible);
 			}

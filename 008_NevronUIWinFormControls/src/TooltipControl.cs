@@ -228,6 +228,9 @@ namespace Nevron.UI.WinForm.Controls
 			// 32 px cursor gives 24 px.
 			Rectangle screen = NUIManager.m_VirtualScreen;
 			Size cursorSize = Cursor.Current.Size;
+			// Mono gives its cursors no size; the system's cursor size stands in.
+			if(cursorSize.IsEmpty)
+				cursorSize = SystemInformation.CursorSize;
 			Point mousePosition = MousePosition;
 
 			int scy = 3 * (cursorSize.Height / 4);
