@@ -39,6 +39,29 @@ namespace Nevron.UI.WinForm.Controls.Tests
 		}
 	}
 
+	internal static class OnScreen
+	{
+		// Whether the screen shows, where the control is, mostly what the control itself draws
+		// (Mono draws no child controls into the bitmap).
+		internal static bool Shows(Control c)
+		{
+			Rectangle r = c.RectangleToScreen(c.ClientRectangle);
+			using (Bitmap drawn = new Bitmap(r.Width, r.Height))
+			using (Bitmap shown = new Bitmap(r.Width, r.Height))
+			{
+				c.DrawToBitmap(drawn, new Rectangle(Point.Empty, r.Size));
+				using (Graphics g = Graphics.FromImage(shown))
+					g.CopyFromScreen(r.Location, Point.Empty, r.Size);
+				int same = 0;
+				for (int x = 0; x < r.Width; x++)
+					for (int y = 0; y < r.Height; y++)
+						if (drawn.GetPixel(x, y) == shown.GetPixel(x, y))
+							same++;
+				return same > r.Width * r.Height * 8 / 10;
+			}
+		}
+	}
+
 	public class ControlsJobTests
 	{
 		static void Pump(int ms)
@@ -160,18 +183,27 @@ namespace Nevron.UI.WinForm.Controls.Tests
 				// Picking a swatch in the dropped pane ends the picker's loop.
 				bool open = false;
 				Timer timer = new Timer();
-				timer.Interval = 100;
+				timer.Interval = 300;
+				bool shown = false, fits = true;
 				timer.Tick += delegate
 				{
 					timer.Stop();
 					open = picker.LoopEntered;
-					((NColorPane)((NColorPaneGroup)picker.m_items[0]).m_Control).Color = Color.Red;
+					// The pane holds all its swatches, the menu the pane and its More Colors item.
+					NColorPane pane = (NColorPane)((NColorPaneGroup)picker.m_items[0]).m_Control;
+					shown = OnScreen.Shows(pane);
+					foreach (NCommand swatch in pane.m_Commands)
+						fits &= pane.ClientRectangle.Contains(swatch.m_State.m_Bounds);
+					fits &= picker.ClientRectangle.Contains(picker.m_items[1].m_State.m_Bounds);
+					pane.Color = Color.Red;
 				};
 				timer.Start();
 				picker.Show(new Point(100, 100));
 				timer.Dispose();
 
 				Assert.True(open);
+				Assert.True(shown);
+				Assert.True(fits);
 				Assert.False(picker.LoopEntered);
 				Assert.Equal(Color.Red.ToArgb(), picker.Color.ToArgb());
 				Assert.Equal(1, changes);
@@ -283,6 +315,19 @@ namespace Nevron.UI.WinForm.Controls.Tests
 				tip.SetTooltip(b);
 				Pump(300);
 				Assert.True(tip.Visible);
+				// On screen below the pointer, with its text (darker than its light background).
+				Control window = tip.m_ToolTip;
+				Assert.True(window.Top > Cursor.Position.Y);
+				Assert.True(OnScreen.Shows(window));
+				bool text = false;
+				using (Bitmap drawn = new Bitmap(window.Width, window.Height))
+				{
+					window.DrawToBitmap(drawn, window.ClientRectangle);
+					for (int x = 3; x < window.Width - 3; x++)
+						for (int y = 3; y < window.Height - 3; y++)
+							text |= drawn.GetPixel(x, y).GetBrightness() < 0.5f;
+				}
+				Assert.True(text);
 				tip.RemoveTooltip();
 				Assert.False(tip.Visible);
 			}
@@ -300,6 +345,7 @@ namespace Nevron.UI.WinForm.Controls.Tests
 				popup.Show();
 				Pump(1500);
 				Assert.True(shown);
+				Assert.True(OnScreen.Shows(popup.Window));
 			}
 		}
 
