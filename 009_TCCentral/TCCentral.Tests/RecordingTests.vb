@@ -191,13 +191,15 @@ Public Class RecordingTests
 
     'Chart tab Start: the dialog picks channel 1 with ambient, °C logging, 1 s, auto-save; one tick
     'later the Data Log and the chart hold two points and the file has the appended row; Stop
-    'rewrites the file in the layout Open Data File reads.
+    'rewrites the file in the layout Open Data File reads, with the delimiter of its type whatever
+    'the saved one (the setting's default is Tab), and it opens again.
     <Fact>
     Public Sub StartRecordingLogsRowsChartsAndAutoSaves()
         UiRunner.Run(Sub()
                          Dim dir As String = Nothing
                          Dim f = UiRunner.NewMainWindow(dir)
                          Dim file = Path.Combine(dir, "rec.csv")
+                         Global.My.MySettings.Default.DelimiterIndex = 1
                          UiRunner.Reading(f, 0, 212D, 68D)
                          UiRunner.OnDialog(Of dlgStartLog)(Sub(d)
                                                               d.lstChannel.SetItemChecked(0, True)
@@ -230,6 +232,16 @@ Public Class RecordingTests
                          Assert.Equal("Chart Properties", lines(0))
                          Assert.Contains("Interval:,1,Seconds", lines)
                          Assert.Contains("DataPoint,LogDate,LogTime,1-P °C,1-A °F", lines)
+                         f.ChangesMade = False
+                         Dim recorded = f.tblData.Rows.Count
+                         f.tblData.Rows.Clear()
+                         Dim shown As New List(Of String)
+                         Dim tm = UiRunner.OnMessage("OK", shown)
+                         UiRunner.OnFileDialog(Nothing, file, 1)
+                         UiRunner.Click(f, "mtsOpen")
+                         tm.Dispose()
+                         Assert.Empty(shown)
+                         Assert.Equal(recorded, f.tblData.Rows.Count)
                          f.Dispose()
                      End Sub)
     End Sub

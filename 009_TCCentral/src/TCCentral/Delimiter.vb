@@ -86,6 +86,17 @@ Public Class Delimiter
             Return _lookup(0)
         End If
     End Function
+    ''' <summary>
+    ''' The ID of the delimiter whose extension the file name has (.csv or .txt, in any case); any
+    ''' other name keeps the saved DelimiterIndex.
+    ''' </summary>
+    Public Shared Function IdOf(ByVal fileName As String) As Integer
+        For Each d As Delimiter In _lookup
+            If String.Equals(IO.Path.GetExtension(fileName), d.Extension, StringComparison.OrdinalIgnoreCase) Then Return d._id
+        Next
+        Return My.Settings.DelimiterIndex
+    End Function
+
     Public Shared Sub SetupFileDialog(ByVal fileDialog As FileDialog)
         fileDialog.Filter = Delimiter.FileDialogFilter
         fileDialog.DefaultExt = Delimiter.DefaultExtension

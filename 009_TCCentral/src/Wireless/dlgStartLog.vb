@@ -48,6 +48,8 @@ Public Class dlgStartLog
         AutoSave.Enabled = chkAutoSave.Checked
         AutoSave.Frequency = CInt(updnAutoSave.Value)
         frmMain.dataTextFile.FileName = txtFileName.Text
+        ' The delimiter follows the file's type, so that Open Data File reads the recording again.
+        My.Settings.DelimiterIndex = Delimiter.IdOf(txtFileName.Text)
         frmMain.dataTextFile.FileDelimiter = Delimiter.Lookup(My.Settings.DelimiterIndex)
         My.Settings.AutoSavePath = txtFileName.Text
         My.Settings.IntervalIndex = cboInterval.SelectedIndex
