@@ -86,6 +86,11 @@ Public Class HelpTests
                          UiRunner.OnMessage("OK", shown)
                          UiRunner.Click(f, "mtsPhone")
                          Assert.Contains("1-800-555-0100", shown.Single())
+                         For Each item In {"mtsUWTCManual", "mtsOnline"}
+                             UiRunner.OnMessage("OK", shown)
+                             UiRunner.Click(f, item)
+                         Next
+                         Assert.Equal(shown(1), shown(2))
                          f.Dispose()
                      End Sub)
     End Sub

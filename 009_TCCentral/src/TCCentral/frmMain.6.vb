@@ -11,7 +11,7 @@ Partial Public Class frmMain
 
     Private Sub mtsOnline_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mtsOnline.Click
         Try
-            Process.Start("iexplore.exe", "http://www.vendor.example/cservice/contactus.html")
+            System.Diagnostics.Process.Start("iexplore.exe", "http://www.vendor.example/cservice/contactus.html")
         Catch ex As Exception
             MsgBox(ex.Message)
         End Try
