@@ -26,11 +26,16 @@ Public Class HelpTests
 
     'Help > Check For Updates reads the feed at the address the settings give (here a feed served
     'on this machine): a newer last item offers the download; an empty title is no newer version.
+    'A new user's default address still holds after the settings were saved at exit and read again
+    'at the next start.
     <Theory>
-    <InlineData("99.1.2.3", "New version available: 99.1.2.3", True)>
-    <InlineData("", "This is the latest version.", False)>
-    Public Sub CheckForUpdatesReadsTheFeed(ByVal latest As String, ByVal status As String, ByVal offered As Boolean)
-        Dim port = New Random().Next(20000, 40000)
+    <InlineData("99.1.2.3", "New version available: 99.1.2.3", True, False)>
+    <InlineData("", "This is the latest version.", False, False)>
+    <InlineData("99.1.2.3", "New version available: 99.1.2.3", True, True)>
+    Public Sub CheckForUpdatesReadsTheFeed(ByVal latest As String, ByVal status As String, ByVal offered As Boolean, ByVal secondStart As Boolean)
+        Dim settings = Global.My.MySettings.Default
+        Dim saved As String = Nothing
+        Dim port = If(secondStart, New Uri(CStr(settings.Properties("UpdatesFeedUrl").DefaultValue)).Port, New Random().Next(20000, 40000))
         Dim listener As New HttpListener()
         listener.Prefixes.Add("http://localhost:" & port & "/")
         listener.Start()
@@ -52,8 +57,17 @@ Public Class HelpTests
         Try
             UiRunner.Run(Sub()
                              Dim dir As String = Nothing
+                             'none saved yet: a new user's settings
+                             If secondStart Then settings.Reload()
                              Dim f = UiRunner.NewMainWindow(dir)
-                             Global.My.MySettings.Default.UpdatesFeedUrl = "http://localhost:" & port & "/tc_central.xml"
+                             If secondStart Then
+                                 'saved at exit, read at the next start
+                                 settings.Save()
+                                 saved = SavedUserConfig()
+                                 settings.Reload()
+                             Else
+                                 settings.UpdatesFeedUrl = "http://localhost:" & port & "/tc_central.xml"
+                             End If
                              Dim seen As String = Nothing
                              Dim download As Boolean
                              UiRunner.OnDialog(Of UpdatesForm)(Sub(d)
@@ -72,6 +86,10 @@ Public Class HelpTests
                          End Sub)
         Finally
             listener.Close()
+            If saved IsNot Nothing Then
+                File.Delete(saved)
+                settings.Reload()
+            End If
         End Try
     End Sub
 
@@ -120,6 +138,12 @@ Public Class HelpTests
                          f.Dispose()
                      End Sub)
     End Sub
+
+    'The user.config the settings were last saved to (in the local application data folder).
+    Private Shared Function SavedUserConfig() As String
+        Dim local As New DirectoryInfo(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData))
+        Return local.GetFiles("user.config", SearchOption.AllDirectories).OrderBy(Function(x) x.LastWriteTimeUtc).Last().FullName
+    End Function
 
     Private Shared Function ConfiguratorProcesses() As List(Of Integer)
         Dim ids As New List(Of Integer)

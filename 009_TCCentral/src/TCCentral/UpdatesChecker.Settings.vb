@@ -16,5 +16,13 @@ Partial Friend NotInheritable Class MySettings
         End Set
     End Property
 
+    ''' <summary>
+    ''' Mono saves a setting that still holds its default as empty, and the next start would read
+    ''' that as the feed address: set to itself, the address is saved as it is.
+    ''' </summary>
+    Private Sub KeepUpdatesFeedUrl(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.SettingsSaving
+        UpdatesFeedUrl = UpdatesFeedUrl
+    End Sub
+
 End Class
 End Namespace
