@@ -246,6 +246,36 @@ Public Class RecordingTests
                      End Sub)
     End Sub
 
+    'Continuous recording past the number of points (100), with the Data Log never shown: the
+    'table keeps its window of points, the grid bound to it follows, and every tick runs through.
+    <Fact>
+    Public Sub ContinuousRecordingKeepsItsWindow()
+        UiRunner.Run(Sub()
+                         Dim dir As String = Nothing
+                         Dim f = UiRunner.NewMainWindow(dir)
+                         UiRunner.Reading(f, 0, 75D, 70D)
+                         UiRunner.OnDialog(Of dlgStartLog)(Sub(d)
+                                                              d.lstChannel.SetItemChecked(0, True)
+                                                              d.btnContinue.Checked = True
+                                                              d.cboDataPoints.SelectedIndex = 0
+                                                              d.txtFileName.Text = Path.Combine(dir, "rec.csv")
+                                                              d.OK_Button.PerformClick()
+                                                          End Sub)
+                         f.TabControl1.SelectedIndex = 4
+                         UiRunner.Click(f, "btnChartSS")
+                         UiRunner.Field(Of System.Windows.Forms.Timer)(f, "tmrRTChart").Interval = 20
+                         Dim sw = Diagnostics.Stopwatch.StartNew()
+                         While AutoSave.DataPointCount < 120 AndAlso sw.ElapsedMilliseconds < 15000
+                             UiRunner.Pump(100)
+                         End While
+                         f.StopDataLog(False)
+                         Assert.True(AutoSave.DataPointCount >= 120)
+                         Assert.Equal(101, f.tblData.Rows.Count)
+                         Assert.Equal(101, f.DataGridView1.Rows.Count)
+                         f.Dispose()
+                     End Sub)
+    End Sub
+
     'The ambient line is drawn in the ambient colour, not the process colour.
     <Fact>
     Public Sub AmbientSeriesTakesTheAmbientColour()

@@ -199,7 +199,10 @@ Partial Public Class frmMain
         Me.Text = "TC Central - Northwind Devices Ltd. [" & modPrint.HeaderFileName & "]"
         ChangesMade = True
 
-        ' The grid is bound only after the columns and the first row are in place.
+        ' The grid is bound only after the columns and the first row are in place. It was bound to
+        ' the same table at Load, and setting the same source again binds nothing: without this
+        ' columns, Mono's grid adds no rows and fails on the first row removed.
+        DataGridView1.DataSource = Nothing
         DataGridView1.DataSource = tblData
         UpdateLegends()
     End Sub
