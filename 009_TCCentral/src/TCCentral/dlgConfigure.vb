@@ -53,6 +53,12 @@ Public Class dlgConfigure
 
     Private Sub dlgConfigure_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
+        ' Mono draws no text in a right-aligned NumericUpDown: there they show left-aligned.
+        If Type.GetType("Mono.Runtime") IsNot Nothing Then
+            updnAddress.TextAlign = HorizontalAlignment.Left
+            updnDTO.TextAlign = HorizontalAlignment.Left
+        End If
+
         ' The designer limits are lifted before any value is loaded, because unit conversion can
         ' produce values outside them, and setting a NumericUpDown Value outside Minimum..Maximum
         ' throws.
