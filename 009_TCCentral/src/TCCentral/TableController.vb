@@ -12,9 +12,12 @@ Module TableController
             .AllowUserToDeleteRows = False
             .ReadOnly = True
             .DataSource = frmMain.tblData
-            ' Mono leaves a column's inherited style without the grid's font, which the data log
-            ' printout measures and draws with; each column gets it as its own.
-            AddHandler .ColumnAdded, Sub(s, e) e.Column.DefaultCellStyle.Font = frmMain.DataGridView1.Font
+            ' Mono leaves a column's inherited style without the grid's font and text colour, which
+            ' the data log printout measures and draws with; each column gets them as its own.
+            AddHandler .ColumnAdded, Sub(s, e)
+                                         e.Column.DefaultCellStyle.Font = frmMain.DataGridView1.Font
+                                         e.Column.DefaultCellStyle.ForeColor = frmMain.DataGridView1.DefaultCellStyle.ForeColor
+                                     End Sub
         End With
     End Sub
 

@@ -16,6 +16,8 @@ Module modPrint
     ''' </summary>
     Public Sub PrintPreview()
         frmMain.dlgPrintPreview.Document = PrintDoc
+        ' Mono's dialogs leave their controller on the document: each job sets its own.
+        PrintDoc.PrintController = New PreviewPrintController
         frmMain.dlgPrintPreview.WindowState = FormWindowState.Maximized
         Try
             frmMain.dlgPrintPreview.ShowDialog()
@@ -69,6 +71,7 @@ Module modPrint
                 pd.AllowSelection = True
         End Select
         pd.Document = PrintDoc
+        PrintDoc.PrintController = New StandardPrintController
         If pd.ShowDialog() = DialogResult.OK Then
             PrintDoc.Print()
         End If
@@ -99,6 +102,20 @@ Module modPrint
     ByVal e As System.Drawing.Printing.PrintPageEventArgs) _
     Handles PrintDoc.PrintPage
 
+        ' Mono's printer surface places text in points where lines take the page's 1/100 inch, and
+        ' drops text laid out in a rectangle: there the chart and data log pages are drawn as the
+        ' preview draws them, on a bitmap (300 dpi), and the bitmap is printed.
+        Dim printed As PrintPageEventArgs = e
+        Dim page As Bitmap = Nothing
+        If Type.GetType("Mono.Runtime") IsNot Nothing AndAlso Not PrintDoc.PrintController.IsPreview _
+            AndAlso frmMain.TabControl1.SelectedIndex >= 4 Then
+            Dim bounds As New Rectangle(0, 0, e.MarginBounds.Right + e.MarginBounds.Left, e.MarginBounds.Bottom + e.MarginBounds.Top)
+            page = New Bitmap(bounds.Width * 3, bounds.Height * 3)
+            page.SetResolution(100, 100)
+            Dim g As Graphics = Graphics.FromImage(page)
+            g.ScaleTransform(3, 3)
+            e = New PrintPageEventArgs(g, e.MarginBounds, bounds, e.PageSettings)
+        End If
 
         Select Case frmMain.TabControl1.SelectedIndex
             Case 0, 1, 2, 3
@@ -109,6 +126,12 @@ Module modPrint
                 pd_PrintDataLog(e)
         End Select
 
+        If page IsNot Nothing Then
+            e.Graphics.Dispose()
+            printed.Graphics.DrawImage(page, e.PageBounds)
+            printed.HasMorePages = e.HasMorePages
+            page.Dispose()
+        End If
     End Sub
 
     Private Sub pd_PrintChart(ByRef e As System.Drawing.Printing.PrintPageEventArgs)
@@ -160,7 +183,8 @@ Module modPrint
     End Sub
 
     ''' <summary>
-    ''' Captures the tab control's client area as the control draws it.
+    ''' Copies the pixels currently on screen over the tab control's client area. Anything covering
+    ''' it on screen is captured too.
     ''' </summary>
     Public Function GetFormImage() As Bitmap
         ' catpures and returns an image of the form
@@ -172,8 +196,10 @@ Module modPrint
         Dim frmImage As New Bitmap(frmMain.TabControl1.ClientSize.Width, frmMain.TabControl1.ClientSize.Height, frmGraphics)
         Dim bmGraphics As Graphics = Graphics.FromImage(frmImage)
 
-        ' gdi32 is not to be had everywhere: the tab control paints itself into the bitmap instead.
-        frmMain.TabControl1.DrawToBitmap(frmImage, New Rectangle(0, 0, frmImage.Width, frmImage.Height))
+        ' The screen copy of the client area that BitBlt made, in its managed form (gdi32 is not to
+        ' be had everywhere), once what lay over it (the menu just closed) is painted over.
+        Application.DoEvents()
+        bmGraphics.CopyFromScreen(frmMain.TabControl1.PointToScreen(Point.Empty), Point.Empty, frmImage.Size)
         Return frmImage
     End Function
 
