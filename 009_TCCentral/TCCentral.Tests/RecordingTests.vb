@@ -191,13 +191,15 @@ Public Class RecordingTests
 
     'Chart tab Start: the dialog picks channel 1 with ambient, °C logging, 1 s, auto-save; one tick
     'later the Data Log and the chart hold two points and the file has the appended row; Stop
-    'rewrites the file in the layout Open Data File reads.
+    'rewrites the file in the layout Open Data File reads, with the delimiter of its type whatever
+    'the saved one (the setting's default is Tab), and it opens again.
     <Fact>
     Public Sub StartRecordingLogsRowsChartsAndAutoSaves()
         UiRunner.Run(Sub()
                          Dim dir As String = Nothing
                          Dim f = UiRunner.NewMainWindow(dir)
                          Dim file = Path.Combine(dir, "rec.csv")
+                         Global.My.MySettings.Default.DelimiterIndex = 1
                          UiRunner.Reading(f, 0, 212D, 68D)
                          UiRunner.OnDialog(Of dlgStartLog)(Sub(d)
                                                               d.lstChannel.SetItemChecked(0, True)
@@ -230,6 +232,46 @@ Public Class RecordingTests
                          Assert.Equal("Chart Properties", lines(0))
                          Assert.Contains("Interval:,1,Seconds", lines)
                          Assert.Contains("DataPoint,LogDate,LogTime,1-P °C,1-A °F", lines)
+                         f.ChangesMade = False
+                         Dim recorded = f.tblData.Rows.Count
+                         f.tblData.Rows.Clear()
+                         Dim shown As New List(Of String)
+                         Dim tm = UiRunner.OnMessage("OK", shown)
+                         UiRunner.OnFileDialog(Nothing, file, 1)
+                         UiRunner.Click(f, "mtsOpen")
+                         tm.Dispose()
+                         Assert.Empty(shown)
+                         Assert.Equal(recorded, f.tblData.Rows.Count)
+                         f.Dispose()
+                     End Sub)
+    End Sub
+
+    'Continuous recording past the number of points (100), with the Data Log never shown: the
+    'table keeps its window of points, the grid bound to it follows, and every tick runs through.
+    <Fact>
+    Public Sub ContinuousRecordingKeepsItsWindow()
+        UiRunner.Run(Sub()
+                         Dim dir As String = Nothing
+                         Dim f = UiRunner.NewMainWindow(dir)
+                         UiRunner.Reading(f, 0, 75D, 70D)
+                         UiRunner.OnDialog(Of dlgStartLog)(Sub(d)
+                                                              d.lstChannel.SetItemChecked(0, True)
+                                                              d.btnContinue.Checked = True
+                                                              d.cboDataPoints.SelectedIndex = 0
+                                                              d.txtFileName.Text = Path.Combine(dir, "rec.csv")
+                                                              d.OK_Button.PerformClick()
+                                                          End Sub)
+                         f.TabControl1.SelectedIndex = 4
+                         UiRunner.Click(f, "btnChartSS")
+                         UiRunner.Field(Of System.Windows.Forms.Timer)(f, "tmrRTChart").Interval = 20
+                         Dim sw = Diagnostics.Stopwatch.StartNew()
+                         While AutoSave.DataPointCount < 120 AndAlso sw.ElapsedMilliseconds < 15000
+                             UiRunner.Pump(100)
+                         End While
+                         f.StopDataLog(False)
+                         Assert.True(AutoSave.DataPointCount >= 120)
+                         Assert.Equal(101, f.tblData.Rows.Count)
+                         Assert.Equal(101, f.DataGridView1.Rows.Count)
                          f.Dispose()
                      End Sub)
     End Sub
