@@ -555,8 +555,6 @@ namespace Nevron.UI
 		
 			switch(m_TextRenderMode)
 			{
-				// Clipped text is measured and drawn as GDI text (see NUIItem).
-				case TextRenderMode.ClipText:
 				case TextRenderMode.Gdi:
 					m_GdiTextFormat = m_Item.GdiTextFormat;
 					size = NTextRenderer.MeasureText(
@@ -581,6 +579,7 @@ namespace Nevron.UI
 						stringFormat));
 					break;
 				case TextRenderMode.NevronDevice:
+				case TextRenderMode.ClipText:
 				case TextRenderMode.Present:
 					NGraphicsDevice device = NGdiCache.Device;
 					// The shared device is attached only for this one measurement and detached

@@ -1693,7 +1693,6 @@ namespace Nevron.UI
 			System.Drawing.Color foreColor = this.ForeColor;
 			switch (this.TextRenderMode)
 			{
-				case TextRenderMode.ClipText:
 				case TextRenderMode.Gdi:
 				{
 					int dwTextFormatFlags = m_RenderCache.GdiTextFormat.FormatMask;
@@ -1710,6 +1709,7 @@ namespace Nevron.UI
 					return;
 				}
 				case TextRenderMode.NevronDevice:
+				case TextRenderMode.ClipText:
 				case TextRenderMode.Present:
 				{
 					Nevron.GraphicsCore.Text.NStyle style = GetTextStyle();
@@ -1882,7 +1882,6 @@ namespace Nevron.UI
 
 			switch (this.TextRenderMode)
 			{
-				case TextRenderMode.ClipText:
 				case TextRenderMode.Gdi:
 				{
 					retSize = Nevron.UI.NTextRenderer.MeasureText(g, bounds, strText, Font, GdiTextFormat.FormatMask);
@@ -1901,6 +1900,7 @@ namespace Nevron.UI
 					break;
 				}
 				case TextRenderMode.NevronDevice:
+				case TextRenderMode.ClipText:
 				case TextRenderMode.Present:
 				{
 					var device = Nevron.UI.NGdiCache.Device;

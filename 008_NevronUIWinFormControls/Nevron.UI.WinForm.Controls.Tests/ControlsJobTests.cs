@@ -334,6 +334,32 @@ namespace Nevron.UI.WinForm.Controls.Tests
 		}
 
 		[Fact]
+		public void TooltipHeadingReadsItsMarkup()
+		{
+			// A command's heading comes as "<b>Zoom</b>": measured and drawn as the text "Zoom".
+			using (new ModalCloser())
+			using (NTooltip marked = new NTooltip(), plain = new NTooltip())
+			{
+				marked.Heading.Text = "<b>Zoom</b>";
+				plain.Heading.Text = "Zoom";
+				Assert.Equal(plain.m_ToolTip.Measure(), marked.m_ToolTip.Measure());
+				Bitmap[] drawn = new Bitmap[2];
+				int i = 0;
+				foreach (NTooltip tip in new NTooltip[] { marked, plain })
+				{
+					TooltipControl window = tip.m_ToolTip;
+					window.Size = new Size(120, 30);
+					window.LayoutItems();
+					drawn[i] = new Bitmap(120, 30);
+					window.DrawToBitmap(drawn[i++], window.ClientRectangle);
+				}
+				for (int x = 0; x < 120; x++)
+					for (int y = 0; y < 30; y++)
+						Assert.Equal(drawn[1].GetPixel(x, y), drawn[0].GetPixel(x, y));
+			}
+		}
+
+		[Fact]
 		public void PopupNotifyShows()
 		{
 			using (new ModalCloser())

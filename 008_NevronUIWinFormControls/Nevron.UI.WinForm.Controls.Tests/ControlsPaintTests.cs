@@ -163,6 +163,62 @@ namespace Nevron.UI.WinForm.Controls.Tests
 			}
 		}
 
+		// Which way the dark triangle in area points: to the side of its narrower end column.
+		static Direction Pointing(Bitmap bmp, Rectangle area)
+		{
+			Rectangle ink = Ink(bmp, area, Dark);
+			Func<int, int> column = x => Ink(bmp, new Rectangle(x, ink.Top, 1, ink.Height), Dark).Height;
+			return column(ink.Left) < column(ink.Right - 1) ? Direction.Left : Direction.Right;
+		}
+
+		[Fact]
+		public void ArrowsPointTheirOwnWay()
+		{
+			using (new ModalCloser())
+			using (Form form = FormAwayFromThePointer())
+			using (NHScrollBar bar = new NHScrollBar())
+			{
+				bar.Bounds = new Rectangle(0, 0, 150, 17);
+				form.Controls.Add(bar);
+				form.Show();
+				Application.DoEvents();
+				using (Bitmap bmp = Shot(bar))
+				{
+					Assert.Equal(Direction.Left, Pointing(bmp, new Rectangle(2, 2, 13, 13)));
+					Assert.Equal(Direction.Right, Pointing(bmp, new Rectangle(135, 2, 13, 13)));
+				}
+			}
+			// The outlined and filled arrows, as a submenu's arrow is drawn.
+			using (Bitmap bmp = new Bitmap(40, 20))
+			using (Graphics g = Graphics.FromImage(bmp))
+			{
+				g.Clear(Color.White);
+				NUIRenderer.DrawArrow(g, new Rectangle(2, 2, 6, 12), Direction.Left, Color.Black, false);
+				NUIRenderer.DrawArrow(g, new Rectangle(22, 2, 6, 12), Direction.Right, Color.Black, true);
+				Assert.Equal(Direction.Left, Pointing(bmp, new Rectangle(0, 0, 20, 20)));
+				Assert.Equal(Direction.Right, Pointing(bmp, new Rectangle(20, 0, 20, 20)));
+			}
+		}
+
+		[Fact]
+		public void OptionButtonCaptionLeavesItsSeparatorRoom()
+		{
+			using (new ModalCloser())
+			using (Form form = FormAwayFromThePointer())
+			using (NOptionButton button = new NOptionButton())
+			{
+				button.Bounds = new Rectangle(0, 0, 100, 30);
+				button.Text = "Options";
+				button.TextAlign = ContentAlignment.MiddleRight;
+				form.Controls.Add(button);
+				form.Show();
+				Application.DoEvents();
+				// The separator is drawn 3 px left of the arrow; the caption, laid out at the right of
+				// the face, ends where it begins.
+				Assert.Equal(button.ArrowRect.Left - 3, button.m_Info.GetTextRect().Right);
+			}
+		}
+
 		[Fact]
 		public void TrackBarKeepsItsLengthAndDrawsItsShaftAndTheThumbWhereTheValueIs()
 		{

@@ -437,7 +437,7 @@ namespace Nevron.UI.WinForm.Controls
 	#region NPanelBarButtonInfo
 	/// <summary>
 	/// The button info of an NOptionButton: the face it lays out its image and text in leaves out
-	/// the drop-down arrow on the right.
+	/// the drop-down arrow on the right and the separator NOptionButton draws 3 px left of it.
 	/// </summary>
 	internal class NOptionButtonInfo : NButtonDefaultInfo
 	{
@@ -450,7 +450,7 @@ namespace Nevron.UI.WinForm.Controls
 			Rectangle r = base.GetPaintRect();
 			NOptionButton button = (NOptionButton)m_Parent;
 			if (button.m_bShowArrow)
-				r.Width = Math.Max(0, button.GetArrowRect().Left - r.Left);
+				r.Width = Math.Max(0, button.GetArrowRect().Left - 3 - r.Left);
 			return r;
 		}
 	}

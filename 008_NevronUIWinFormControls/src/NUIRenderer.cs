@@ -462,14 +462,14 @@ namespace Nevron.UI.WinForm.Controls
 					pts[2] = new Point(bounds.Left + bounds.Width/2 , bounds.Top - 1);
 					break;
 				}
-				case Direction.Left:
+				case Direction.Right:
 				{
 					pts[0] = new Point(bounds.Left, bounds.Top);
 					pts[1] = new Point(bounds.Left, bounds.Bottom);
 					pts[2] = new Point(bounds.Right, bounds.Top + bounds.Height/2);
 					break;
 				}
-				case Direction.Right:
+				case Direction.Left:
 				{
 					pts[0] = new Point(bounds.Left, bounds.Top + bounds.Height/2);
 					pts[1] = new Point(bounds.Right, bounds.Bottom);
@@ -533,7 +533,7 @@ namespace Nevron.UI.WinForm.Controls
 					pts[2] = new Point(bounds.Left + bounds.Width/2 + widthMod , bounds.Top);
 					break;
 				}
-				case Direction.Left:
+				case Direction.Right:
 				{
 					if (filled)
 					{
@@ -546,7 +546,7 @@ namespace Nevron.UI.WinForm.Controls
 					pts[2] = new Point(bounds.Right, bounds.Top + bounds.Height/2 + heightMod);
 					break;
 				}
-				case Direction.Right:
+				case Direction.Left:
 				{
 					if (filled)
 					{
