@@ -133,6 +133,46 @@ namespace Nevron.UI.WinForm.Controls.Tests
 			}
 		}
 
+		// Waits at most ms for the screen to show what each control draws; those that it doesn't.
+		static Control[] NotShown(Control[] controls, int ms)
+		{
+			DateTime end = DateTime.Now.AddMilliseconds(ms);
+			while (!Array.TrueForAll(controls, OnScreen.Shows) && DateTime.Now < end)
+			{
+				Application.DoEvents();
+				Thread.Sleep(10);
+			}
+			return Array.FindAll(controls, c => !OnScreen.Shows(c));
+		}
+
+		[Fact]
+		public void ButtonsAndPanelRepaintOnceAWindowOverThemCloses()
+		{
+			using (new ModalCloser())
+			using (Form form = FormAwayFromThePointer())
+			using (Form over = new Form())
+			{
+				Control[] controls = { new NButton(), new NOptionButton(), new NUIPanel() };
+				for (int i = 0; i < controls.Length; i++)
+				{
+					controls[i].Bounds = new Rectangle(10, 10 + 50 * i, 150, 40);
+					controls[i].Text = "Text";
+				}
+				form.Controls.AddRange(controls);
+				form.Show();
+				Assert.Empty(NotShown(controls, 3000));
+
+				over.FormBorderStyle = FormBorderStyle.None;
+				over.StartPosition = FormStartPosition.Manual;
+				over.BackColor = Color.Magenta;
+				over.Bounds = form.RectangleToScreen(form.ClientRectangle);
+				over.Show();
+				Assert.Empty(NotShown(new Control[] { over }, 3000));
+				over.Close();
+				Assert.Empty(NotShown(controls, 3000));
+			}
+		}
+
 		[Fact]
 		public void LabelsOfRichTextLabelEntryBoxAndGrouperShowTheirText()
 		{

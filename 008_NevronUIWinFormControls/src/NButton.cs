@@ -324,9 +324,12 @@ namespace Nevron.UI.WinForm.Controls
 					controlBorder.AdjustNonClientArea(ref m);
 					break;
 				case NUser32.WM_NCPAINT:
-					// The border paints the nonclient area itself; the default nonclient painting
-					// is skipped because base is not called.
+					// The border paints the nonclient area itself; base sees the message only under
+					// Mono, whose window keeps a nonclient expose pending (and queues no further
+					// paint) until its own handling sees it.
 					controlBorder.PaintWindowBorder(this, this.Palette, m);
+					if(Type.GetType("Mono.Runtime") != null)
+						base.WndProc(ref m);
 					break;
 				case NUser32.WM_SHOWWINDOW:
 					// show after load
