@@ -747,7 +747,8 @@ namespace Nevron.UI.WinForm.Controls
 				case WM_NCPAINT:
 					// The non-client area is painted entirely by the border and the host; base
 					// sees WM_NCPAINT only under Mono, whose window keeps a non-client expose
-					// pending (and queues no further paint) until its own handling sees it.
+					// pending (and queues no further paint, nor the host's invalidation) until its
+					// own handling sees it.
 					m_UIHost.m_Border.PaintWindowBorder((Control)this, this.Palette, m);
 					if(Type.GetType("Mono.Runtime") != null)
 						base.WndProc(ref m);
