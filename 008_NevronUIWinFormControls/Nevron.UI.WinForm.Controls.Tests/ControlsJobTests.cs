@@ -350,6 +350,30 @@ namespace Nevron.UI.WinForm.Controls.Tests
 		}
 
 		[Fact]
+		public void PopupNotifyStaysWhileHoveredAndClosesOnceLeft()
+		{
+			using (new ModalCloser())
+			using (NPopupNotify popup = new NPopupNotify())
+			{
+				bool closed = false;
+				popup.Closed += delegate { closed = true; };
+				popup.Animation = PopupAnimation.None;
+				popup.VisibleSpan = 200;
+				popup.Content.Text = "Hover";
+				Cursor.Position = Point.Empty;
+				popup.Show();
+				Rectangle bounds = popup.Window.Bounds;
+				Cursor.Position = new Point(bounds.X + bounds.Width / 2, bounds.Y + bounds.Height / 2);
+				Pump(800);
+				Assert.False(closed);
+				Assert.True(popup.Window.Visible);
+				Cursor.Position = Point.Empty;
+				Pump(800);
+				Assert.True(closed);
+			}
+		}
+
+		[Fact]
 		public void ApplyPaletteRestylesTheControlsOfAForm()
 		{
 			using (new ModalCloser())

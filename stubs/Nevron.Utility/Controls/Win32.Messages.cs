@@ -280,14 +280,23 @@ namespace Nevron.Utility
 		/// <summary>
 		/// A control counts as visible from the start, so a window without a parent control whose
 		/// style leaves out WS_VISIBLE (a popup) would stay off screen: it is hidden first, so that
-		/// showing it puts it on screen.
+		/// showing it puts it on screen. The pop-ups on screen are kept, the last shown last, for
+		/// WindowFromPoint.
 		/// </summary>
 		static void SetVisible(Control c, bool visible)
 		{
 			if (visible && c.Visible && c.Parent == null && !(c is Form))
 				c.Visible = false;
 			c.Visible = visible;
+			if (c.Parent == null && !(c is Form))
+			{
+				s_PopUps.Remove(c);
+				if (visible)
+					s_PopUps.Add(c);
+			}
 		}
+
+		static readonly System.Collections.ArrayList s_PopUps = new System.Collections.ArrayList();
 
 		public static bool IsWindowVisible(IntPtr hwnd)
 		{

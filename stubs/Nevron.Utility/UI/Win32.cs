@@ -284,10 +284,15 @@ namespace Nevron.Utility
 			return false;
 		}
 
-		/// <summary>The system region of a window's device context: there is no window DC here, so it stays empty.</summary>
+		/// <summary>The system region of a device context, in screen coordinates. There are no window DCs here: GetDC
+		/// and GetWindowDC hand out the zero DC, the screen's, whose region is the whole screen (which window shows
+		/// at a point, WindowFromPoint tells). A Graphics' DC has no system region.</summary>
 		public static int GetRandomRgn(IntPtr hdc, IntPtr region, int which)
 		{
-			return 0;
+			if (hdc != IntPtr.Zero || NWin32.Lookup(region) == null)
+				return 0;
+			NWin32.Replace(region, SystemInformation.VirtualScreen);
+			return 1;
 		}
 
 		public static bool PointInRegion(IntPtr region, Point pt)
@@ -454,14 +459,19 @@ namespace Nevron.Utility
 			return IntPtr.Zero;
 		}
 
+		/// <summary>The window under the point: of the pop-ups shown here (ShowWindow, AnimateWindow; the last on top) and
+		/// the open forms, the first visible one there, then its child there, as deep as they go.</summary>
 		public static IntPtr WindowFromPoint(NWin32.POINT pt)
 		{
 			Point p = new Point(pt.x, pt.y);
-			foreach (Form form in Application.OpenForms)
+			ArrayList windows = new ArrayList(s_PopUps);
+			windows.Reverse();
+			windows.AddRange(Application.OpenForms);
+			foreach (Control window in windows)
 			{
-				if (!form.Visible || !form.Bounds.Contains(p))
+				if (!window.IsHandleCreated || !window.Visible || !window.Bounds.Contains(p))
 					continue;
-				Control c = form;
+				Control c = window;
 				while (true)
 				{
 					Control child = c.GetChildAtPoint(c.PointToClient(p), GetChildAtPointSkip.Invisible);
