@@ -169,6 +169,59 @@ namespace Nevron.UI.WinForm.Controls.Tests
 			}
 		}
 
+		// Issue 22 item 8.
+		[Fact]
+		public void MaximizedChildPutsItsSystemCommandsOnTheMenuBarAndRestoreTakesThemBack()
+		{
+			using (new ModalCloser())
+			using (Form form = new Form())
+			{
+				form.Text = "App";
+				NMdiChildHost host = ShowMdiHost(form);
+				NCommandBarsManager manager = new NCommandBarsManager(form);
+				NMenuBar menu = new NMenuBar(manager);
+				menu.Commands.Add(Command("&File"));
+				manager.Toolbars.Add(menu);
+				Pump(50);
+				NMdiChild child = host.ActiveChild;
+				Rectangle bounds = child.Bounds;
+
+				// The child's caption goes to the frame, its icon and buttons to the menu bar,
+				// where each is drawn; the child keeps no caption of its own.
+				child.WindowState = FormWindowState.Maximized;
+				Pump(50);
+				System.Collections.ArrayList mdi = menu.Commands.GetCommands(CommandMeaning.Mdi, false);
+				Assert.Equal(4, mdi.Count);
+				Assert.Equal("App - [Doc3]", form.Text);
+				Assert.Equal(child.Size, child.ClientSize);
+				using (Bitmap bar = new Bitmap(menu.Width, menu.Height))
+				{
+					menu.DrawToBitmap(bar, menu.ClientRectangle);
+					Color back = bar.GetPixel(0, 0);
+					foreach (NSystemCommand command in mdi.GetRange(1, 3))
+					{
+						Rectangle r = command.m_State.m_Bounds;
+						Assert.True(menu.ClientRectangle.Contains(r) && r.Width > 0, r.ToString());
+						Assert.Contains(Enumerable.Range(r.Left, r.Width), x => Enumerable.Range(r.Top, r.Height).Any(y => bar.GetPixel(x, y) != back));
+					}
+				}
+
+				// The bar's restore command gives the child its bounds and the bar its own menu.
+				((NCommand)mdi[2]).PerformClick();
+				Pump(50);
+				Assert.Empty(menu.Commands.GetCommands(CommandMeaning.Mdi, false));
+				Assert.Equal("App", form.Text);
+				Assert.Equal(bounds, child.Bounds);
+
+				// Its close command, too, gives the bar its own menu back.
+				child.WindowState = FormWindowState.Maximized;
+				((NCommand)menu.Commands.GetCommands(CommandMeaning.Mdi, false)[3]).PerformClick();
+				Pump(50);
+				Assert.Empty(menu.Commands.GetCommands(CommandMeaning.Mdi, false));
+				Assert.Equal("App", form.Text);
+			}
+		}
+
 		[Fact]
 		public void ExpanderCollapsesToItsHeaderAndExpandsBackInAnExplorerBar()
 		{

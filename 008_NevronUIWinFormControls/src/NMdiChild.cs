@@ -87,15 +87,18 @@ namespace Nevron.UI.WinForm.Controls
 			WindowState = m_State;
 			Dock = DockStyle.Fill;
 			BringToFront();
+			SetMdiMenu(m_Document);
 		}
 
 		internal void OnMinimized()
 		{
 			if (m_State == FormWindowState.Normal)
 				m_RestoreBounds = Bounds;
+			else if (m_State == FormWindowState.Maximized)
+				SetMdiMenu(null);
+			Dock = DockStyle.None;
 			m_State = FormWindowState.Minimized;
 			WindowState = m_State;
-			Dock = DockStyle.None;
 			int height = SystemInformation.CaptionHeight + 2 * SystemInformation.FrameBorderSize.Height;
 			int top = Parent != null ? Parent.ClientSize.Height - height : Top;
 			Bounds = new Rectangle(0, top, SystemInformation.MinimizedWindowSize.Width, height);
@@ -105,10 +108,27 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			if (m_State == FormWindowState.Normal)
 				return;
+			if (m_State == FormWindowState.Maximized)
+				SetMdiMenu(null);
+			// Undocked first, so that the bounds WinForms gives the new WindowState are not laid
+			// out again by the dock (which left a restored child as large as the client area).
+			Dock = DockStyle.None;
 			m_State = FormWindowState.Normal;
 			WindowState = m_State;
-			Dock = DockStyle.None;
 			Bounds = m_RestoreBounds;
+		}
+
+		/// <summary>
+		/// Hands the document of a maximized child to the client area's MDI menu target (its
+		/// system commands and caption), or null to give the target its own menu back.
+		/// </summary>
+		void SetMdiMenu(NUIDocument doc)
+		{
+			if (m_MdiClient == null)
+				return;
+			m_MdiClient.UpdateMenuTarget();
+			if (m_MdiClient.m_MenuTarget != null)
+				m_MdiClient.m_MenuTarget.SetMenu(doc);
 		}
 
 		/// <summary>
@@ -126,6 +146,17 @@ namespace Nevron.UI.WinForm.Controls
 				OnMinimized();
 			else
 				OnRestored();
+		}
+
+		/// <summary>
+		/// A maximized child has no frame or caption of its own, as in Windows' MDI: its caption
+		/// and buttons are on the frame and its menu target.
+		/// </summary>
+		protected override void WndProc(ref Message m)
+		{
+			if (m.Msg == WM_NCCALCSIZE && m_State == FormWindowState.Maximized)
+				return;
+			base.WndProc(ref m);
 		}
 
 		internal void Restore()
@@ -146,9 +177,12 @@ namespace Nevron.UI.WinForm.Controls
 			base.OnFormClosed(e);
 		}
 
-		/// <summary>Leaves the client area's children and gives the document back.</summary>
+		/// <summary>Leaves the client area's children and gives the document back (and a maximized
+		/// child the menu target its own menu).</summary>
 		void Leave()
 		{
+			if (m_State == FormWindowState.Maximized)
+				SetMdiMenu(null);
 			if (m_MdiClient != null)
 				m_MdiClient.m_arrChildren.Remove(this);
 			NUIDocument doc = m_Document;
@@ -169,6 +203,7 @@ namespace Nevron.UI.WinForm.Controls
 
 		#endregion
 
+		const int WM_NCCALCSIZE = 0x0083;
 		internal NMdiClientArea m_MdiClient;
 		internal NUIDocument m_Document;
 		internal FormWindowState m_State;

@@ -1,3 +1,5 @@
+using System.Drawing;
+using System.Windows.Forms;
 using Nevron.UI;
 
 namespace Nevron.UI.WinForm.Controls
@@ -16,7 +18,8 @@ namespace Nevron.UI.WinForm.Controls
 
 	/// <summary>
 	/// An MDI system command of the menu bar; a click minimizes, restores or closes the window
-	/// of the current document.
+	/// of the current document. As an MDI command it measures and paints itself: an image
+	/// command of the bar showing the document window's icon or its caption glyph.
 	/// </summary>
 	internal class NSystemCommand : NCommand
 	{
@@ -24,6 +27,29 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			m_Meaning = CommandMeaning.Mdi;
 			m_Properties.m_CommonImage = glyph;
+			m_State.m_CurrStyle = CommandStyle.Image;
+		}
+
+		protected internal override void OnMeasure(MeasureCommandEventArgs args)
+		{
+			m_Parent.MeasureCommand(args);
+		}
+
+		protected internal override void OnPaint(Graphics g)
+		{
+			NCommandRenderer renderer = m_Parent.m_Renderer;
+			renderer.DrawCommandBackground(this, g);
+			renderer.DrawCommandBorder(this, g);
+			Rectangle bounds = m_State.m_Bounds;
+			NMdiChild child = m_Document == null ? null : m_Document.m_Host as NMdiChild;
+			if (m_Properties.m_CommonImage == CommonGlyphs.None)
+			{
+				if (child != null && child.Icon != null)
+					g.DrawIcon(child.Icon, NLayoutHelper.CenterRect(bounds, SystemInformation.SmallIconSize));
+				return;
+			}
+			// The caption glyph as the renderer draws one (9x9, in the text colour).
+			NGlyphRenderer.DrawGlyph(g, NLayoutHelper.CenterRect(bounds, new Size(9, 9)), m_Properties.m_CommonImage, renderer.m_Palette.m_ColorTable.m_ControlText.Color, false);
 		}
 
 		protected override void OnClick()
