@@ -28,6 +28,29 @@ Public Class ConfigureTests
                      End Sub)
     End Sub
 
+    'A process offset typed with one key and then the process units changed: the offset is
+    'converted from what was typed (9 °F is 5 °C) and OK keeps it (in °F, the device's units).
+    <Fact>
+    Public Sub TypedOffsetFollowsAUnitsChange()
+        UiRunner.Run(Sub()
+                         Dim dir As String = Nothing
+                         Dim f = UiRunner.NewMainWindow(dir)
+                         UiRunner.Reading(f, 0, 75D, 70D)
+                         Dim shown As Decimal
+                         UiRunner.OnDialog(Of dlgConfigure)(Sub(d)
+                                                               d.updnProcOffset.Controls.OfType(Of TextBox).Single().Text = "9"
+                                                               d.cboProcessUnits.SelectedItem = Wireless.Units.Celsius
+                                                               GetType(ComboBox).GetMethod("OnSelectionChangeCommitted", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(d.cboProcessUnits, {EventArgs.Empty})
+                                                               shown = d.updnProcOffset.Value
+                                                               d.OK_Button.PerformClick()
+                                                           End Sub)
+                         UiRunner.Field(Of Button)(f.tcc(0), "btnConfigure").PerformClick()
+                         Assert.Equal(5D, shown)
+                         Assert.Equal(9D, TD(0).Offset.ProcValue)
+                         f.Dispose()
+                     End Sub)
+    End Sub
+
     'For a process input the UWPC dialog turns source and scale into slope and offset, which the
     'tile then uses; the IR dialog sets the channel's unit conversion.
     <Fact>

@@ -93,24 +93,48 @@ Public Class HelpTests
         End Try
     End Sub
 
-    'Help > Technical Support > Phone shows the support numbers; the online items go to the
-    'browser the code names, and a failure to start it is shown as a message.
+    'Help > Technical Support > Phone shows the support numbers; both Online Manual items and
+    'Technical Support > Online hand their own address to the browser, here the stand-in
+    '(stubs/browser) put on PATH, which writes it to its log; no message shows.
     <Fact>
     Public Sub SupportItemsAnswer()
-        UiRunner.Run(Sub()
-                         Dim dir As String = Nothing
-                         Dim f = UiRunner.NewMainWindow(dir)
-                         Dim shown As New List(Of String)
-                         UiRunner.OnMessage("OK", shown)
-                         UiRunner.Click(f, "mtsPhone")
-                         Assert.Contains("1-800-555-0100", shown.Single())
-                         For Each item In {"mtsUWTCManual", "mtsOnline"}
+        Dim root As String = AppDomain.CurrentDomain.BaseDirectory
+        While Not Directory.Exists(Path.Combine(root, "stubs/browser"))
+            root = Path.GetDirectoryName(root.TrimEnd("/"c))
+        End While
+        Dim oldPath = Environment.GetEnvironmentVariable("PATH")
+        Dim log = Path.GetTempFileName()
+        Environment.SetEnvironmentVariable("PATH", Path.Combine(root, "stubs/browser") & ":" & oldPath)
+        Environment.SetEnvironmentVariable("BROWSER_LOG", log)
+        Try
+            UiRunner.Run(Sub()
+                             Dim dir As String = Nothing
+                             Dim f = UiRunner.NewMainWindow(dir)
+                             Dim shown As New List(Of String)
                              UiRunner.OnMessage("OK", shown)
-                             UiRunner.Click(f, item)
-                         Next
-                         Assert.Equal(shown(1), shown(2))
-                         f.Dispose()
-                     End Sub)
+                             UiRunner.Click(f, "mtsPhone")
+                             Dim items = {"mtsUWTCManual", "mtsMWTCManual", "mtsOnline"}
+                             For i = 0 To items.Length - 1
+                                 Dim tm = UiRunner.OnMessage("OK", shown)
+                                 UiRunner.Click(f, items(i))
+                                 tm.Dispose()
+                                 'the stand-in runs beside the program: its line comes a little later
+                                 Dim sw = Diagnostics.Stopwatch.StartNew()
+                                 While File.ReadAllLines(log).Length <= i AndAlso sw.ElapsedMilliseconds < 5000
+                                     Thread.Sleep(20)
+                                 End While
+                             Next
+                             Assert.Contains("1-800-555-0100", shown.Single())
+                             Assert.Equal({"http://www.instruments-vendor.example/manuals/manualpdf/M4432.pdf",
+                                           "http://www.instruments-vendor.example/manuals/manualpdf/M4721.pdf",
+                                           "http://www.vendor.example/cservice/contactus.html"}, File.ReadAllLines(log))
+                             f.Dispose()
+                         End Sub)
+        Finally
+            Environment.SetEnvironmentVariable("PATH", oldPath)
+            Environment.SetEnvironmentVariable("BROWSER_LOG", Nothing)
+            File.Delete(log)
+        End Try
     End Sub
 
     'Tools > Configure End Device starts the configurator program found beside the program.

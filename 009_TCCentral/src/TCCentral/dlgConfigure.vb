@@ -340,7 +340,12 @@ Public Class dlgConfigure
 
 
 
+    ''' <summary>
+    ''' The box first parses the number typed into it (its protected ValidateEditText): Mono's box
+    ''' misses a one-key number typed after it set its own text, and its Value would still be the old one.
+    ''' </summary>
     Private Sub ConvertProcOffsetUI(ByVal device As Wireless.IDevice, ByVal fromUnits As Units, ByVal toUnits As Units)
+        GetType(NumericUpDown).GetMethod("ValidateEditText", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(updnProcOffset, Nothing)
         updnProcOffset.Value = device.ConvertProcessOffset(updnProcOffset.Value, fromUnits, toUnits)
     End Sub
 
