@@ -29,7 +29,8 @@ Public Class ConfigureTests
     End Sub
 
     'A process offset typed with one key and then the process units changed: the offset is
-    'converted from what was typed (9 °F is 5 °C) and OK keeps it (in °F, the device's units).
+    'converted from what was typed (9 °F is 5 °C) and OK keeps it (in °F, the device's units), as it
+    'keeps an ambient offset typed with one key.
     <Fact>
     Public Sub TypedOffsetFollowsAUnitsChange()
         UiRunner.Run(Sub()
@@ -42,11 +43,13 @@ Public Class ConfigureTests
                                                                d.cboProcessUnits.SelectedItem = Wireless.Units.Celsius
                                                                GetType(ComboBox).GetMethod("OnSelectionChangeCommitted", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(d.cboProcessUnits, {EventArgs.Empty})
                                                                shown = d.updnProcOffset.Value
+                                                               d.updnAmbOffset.Controls.OfType(Of TextBox).Single().Text = "3"
                                                                d.OK_Button.PerformClick()
                                                            End Sub)
                          UiRunner.Field(Of Button)(f.tcc(0), "btnConfigure").PerformClick()
                          Assert.Equal(5D, shown)
                          Assert.Equal(9D, TD(0).Offset.ProcValue)
+                         Assert.Equal(3D, TD(0).Offset.AmbValue)
                          f.Dispose()
                      End Sub)
     End Sub

@@ -25,7 +25,8 @@ Public Class HelpTests
     End Sub
 
     'Help > Check For Updates reads the feed at the address the settings give (here a feed served
-    'on this machine): a newer last item offers the download; an empty title is no newer version.
+    'on this machine): a newer last item offers the download, whose address goes to the browser; an
+    'empty title is no newer version.
     'A new user's default address still holds after the settings were saved at exit and read again
     'at the next start.
     <Theory>
@@ -77,6 +78,9 @@ Public Class HelpTests
                                                                   End While
                                                                   seen = d._uxStatus.Text
                                                                   download = d._uxDownloadButton.Visible
+                                                                  If download Then
+                                                                      Assert.Equal({"http://localhost:" & port & "/download/"}, BrowserLog(Sub() d._uxDownloadButton.PerformClick()))
+                                                                  End If
                                                                   d.Close()
                                                               End Sub)
                              UiRunner.Click(f, "CheckForUpdatesToolStripMenuItem")
@@ -94,47 +98,23 @@ Public Class HelpTests
     End Sub
 
     'Help > Technical Support > Phone shows the support numbers; both Online Manual items and
-    'Technical Support > Online hand their own address to the browser, here the stand-in
-    '(stubs/browser) put on PATH, which writes it to its log; no message shows.
+    'Technical Support > Online hand their own address to the browser, and no message shows.
     <Fact>
     Public Sub SupportItemsAnswer()
-        Dim root As String = AppDomain.CurrentDomain.BaseDirectory
-        While Not Directory.Exists(Path.Combine(root, "stubs/browser"))
-            root = Path.GetDirectoryName(root.TrimEnd("/"c))
-        End While
-        Dim oldPath = Environment.GetEnvironmentVariable("PATH")
-        Dim log = Path.GetTempFileName()
-        Environment.SetEnvironmentVariable("PATH", Path.Combine(root, "stubs/browser") & ":" & oldPath)
-        Environment.SetEnvironmentVariable("BROWSER_LOG", log)
-        Try
-            UiRunner.Run(Sub()
-                             Dim dir As String = Nothing
-                             Dim f = UiRunner.NewMainWindow(dir)
-                             Dim shown As New List(Of String)
-                             UiRunner.OnMessage("OK", shown)
-                             UiRunner.Click(f, "mtsPhone")
-                             Dim items = {"mtsUWTCManual", "mtsMWTCManual", "mtsOnline"}
-                             For i = 0 To items.Length - 1
-                                 Dim tm = UiRunner.OnMessage("OK", shown)
-                                 UiRunner.Click(f, items(i))
-                                 tm.Dispose()
-                                 'the stand-in runs beside the program: its line comes a little later
-                                 Dim sw = Diagnostics.Stopwatch.StartNew()
-                                 While File.ReadAllLines(log).Length <= i AndAlso sw.ElapsedMilliseconds < 5000
-                                     Thread.Sleep(20)
-                                 End While
-                             Next
-                             Assert.Contains("1-800-555-0100", shown.Single())
-                             Assert.Equal({"http://www.instruments-vendor.example/manuals/manualpdf/M4432.pdf",
-                                           "http://www.instruments-vendor.example/manuals/manualpdf/M4721.pdf",
-                                           "http://www.vendor.example/cservice/contactus.html"}, File.ReadAllLines(log))
-                             f.Dispose()
-                         End Sub)
-        Finally
-            Environment.SetEnvironmentVariable("PATH", oldPath)
-            Environment.SetEnvironmentVariable("BROWSER_LOG", Nothing)
-            File.Delete(log)
-        End Try
+        UiRunner.Run(Sub()
+                         Dim dir As String = Nothing
+                         Dim f = UiRunner.NewMainWindow(dir)
+                         Dim shown As New List(Of String)
+                         UiRunner.OnMessage("OK", shown)
+                         UiRunner.Click(f, "mtsPhone")
+                         Dim tm = UiRunner.OnMessage("OK", shown)
+                         Assert.Equal({"http://www.instruments-vendor.example/manuals/manualpdf/M4432.pdf"}, BrowserLog(Sub() UiRunner.Click(f, "mtsUWTCManual")))
+                         Assert.Equal({"http://www.instruments-vendor.example/manuals/manualpdf/M4721.pdf"}, BrowserLog(Sub() UiRunner.Click(f, "mtsMWTCManual")))
+                         Assert.Equal({"http://www.vendor.example/cservice/contactus.html"}, BrowserLog(Sub() UiRunner.Click(f, "mtsOnline")))
+                         tm.Dispose()
+                         Assert.Contains("1-800-555-0100", shown.Single())
+                         f.Dispose()
+                     End Sub)
     End Sub
 
     'Tools > Configure End Device starts the configurator program found beside the program.
@@ -162,6 +142,31 @@ Public Class HelpTests
                          f.Dispose()
                      End Sub)
     End Sub
+
+    'What the browser was handed while run ran: the stand-in (stubs/browser) put on PATH writes each
+    'address to a log of its own, beside the program, so its line is waited for.
+    Private Shared Function BrowserLog(ByVal run As Action) As String()
+        Dim root As String = AppDomain.CurrentDomain.BaseDirectory
+        While Not Directory.Exists(Path.Combine(root, "stubs/browser"))
+            root = Path.GetDirectoryName(root.TrimEnd("/"c))
+        End While
+        Dim oldPath = Environment.GetEnvironmentVariable("PATH")
+        Dim log = Path.GetTempFileName()
+        Environment.SetEnvironmentVariable("PATH", Path.Combine(root, "stubs/browser") & ":" & oldPath)
+        Environment.SetEnvironmentVariable("BROWSER_LOG", log)
+        Try
+            run()
+            Dim sw = Diagnostics.Stopwatch.StartNew()
+            While File.ReadAllLines(log).Length = 0 AndAlso sw.ElapsedMilliseconds < 5000
+                Thread.Sleep(20)
+            End While
+            Return File.ReadAllLines(log)
+        Finally
+            Environment.SetEnvironmentVariable("PATH", oldPath)
+            Environment.SetEnvironmentVariable("BROWSER_LOG", Nothing)
+            File.Delete(log)
+        End Try
+    End Function
 
     'The user.config the settings were last saved to (in the local application data folder).
     Private Shared Function SavedUserConfig() As String

@@ -54,7 +54,12 @@ Friend Class UpdatesForm
         ' just shows a status message.
         If Uri.TryCreate(_updater.DownloadFolder, UriKind.Absolute, link) AndAlso _
             (link.Scheme = Uri.UriSchemeHttp OrElse link.Scheme = Uri.UriSchemeHttps OrElse link.Scheme = Uri.UriSchemeFtp) Then
-            System.Diagnostics.Process.Start(link.AbsoluteUri)
+            Try
+                System.Diagnostics.Process.Start(link.AbsoluteUri)
+            Catch ex As System.ComponentModel.Win32Exception When Type.GetType("Mono.Runtime") IsNot Nothing
+                ' Mono's shell start finds the desktop's URL opener (xdg-open) but does not run it.
+                System.Diagnostics.Process.Start("xdg-open", link.AbsoluteUri)
+            End Try
         Else
             UpdateStatus("Unable to open download link.")
         End If

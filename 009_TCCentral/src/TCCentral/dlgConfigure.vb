@@ -5,6 +5,7 @@ Public Class dlgConfigure
 
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
 
+        ValidateSpinBoxes(Me)
         Dim device As Wireless.IDevice
         Dim fromUnits, toUnits As TCCentral.Wireless.Units
 
@@ -305,6 +306,7 @@ Public Class dlgConfigure
     ''' the values a second time.
     ''' </summary>
     Private Sub cboProcessUnits_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboProcessUnits.SelectionChangeCommitted
+        ValidateSpinBoxes(Me)
         ' The old units must be read before the next line overwrites them. tcc is updated when the
         ' choice is committed, not when OK is pressed.
         Dim oldProcessUnits As Units = frmMain.tcc(EditChannel).ProcessUnits
@@ -319,6 +321,7 @@ Public Class dlgConfigure
     End Sub
 
     Private Sub cboAmbientUnits_SelectionChangeCommitted(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboAmbientUnits.SelectionChangeCommitted
+        ValidateSpinBoxes(Me)
         Dim oldAmbientUnits As Units = frmMain.tcc(EditChannel).AmbientUnits
         Dim newAmbientUnits As Units = CType(cboAmbientUnits.SelectedItem, Units)
         Dim mTC As Wireless.IDevice = frmMain.tcc(EditChannel).DeviceType  'in progress or locked
@@ -340,13 +343,23 @@ Public Class dlgConfigure
 
 
 
-    ''' <summary>
-    ''' The box first parses the number typed into it (its protected ValidateEditText): Mono's box
-    ''' misses a one-key number typed after it set its own text, and its Value would still be the old one.
-    ''' </summary>
     Private Sub ConvertProcOffsetUI(ByVal device As Wireless.IDevice, ByVal fromUnits As Units, ByVal toUnits As Units)
-        GetType(NumericUpDown).GetMethod("ValidateEditText", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(updnProcOffset, Nothing)
         updnProcOffset.Value = device.ConvertProcessOffset(updnProcOffset.Value, fromUnits, toUnits)
+    End Sub
+
+    ''' <summary>
+    ''' Has each NumericUpDown parse the number typed into it (its protected ValidateEditText), as
+    ''' Windows does when the box loses focus: Mono's box misses a one-key number typed after it set
+    ''' its own text, and its Value would still be the old one when OK or a units change reads it.
+    ''' </summary>
+    Private Sub ValidateSpinBoxes(ByVal parent As Control)
+        For Each child As Control In parent.Controls
+            If TypeOf child Is NumericUpDown Then
+                GetType(NumericUpDown).GetMethod("ValidateEditText", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(child, Nothing)
+            Else
+                ValidateSpinBoxes(child)
+            End If
+        Next
     End Sub
 
     Private Sub ConvertAmbOffsetUI(ByVal device As Wireless.IDevice, ByVal fromUnits As Units, ByVal toUnits As Units)
