@@ -8,7 +8,8 @@ using Xunit;
 namespace Nevron.UI.WinForm.Controls.Tests
 {
 	// Issue 11's jobs: MDI, expander and explorer bar, the customize editor, the context menu;
-	// issue 16's: menus on screen where they are asked for, submenus, the menu bar.
+	// issue 16's: menus on screen where they are asked for, submenus, the menu bar; issue 22's: a toolbar
+	// docked left, a layout loaded.
 	public class CommandBarsJobTests
 	{
 		static void Pump(int ms)
@@ -549,7 +550,7 @@ namespace Nevron.UI.WinForm.Controls.Tests
 		}
 
 		[Fact]
-		public void ToolbarLayoutIsSavedToAFileAndRestored()
+		public void ToolbarLayoutIsSavedToAFileAndRestoredInPlaceOfTheToolbarsShown()
 		{
 			using (new ModalCloser())
 			using (Form form = new Form())
@@ -565,7 +566,9 @@ namespace Nevron.UI.WinForm.Controls.Tests
 					NCommandBarsState state = new NCommandBarsState(manager);
 					Assert.True(state.Save(path, NCommandBarsState.Flags.Toolbars));
 
-					// Loading builds the toolbars again from the file, shown and docked as saved.
+					// Loading builds the toolbars again from the file, shown and docked as saved;
+					// the toolbars shown before (one added after the save) leave their docks.
+					NDockingToolbar drawing = AddToolbar(manager, "Drawing");
 					toolbar.Visible = false;
 					Assert.True(state.Load(path, NCommandBarsState.Flags.Toolbars));
 					Assert.Equal(1, manager.Toolbars.Count);
@@ -573,6 +576,9 @@ namespace Nevron.UI.WinForm.Controls.Tests
 					Assert.Equal("Standard", restored.Text);
 					Assert.True(restored.Visible);
 					Assert.Equal(DockStyle.Top, restored.m_DockStyle);
+					Assert.Null(toolbar.Parent);
+					Assert.Null(drawing.Parent);
+					Assert.Equal(new Control[] { restored }, restored.Parent.Controls.Cast<Control>());
 				}
 				finally
 				{
@@ -733,6 +739,50 @@ namespace Nevron.UI.WinForm.Controls.Tests
 				Assert.IsType<NToolbarDock>(toolbar.Parent);
 				Assert.Equal(DockStyle.Left, toolbar.Parent.Dock);
 				Assert.NotNull(toolbar.m_Row);
+			}
+		}
+
+		[Fact]
+		public void ToolbarDockedLeftStacksItsCommandsInAColumnWithTheirCaptions()
+		{
+			using (new ModalCloser())
+			using (Form form = new Form())
+			{
+				NCommandBarsManager manager = new NCommandBarsManager(form);
+				NDockingToolbar toolbar = new NDockingToolbar(manager);
+				toolbar.Dock = DockStyle.Left;
+				foreach (string text in new string[] { "New", "Open", "Save" })
+				{
+					NCommand command = Command(text);
+					command.Properties.Style = CommandStyle.Text;
+					toolbar.Commands.Add(command);
+				}
+				manager.Toolbars.Add(toolbar);
+				form.Show();
+				Pump(100);
+
+				// Taller than wide and within its dock, each command below the one before, and each
+				// caption drawn inside its own command (its ink has far less red than the light bar).
+				Assert.Equal(DockStyle.Left, toolbar.Parent.Dock);
+				Assert.True(toolbar.Height > toolbar.Width, toolbar.Bounds.ToString());
+				Assert.True(toolbar.Width <= toolbar.Parent.Width);
+				using (Bitmap bmp = new Bitmap(toolbar.Width, toolbar.Height))
+				{
+					toolbar.DrawToBitmap(bmp, new Rectangle(0, 0, bmp.Width, bmp.Height));
+					Rectangle previous = Rectangle.Empty;
+					foreach (NCommand command in toolbar.Commands.GetCommands(CommandMeaning.Default, false))
+					{
+						Rectangle r = command.m_State.m_HitRect;
+						Assert.True(r.Top >= previous.Bottom && r.Height > r.Width, command.Properties.Text + " " + r);
+						int ink = 0;
+						for (int y = r.Top; y < r.Bottom; y++)
+							for (int x = r.Left; x < r.Right; x++)
+								if (bmp.GetPixel(x, y).R < 100)
+									ink++;
+						Assert.True(ink > 20, command.Properties.Text + " ink " + ink);
+						previous = r;
+					}
+				}
 			}
 		}
 

@@ -247,6 +247,19 @@ namespace Nevron.UI.WinForm.Controls
 			if (windef && comm.m_State.m_State == CommandState.Pushed)
 				textRect.Offset(1,1);
 
+			// libgdiplus puts vertical text in the wrong place, so under Mono it is drawn across in
+			// the rectangle turned a quarter right, as Windows draws vertical text.
+			if ((m_StringFormat.FormatFlags & StringFormatFlags.DirectionVertical) != 0 && Type.GetType("Mono.Runtime") != null)
+			{
+				GraphicsState state = g.Save();
+				g.TranslateTransform(textRect.Right, textRect.Top);
+				g.RotateTransform(90);
+				m_StringFormat.FormatFlags &= ~StringFormatFlags.DirectionVertical;
+				g.DrawString(comm.m_Properties.m_sText,m_Parent.Font,m_Brush,new Rectangle(0,0,textRect.Height,textRect.Width),m_StringFormat);
+				m_StringFormat.FormatFlags |= StringFormatFlags.DirectionVertical;
+				g.Restore(state);
+				return;
+			}
 			g.DrawString(comm.m_Properties.m_sText,m_Parent.Font,m_Brush,textRect,m_StringFormat);
 		}
     

@@ -87,15 +87,30 @@ namespace Nevron.UI.WinForm.Controls
 			if (toolbar.m_Row != null)
 				UndockToolbar(toolbar, true);
 		}
+		/// <summary>
+		/// Toolbars cleared from the manager leave their docks too.
+		/// </summary>
+		protected override void OnClear()
+		{
+			base.OnClear();
+
+			for (int i = Count - 1; i >= 0; i--)
+				if (this[i].m_Row != null)
+					UndockToolbar(this[i], true);
+		}
 
 		/// <summary>
-		/// Puts the toolbar into the dock on the given row.
+		/// Puts the toolbar into the dock on the given row, laid out in a column on a left or right
+		/// dock and in a row on the others.
 		/// </summary>
 		internal void DockToolbar(NToolbarDock dock, NDockingToolbar toolbar, DockingToolbarRow row, bool update)
 		{
 			toolbar.m_DockStyle = dock.Dock;
 			if (toolbar.Parent != dock)
 				dock.Controls.Add(toolbar);
+
+			bool vertical = dock.Dock == DockStyle.Left || dock.Dock == DockStyle.Right;
+			toolbar.SetLayout(vertical ? CommandLayout.VerticalSingleColumn : CommandLayout.HorizontalSingleRow, true);
 
 			row.AddToolbar(toolbar);
 
