@@ -3,6 +3,10 @@ using Nevron.Chart;
 using Nevron.Chart.Functions;
 using Xunit;
 
+// Mono's loader races when test classes start side by side in xunit's test domain (a crash or "Method
+// has zero rva" now and then), so the tests of this assembly run one after another.
+[assembly: CollectionBehavior(DisableTestParallelization = true)]
+
 namespace Nevron.Chart.Functions.Tests
 {
 	// Builds argument series (null = an empty point) and reads a result back as double? (null = DBNull).

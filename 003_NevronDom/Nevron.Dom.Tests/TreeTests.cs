@@ -4,6 +4,10 @@ using Nevron.Dom;
 using Nevron.Utility;
 using Xunit;
 
+// Mono's loader races when test classes start side by side in xunit's test domain (a crash or "Method
+// has zero rva" now and then), so the tests of this assembly run one after another.
+[assembly: CollectionBehavior(DisableTestParallelization = true)]
+
 namespace Nevron.Dom.Tests
 {
 	public class TreeTests

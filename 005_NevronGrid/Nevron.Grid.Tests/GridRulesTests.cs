@@ -2,6 +2,10 @@ using Nevron.GraphicsCore;
 using Nevron.Grid;
 using Xunit;
 
+// Mono's loader races when test classes start side by side in xunit's test domain (a crash or "Method
+// has zero rva" now and then), so the tests of this assembly run one after another.
+[assembly: CollectionBehavior(DisableTestParallelization = true)]
+
 namespace Nevron.Grid.Tests
 {
 	public class GridRulesTests
