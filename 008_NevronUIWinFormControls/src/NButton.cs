@@ -328,7 +328,7 @@ namespace Nevron.UI.WinForm.Controls
 					// Mono, whose window keeps a nonclient expose pending (and queues no further
 					// paint) until its own handling sees it.
 					controlBorder.PaintWindowBorder(this, this.Palette, m);
-					if(Type.GetType("Mono.Runtime") != null)
+					if(NUIManager.m_bMono)
 						base.WndProc(ref m);
 					break;
 				case NUser32.WM_SHOWWINDOW:

@@ -249,7 +249,7 @@ namespace Nevron.UI.WinForm.Controls
 
 			// libgdiplus puts vertical text in the wrong place, so under Mono it is drawn across in
 			// the rectangle turned a quarter right, as Windows draws vertical text.
-			if ((m_StringFormat.FormatFlags & StringFormatFlags.DirectionVertical) != 0 && Type.GetType("Mono.Runtime") != null)
+			if ((m_StringFormat.FormatFlags & StringFormatFlags.DirectionVertical) != 0 && NUIManager.m_bMono)
 			{
 				GraphicsState state = g.Save();
 				g.TranslateTransform(textRect.Right, textRect.Top);

@@ -82,7 +82,7 @@ namespace Nevron.UI.WinForm.Controls
 				// Mono's window system makes a window with a parent that parent's child, placed in
 				// its client coordinates; there the popup stays without an owner, a top-level
 				// window placed in screen coordinates.
-				if(c != null && Type.GetType("Mono.Runtime") == null)
+				if(c != null && !NUIManager.m_bMono)
 				{
 					// Owning the popup by the main window keeps it above that window and hides it
 					// when the window is minimized.

@@ -799,6 +799,8 @@ namespace Nevron.UI.WinForm.Controls
 		internal static ArrayList m_FrameControls;
 		internal static l11llI11l m_WindowTracker;
 		internal static Rectangle m_VirtualScreen;
+		/// <summary>Whether the library runs under Mono, whose window system some controls meet in their own way.</summary>
+		internal static readonly bool m_bMono = Type.GetType("Mono.Runtime") != null;
 		[EditorBrowsable(EditorBrowsableState.Never)]
 		public static System.Type[] lI111Il11l= null;
 		#endregion

@@ -750,7 +750,7 @@ namespace Nevron.UI.WinForm.Controls
 					// pending (and queues no further paint, nor the host's invalidation) until its
 					// own handling sees it.
 					m_UIHost.m_Border.PaintWindowBorder((Control)this, this.Palette, m);
-					if(Type.GetType("Mono.Runtime") != null)
+					if(NUIManager.m_bMono)
 						base.WndProc(ref m);
 					m_UIHost.OnInvalidateRequested();
 					break;

@@ -285,10 +285,11 @@ namespace Nevron.Utility
 		/// </summary>
 		static void SetVisible(Control c, bool visible)
 		{
-			if (visible && c.Visible && c.Parent == null && !(c is Form))
+			bool popUp = c.Parent == null && !(c is Form);
+			if (visible && c.Visible && popUp)
 				c.Visible = false;
 			c.Visible = visible;
-			if (c.Parent == null && !(c is Form))
+			if (popUp)
 			{
 				s_PopUps.Remove(c);
 				if (visible)
