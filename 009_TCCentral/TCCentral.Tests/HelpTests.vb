@@ -146,13 +146,9 @@ Public Class HelpTests
     'What the browser was handed while run ran: the stand-in (stubs/browser) put on PATH writes each
     'address to a log of its own, beside the program, so its line is waited for.
     Private Shared Function BrowserLog(ByVal run As Action) As String()
-        Dim root As String = AppDomain.CurrentDomain.BaseDirectory
-        While Not Directory.Exists(Path.Combine(root, "stubs/browser"))
-            root = Path.GetDirectoryName(root.TrimEnd("/"c))
-        End While
         Dim oldPath = Environment.GetEnvironmentVariable("PATH")
         Dim log = Path.GetTempFileName()
-        Environment.SetEnvironmentVariable("PATH", Path.Combine(root, "stubs/browser") & ":" & oldPath)
+        Environment.SetEnvironmentVariable("PATH", UiRunner.StubPath("browser") & ":" & oldPath)
         Environment.SetEnvironmentVariable("BROWSER_LOG", log)
         Try
             run()

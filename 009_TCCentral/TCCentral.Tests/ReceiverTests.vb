@@ -15,12 +15,8 @@ Friend NotInheritable Class StandInReceiver
 
     Friend Sub New(ByVal args As String, Optional ByVal port As String = Nothing)
         Me.Port = If(port, "/dev/ttyUSB9" & (Process.GetCurrentProcess().Id Mod 1000).ToString("000") & Interlocked.Increment(seq))
-        Dim dir As String = AppDomain.CurrentDomain.BaseDirectory
-        While Not File.Exists(Path.Combine(dir, "stubs/UWTCReceiver/uwtc_receiver.py"))
-            dir = Path.GetDirectoryName(dir.TrimEnd("/"c))
-        End While
         Dim psi As New ProcessStartInfo("python3", String.Format("""{0}"" --link {1} --log {2} --period 0.3 {3}",
-                                        Path.Combine(dir, "stubs/UWTCReceiver/uwtc_receiver.py"), Me.Port, Log, args))
+                                        UiRunner.StubPath("UWTCReceiver/uwtc_receiver.py"), Me.Port, Log, args))
         psi.UseShellExecute = False
         psi.RedirectStandardOutput = True
         proc = Process.Start(psi)

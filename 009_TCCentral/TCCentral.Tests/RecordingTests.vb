@@ -13,6 +13,15 @@ Friend Module UiRunner
     Private ReadOnly _lock As New Object
     Private _uiError As Exception
 
+    'The path of a stand-in under the repository's stubs folder, found upward from the tests' folder.
+    Friend Function StubPath(ByVal name As String) As String
+        Dim dir As String = AppDomain.CurrentDomain.BaseDirectory
+        While Not Directory.Exists(Path.Combine(dir, "stubs"))
+            dir = Path.GetDirectoryName(dir.TrimEnd("/"c))
+        End While
+        Return Path.Combine(dir, "stubs", name)
+    End Function
+
     Friend Sub Run(ByVal body As Action)
         SyncLock _lock
             If _owner Is Nothing Then
