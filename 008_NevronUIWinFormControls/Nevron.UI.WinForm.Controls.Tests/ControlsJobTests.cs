@@ -292,6 +292,30 @@ namespace Nevron.UI.WinForm.Controls.Tests
 		}
 
 		[Fact]
+		public void StatusBarSpringPanelTakesTheRoomTheOthersLeaveAfterAResize()
+		{
+			using (new ModalCloser())
+			using (Form form = new Form())
+			using (NStatusBar bar = new NStatusBar())
+			{
+				NStatusBarPanel spring = new NStatusBarPanel("Palette Office2007");
+				spring.AutoSize = StatusBarPanelAutoSize.Spring;
+				NStatusBarPanel other = new NStatusBarPanel("Ready");
+				bar.Panels.Add(spring);
+				bar.Panels.Add(other);
+				form.Width = 480;
+				form.Controls.Add(bar);
+				form.Show();
+				Pump(50);
+				form.Width = 640;
+				Pump(50);
+				// the room the other panel, the 1 pixel gap and the grip's 16 pixels leave
+				Assert.Equal(bar.ClientSize.Width - other.Width - 1 - 16, spring.Width);
+				Assert.Equal(spring.Width, spring.Bounds.Width);
+			}
+		}
+
+		[Fact]
 		public void TooltipShowsOnlyWhileThePointerIsOverItsControl()
 		{
 			using (new ModalCloser())

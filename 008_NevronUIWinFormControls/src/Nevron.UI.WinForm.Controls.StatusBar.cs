@@ -206,6 +206,23 @@ namespace Nevron.UI.WinForm.Controls
 
 			int nMaxWidth = rcClient.Width;
 
+			// Spring panels share equally the room that the other visible panels, the 1 pixel gaps
+			// (one fewer than the panels) and the last panel's reserve leave, each at least its
+			// MinWidth.
+			int nSprings = 0;
+			int nRoom = (bGripperVisible ? nMaxWidth - 16 : nMaxWidth - 1) + 1;
+			for (int i = 0; i < nCount; i++)
+			{
+				pPanel = m_arrPanels[i];
+				if (!pPanel.m_bVisible)
+					continue;
+				if (pPanel.AutoSize == StatusBarPanelAutoSize.Spring)
+					nSprings++;
+				else
+					nRoom -= pPanel.Width;
+				nRoom -= 1;
+			}
+
 			for (int i = 0; i < nCount; i++)
 			{
                 // get the panel
@@ -217,6 +234,9 @@ namespace Nevron.UI.WinForm.Controls
                 // if the panel is visible set its bounds
                 if (pPanel != null && pPanel.m_bVisible)
 				{
+					if (pPanel.AutoSize == StatusBarPanelAutoSize.Spring)
+						pPanel.Width = Math.Max(nRoom / nSprings, pPanel.MinWidth);
+
 					nPanelWidth = pPanel.Width;
                     nAvailWidth = nMaxWidth - nLastRight;
 
