@@ -170,6 +170,17 @@ namespace Nevron.UI.WinForm.Controls.Tests
 			}
 		}
 
+		// A menu bar with File on the form.
+		static NMenuBar ShowMenuBar(Form form)
+		{
+			NCommandBarsManager manager = new NCommandBarsManager(form);
+			NMenuBar menu = new NMenuBar(manager);
+			menu.Commands.Add(Command("&File"));
+			manager.Toolbars.Add(menu);
+			Pump(50);
+			return menu;
+		}
+
 		// Issue 22 item 8.
 		[Fact]
 		public void MaximizedChildPutsItsSystemCommandsOnTheMenuBarAndRestoreTakesThemBack()
@@ -179,11 +190,7 @@ namespace Nevron.UI.WinForm.Controls.Tests
 			{
 				form.Text = "App";
 				NMdiChildHost host = ShowMdiHost(form);
-				NCommandBarsManager manager = new NCommandBarsManager(form);
-				NMenuBar menu = new NMenuBar(manager);
-				menu.Commands.Add(Command("&File"));
-				manager.Toolbars.Add(menu);
-				Pump(50);
+				NMenuBar menu = ShowMenuBar(form);
 				NMdiChild child = host.ActiveChild;
 				Rectangle bounds = child.Bounds;
 
@@ -220,6 +227,40 @@ namespace Nevron.UI.WinForm.Controls.Tests
 				Pump(50);
 				Assert.Empty(menu.Commands.GetCommands(CommandMeaning.Mdi, false));
 				Assert.Equal("App", form.Text);
+			}
+		}
+
+		// Issue 26 item 3.
+		[Fact]
+		public void IconOfAMaximizedChildOnTheMenuBarOpensTheSystemMenuBelowItAndItsMinimizeActs()
+		{
+			using (new ModalCloser())
+			using (Form form = new Form())
+			{
+				NMdiChildHost host = ShowMdiHost(form);
+				NMenuBar menu = ShowMenuBar(form);
+				NMdiChild child = host.ActiveChild;
+				child.WindowState = FormWindowState.Maximized;
+				Pump(50);
+				NCommand icon = (NCommand)menu.Commands.GetCommands(CommandMeaning.Mdi, false)[0];
+
+				// The click runs the system menu's loop; the timer looks at it and clicks Minimize.
+				Point below = menu.PointToScreen(new Point(icon.m_State.m_Bounds.Left, icon.m_State.m_Bounds.Bottom)), location = Point.Empty;
+				Timer timer = new Timer();
+				timer.Interval = 300;
+				timer.Tick += delegate
+				{
+					timer.Stop();
+					location = host.m_Menu.m_Menu.PointToScreen(Point.Empty);
+					Mouse(host.m_Menu.m_Menu, host.m_Menu.Commands[3], true);
+				};
+				timer.Start();
+				Mouse(menu, icon, true);
+				timer.Dispose();
+
+				Assert.Equal(below, location);
+				Assert.Equal(FormWindowState.Minimized, child.m_State);
+				Assert.Empty(menu.Commands.GetCommands(CommandMeaning.Mdi, false));
 			}
 		}
 

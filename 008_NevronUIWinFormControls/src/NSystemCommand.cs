@@ -18,8 +18,9 @@ namespace Nevron.UI.WinForm.Controls
 
 	/// <summary>
 	/// An MDI system command of the menu bar; a click minimizes, restores or closes the window
-	/// of the current document. As an MDI command it measures and paints itself: an image
-	/// command of the bar showing the document window's icon or its caption glyph.
+	/// of the current document, or (the icon) opens its system menu. As an MDI command it
+	/// measures and paints itself: an image command of the bar showing the document window's
+	/// icon or its caption glyph.
 	/// </summary>
 	internal class NSystemCommand : NCommand
 	{
@@ -59,6 +60,14 @@ namespace Nevron.UI.WinForm.Controls
 			{
 				switch (m_Properties.m_CommonImage)
 				{
+					case CommonGlyphs.None:
+						// The icon opens the host's system menu below itself.
+						if (child.m_MdiClient != null && m_Parent != null)
+						{
+							Rectangle bounds = m_Parent.RectangleToScreen(m_State.m_Bounds);
+							child.m_MdiClient.m_Frame.m_Menu.Show(new Point(bounds.Left, bounds.Bottom));
+						}
+						break;
 					case CommonGlyphs.Minimize:
 						child.OnMinimized();
 						break;
