@@ -154,10 +154,13 @@ namespace Nevron.UI.WinForm.Controls.Tests
 				NMdiChild child = host.ActiveChild;
 				Rectangle bounds = child.Bounds;
 
-				// The caption buttons set WindowState, or close the form.
+				// The caption buttons set WindowState, or close the form. With no menu bar, the
+				// maximized child keeps its caption and the restore box on it (issue 26 item 1).
 				child.WindowState = FormWindowState.Maximized;
 				Assert.Same(child, host.m_DocumentContainer.MaximizedChild);
 				Assert.Equal(host.m_DocumentContainer.ClientSize, child.Size);
+				Pump(50);
+				Assert.True(child.ClientSize.Height < child.Height, child.ClientSize + " in " + child.Size);
 				child.WindowState = FormWindowState.Normal;
 				Assert.Null(host.m_DocumentContainer.MaximizedChild);
 				Assert.Equal(bounds, child.Bounds);

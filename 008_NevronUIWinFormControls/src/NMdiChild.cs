@@ -149,12 +149,13 @@ namespace Nevron.UI.WinForm.Controls
 		}
 
 		/// <summary>
-		/// A maximized child has no frame or caption of its own, as in Windows' MDI: its caption
-		/// and buttons are on the frame and its menu target.
+		/// A maximized child has no frame or caption of its own when the client area's menu target
+		/// takes its caption and buttons, as in Windows' MDI; with no menu target it keeps its own.
 		/// </summary>
 		protected override void WndProc(ref Message m)
 		{
-			if (m.Msg == WM_NCCALCSIZE && m_State == FormWindowState.Maximized)
+			if (m.Msg == WM_NCCALCSIZE && m_State == FormWindowState.Maximized
+				&& m_MdiClient != null && m_MdiClient.m_MenuTarget != null)
 				return;
 			base.WndProc(ref m);
 		}
