@@ -213,13 +213,38 @@ namespace Nevron.UI.WinForm.Controls.Tests
 				Assert.Empty(menu.Commands.GetCommands(CommandMeaning.Mdi, false));
 				Assert.Equal("App", form.Text);
 				Assert.Equal(bounds, child.Bounds);
+			}
+		}
 
-				// Its close command, too, gives the bar its own menu back.
-				child.WindowState = FormWindowState.Maximized;
+		// Issue 26 item 2.
+		[Fact]
+		public void ClosingAMaximizedChildFromTheBarLeavesTheNextMaximizedWithItsDocumentOnTheBar()
+		{
+			using (new ModalCloser())
+			using (Form form = new Form())
+			{
+				form.Text = "App";
+				NMdiChildHost host = new NMdiChildHost();
+				host.Dock = DockStyle.Fill;
+				form.Controls.Add(host);
+				NCommandBarsManager manager = new NCommandBarsManager(form);
+				NMenuBar menu = new NMenuBar(manager);
+				manager.Toolbars.Add(menu);
+				form.Show();
+				NUIDocument first = new NUIDocument("Doc1", new TextBox());
+				host.AddDocument(first);
+				host.AddDocument(new NUIDocument("Doc2", new TextBox()));
+				Pump(50);
+				NMdiChild next = first.Host as NMdiChild;
+
+				host.ActiveChild.WindowState = FormWindowState.Maximized;
 				((NCommand)menu.Commands.GetCommands(CommandMeaning.Mdi, false)[3]).PerformClick();
 				Pump(50);
-				Assert.Empty(menu.Commands.GetCommands(CommandMeaning.Mdi, false));
-				Assert.Equal("App", form.Text);
+				Assert.Same(next, host.m_DocumentContainer.MaximizedChild);
+				System.Collections.ArrayList mdi = menu.Commands.GetCommands(CommandMeaning.Mdi, false);
+				Assert.Equal(4, mdi.Count);
+				Assert.Same(first, ((NSystemCommand)mdi[3]).m_Document);
+				Assert.Equal("App - [Doc1]", form.Text);
 			}
 		}
 

@@ -177,17 +177,16 @@ namespace Nevron.UI.WinForm.Controls
 			base.OnFormClosed(e);
 		}
 
-		/// <summary>Leaves the client area's children and gives the document back (and a maximized
-		/// child the menu target its own menu).</summary>
+		/// <summary>Leaves the client area's children once, sending it WM_MDIDESTROY as a closed MDI
+		/// child does (it removes the document and, for a maximized child, maximizes the child that
+		/// becomes active and hands its document to the menu target), and gives the document back.</summary>
 		void Leave()
 		{
-			if (m_State == FormWindowState.Maximized)
-				SetMdiMenu(null);
-			if (m_MdiClient != null)
+			if (m_MdiClient != null && m_MdiClient.m_arrChildren.Contains(this))
+			{
 				m_MdiClient.m_arrChildren.Remove(this);
-			NUIDocument doc = m_Document;
-			if (doc != null && doc.m_DocumentManager != null)
-				doc.m_DocumentManager.RemoveDocument(doc);
+				Nevron.Utility.NUser32.SendMessage(m_MdiClient.Handle, Nevron.Utility.NWin32.WM_MDIDESTROY, Handle, IntPtr.Zero);
+			}
 			Detach();
 		}
 

@@ -2,7 +2,8 @@
 // control, its MDI children are the forms it holds (front-most first), a child's maximized or minimized
 // state is the form's WindowState, and activating a child brings it to the front. The message goes to
 // the control's window procedure first; the work the MDI client's default window procedure does in
-// Windows (Mono's default procedure does none) follows it.
+// Windows (Mono's default procedure does none) follows it, save for WM_MDIDESTROY's, which comes first:
+// the client's window procedure reads the child activated after it has called the default one.
 using System;
 using System.Collections.Generic;
 using System.Drawing;
@@ -20,17 +21,21 @@ namespace Nevron.Utility
 
 		static bool IsMdiMessage(int msg)
 		{
-			return msg == WM_MDINEXT || msg == WM_MDITILE || msg == WM_MDICASCADE || msg == WM_MDIICONARRANGE;
+			return msg == WM_MDINEXT || msg == WM_MDITILE || msg == WM_MDICASCADE || msg == WM_MDIICONARRANGE || msg == NWin32.WM_MDIDESTROY;
 		}
 
 		/// <summary>
 		/// Sends an MDI client message: WM_MDITILE (wParam MDITILE_HORIZONTAL stacks the children, 0
 		/// puts them side by side), WM_MDICASCADE, WM_MDIICONARRANGE or WM_MDINEXT (wParam the child,
 		/// 0 for the active one; lParam 0 activates the child behind it and sends it to the back,
-		/// otherwise the one at the back comes in front).
+		/// otherwise the one at the back comes in front) or WM_MDIDESTROY (wParam the child, which is
+		/// hidden first, so that the child behind it is the active one; its own close disposes it).
 		/// </summary>
 		static IntPtr SendMdiMessage(Control client, int msg, IntPtr wParam, IntPtr lParam)
 		{
+			Control destroyed = msg == NWin32.WM_MDIDESTROY ? FromHandle(wParam) : null;
+			if (destroyed != null)
+				destroyed.Visible = false;
 			Message m = Message.Create(client.Handle, msg, wParam, lParam);
 			client.WindowTarget.OnMessage(ref m);
 
