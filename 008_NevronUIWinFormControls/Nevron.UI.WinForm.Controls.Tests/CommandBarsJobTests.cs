@@ -234,27 +234,18 @@ namespace Nevron.UI.WinForm.Controls.Tests
 			using (Form form = new Form())
 			{
 				form.Text = "App";
-				NMdiChildHost host = new NMdiChildHost();
-				host.Dock = DockStyle.Fill;
-				form.Controls.Add(host);
-				NCommandBarsManager manager = new NCommandBarsManager(form);
-				NMenuBar menu = new NMenuBar(manager);
-				manager.Toolbars.Add(menu);
-				form.Show();
-				NUIDocument first = new NUIDocument("Doc1", new TextBox());
-				host.AddDocument(first);
-				host.AddDocument(new NUIDocument("Doc2", new TextBox()));
-				Pump(50);
-				NMdiChild next = first.Host as NMdiChild;
+				NMdiChildHost host = ShowMdiHost(form);
+				NMenuBar menu = ShowMenuBar(form);
+				NUIDocument next = host.m_DocumentContainer.MdiChildren[1].Document;
 
 				host.ActiveChild.WindowState = FormWindowState.Maximized;
 				((NCommand)menu.Commands.GetCommands(CommandMeaning.Mdi, false)[3]).PerformClick();
 				Pump(50);
-				Assert.Same(next, host.m_DocumentContainer.MaximizedChild);
+				Assert.Same(next.Host, host.m_DocumentContainer.MaximizedChild);
 				System.Collections.ArrayList mdi = menu.Commands.GetCommands(CommandMeaning.Mdi, false);
 				Assert.Equal(4, mdi.Count);
-				Assert.Same(first, ((NSystemCommand)mdi[3]).m_Document);
-				Assert.Equal("App - [Doc1]", form.Text);
+				Assert.Same(next, ((NSystemCommand)mdi[3]).m_Document);
+				Assert.Equal("App - [Doc2]", form.Text);
 			}
 		}
 
