@@ -3,6 +3,7 @@ using System.Drawing;
 using System.Windows.Forms;
 
 using Nevron.UI;
+using Nevron.Utility;
 
 namespace Nevron.UI.WinForm.Controls
 {
@@ -186,7 +187,7 @@ namespace Nevron.UI.WinForm.Controls
 			if (m_MdiClient != null && m_MdiClient.m_arrChildren.Contains(this))
 			{
 				m_MdiClient.m_arrChildren.Remove(this);
-				Nevron.Utility.NUser32.SendMessage(m_MdiClient.Handle, Nevron.Utility.NWin32.WM_MDIDESTROY, Handle, IntPtr.Zero);
+				NUser32.SendMessage(m_MdiClient.Handle, NWin32.WM_MDIDESTROY, Handle, IntPtr.Zero);
 			}
 			Detach();
 		}
