@@ -62,7 +62,7 @@ namespace Nevron.UI.WinForm.Controls
 				{
 					case CommonGlyphs.None:
 						// The icon opens the host's system menu below itself.
-						if (child.m_MdiClient != null && m_Parent != null)
+						if (child.m_MdiClient != null)
 						{
 							Rectangle bounds = m_Parent.RectangleToScreen(m_State.m_Bounds);
 							child.m_MdiClient.m_Frame.m_Menu.Show(new Point(bounds.Left, bounds.Bottom));
