@@ -73,7 +73,8 @@ Public Class HelpTests
                              Dim download As Boolean
                              UiRunner.OnDialog(Of UpdatesForm)(Sub(d)
                                                                   Dim sw = Diagnostics.Stopwatch.StartNew()
-                                                                  While d._uxStatus.Text.StartsWith("Checking") AndAlso sw.ElapsedMilliseconds < 10000
+                                                                  'the checker's thread sets the status and then the button, each by its own Invoke
+                                                                  While (d._uxStatus.Text.StartsWith("Checking") OrElse (offered AndAlso Not d._uxDownloadButton.Visible)) AndAlso sw.ElapsedMilliseconds < 10000
                                                                       Application.DoEvents()
                                                                   End While
                                                                   seen = d._uxStatus.Text
