@@ -9,6 +9,7 @@ namespace Nevron.Dom
 		#region Constructors
 		public NHierarchicalIdentifier()
 		{
+			m_Indices = new int[0];
 		}
 		public NHierarchicalIdentifier(INNode node)
 		{
