@@ -34,6 +34,16 @@ namespace Nevron.Dom.Tests
 			Assert.Throws<ArgumentException>(() => sink.AddNodeEventListener("NoSuchEvent", doc, null));
 		}
 
+		// A resume that no pause went before leaves running services running.
+		[Fact]
+		public void ResumeWithoutPauseKeepsServicesStarted()
+		{
+			TDocument doc = new TDocument(new TElement("E"));
+			doc.Services.ResumeAllServices();
+			Assert.Equal(ServiceStatus.Started, doc.EventSink.Status);
+			Assert.Equal(ServiceStatus.Started, doc.History.Status);
+		}
+
 		[Fact]
 		public void Job8_ElementIndexAndServiceManager()
 		{

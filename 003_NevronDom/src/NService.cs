@@ -153,8 +153,10 @@ namespace Nevron.Dom
 			if (m_Started == false)
 				return;
 
-			// The counter is not clamped at zero, so an unmatched Resume makes it negative, and
-			// Status then reports Paused because it only checks for nonzero.
+			// An unmatched Resume is ignored, so the counter never goes below zero.
+			if (m_PauseCount <= 0)
+				return;
+
 			m_PauseCount --;
 
 			OnResume();
