@@ -101,6 +101,22 @@ namespace Nevron.Editors.Tests
 			Assert.Equal("kept", dialog.Alias);
 		}
 
+		// Opening the dialog on a point with fractions and cancelling leaves the point as it was.
+		[Fact]
+		public void CancelLeavesAFractionalPointAsItWas()
+		{
+			NAdvancedGradientFillStyle style = TwoPoints();
+			style.Points[1] = new NAdvancedGradientPoint(Color.Yellow, 80.5f, 70.5f, 0, 40.5f, AGPointShape.Rectangle);
+			style.BackgroundColor = Color.Navy;
+			NAdvancedGradientEditor dialog = new NAdvancedGradientEditor();
+			dialog.AdvancedGradientDescription = style;
+			m_Dialogs.On<NAdvancedGradientEditor>(d => Dialogs.Click(d, "ButtonCancel"));
+			Assert.Equal(DialogResult.Cancel, dialog.ShowDialog());
+			m_Dialogs.Check();
+			NAdvancedGradientPoint point = (NAdvancedGradientPoint)style.Points[1];
+			Assert.Equal(new[] { 80.5f, 70.5f, 40.5f }, new[] { point.X, point.Y, point.Intensity });
+		}
+
 		// The canvas shows the rendered gradient: at a point that is not active its own colour lies under the
 		// point's marker, mapped from percent to the paint area; a click near a point makes it the active one.
 		[Fact]

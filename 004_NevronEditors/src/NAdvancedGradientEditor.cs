@@ -64,7 +64,7 @@ namespace Nevron.Editors
 			this.nBackgroundColorButton.Color = this.nAGEditorUC.AdvancedGradientDescription.BackgroundColor;
 			
 			//update the preview
-			this.UpdatePreview();
+			this.nAGEditorUC.UpdatePreview();
 			
 			// The gallery flag and alias are shown from the fields that the caller set through the
 			// properties before showing the dialog.
@@ -259,7 +259,7 @@ namespace Nevron.Editors
 		private void nBackgroundColorButton_ColorChanged(object sender, System.EventArgs e)
 		{
 			this.nAGEditorUC.AdvancedGradientDescription.BackgroundColor = this.nBackgroundColorButton.Color;
-			this.UpdatePreview();
+			this.nAGEditorUC.UpdatePreview();
 		}						
 		private void nPointColorButton_ColorChanged(object sender, System.EventArgs e)
 		{
@@ -302,7 +302,8 @@ namespace Nevron.Editors
 			// The intensity is set on the point directly, not only through SyncPointData.
 			// ActivePoint must be non-null here, but the control is disabled when there is no
 			// active point.
-			this.nAGEditorUC.ActivePoint.Intensity = (float)(int)this.IntensityNumericUpDown.Value;
+			if( !this.m_bUpdating )
+				this.nAGEditorUC.ActivePoint.Intensity = (float)(int)this.IntensityNumericUpDown.Value;
 			this.UpdatePreview();
 		}
 		/// <summary>
