@@ -71,9 +71,11 @@ namespace Nevron.Editors
 
 		public override object Clone()
 		{
-			// The clone shares the gradient description but not the bitmap, so disposing one
-			// item's bitmap never affects another.
+			// The clone shares neither the gradient description nor the bitmap, so changing or
+			// disposing one item's state never affects another.
 			NAdvancedGradientImageItem clonedObj = (NAdvancedGradientImageItem)MemberwiseClone();
+			if( m_AdvancedGradientDescription != null )
+				clonedObj.m_AdvancedGradientDescription = (NAdvancedGradientFillStyle)m_AdvancedGradientDescription.Clone();
 			clonedObj.m_Bitmap = null;
 			return clonedObj;
 		}
