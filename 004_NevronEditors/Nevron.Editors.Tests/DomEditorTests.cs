@@ -39,6 +39,26 @@ namespace Nevron.Editors.Tests
 		public override Type ItemType { get { return typeof(TItem); } }
 	}
 
+	// An item that brings its own user control, which keeps the value until it is written back.
+	public class TEditedItem : ICloneable, INUserControlProvider
+	{
+		public int Value;
+		public object Clone() { return MemberwiseClone(); }
+		public NObjectUserControl GetUserControl() { return new TEditedItemControl(); }
+	}
+
+	public class TEditedItemControl : NObjectUserControl
+	{
+		public int Value;
+		public override void UpdateFromObject(object obj) { Value = ((TEditedItem)obj).Value; }
+		public override void UpdateObject(ref object obj) { ((TEditedItem)obj).Value = Value; }
+	}
+
+	public class TEditedItemList : NArrayList
+	{
+		public override Type ItemType { get { return typeof(TEditedItem); } }
+	}
+
 	public class TItemCollectionForm : NCollectionForm
 	{
 		public TItemCollectionForm() : base("Items", true) { }
@@ -278,6 +298,36 @@ namespace Nevron.Editors.Tests
 				Assert.Empty(editor.Collection);
 				Assert.False(editor.m_DeleteButton.Enabled);
 				Assert.Equal(3, changes);
+			}
+		}
+
+		// An item's own user control is written back when the selection leaves the item and when the
+		// collection is read; loading and reading raise no change.
+		[Fact]
+		public void CollectionEditorWritesUserControlEditsBack()
+		{
+			TEditedItemList items = new TEditedItemList();
+			items.Add(new TEditedItem());
+			items.Add(new TEditedItem());
+			using (Form form = new Form())
+			{
+				NCollectionEditorUC editor = new NCollectionEditorUC();
+				form.Controls.Add(editor);
+				form.Show();
+				int changes = 0;
+				editor.CollectionChanged += delegate { changes++; };
+				editor.Collection = items;
+				Assert.Equal(0, changes);
+				Panel panel = Dialogs.Field<Panel>(editor, "m_ObjectPanel");
+
+				((TEditedItemControl)panel.Controls[0]).Value = 20;
+				Dialogs.Field<ListView>(editor, "ObjView").Items[0].Selected = true;
+				Assert.Equal(1, changes);
+				((TEditedItemControl)panel.Controls[0]).Value = 10;
+				NArrayList edited = editor.Collection;
+				Assert.Equal(10, ((TEditedItem)edited[0]).Value);
+				Assert.Equal(20, ((TEditedItem)edited[1]).Value);
+				Assert.Equal(1, changes);
 			}
 		}
 

@@ -32,6 +32,7 @@ namespace Nevron.Editors
 		private ArrayList m_AllowedTypes;
 		private Type m_CollectionType;
 		private bool m_bUpdating;
+		private ListViewItem m_EditedItem;
 		#endregion
 		#region Construction		
 		public NCollectionEditorUC()
@@ -97,6 +98,12 @@ namespace Nevron.Editors
 			// view order; the objects themselves are not copied again.
 			get
 			{
+				// write the shown user control back to its item; CollectionChanged is not raised here
+				bool bUpdating = this.m_bUpdating;
+				this.m_bUpdating = true;
+				UpdateObject();
+				this.m_bUpdating = bUpdating;
+
 				// create the new collection with the same type 
 				NArrayList objectsCopy = (NArrayList)Activator.CreateInstance( m_CollectionType );
 				
@@ -318,6 +325,7 @@ namespace Nevron.Editors
 		{
 			// get the selected object
 			object objSelected = GetSelectedObject();
+			m_EditedItem = null;
 			// if no such object clear the editor
 			if ( objSelected == null )
 			{
@@ -333,6 +341,7 @@ namespace Nevron.Editors
 					NObjectUserControl userControl	= ((INUserControlProvider)objSelected).GetUserControl();
 					userControl				= ((INUserControlProvider)objSelected).GetUserControl();
 					userControl.UpdateFromObject( objSelected );
+					m_EditedItem			= ObjView.Items[GetSelectedObjectIndex()];
 					userControl.Dock		= DockStyle.Fill;				
 					m_ObjectPanel.Controls.Clear();
 					m_ObjectPanel.Controls.Add( userControl );
@@ -377,13 +386,15 @@ namespace Nevron.Editors
 				return;
 
 			// get the selected object
-			object objSelected = GetSelectedObject();
-			// Nothing to write back when the list has no selection.
-			if ( objSelected == null )
+			// Nothing to write back when no item in the list is being edited.
+			if ( m_EditedItem == null || m_EditedItem.ListView == null )
 				return;
+			object objSelected = m_EditedItem.Tag;
 
 			// update the object
 			userControl.UpdateObject( ref objSelected );
+			m_EditedItem.Tag = objSelected;
+			OnCollectionChanged( this, EventArgs.Empty );
 		}
 		// gets the first selected object in the list
 		private int GetSelectedObjectIndex()
@@ -494,6 +505,9 @@ namespace Nevron.Editors
 		/// </summary>
 		private void ObjViewSelectedIndexChanged(object sender, System.EventArgs e)
 		{								
+			// write the user control back to the item it was showing, once the selection has left it
+			if ( m_EditedItem != null && !m_EditedItem.Selected )
+				UpdateObject();
 			// update the property editor
 			UpdateProperty();
 			// set the state of the buttons
