@@ -28,7 +28,7 @@ namespace Nevron.Editors
 		#region ICommand implementation
 		public override bool CanExecute(ref NListBoxCommandInfo info)
 		{
-			return true;
+			return info.NodeComposite != null;
 		}
 
 		public override void Execute(ref NListBoxCommandInfo info)
