@@ -317,6 +317,19 @@ namespace Nevron.Editors.Tests
 			}
 		}
 
+		// New also works in an interactivity editor that was given no style yet.
+		[Fact]
+		public void InteractivityEditorAddsBeforeAnyStyleIsSet()
+		{
+			using (NStyleEditorUC editor = CreateEditor(typeof(NInteractivityStyle)))
+			{
+				OnCreateInstance(typeof(NCursorAttribute));
+				Field<NCommand>(editor, "m_AddCommand").PerformClick();
+				m_Dialogs.Check();
+				Assert.IsType<NCursorAttribute>(Assert.Single(((NInteractivityStyle)editor.Style).InteractivityAttributes));
+			}
+		}
+
 		// Job 1: an image filter is added to an image filters style in its dialog and moved before the first.
 		[Fact]
 		public void ImageFilterIsAddedInTheImageFiltersDialog()

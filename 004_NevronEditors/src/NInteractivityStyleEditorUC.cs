@@ -169,9 +169,8 @@ namespace Nevron.Editors
 				// Update
 				UpdateCommands();
 
-				// The flag is set to true here, not false, so after the first assignment
-				// OnStyleChanged never raises StyleChanged for this editor.
-				m_bUpdating = true;
+				// The flag is cleared here so that later edits raise StyleChanged again.
+				m_bUpdating = false;
 			}
 		}
 
@@ -340,8 +339,11 @@ namespace Nevron.Editors
 				// Create interactivity attribute
 				NInteractivityAttribute  oInteractivityAttribute = (NInteractivityAttribute)oFrm.NewObject;
 			
-				// m_InteractivityAttributes is null if the loaded style had no collection, and Add
-				// then throws.
+				// m_InteractivityAttributes is null if the loaded style had no collection, so one
+				// is created first.
+				if(m_InteractivityAttributes == null)
+					m_InteractivityAttributes = new NInteractivityAttributeCollection();
+
 				m_InteractivityAttributes.Add(oInteractivityAttribute);
 		
 				// Add item in the list
