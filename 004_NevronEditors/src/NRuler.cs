@@ -96,6 +96,8 @@ namespace Nevron.Editors
 
             nStep /= 10;
             nStep /= 2;
+            if (nStep < 1)
+                nStep = 1;
 
             if (m_bHorz)
             {
