@@ -257,6 +257,7 @@ namespace Nevron.Editors
 			TextFormatComboBox.Name = "TextFormatComboBox";
 			TextFormatComboBox.Size = new System.Drawing.Size(121, 21);
 			TextFormatComboBox.TabIndex = 1;
+			TextFormatComboBox.SelectedIndexChanged += new System.EventHandler(HandleTextFormatChanged);
 			// 
 			// TabSizeInSpacesNumericUpDown
 			// 
@@ -264,6 +265,7 @@ namespace Nevron.Editors
 			TabSizeInSpacesNumericUpDown.Name = "TabSizeInSpacesNumericUpDown";
 			TabSizeInSpacesNumericUpDown.Size = new System.Drawing.Size(64, 22);
 			TabSizeInSpacesNumericUpDown.TabIndex = 4;
+			TabSizeInSpacesNumericUpDown.ValueChanged += new System.EventHandler(HandleTabSizeChanged);
 			// 
 			// label12
 			// 
@@ -281,6 +283,7 @@ namespace Nevron.Editors
 			ReplaceTabsWithSpacesCheckBox.Size = new System.Drawing.Size(176, 24);
 			ReplaceTabsWithSpacesCheckBox.TabIndex = 2;
 			ReplaceTabsWithSpacesCheckBox.Text = "Replace tabs with spaces";
+			ReplaceTabsWithSpacesCheckBox.CheckedChanged += new System.EventHandler(HandleReplaceTabsChanged);
 			// 
 			// label11
 			// 
