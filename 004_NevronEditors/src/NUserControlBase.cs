@@ -22,6 +22,7 @@ namespace Nevron.Editors
 
 		public NUserControlBase()
 		{
+			InitializeComponent();
 		}
 
 		#region Component Designer generated code
