@@ -59,6 +59,12 @@ namespace Nevron.Editors.Tests
 		public override Type ItemType { get { return typeof(TEditedItem); } }
 	}
 
+	// A user control of the caller's for an item that brings none of its own.
+	public class TRenameControl : NObjectUserControl
+	{
+		public override void UpdateObject(ref object obj) { ((TItem)obj).Name = "edited"; }
+	}
+
 	public class TItemCollectionForm : NCollectionForm
 	{
 		public TItemCollectionForm() : base("Items", true) { }
@@ -356,6 +362,21 @@ namespace Nevron.Editors.Tests
 				Assert.Single(form.m_CollectionOut);
 				Assert.NotSame(items[0], form.m_CollectionOut[0]);
 				Assert.Single(items);
+			}
+		}
+
+		// The object form writes the user control it was given back into its copy on OK.
+		[Fact]
+		public void ObjectFormWritesTheGivenUserControlBack()
+		{
+			using (NObjectForm form = new NObjectForm(true, new TRenameControl()))
+			{
+				form.m_ObjectIn = new TItem();
+				m_Dialogs.On<NObjectForm>(dialog => Dialogs.Click(dialog, "ButtonOK"));
+				Assert.Equal(DialogResult.OK, form.ShowDialog());
+				m_Dialogs.Check();
+				Assert.Equal("edited", ((TItem)form.m_ObjectOut).Name);
+				Assert.Equal("item", ((TItem)form.m_ObjectIn).Name);
 			}
 		}
 

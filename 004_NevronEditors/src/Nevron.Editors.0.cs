@@ -741,9 +741,9 @@ public class NObjectForm : NForm
 			return;
 		}
 
-		// Only objects that provide their own user control are written back through it. A property
+		// Whenever a user control is shown, m_Object is written back through it. A property
 		// grid edits m_Object in place, so nothing needs copying for that path.
-		if((m_Object is INUserControlProvider) && m_bAllowUserControl)
+		if(m_UserControl != null)
 		{
 			m_UserControl.UpdateObject(ref m_Object);
 		}
