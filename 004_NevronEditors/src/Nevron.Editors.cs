@@ -174,7 +174,7 @@ namespace Nevron.Editors
 			float centerY = m_CombinedBounds.Y + m_CombinedBounds.Height / 2;
 
 			// center the shape
-			device.TranslateTransform(m_PreviewBounds.Width / 2, m_PreviewBounds.Height / 2, MatrixOrder.Prepend);
+			device.TranslateTransform(m_PreviewBounds.X + m_PreviewBounds.Width / 2, m_PreviewBounds.Y + m_PreviewBounds.Height / 2, MatrixOrder.Prepend);
 			device.ScaleTransform(scale, scale, MatrixOrder.Prepend);
 			device.TranslateTransform(-centerX, -centerY, MatrixOrder.Prepend);
 		}
