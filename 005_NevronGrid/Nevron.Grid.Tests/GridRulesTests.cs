@@ -47,5 +47,18 @@ namespace Nevron.Grid.Tests
 			Assert.Equal(CellType.Slave, merged.GetCellType(1, 1));
 			Assert.Equal(CellType.Master, merged.GetCellType(0, 0));
 		}
+
+		// A new merge replaces the merges inside it and keeps the one around it.
+		[Fact]
+		public void MergeReplacesOnlyTheRangesInsideIt()
+		{
+			MergeCellCollection merged = new MergeCellCollection();
+			merged.AddMergeCell(new NRange(0, 0, 4, 4));
+			merged.AddMergeCell(new NRange(1, 1, 2, 2));
+			Assert.Equal(CellType.Master, merged.GetCellType(0, 0));
+
+			merged.AddMergeCell(new NRange(0, 0, 6, 6));
+			Assert.Single(merged);
+		}
 	}
 }

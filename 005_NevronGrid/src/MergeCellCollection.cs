@@ -30,10 +30,9 @@ namespace Nevron.Grid
 			// Remove all ranges that are contained within the new one
 			for(int i=this.Count - 1;i >= 0; i--)
 			{
-				// Existing ranges that contain the new rectangle are removed, even when they are
-				// larger than it.
+				// Existing ranges that lie within the new rectangle are removed.
 				NRange mergeCell = (NRange)this[i];
-				if(mergeCell.Contains(mergeRect))
+				if(mergeCellRange.Contains(mergeCell.m_Rectangle))
 					this.RemoveAt(i);
 			}
 			
