@@ -103,5 +103,26 @@ namespace Nevron.Grid.Tests
 				Assert.Equal(size.Width * 2, grid.Bounds.Width, 3);
 			}
 		}
+
+		// A cell holding a number is measured and drawn by its text.
+		[Theory]
+		[InlineData(12345)]
+		[InlineData("12345")]
+		public void CellValueIsMeasuredAndDrawnAsItsText(object value)
+		{
+			GridControl grid = new GridControl();
+			grid.Data = new ArrayGridData(1, 1);
+			grid.Data.SetValueAt(0, 0, value);
+			grid.Columns.SetAutoSizeAt(0, true);
+			using (Bitmap bitmap = new Bitmap(100, 40))
+			using (Graphics g = Graphics.FromImage(bitmap))
+			{
+				GraphicsContext context = new GraphicsContext(g);
+				grid.Measure(context);
+				Assert.InRange(grid.Columns.GetScaledValueAt(0), 25f, 60f);
+				grid.SetBounds(new NRectangleF(0, 0, 100, 40), true);
+				grid.Render(context);
+			}
+		}
 	}
 }

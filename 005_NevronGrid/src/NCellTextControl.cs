@@ -77,8 +77,8 @@ namespace Nevron.Grid
 		[EditorBrowsable(EditorBrowsableState.Never)]
 		public override NSizeF Measure(GraphicsContext context, object obj)
 		{
-			// Casts the cell value to string, so a non-string value throws InvalidCastException.
-			return context.TextRenderer.MeasureTextWithBackplane(m_TextStyle, (string)obj);
+			// Converts the cell value to its text representation.
+			return context.TextRenderer.MeasureTextWithBackplane(m_TextStyle, obj == null ? null : obj.ToString());
 		}
 		#endregion
 
@@ -93,7 +93,7 @@ namespace Nevron.Grid
 		[EditorBrowsable(EditorBrowsableState.Never)]
 		public override void Draw(GraphicsContext context, NRectangleF rcBounds, object obj)
 		{
-			context.TextRenderer.PaintTextWithBackplaneAndOrientation(m_TextStyle, (string)obj, rcBounds, true);
+			context.TextRenderer.PaintTextWithBackplaneAndOrientation(m_TextStyle, obj == null ? null : obj.ToString(), rcBounds, true);
 		}
 		#endregion
 
