@@ -94,8 +94,8 @@ namespace Nevron.UI
 
 			// get the padding
 			NPadding padding = m_Container.Padding;
-			// Only a horizontal orientation produces a size; for any other orientation both width
-			// and height stay zero.
+			// A horizontal orientation follows the container height; a vertical one follows the
+			// container width.
 			if(Orientation == Orientation.Horizontal)
 			{
 				width	= SeparatorWidth;
@@ -103,9 +103,13 @@ namespace Nevron.UI
 				// example 6 - 2 * 4 = -2.
 				height	= itemSize.Height - 2 * SeparatorPadding;
 			}
+			else
+			{
+				width	= itemSize.Width - 2 * SeparatorPadding;
+				height	= SeparatorWidth;
+			}
 			
-			// Returns Size.Empty when there is no render engine or when the orientation is not
-			// horizontal.
+			// Returns Size.Empty when there is no render engine.
 			return new Size(width, height);
 		}
 		#endregion
@@ -372,6 +376,7 @@ namespace Nevron.UI
 					m_nImageTextSpacing = 0;
 					m_ContentSize = Size.Empty;
 					m_CombinedBounds = Rectangle.Empty;
+					m_bTreatAsOneEntity = false;
 					break;
 				default:
 				{
