@@ -40,13 +40,14 @@ namespace Nevron.UI
 		/// </summary>
 		public virtual void UpdateBounds()
 		{
-			// Reapplies the current bounds, so current constraints, autosize and min/max are
-			// re-evaluated against them. When nothing changes, no event is raised.
+			// Reapplies the requested (proposed) size at the current location, so current constraints,
+			// autosize and min/max are re-evaluated against it. When nothing changes, no event is raised.
+			Rectangle requested = m_ProposedBounds.IsEmpty ? m_Bounds : m_ProposedBounds;
 			this.SetBoundsCore(
 				m_Bounds.Left,
 				m_Bounds.Top,
-				m_Bounds.Width,
-				m_Bounds.Height);
+				requested.Width,
+				requested.Height);
 		}
 		#endregion
 
