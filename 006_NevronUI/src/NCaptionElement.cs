@@ -137,9 +137,9 @@ namespace Nevron.UI
 			}
 
 			
-			// The margins are passed to DeflateSize rather than added, so the result depends on
-			// how NLayoutHelper treats padding.
-			return NLayoutHelper.DeflateSize(width, height, this.m_ButtonsMargins);
+			// The margins are added around the buttons' size.
+			return new Size(width + this.m_ButtonsMargins.Left + this.m_ButtonsMargins.Right,
+				height + this.m_ButtonsMargins.Top + this.m_ButtonsMargins.Bottom);
 		}
 		/// <summary>
 		/// Gets the caption buttons rect
@@ -346,13 +346,15 @@ namespace Nevron.UI
 				
 						break;
 					}
-					// In vertical orientation x is never moved, so every visible button gets the
-					// same bounds.
+					// In vertical orientation buttons are stacked downward from the top margin.
 					case Orientation.Vertical:
+						x = buttonsRect.Right - this.m_ButtonsMargins.Right - size.Width;
 						break;
 				}
 
 				item.Bounds = new Rectangle(x, y2, size.Width, size.Height);
+				if(m_Orientation == Orientation.Vertical)
+					y2 += size.Height + this.m_ButtonSpacing;
 			}
 		}
 		/// <summary>
