@@ -49,8 +49,8 @@ namespace Nevron.UI
 			if(options.m_Alpha < 1f)
 				ApplyAlpha(bmp, options.m_Alpha);
 
-			// Gray-scale runs after alpha and ToGrayScale reads the alpha byte, so a lowered alpha
-			// also darkens the gray result.
+			// Gray-scale runs after alpha and ToGrayScale leaves the alpha byte as it is, so a
+			// lowered alpha is kept in the gray result.
 			if(options.m_Grayscale)
 				ToGrayScale(bmp, options.m_GrayScaleIntensity);
 
@@ -278,7 +278,7 @@ namespace Nevron.UI
 				for (int x = 0; x < w; ++x)
 				{
 					// calculate the gray value for the current pixel 
-					byte clrResult = (byte)((pCur[1] + pCur[2] + pCur[3]) / intensity);
+					byte clrResult = (byte)((pCur[0] + pCur[1] + pCur[2]) / intensity);
 
 					// set the gray value for the current pixel pixel 
 					// to the result valeu for each channel
