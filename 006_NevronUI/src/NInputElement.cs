@@ -52,7 +52,9 @@ namespace Nevron.UI
 			}
 			set
 			{
-				if (Enabled == value)
+				bool localSet;
+				object localVal = m_Properties.GetValue(3, out localSet);
+				if ((!localSet || (bool)localVal) == value)
 					return;
 						
 				NPropertyChangingEventArgs args = new NPropertyChangingEventArgs(PropertyNames.PropEnabled, value);
@@ -211,8 +213,10 @@ namespace Nevron.UI
 
 		protected virtual bool ShouldSerializeEnabled()
 		{
-			// Enabled is the default, so only a disabled element writes the property.
-			return !Enabled;
+			// Enabled is the default, so only an element disabled locally writes the property.
+			bool propSet;
+			object val = m_Properties.GetValue(3, out propSet);
+			return propSet && !(bool)val;
 		}
 
 		#endregion
