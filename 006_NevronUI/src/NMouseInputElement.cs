@@ -68,9 +68,10 @@ namespace Nevron.UI
 			if (!CanInterceptMouseInput())
 				return;
 			
-			// Capture is taken before the Process hook runs, so a derived ProcessMouseDown already
-			// sees IsMouseCaptured as true.
-			SetCaptureCore();
+			// When allowed, capture is taken before the Process hook runs, so a derived
+			// ProcessMouseDown already sees IsMouseCaptured as true.
+			if (AllowCapture)
+				SetCaptureCore();
 			if (_FocusOnMouseDown)
 				Focus();;
 			ProcessMouseDown(e);
