@@ -200,7 +200,7 @@ namespace Nevron.UI
         
         // Data Members
         internal static int sDefButtonHeight      = 14;
-        internal static int sDefOverflowMargins = 6;
+        internal static int sDefOverflowMargins = 3;
         internal static NPadding sDefPadding = new NPadding();
     }
 	#endregion
