@@ -329,8 +329,9 @@ namespace Nevron.UI
 				}
 
 				Matrix transform = g.Transform;
-				// The Graphics transform is replaced rather than combined, so any transform
-				// already on g is ignored while drawing and put back after.
+				// The rotation is combined with any transform already on g, which is put back
+				// after drawing.
+				translate.Multiply(transform, MatrixOrder.Append);
 				g.Transform = translate;
 				
 				g.DrawString(text, f, brush, rectTranslated, format);
@@ -386,7 +387,7 @@ namespace Nevron.UI
             // A rotation is applied first and then any existing transform, so rotated text still
             // follows the caller's transform.
             if (!originalTransform.IsIdentity)
-                rotateTransform.Multiply(originalTransform);
+                rotateTransform.Multiply(originalTransform, MatrixOrder.Append);
             g.Transform = rotateTransform;
 
             //attach the device
