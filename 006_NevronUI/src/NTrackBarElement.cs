@@ -146,7 +146,7 @@ namespace Nevron.UI
 			RectangleF rectB        = availableRect;
 			
 			float fMaximum = m_Maximum - m_Minimum;
-			float fValue   = m_Value;
+			float fValue   = m_Value - m_Minimum;
 			
 			float fRatio = 0f;
 			float fThumbSize= 0f;
