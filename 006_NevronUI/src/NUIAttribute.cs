@@ -1,5 +1,6 @@
 using System;
 using System.ComponentModel;
+using System.Runtime.Serialization;
 using Nevron.Dom;
 
 namespace Nevron.UI
@@ -120,6 +121,12 @@ public abstract class NUIAttribute : NAttribute
 	#region Hidden Members
 	[NonSerialized]
 	internal EventHandlerList m_EventsList;
+
+	[OnDeserialized]
+	private void OnDeserializedRecreateEvents(StreamingContext context)
+	{
+		m_EventsList = new EventHandlerList();
+	}
 	#endregion
 }
 #endregion
