@@ -445,7 +445,10 @@ namespace Nevron.UI
 		/// <param name="node">The child to insert.</param>
 		public void AddChild(INNode node)
 		{
-			this.InsertChild(m_arrChildren.Count, node);
+			int index = m_arrChildren.Count;
+			if(m_arrChildren.Contains(node))
+				index--;
+			this.InsertChild(index, node);
 		}
 		/// <summary>
 		/// Inserts a new child at the specified index.
