@@ -17,9 +17,9 @@ namespace Nevron.UI
 			if (m_CurrElement == null || m_CurrStyle == null)
 				return;
 
-			// The shared device is brought up to date with the current style before its painter is
+			// The renderer's device is brought up to date with the current style before its painter is
 			// read.
-			NUIRendererBase.UpdateDevice(NGdiCache.Device, m_CurrStyle);
+			NUIRendererBase.UpdateDevice(m_Device, m_CurrStyle);
 
 			var painter = m_Device.Painter;
 			if (painter == null)
