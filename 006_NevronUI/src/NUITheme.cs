@@ -93,7 +93,10 @@ namespace Nevron.UI
 			m_CurrStyle = null;
 			m_CurrContext = null;
 			m_CurrLocalStyle = null;
-			m_Device.Detach();
+			if (m_Device != null)
+			{
+				m_Device.Detach();
+			}
 			m_Device = null;
 		}
 
