@@ -150,12 +150,12 @@ namespace Nevron.UI
 			// The thumb offset is value times the shaft pixels per logical unit. If Maximum equals
 			// Minimum the ratio divides by zero and yields infinity.
 			float fMaximum = this.m_Maximum - this.m_Minimum;
-			float fValue = this.m_Value;
+			float fValue = this.m_Value - this.m_Minimum;
 			
 			float fRatio = fAvailableShaft / fMaximum;
 			
-			// m_Value is scaled without subtracting m_Minimum, so this position matches the range
-			// only when Minimum is 0.
+			// m_Value is scaled relative to m_Minimum, so this position matches the range
+			// whatever Minimum is.
 			int iThumbTop = (int)Math.Round((availableRect.Top + fValue*fRatio));
 						
 			return new Point(availableRect.Left, iThumbTop);
