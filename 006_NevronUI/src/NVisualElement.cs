@@ -770,7 +770,7 @@ namespace Nevron.UI
 		{
 			// Visible is written only when false, which is the non-default value set in
 			// InitializeDefault.
-			return !this.Visible;
+			return !m_State[NElementStateMasks.m_iStateVisible];
 		}
 		protected virtual bool ShouldSerializeComposeTheme()
 		{
