@@ -1050,7 +1050,7 @@ public abstract class NUINodeContainer : NUINode, INUINodeContainer
 
 		// The node swaps places with the current occupant of index instead of shifting the others.
 		// Moving C to 0 in [A, B, C] gives [C, B, A], not [C, A, B].
-		object temp = m_arrChildren[oldIndex];
+		object temp = m_arrChildren[index];
 
 		m_arrChildren[index] = node;
 		m_arrChildren[oldIndex] = temp;
