@@ -24,6 +24,7 @@ namespace Nevron
 			internal int m_SmallChange;
 			internal int m_LargeChange;
 			internal int m_Value;
+			private bool m_ValueChangedWhileSuspended;
 
 			#endregion
 
@@ -218,9 +219,14 @@ namespace Nevron
 				base.OnPropertyChanged (e);
 
 				// While updates are suspended the per-property layout and repaint are skipped.
-				// UpdateAfterResume then does a single layout and invalidate for all of them.
+				// UpdateAfterResume then does a single layout and invalidate for all of them, and
+				// Resume raises the ValueChanged of a Value change.
 				if(this.m_SuspendCount > 0)
+				{
+					if(e.PropId == 5010)
+						this.m_ValueChangedWhileSuspended = true;
 					return;
+				}
 
 				// These IDs match the ones passed by the property setters below: 5006 for Minimum
 				// through 5010 for Value.
@@ -251,6 +257,20 @@ namespace Nevron
 				base.UpdateAfterResume ();
 				this.PerformLayout();
 				this.Invalidate();
+			}
+			/// <summary>
+			/// Raises the ValueChanged that a Value change made while suspended has held back, once the
+			/// last Resume ends the suspension
+			/// </summary>
+			/// <param name="update">Determines whether to perform layout.</param>
+			public override void Resume(bool update)
+			{
+				base.Resume (update);
+				if(this.m_SuspendCount == 0 && this.m_ValueChangedWhileSuspended)
+				{
+					this.m_ValueChangedWhileSuspended = false;
+					this.OnValueChanged(EventArgs.Empty);
+				}
 			}
 			#endregion
 
