@@ -329,16 +329,16 @@ namespace Nevron
 						// recalculated only when the coordinate along the orientation changes.
 						if(mouse.X != this.m_LastMouse.X)
 						{
-							// The logical position is rounded, not added to Minimum, and then
+							// The logical position is rounded, added to Minimum, and then
 							// passed to OnValueUpdateRequested, which clamps it.
-							newValue = (int)(Math.Round(this.GetThumbLogicalPosition(mouse.X)) );
+							newValue = (int)(this.m_Minimum + Math.Round(this.GetThumbLogicalPosition(mouse.X)) );
 							iNewValue = newValue;
 						}
 						break;
 					case Orientation.Vertical:
 						if(mouse.Y != this.m_LastMouse.Y )
 						{
-							newValue = (int)(Math.Round(this.GetThumbLogicalPosition(mouse.Y)) );
+							newValue = (int)(this.m_Minimum + Math.Round(this.GetThumbLogicalPosition(mouse.Y)) );
 							iNewValue = newValue;
 						}
 					break;
