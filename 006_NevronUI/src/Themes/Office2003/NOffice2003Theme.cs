@@ -66,7 +66,7 @@ namespace Nevron.UI.Themes.Office2003
             {
                 case (int)ClassId.ToolStrip:
                     styleHelper = new NOffice2003ToolStripThemeStyleHelper(classId);
-					// The helper copies the scheme resolved at construction time; changing
+					// The helper copies the scheme resolved when it is created; changing
 					// ColorScheme later does not rebuild it.
 					styleHelper.m_ThemeColorScheme = m_CurrentColorScheme;
 							
@@ -146,6 +146,7 @@ namespace Nevron.UI.Themes.Office2003
                 }
 
                 m_ColorScheme = value;
+                m_CurrentColorScheme = GetCurrentColorScheme();
                 // Theme users are notified only when the value actually changes.
                 NThemeManager.Instance.NotifyThemeChanged();
             }
