@@ -169,7 +169,7 @@ namespace Nevron.UI.WinForm
          r.bottom = r.top + rect.Height;
          // MapWindowPoints with a count of 2 maps both corners of the RECT into screen coordinates
          // in one call; a null target window means the screen.
-         NUser32.MapWindowPoints(c.Handle, IntPtr.Zero, ref r, 2);
+         NUser32.MapWindowPoints(c.Parent != null ? c.Parent.Handle : IntPtr.Zero, IntPtr.Zero, ref r, 2);
          return Rectangle.FromLTRB(r.left, r.top, r.right, r.bottom);
       }
       public static bool HScroll(Control c)
