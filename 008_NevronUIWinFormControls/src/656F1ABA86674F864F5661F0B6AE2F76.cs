@@ -636,10 +636,10 @@ namespace Nevron.UI.WinForm.Controls
             if ((index < 0) || (index > m_ImageList.Images.Count - 1))
                 return;
 
-            // SelectedIndex is set to the image index itself, but because of the "(None)" row at
-            // item 0 that selects the row before image index.
-            this.SelectedIndex = index;
-            this.TopIndex = index;
+            // SelectedIndex is set to the image index plus one, because of the "(None)" row at
+            // item 0.
+            this.SelectedIndex = index + 1;
+            this.TopIndex = index + 1;
         }
 
         #endregion
