@@ -985,6 +985,7 @@ namespace Nevron.UI.WinForm.Controls
 			Rectangle r;
 			int width=0;
 			int count = 0;
+			int last = 0;
 			for (int i=0; i<m_Parent.m_CommandCollection.Count; i++)
 			{
 				comm = m_Parent.m_CommandCollection[i];
@@ -1000,10 +1001,8 @@ namespace Nevron.UI.WinForm.Controls
 					xx = ori_x;
 					if (count > 0)
 					{
-						// The new row starts below command count-1, where count counts visible
-						// commands while the collection index counts all of them. The two line up
-						// only when no earlier command is hidden.
-						NCommand c = m_Parent.m_CommandCollection[count-1];
+						// The new row starts below the last visible command placed before this one.
+						NCommand c = m_Parent.m_CommandCollection[last];
 						yy = c.m_State.Region.Bottom;
 						// A command that wraps to a new row takes no separator gap in front of it.
 						comm.m_State.m_bFullRow = true;
@@ -1017,6 +1016,7 @@ namespace Nevron.UI.WinForm.Controls
 
 				xx += r.Width;
 
+				last = i;
 				count++;
 			}
 		}
