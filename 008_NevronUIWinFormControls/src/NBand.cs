@@ -191,6 +191,12 @@ namespace Nevron.UI.WinForm.Controls
 
 		internal void Animating()
 		{
+			if(InvokeRequired)
+			{
+				Invoke(new ThreadStart(Animating));
+				return;
+			}
+
 			NBand expanded = ((NPanelBar)Parent).GetExpandedBand();
 			
 
@@ -206,7 +212,7 @@ namespace Nevron.UI.WinForm.Controls
 
 			// Step size in pixels grows with the distance between the two bands. With the expanded
 			// band at index 0 and this band at index 2 it is 5 * |0 - 2 - 1| = 15.
-			int speed = 5 * (System.Math.Abs(indexOfExpanded - indexOfThis-1)) ;//this is just a formula calculating the speed
+			int speed = System.Math.Max(5, 5 * (System.Math.Abs(indexOfExpanded - indexOfThis-1))) ;//this is just a formula calculating the speed
 
 			while(expanded.Height > expanded.CaptionHeightValue + 1)
 			{
