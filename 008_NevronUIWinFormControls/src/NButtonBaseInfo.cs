@@ -260,6 +260,7 @@ namespace Nevron.UI.WinForm.Controls
 			if (ShouldSerializeShowFocusRect()) return true;
 			if (ShouldSerializeImageSize()) return true;
 			if (m_WrapText) return true;
+			if (ShouldSerializeBorderOffset()) return true;
 
 			//it not overriden just return false
 			return false;
