@@ -235,6 +235,10 @@ namespace Nevron.UI.WinForm.Controls
 		protected override void OnClear()
 		{
 			base.OnClear ();
+		}
+		protected override void OnClearComplete()
+		{
+			base.OnClearComplete ();
 
 			EventHandler handler = eventHandlers[EventCleared] as EventHandler;
 			if (handler != null)
