@@ -400,12 +400,12 @@ namespace Nevron.UI.WinForm.Controls
 
 				// After removing the dragged command, every index above it shifts down by one, so
 				// the target index is adjusted by where the command sat relative to it. Example:
-				// moving index 1 before index 4 gives 4 + 1 = 5 here, so it lands just before the
+				// moving index 1 before index 4 gives 4 - 1 = 3 here, so it lands just before the
 				// same target item.
 				if (index >= m_InsertIndex)
 					m_InsertIndex = m_InsertAfter ? m_InsertIndex + 1 : m_InsertIndex;
 				else
-					m_InsertIndex = m_InsertAfter ? m_InsertIndex : m_InsertIndex + 1;
+					m_InsertIndex = m_InsertAfter ? m_InsertIndex : m_InsertIndex - 1;
 
 				m_Parent.Commands.Insert (m_InsertIndex, command);
 
