@@ -1428,11 +1428,11 @@ namespace Nevron.UI.WinForm.Controls
 			{
 				m_oImageList = value;
 
-				// Contexts that do not inherit their image receive the new list. Contexts that
-				// inherit are skipped.
+				// Contexts whose image list was set by hand keep it. Only the rest take the
+				// manager's list.
 				foreach (NCommandContext context in m_CommandManager.m_arrContexts)
 				{
-					if (!context.m_Properties.m_bInheritImage)
+					if (!context.m_Properties.m_fManualSetImageList)
 					{
 						context.m_Properties.m_oImageList = value;
 					}
@@ -1466,9 +1466,9 @@ namespace Nevron.UI.WinForm.Controls
 			
 			m_Palette.SuspendEvents = false;
 
-			// When a parent control is set, the method returns here, so the docks and floating
+			// When no parent control is set, the method returns here, so the docks and floating
 			// toolbars are not repainted by this call; only the manager's own palette is updated.
-			if (m_ParentControl != null)
+			if (m_ParentControl == null)
 			{
 				return;
 			}
