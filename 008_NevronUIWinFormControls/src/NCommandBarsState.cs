@@ -103,6 +103,9 @@ namespace Nevron.UI.WinForm.Controls
         {
             try
             {
+                // Get a flattened version of the CommandBars object.
+                m_CmdBarsManagerData = m_Manager.GetSerializationData() as NCommandBarsManagerData;
+                m_CmdBarsManagerData.m_Flags = m_Flags;
                 // Ask the manager to save his data.
                 m_CmdBarsManagerData.SaveData();
                 BinaryFormatter formatter = new BinaryFormatter();
