@@ -23,6 +23,7 @@ namespace Nevron.UI.WinForm.Controls
 		internal int m_nSelectedImageIndex;
 		internal int m_nPressedImageIndex;
 		internal int m_nID;
+		[NNonCloneableField]
 		internal NDrawImageInfo m_ImageInfo;
 		internal bool m_bBeginGroup;
 		internal bool m_bMenuCenteredText;
