@@ -81,6 +81,7 @@ namespace Nevron.UI.WinForm.Controls
 			this.edtHeight.Value = comm.PrefferedHeight;
 			
 			this.cmbBounds.SelectedItem = comm.ExceedBoundsLogic;
+			this.m_chkBeginGroup.Checked = comm.m_Properties.BeginGroup;
 
 			this.edtText.Text  = comm.ControlText;
 			// The loaded text matches the command, so there is nothing to apply until the user
