@@ -478,6 +478,20 @@ namespace Nevron.UI.WinForm.Controls.Tests
 			}
 		}
 
+		// A grid on the form showing the table "t" through this one column.
+		static DataGrid ShowGrid(Form form, DataTable table, DataGridColumnStyle column)
+		{
+			DataGrid grid = new DataGrid();
+			DataGridTableStyle tableStyle = new DataGridTableStyle();
+			tableStyle.MappingName = "t";
+			tableStyle.GridColumnStyles.Add(column);
+			grid.TableStyles.Add(tableStyle);
+			grid.DataSource = table;
+			form.Controls.Add(grid);
+			form.Show();
+			return grid;
+		}
+
 		[Fact]
 		public void ComboBoxColumnStylePutsTheCellValueInItsControl()
 		{
@@ -486,18 +500,11 @@ namespace Nevron.UI.WinForm.Controls.Tests
 				DataTable table = new DataTable("t");
 				table.Columns.Add("fruit", typeof(string));
 				table.Rows.Add("Apple");
-				DataGrid grid = new DataGrid();
-				DataGridTableStyle tableStyle = new DataGridTableStyle();
-				tableStyle.MappingName = "t";
-				NDataGridComboBoxColumnStyle column = new NDataGridComboBoxColumnStyle(new ArrayList(new string[] { "Pear", "Apple" }), false);
+				NDataGridComboBoxColumnStyle column = new NDataGridComboBoxColumnStyle(new ArrayList(new string[] { "Apple pie", "Apple" }), false);
 				column.MappingName = "fruit";
-				tableStyle.GridColumnStyles.Add(column);
-				grid.TableStyles.Add(tableStyle);
-				grid.DataSource = table;
-				form.Controls.Add(grid);
-				form.Show();
+				ShowGrid(form, table, column);
 
-				column.SetControlObject("ap");
+				column.SetControlObject("Apple");
 				Assert.Equal("Apple", column.GetControlObject());
 			}
 		}

@@ -255,6 +255,8 @@ namespace Nevron.UI.WinForm.Controls
 		/// <returns></returns>
 		public override object GetControlObject()
 		{
+			if (!m_bObjectChanged && m_OldObject == DBNull.Value)
+				return DBNull.Value;
 			return ((System.Windows.Forms.DateTimePicker)((object)m_Control)).Value;
 		}
     
@@ -264,7 +266,8 @@ namespace Nevron.UI.WinForm.Controls
 		/// <param name="obj"></param>
 		public override void SetControlObject(object obj)
 		{
-			((System.Windows.Forms.DateTimePicker)((object)m_Control)).Value = (DateTime)obj;
+			if (obj is DateTime)
+				((System.Windows.Forms.DateTimePicker)((object)m_Control)).Value = (DateTime)obj;
 		}
 
 		protected override void SetColumnValueAtRow(CurrencyManager source, int rowNum, object value)
@@ -283,7 +286,7 @@ namespace Nevron.UI.WinForm.Controls
 		protected override object GetColumnValueAtRow(CurrencyManager source, int rowNum)
 		{
 			object value = base.GetColumnValueAtRow(source, rowNum);
-			if (value == null)
+			if (value == null || value == DBNull.Value)
 				return DBNull.Value;
 			else if(value is DateTime)
 				return value;
@@ -392,7 +395,7 @@ namespace Nevron.UI.WinForm.Controls
 				return nIndex;
 			
 			// In value mode the selected item itself is stored.
-			if(nIndex>=((System.Windows.Forms.ComboBox)((object)m_Control)).Items.Count)
+			if(nIndex < 0 || nIndex>=((System.Windows.Forms.ComboBox)((object)m_Control)).Items.Count)
 				return null;
 			else
 				return ((System.Windows.Forms.ComboBox)((object)m_Control)).Items[nIndex];
@@ -411,10 +414,10 @@ namespace Nevron.UI.WinForm.Controls
 					((System.Windows.Forms.ComboBox)((object)m_Control)).SelectedIndex = ((IConvertible)obj).ToInt32(CultureInfo.CurrentCulture);
 				else 
 				{
-					// FindString picks the first item that starts with the text, ignoring case, so
-					// "ap" selects "Apple"; no match gives -1 and clears the selection.
+					// FindStringExact picks the first item that matches the whole text, ignoring case;
+					// no match gives -1 and clears the selection.
 					string strVal = ((IConvertible)obj).ToString(CultureInfo.CurrentCulture);
-					((System.Windows.Forms.ComboBox)((object)m_Control)).SelectedIndex = ((System.Windows.Forms.ComboBox)((object)m_Control)).FindString(strVal);
+					((System.Windows.Forms.ComboBox)((object)m_Control)).SelectedIndex = ((System.Windows.Forms.ComboBox)((object)m_Control)).FindStringExact(strVal);
 				}
 			}
 		}
