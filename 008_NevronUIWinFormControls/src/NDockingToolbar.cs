@@ -819,14 +819,18 @@ namespace Nevron.UI.WinForm.Controls
 					break;
 			}
 
+			bool bFloating = (m_DockStyle == DockStyle.None);
 			m_DockStyle = style;
 
 			// A toolbar not yet in the manager's list only records the new style.
 			if (m_Manager.Toolbars.IndexOf(this) == -1)
 				return;
 
-			if (this.m_DockStyle == DockStyle.None)
+			if (bFloating)
+			{
 				this.MakeDocked (false);
+				m_DockStyle = style;
+			}
 
 			// Removing and re-adding the toolbar makes the manager dock it again on the new edge.
 			m_Manager.Toolbars.Remove (this);	
