@@ -152,9 +152,11 @@ namespace Nevron.UI.WinForm.Controls
 
 				// Set the inheritance
 				value.PaletteInheritance = m_Palette.PaletteInheritance;
+				m_Palette.PaletteChanged -= new PaletteChangeEventHandler(OnPaletteChanged);
 				// Assign the palette
 				m_Palette = value;
-				this.Invalidate(true);
+				m_Palette.PaletteChanged += new PaletteChangeEventHandler(OnPaletteChanged);
+				ApplyPalette(null);
 			}
 		}
 		/// <summary>
