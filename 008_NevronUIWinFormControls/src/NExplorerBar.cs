@@ -148,7 +148,10 @@ namespace Nevron.UI.WinForm.Controls
 				value.PaletteInheritance = m_Palette.PaletteInheritance;
 
 				// 3. assign the palette
+				m_Palette.PaletteChanged -= new PaletteChangeEventHandler(OnPaletteChanged);
 				m_Palette = value;
+				m_Palette.PaletteChanged += new PaletteChangeEventHandler(OnPaletteChanged);
+				NUIManager.UpdateChildControls(this, m_Palette);
 
 				// 4. invalidate if control is visible
 				this.Invalidate(true);
