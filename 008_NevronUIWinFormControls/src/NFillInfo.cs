@@ -430,9 +430,9 @@ namespace Nevron.UI.WinForm.Controls
 					brush = CreateGelBrush(bounds, rounding, edges);
 					break;
 				case FillStyle.Hatch:
-					// Reads the raw fields, so an unset color stays Color.Empty here instead of
-					// taking the Gradient1 and Gradient2 fallbacks.
-					brush = new HatchBrush(m_HatchStyle, m_Gradient1, m_Gradient2);
+					// Reads the properties, so an unset color takes the Gradient1 and Gradient2
+					// fallbacks.
+					brush = new HatchBrush(m_HatchStyle, Gradient1, Gradient2);
 					break;
 				case FillStyle.Gradient:
 				{
@@ -502,7 +502,7 @@ namespace Nevron.UI.WinForm.Controls
 							float yScale = (float)bounds.Height / m_Texture.Height;
 							m_Offset.Scale(xScale, yScale);
 						}
-						m_Offset.Translate(bounds.X, bounds.Y);
+						m_Offset.Translate(bounds.X, bounds.Y, MatrixOrder.Append);
 						// Assigning Transform gives the brush its own copy, so reusing m_Offset
 						// later does not change brushes already returned.
 						textureBrush.Transform = m_Offset;
