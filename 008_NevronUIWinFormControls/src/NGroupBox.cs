@@ -385,8 +385,10 @@ namespace Nevron.UI.WinForm.Controls
                 // A new palette keeps the current inheritance setting. Null is rejected because
                 // drawing dereferences m_Palette throughout.
                 value.m_PaletteInheritance = m_Palette.m_PaletteInheritance;
+                m_Palette.PaletteChanged -= new PaletteChangeEventHandler(OnPaletteChanged);
                 m_Palette = value;
-				Invalidate(true);
+                m_Palette.PaletteChanged += new PaletteChangeEventHandler(OnPaletteChanged);
+                ApplyPalette(null);
 			}
 		}
 
@@ -441,7 +443,7 @@ namespace Nevron.UI.WinForm.Controls
 		internal StringFormat m_TextFormat = null;
 
 		internal NPalette m_Palette;
-		internal int m_ImageIndex;
+		internal int m_ImageIndex = -1;
 		internal bool m_bTransparentBackground;
 		internal ImageList m_ImageList = null;
 
