@@ -75,8 +75,7 @@ namespace Nevron.UI.WinForm.Controls
 
 			for (int i = 0; i < objects.Length; i++)
 			{
-				NListBoxItem item = new NListBoxItem(objects[i]);
-				this.Add(item);
+				this.Add(objects[i]);
 			}
 		}
 		
