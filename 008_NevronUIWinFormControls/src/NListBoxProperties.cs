@@ -122,6 +122,7 @@ namespace Nevron.UI.WinForm.Controls
             list.HorizontalExtent = props.horizontalExtentValue;
             list.ItemHeight = props.itemHeightValue;
             list.CheckStyle = props.checkStyleValue;
+            list.m_nDefaultImageIndex = props.defaultImageIndexValue;
 
             list.EndUpdate();
         }
@@ -168,6 +169,8 @@ namespace Nevron.UI.WinForm.Controls
             columnWidthValue = list.ColumnWidth;
             horizontalExtentValue = list.HorizontalExtent;
             itemHeightValue = list.ItemHeight;
+            checkStyleValue = list.CheckStyle;
+            defaultImageIndexValue = list.m_nDefaultImageIndex;
         }
 
 
