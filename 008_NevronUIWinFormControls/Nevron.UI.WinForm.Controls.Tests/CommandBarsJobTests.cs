@@ -129,16 +129,16 @@ namespace Nevron.UI.WinForm.Controls.Tests
 			{
 				NMdiChildHost host = ShowMdiHost(form);
 				host.NextWindow(true);
-				Assert.Equal("Doc1", host.ActiveChild.Text);
-				host.NextWindow(true);
 				Assert.Equal("Doc2", host.ActiveChild.Text);
-				host.NextWindow(false);
+				host.NextWindow(true);
 				Assert.Equal("Doc1", host.ActiveChild.Text);
+				host.NextWindow(false);
+				Assert.Equal("Doc2", host.ActiveChild.Text);
 
 				NMdiChild maximized = host.ActiveChild;
 				maximized.WindowState = FormWindowState.Maximized;
 				host.NextWindow(true);
-				Assert.Equal("Doc2", host.ActiveChild.Text);
+				Assert.Equal("Doc1", host.ActiveChild.Text);
 				Assert.Same(host.ActiveChild, host.m_DocumentContainer.MaximizedChild);
 				Assert.Equal(FormWindowState.Normal, maximized.m_State);
 			}

@@ -133,8 +133,8 @@ namespace Nevron.UI.WinForm.Controls
 				return;
 						
 			System.IntPtr wParam = (mdiChild == null)? System.IntPtr.Zero : mdiChild.Handle;
-			// An lParam of 1 moves to the next child and 0 to the previous one.
-			System.IntPtr lParam = (forward)? (System.IntPtr)1:(System.IntPtr)0;
+			// An lParam of 0 moves to the next child and 1 to the previous one.
+			System.IntPtr lParam = (forward)? (System.IntPtr)0:(System.IntPtr)1;
 
 			NUser32.SendMessage(m_DocumentContainer.Handle, WM_MDINEXT, 
 				wParam, lParam);						
