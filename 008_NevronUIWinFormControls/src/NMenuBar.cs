@@ -1070,7 +1070,7 @@ namespace Nevron.UI.WinForm.Controls
             // overflow flag, so it does not reappear in the hidden list.
             comm.Checked = !comm.Checked;
 
-            if (comm.m_bVisibleStateSetByUser)
+            if (!copied.m_Properties.m_bVisible)
                 copied.m_Properties.m_bVisible = true;
             else
             {
