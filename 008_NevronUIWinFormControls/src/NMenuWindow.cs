@@ -950,7 +950,7 @@ namespace Nevron.UI.WinForm.Controls
 				if(rc.Y < top || rc.Y + rc.Height > bottom)
 					comm.SetVisibility(false);
 				else
-					comm.SetVisibility(true);
+					comm.SetVisibility(comm.m_Properties.m_bVisible);
 			}
 		}
 
