@@ -133,7 +133,7 @@ namespace Nevron.UI.WinForm.Controls
 					return -1;
                 
 				// This is quite simple now, perform the calculation
-				return (bottomIndex - top);
+				return (bottomIndex - top + 1);
 			}
 		}
 
