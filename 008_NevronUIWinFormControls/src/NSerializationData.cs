@@ -27,7 +27,7 @@ namespace Nevron.UI.WinForm.Controls
 
 		protected virtual void SetSavedCore( bool bSaved )
 		{
-            SavedFlag = true;
+            SavedFlag = bSaved;
 		}
 
         public Type Type { get { return this.m_Type; } }
