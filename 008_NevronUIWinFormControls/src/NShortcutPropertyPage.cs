@@ -79,12 +79,12 @@ namespace Nevron.UI.WinForm.Controls
 				if ((object)item != (object)this.m_Shortcut && item.Shortcut.Key == this.editedShortcut.Key && item.Shortcut.Modifier == this.editedShortcut.Modifier)
 				{
 					this.usedByTextBox.Text = item.Description;
-					this.usedByTextBox.Tag = item;
+					this.usedByTextBox.Tag = item.Shortcut;
 					this.removeButton.Enabled = this.usedByTextBox.Text.Length > 0;
 				}
 			}
 
-			this.removeButton.Enabled = false;
+			this.removeButton.Enabled = this.usedByTextBox.Text.Length > 0;
 		}
 
 		#endregion
