@@ -254,6 +254,8 @@ namespace Nevron.UI.WinForm.Controls
 			Image img = panel.GetImage();
 			if (img == null)
 				return Rectangle.Empty;
+			if (panel.Icon != null)
+				img.Dispose();
 
 			Rectangle r = panel.Bounds;
 			Size s = panel.m_TextSize;
