@@ -707,7 +707,7 @@ namespace Nevron.UI.WinForm.Controls
 					// and MA_NOACTIVATE (3) otherwise, so clicking a non-selectable strip does not
 					// activate its window.
 					m.Result = m_bSelectable ? (IntPtr)1 : (IntPtr)3;
-					break;
+					return;
 			}
 			base.WndProc(ref m);
 		}
