@@ -258,8 +258,7 @@ namespace Nevron.UI.WinForm.Controls
 			TabAlign tabAlign					= m_TabStrip.TabAlign;
 
 			int buttonCount						= 0;			
-			// A button, once attached, is never detached here, so turning a flag off later changes
-			// the count and size but leaves the button parented.
+			// A button is attached while its flag is on and detached when it is off.
 			if(m_bShowClose)
 			{
 				if(m_ButtonClose.Parent == null)
@@ -268,6 +267,10 @@ namespace Nevron.UI.WinForm.Controls
 				}
 				
 				buttonCount++;
+			}
+			else
+			{
+				m_ButtonClose.Parent = null;
 			}
 
 			if(m_bShowScroll)
@@ -282,6 +285,11 @@ namespace Nevron.UI.WinForm.Controls
 				}
 
 				buttonCount += 2;
+			}
+			else
+			{
+				m_ButtonScrollLeft.Parent = null;
+				m_ButtonScrollRight.Parent = null;
 			}
 
 			switch(tabAlign)
