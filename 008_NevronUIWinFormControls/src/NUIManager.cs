@@ -23,6 +23,7 @@ namespace Nevron.UI.WinForm.Controls
 			// Hooked once in the static constructor so registered components get disposed at exit
 			// and system color changes reach the palette.
 			Application.ApplicationExit			+= new EventHandler		(OnApplicationExit);
+			Application.Idle					+= new EventHandler		(OnApplicationIdle);
 			SystemEvents.UserPreferenceChanged	+= new UserPreferenceChangedEventHandler(OnUserPreferencesChanged);
 
 			// Initialize the NUIManager m_Palette
