@@ -139,7 +139,10 @@ namespace Nevron.UI.WinForm.Controls
 				// palette does not reset how it follows a higher-level palette.
 				value.m_PaletteInheritance = m_Palette.m_PaletteInheritance;
 
+				m_Palette.PaletteChanged -= new PaletteChangeEventHandler(OnPaletteChanged);
 				m_Palette = value;
+				m_Palette.PaletteChanged += new PaletteChangeEventHandler(OnPaletteChanged);
+				ApplyPalette(null);
 				this.Invalidate(true);
 			}
 		}
