@@ -159,8 +159,12 @@ namespace Nevron.UI.WinForm.Controls
 		public Color ControlBorder
 		{
 			get { return m_ControlBorder.Color; }
-			// Unlike the other colour setters, this one writes only DefaultColor.
-			set { m_ControlBorder.DefaultColor = value; }
+			// Like the other colour setters, this one writes both DefaultColor and CustomColor.
+			set 
+			{ 
+				m_ControlBorder.DefaultColor = value; 
+				m_ControlBorder.CustomColor = value;
+			}
 		}
 
 		/// <summary>Indicates whether default color should be serialized.</summary>
@@ -1082,20 +1086,31 @@ namespace Nevron.UI.WinForm.Controls
 					Marshal.GetLastWin32Error();
 					return null;
 				}
-				NGdi32.BITMAP bmp;
-				bmp=new NGdi32.BITMAP();
-				// Only the size and bmBits are used from here on. They decide both the dimensions
-				// of the managed bitmap and where the pixel copy reads from.
-				NGdi32.GetObjectBitmap(hBitmap,Marshal.SizeOf(bmp),ref bmp);
+				try
+				{
+					NGdi32.BITMAP bmp;
+					bmp=new NGdi32.BITMAP();
+					// Only the size, pixel depth and bmBits are used from here on. They decide both the dimensions
+					// of the managed bitmap and where the pixel copy reads from.
+					NGdi32.GetObjectBitmap(hBitmap,Marshal.SizeOf(bmp),ref bmp);
+					if(bmp.bmBitsPixel != 32)
+						return null;
   
-				System.Drawing.Bitmap image0=new Bitmap(bmp.bmWidth,bmp.bmHeight);
-				System.Drawing.Rectangle r=new Rectangle(0,0,bmp.bmWidth,bmp.bmHeight);
-				// Cloning into Format32bppArgb makes LockBits in copy_argb32_bits expose exactly 4
-				// bytes per pixel, which matches the copy loop.
-				image0=image0.Clone(r,System.Drawing.Imaging.PixelFormat.Format32bppArgb);
+					System.Drawing.Bitmap image0=new Bitmap(bmp.bmWidth,bmp.bmHeight);
+					System.Drawing.Rectangle r=new Rectangle(0,0,bmp.bmWidth,bmp.bmHeight);
+					// Cloning into Format32bppArgb makes LockBits in copy_argb32_bits expose exactly 4
+					// bytes per pixel, which matches the copy loop.
+					Bitmap image_tmp=image0;
+					image0=image0.Clone(r,System.Drawing.Imaging.PixelFormat.Format32bppArgb);
+					image_tmp.Dispose();
 
-				copy_argb32_bits(ref image0,bmp.bmBits);
-				return image0;
+					copy_argb32_bits(ref image0,bmp.bmBits);
+					return image0;
+				}
+				finally
+				{
+					NGdi32.DeleteObject(hBitmap);
+				}
 			}
 			catch
 			{
@@ -1117,21 +1132,32 @@ namespace Nevron.UI.WinForm.Controls
 			// GetManifestResourceStream returns null when no resource has this exact name, which
 			// includes the namespace prefix. The Bitmap constructor below then throws, so this
 			// method throws rather than returning null.
-			Stream stream = assembly.GetManifestResourceStream(resourceName);
-			Bitmap bmp_tmp=new Bitmap(stream);
-			// GetHbitmap produces a GDI bitmap handle whose description is read the same way as in
-			// FromFile, so both paths share copy_argb32_bits.
-			IntPtr hbitmap=bmp_tmp.GetHbitmap(); 
-			NGdi32.BITMAP bmp;
-			bmp=new NGdi32.BITMAP();
-			NGdi32.GetObjectBitmap(hbitmap,Marshal.SizeOf(bmp),ref bmp);
+			using(Stream stream = assembly.GetManifestResourceStream(resourceName))
+			using(Bitmap bmp_tmp=new Bitmap(stream))
+			{
+				// GetHbitmap produces a GDI bitmap handle whose description is read the same way as in
+				// FromFile, so both paths share copy_argb32_bits.
+				IntPtr hbitmap=bmp_tmp.GetHbitmap(); 
+				try
+				{
+					NGdi32.BITMAP bmp;
+					bmp=new NGdi32.BITMAP();
+					NGdi32.GetObjectBitmap(hbitmap,Marshal.SizeOf(bmp),ref bmp);
    
-			System.Drawing.Bitmap image0=new Bitmap(bmp.bmWidth,bmp.bmHeight);
-			System.Drawing.Rectangle r=new Rectangle(0,0,bmp.bmWidth,bmp.bmHeight);
-			image0=image0.Clone(r,System.Drawing.Imaging.PixelFormat.Format32bppArgb);
+					System.Drawing.Bitmap image0=new Bitmap(bmp.bmWidth,bmp.bmHeight);
+					System.Drawing.Rectangle r=new Rectangle(0,0,bmp.bmWidth,bmp.bmHeight);
+					Bitmap image_tmp=image0;
+					image0=image0.Clone(r,System.Drawing.Imaging.PixelFormat.Format32bppArgb);
+					image_tmp.Dispose();
 
-			copy_argb32_bits(ref image0,bmp.bmBits);
-			return image0;
+					copy_argb32_bits(ref image0,bmp.bmBits);
+					return image0;
+				}
+				finally
+				{
+					NGdi32.DeleteObject(hbitmap);
+				}
+			}
 		}
 
 		#endregion
