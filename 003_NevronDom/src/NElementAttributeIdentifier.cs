@@ -75,9 +75,7 @@ namespace Nevron.Dom
 		/// <returns>A string representaion of the identifier.</returns>
 		public override string ToString()
 		{
-			// If ToString is called on an instance made by the default constructor, m_FullName is
-			// null and this line throws.
-			return ((int)IdentifierType.Attribute).ToString() + NIdentifier.Delimiter + this.m_ElementId.ToString() + NIdentifier.Delimiter + this.m_FullName.ToString();
+			return ((int)IdentifierType.Attribute).ToString() + NIdentifier.Delimiter + this.m_ElementId.ToString() + NIdentifier.Delimiter + this.m_FullName;
 		}
 		/// <summary>
 		/// Finds an attribute in a given document.
