@@ -631,10 +631,11 @@ namespace Nevron.Editors
 				return;
 
 			// Only user controls need an explicit write back, because the property grid edits the
-			// selected object in place. The object passed by ref is not stored back into
-			// m_Collection, so a user control that replaces the object loses the change.
+			// selected object in place. The object passed by ref is stored back into
+			// m_Collection, so a user control may also replace the object.
 			object obj = m_Collection[m_nSelObj];
 			m_UserControl.UpdateObject(ref obj);
+			m_Collection[m_nSelObj] = obj;
 		}
 
 		#endregion
