@@ -129,7 +129,7 @@ namespace Nevron.UI
 			// The scrollable range leaves out the line skip length. The step is the pixels per
 			// logical unit, so a zero range divides by zero.
 			float totalLength	  = this.m_Maximum - this.m_Minimum;
-			float scrollPos		  = this.m_Value;
+			float scrollPos		  = this.m_Value - this.m_Minimum;
 			float step			  = shaftWidth / totalLength;
 
 			// In right-to-left mode the position is mirrored, so position 0 puts the thumb at the
