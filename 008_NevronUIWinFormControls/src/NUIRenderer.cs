@@ -1445,7 +1445,7 @@ namespace Nevron.UI.WinForm.Controls
 		/// Converts the bitmap to gray scale based on a given intensity value.
 		/// </summary>
 		/// <param name="bitmap">The source bitmap</param>
-		/// <param name="intensity">The intensity in which to divide the sum of all four components. The equation is R + G + B + A / intensity. 
+		/// <param name="intensity">The intensity in which to divide the sum of the three colour components. The equation is (R + G + B) / intensity. 
 		/// Normaly should be set to 3 or 4</param>
 		public static unsafe void ToGrayScale(Bitmap bitmap, byte intensity)
 		{
@@ -1470,7 +1470,7 @@ namespace Nevron.UI.WinForm.Controls
 				for(int x = 0; x < width; x++)
 				{
 					// get the average
-					gray = (byte)((row[1]+row[2]+row[3]) / intensity);
+					gray = (byte)((row[0]+row[1]+row[2]) / intensity);
 
 					// set the pixel
 					*row = gray;
