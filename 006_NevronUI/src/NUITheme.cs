@@ -351,7 +351,7 @@ namespace Nevron.UI
             }
 
             // update the device
-            UpdateDevice(NGdiCache.Device, m_CurrStyle);
+            UpdateDevice(m_Device, m_CurrStyle);
 
             switch (m_CurrInfo.PartId)
             {
