@@ -10,7 +10,7 @@ namespace Nevron.UI.WinForm.Controls.Tests
 	// Issue 11's jobs: MDI, expander and explorer bar, the customize editor, the context menu;
 	// issue 16's: menus on screen where they are asked for, submenus, the menu bar; issue 22's: a toolbar
 	// docked left, a layout loaded.
-	public class CommandBarsJobTests
+	public partial class CommandBarsJobTests
 	{
 		static void Pump(int ms)
 		{
