@@ -852,6 +852,19 @@ namespace Nevron.UI.WinForm.Controls.Tests
 				Assert.IsType<NToolbarDock>(toolbar.Parent);
 				Assert.Equal(DockStyle.Left, toolbar.Parent.Dock);
 				Assert.NotNull(toolbar.m_Row);
+				Assert.True(window.IsDisposed);
+			}
+		}
+
+		[Fact]
+		public void ControlHostCommandPageShowsTheBeginGroupOfItsCommand()
+		{
+			using (new ModalCloser())
+			{
+				NControlHostCommand command = new NControlHostCommand();
+				command.Properties.BeginGroup = true;
+				NPropertyPage page = command.PropertyPage;
+				Assert.True(page.Controls.OfType<NCheckBox>().Single().Checked);
 			}
 		}
 

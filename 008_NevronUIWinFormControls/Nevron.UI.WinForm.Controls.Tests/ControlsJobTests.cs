@@ -103,6 +103,34 @@ namespace Nevron.UI.WinForm.Controls.Tests
 		}
 
 		[Fact]
+		public void ListBoxAddRangeKeepsTheItemsItIsGiven()
+		{
+			using (new ModalCloser())
+			using (NListBox list = new NListBox())
+			{
+				NListBoxItem item = new NListBoxItem(30, -1, "Big", false);
+				list.Items.AddRange(new object[] { item, "Plain" });
+				Assert.Same(item, list.Items[0]);
+				Assert.Equal("Plain", list.Items[1].Text);
+			}
+		}
+
+		[Fact]
+		public void ListBoxPropertiesCarryTheCheckStyleAndDefaultImageToAnotherList()
+		{
+			using (new ModalCloser())
+			using (NListBox list = new NListBox())
+			using (NListBox other = new NListBox())
+			{
+				list.CheckStyle = CheckStyle.Flat;
+				list.m_nDefaultImageIndex = 2;
+				NListBoxProperties.UpdateList(other, new NListBoxProperties(list));
+				Assert.Equal(CheckStyle.Flat, other.CheckStyle);
+				Assert.Equal(2, other.m_nDefaultImageIndex);
+			}
+		}
+
+		[Fact]
 		public void OptionButtonClicksOnItsFaceAndItsArrowOpensTheMenuToPickFrom()
 		{
 			using (new ModalCloser())
@@ -439,6 +467,26 @@ namespace Nevron.UI.WinForm.Controls.Tests
 			}
 		}
 
+		[Theory]
+		[InlineData(typeof(NGroupBox))]
+		[InlineData(typeof(NExpander))]
+		[InlineData(typeof(NExplorerBar))]
+		public void ContainerPassesChangesOfItsNewPaletteOnToItsControls(Type type)
+		{
+			using (new ModalCloser())
+			using (Form form = new Form())
+			{
+				Control container = (Control)Activator.CreateInstance(type);
+				NExpander child = new NExpander();
+				container.Controls.Add(child);
+				form.Controls.Add(container);
+				NUIPalette palette = new NUIPalette();
+				((INPaletteProvider)container).Palette = palette;
+				palette.Scheme = ColorScheme.Office2003;
+				Assert.Equal(ColorScheme.Office2003, child.Palette.Scheme);
+			}
+		}
+
 		[Fact]
 		public void PaletteSavesToXmlAndLoadsBack()
 		{
@@ -506,6 +554,24 @@ namespace Nevron.UI.WinForm.Controls.Tests
 
 				column.SetControlObject("Apple");
 				Assert.Equal("Apple", column.GetControlObject());
+			}
+		}
+
+		[Fact]
+		public void DateTimeColumnStyleLeavesAnEmptyCellEmpty()
+		{
+			using (Form form = new Form())
+			{
+				DataTable table = new DataTable("t");
+				table.Columns.Add("when", typeof(double));
+				table.Rows.Add(DBNull.Value);
+				NDataGridDateTimeColumnStyle column = new NDataGridDateTimeColumnStyle(DataGridDateTimeFormat.Date, "", null);
+				column.MappingName = "when";
+				DataGrid grid = ShowGrid(form, table, column);
+
+				grid.CurrentCell = new DataGridCell(0, 0);
+				grid.EndEdit(column, 0, false);
+				Assert.Equal(DBNull.Value, table.Rows[0][0]);
 			}
 		}
 			[Fact]

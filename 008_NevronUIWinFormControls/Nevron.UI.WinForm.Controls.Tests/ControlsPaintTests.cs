@@ -260,6 +260,29 @@ namespace Nevron.UI.WinForm.Controls.Tests
 		}
 
 		[Fact]
+		public void HatchFillTakesTheDefaultGradientColours()
+		{
+			NFillInfo fill = new NFillInfo();
+			fill.FillStyle = FillStyle.Hatch;
+			using (System.Drawing.Drawing2D.HatchBrush brush = (System.Drawing.Drawing2D.HatchBrush)fill.CreateBrush(new Rectangle(0, 0, 10, 10), 0, RoundingEdges.None))
+			{
+				Assert.Equal(fill.Gradient1.ToArgb(), brush.ForegroundColor.ToArgb());
+				Assert.Equal(fill.Gradient2.ToArgb(), brush.BackgroundColor.ToArgb());
+			}
+		}
+
+		[Fact]
+		public void StretchedTextureFillCoversItsBounds()
+		{
+			NFillInfo fill = new NFillInfo();
+			fill.FillStyle = FillStyle.Texture;
+			fill.TextureMode = TextureMode.Stretch;
+			fill.Texture = new Bitmap(10, 10);
+			using (TextureBrush brush = (TextureBrush)fill.CreateBrush(new Rectangle(20, 30, 40, 50), 0, RoundingEdges.None))
+				Assert.Equal(new float[] { 4, 0, 0, 5, 20, 30 }, brush.Transform.Elements);
+		}
+
+		[Fact]
 		public void TrackBarKeepsItsLengthAndDrawsItsShaftAndTheThumbWhereTheValueIs()
 		{
 			using (new ModalCloser())
