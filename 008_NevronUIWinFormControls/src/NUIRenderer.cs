@@ -2260,7 +2260,10 @@ namespace Nevron.UI.WinForm.Controls
 				if (value == null)
 					throw new ArgumentException("You may not set null as a Palette.");
 
+				if (m_Palette != null)
+					m_Palette.PaletteChanged -= new PaletteChangeEventHandler(OnPaletteChanged);
 				m_Palette = value; 
+				m_Palette.PaletteChanged += new PaletteChangeEventHandler(OnPaletteChanged);
 				this.Update();
 			}
 		}
