@@ -429,7 +429,7 @@ namespace Nevron.UI.WinForm.Controls
 				value.m_PaletteInheritance = m_Renderer.m_Palette.m_PaletteInheritance;
 
 				// set new palette
-				m_Renderer.m_Palette = value;
+				m_Renderer.Palette = value;
 
 				// refresh
 				Refresh();
