@@ -254,7 +254,7 @@ namespace Nevron.UI.WinForm.Controls
 				
 				// The control's inheritance setting survives assignment of a new palette.
 				value.m_PaletteInheritance = m_Renderer.m_Palette.m_PaletteInheritance;
-				m_Renderer.m_Palette = value;
+				m_Renderer.Palette = value;
 				
 				Refresh();
 			}
