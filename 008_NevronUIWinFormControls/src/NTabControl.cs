@@ -354,7 +354,7 @@ public NPalette Palette
 			throw new ArgumentException("You may not assign a null as a Palette!");
 		}
 		value.m_PaletteInheritance = this.m_Renderer.m_Palette.m_PaletteInheritance;
-		m_Renderer.m_Palette = value;
+		m_Renderer.Palette = value;
 		this.Refresh();
 	}
 }
