@@ -1649,7 +1649,7 @@ namespace Nevron.UI.WinForm.Controls
                 // The assigned palette takes over the current inheritance mode before replacing
                 // the renderer's palette.
                 value.m_PaletteInheritance = m_Renderer.m_Palette.m_PaletteInheritance;
-                m_Renderer.m_Palette = value;
+                m_Renderer.Palette = value;
 
                 Invalidate(true);
 			}
