@@ -111,7 +111,7 @@ namespace Nevron.UI.WinForm.Controls
                 // The incoming palette adopts the current inheritance setting and then replaces
                 // the palette object itself rather than copying into it.
                 value.m_PaletteInheritance = m_Renderer.m_Palette.m_PaletteInheritance;
-				m_Renderer.m_Palette = value;
+				m_Renderer.Palette = value;
 				Refresh();
 			}
 		}
