@@ -487,6 +487,24 @@ namespace Nevron.UI.WinForm.Controls.Tests
 			}
 		}
 
+		[Theory]
+		[InlineData(typeof(NListBox))]
+		[InlineData(typeof(NTabControl))]
+		public void ControlTakesTheChangesOfItsNewPalette(Type type)
+		{
+			using (new ModalCloser())
+			using (Control control = (Control)Activator.CreateInstance(type))
+			{
+				NUIPalette palette = new NUIPalette();
+				((INPaletteProvider)control).Palette = palette;
+				NColorTable table = new NColorTable();
+				table.MenuBack.CustomColor = Color.Red;
+				table.m_Control.CustomColor = Color.Red;
+				palette.SetColorTable(table);
+				Assert.Equal(Color.Red, control.BackColor);
+			}
+		}
+
 		[Fact]
 		public void PaletteSavesToXmlAndLoadsBack()
 		{
