@@ -1296,7 +1296,7 @@ namespace Nevron.UI.WinForm.Controls
 
 				// The new palette keeps the current inheritance setting, not its own.
 				value.m_PaletteInheritance = m_Renderer.m_Palette.m_PaletteInheritance;
-				m_Renderer.m_Palette = value;
+				m_Renderer.Palette = value;
 
 				this.Invalidate(true);
 			}
