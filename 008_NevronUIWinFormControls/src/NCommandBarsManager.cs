@@ -1537,7 +1537,9 @@ namespace Nevron.UI.WinForm.Controls
 				// survives replacing the palette.
 				value.PaletteInheritance = m_Palette.PaletteInheritance;
 
+				m_Palette.PaletteChanged -= new PaletteChangeEventHandler (OnPaletteChanged);
 				m_Palette = value;
+				m_Palette.PaletteChanged += new PaletteChangeEventHandler (OnPaletteChanged);
 
 				Refresh ();
 			}
