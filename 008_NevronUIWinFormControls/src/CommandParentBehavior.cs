@@ -226,7 +226,7 @@ internal partial class CommandParentBehavior
 
 			// While captured, the pressed command looks pushed only while the pointer is inside
 			// its bounds, as a standard button does.
-			if (command.m_State.l11lllIl1l.Contains(pt))
+			if (command.m_State.m_Bounds.Contains(pt))
 				m_Parent.SetCommandState(command, CommandState.Pushed);
 			else
 				m_Parent.SetCommandState(command, CommandState.Hovered);
@@ -264,7 +264,7 @@ internal partial class CommandParentBehavior
 			// chained to the popup when CommandState.DroppedDown is the current state
 			// otherwise..the command appears to overlap toolbars
 			// ( redrawing the command is no good since toolbar(s) draw on top of it )
-			m_Parent.Invalidate(activeCommand.m_State.l11lllIl1l);
+			m_Parent.Invalidate(activeCommand.m_State.m_Bounds);
 			return null;
 		}
 

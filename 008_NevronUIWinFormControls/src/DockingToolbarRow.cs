@@ -67,7 +67,7 @@ namespace Nevron.UI.WinForm.Controls
 		}
 
 		/// <summary>
-		/// Runs at most once. When ParentDock.l11l11lllI is set the row is not taken out of the
+		/// Runs at most once. When ParentDock.m_bDisposing is set the row is not taken out of the
 		/// dock and rows are not updated.
 		/// </summary>
 		protected virtual void Dispose( bool disposing )
@@ -79,7 +79,7 @@ namespace Nevron.UI.WinForm.Controls
 			{
 				Toolbars.Clear();
 				
-				if ( !ParentDock.l11l11lllI )
+				if ( !ParentDock.m_bDisposing )
 				{
 					ParentDock.RemoveRow( this );
 					ParentDock.UpdateRows( false );
@@ -115,7 +115,7 @@ namespace Nevron.UI.WinForm.Controls
 			c.DragState.m_CurrentPoint   = DragState.m_CurrentPoint;
 			c.DragState.m_LastPoint = DragState.m_CurrentPoint;
 	
-			ParentDock.l11lIIIII = true; 
+			ParentDock.m_bRowChanged = true; 
 			// InsertToolbar with false skips PerformLayout on the target row, so layout there is
 			// left to the dock.
 			c.InsertToolbar( tb , false );
@@ -146,7 +146,7 @@ namespace Nevron.UI.WinForm.Controls
 					break;
 			}
 			Toolbars.Add( tb );
-			tb.l1I1IlI1 = this;
+			tb.m_Row = this;
 			
 			UpdateLayout();
             
@@ -165,9 +165,9 @@ namespace Nevron.UI.WinForm.Controls
 			// remove the row if it is empty
 			if ( Toolbars.Count == 0 )
 			{
-				// While ParentDock.lIIIIIlI1 is nonzero an emptied row stays in the dock, and no
+				// While ParentDock.m_iSuspendCount is nonzero an emptied row stays in the dock, and no
 				// layout runs for it.
-				if ( ParentDock.lIIIIIlI1 != 0 )
+				if ( ParentDock.m_iSuspendCount != 0 )
 					return;
 				ParentDock.RemoveRow( this ); 
 				if ( update )
@@ -187,7 +187,7 @@ namespace Nevron.UI.WinForm.Controls
 
 			// The slot depends on DragState.m_CurrentPoint, so that point must be set before inserting.
 			Toolbars.Insert( GetInsertIndex(), tb );
-			tb.l1I1IlI1 = this;
+			tb.m_Row = this;
 			
 			UpdateLayout();
 			
@@ -463,7 +463,7 @@ namespace Nevron.UI.WinForm.Controls
 		// for debugging purposes
 		public override string ToString()
 		{
-			return "Row index : " + ParentDock.lIII1lIl.IndexOf( this ) + "menu: " + ContainsMenu;
+			return "Row index : " + ParentDock.m_Rows.IndexOf( this ) + "menu: " + ContainsMenu;
 		}
 
 		// tells whether or not the row can take this toolbar
@@ -536,7 +536,7 @@ namespace Nevron.UI.WinForm.Controls
 
 		/// <summary>
 		/// Every toolbar, hidden ones included, is moved onto the row's cross coordinate, which is
-		/// mirrored into tb.l1lIIIlI1. The coordinate along the row is kept.
+		/// mirrored into tb.m_DefaultLocation. The coordinate along the row is kept.
 		/// </summary>
 		internal void SetLocation( Point location )
 		{
@@ -548,7 +548,7 @@ namespace Nevron.UI.WinForm.Controls
 			for ( int i = 0 ; i < Toolbars.Count; i++ )
 			{
 				tb		 = Toolbars[i] as NDockingToolbar;
-				toolbarLocation = tb.l1lIIIlI1;
+				toolbarLocation = tb.m_DefaultLocation;
 				switch ( ParentDock.Dock )
 				{
 					case DockStyle.Top : 
@@ -563,7 +563,7 @@ namespace Nevron.UI.WinForm.Controls
 						toolbarLocation.X = tb.Left;
 						break;
 				}
-				tb.l1lIIIlI1 = toolbarLocation;
+				tb.m_DefaultLocation = toolbarLocation;
 			}
 		}
 
@@ -576,7 +576,7 @@ namespace Nevron.UI.WinForm.Controls
 			// calculate the largest width and the largest height
 			NDockingToolbar tb;
 			Size	   size;
-			// The maxima come only from tb.lIIIIllI1 of visible toolbars, but every toolbar,
+			// The maxima come only from tb.m_OldSize of visible toolbars, but every toolbar,
 			// hidden or not, is stretched to them across the row.
 			MaxHeight = 0;
 			MaxWidth = 0;
@@ -586,7 +586,7 @@ namespace Nevron.UI.WinForm.Controls
 				tb = Toolbars[i] as NDockingToolbar;
 				if ( tb.Visible)
 				{
-					size = tb.lIIIIllI1;
+					size = tb.m_OldSize;
 					MaxWidth = Math.Max(MaxWidth, size.Width );
 					MaxHeight = Math.Max(MaxHeight, size.Height);
 				}
@@ -707,7 +707,7 @@ namespace Nevron.UI.WinForm.Controls
 			int index = 0;
 
 			// get the index of this row
-			int rowIndex = ParentDock.lIII1lIl.IndexOf( this );
+			int rowIndex = ParentDock.m_Rows.IndexOf( this );
 
 			// if match the position and add
 			bool before =  ( ( alternate && ( DragState.m_Direction & Direction.Top ) != 0 ) ||
@@ -726,7 +726,7 @@ namespace Nevron.UI.WinForm.Controls
 				if ( before  )
 					index = rowIndex;
 				else if ( after )
-					index = Math.Min( ParentDock.lIII1lIl.Count, rowIndex + 1 );
+					index = Math.Min( ParentDock.m_Rows.Count, rowIndex + 1 );
 
 				ParentDock.AddRow( newRow, index );
 				return newRow;
@@ -739,7 +739,7 @@ namespace Nevron.UI.WinForm.Controls
 				return oldRow;
 
 			// find the previous row of the old row
-			int oldIndex = ParentDock.lIII1lIl.IndexOf( oldRow );
+			int oldIndex = ParentDock.m_Rows.IndexOf( oldRow );
 			
 			// A lone toolbar over a non-menu row joins that row. Over a menu row, which accepts
 			// nothing more, it gets a new row beside it.
@@ -748,7 +748,7 @@ namespace Nevron.UI.WinForm.Controls
 			if ( before )
 				index = oldIndex;
 			else if ( after )
-				index = Math.Min( ParentDock.lIII1lIl.Count, oldIndex + 1 );
+				index = Math.Min( ParentDock.m_Rows.Count, oldIndex + 1 );
 
 			ParentDock.AddRow( newRow1, index );
 			return newRow1;

@@ -11,7 +11,6 @@ namespace Nevron.UI.WinForm.Controls
 	{
 		internal ref NDockingToolbarCollection m_Toolbars { get { return ref m_arrToolbars; } }
 		internal ref NDockingToolbarCollection m_ToolBars { get { return ref m_arrToolbars; } }
-		internal ref NDockingToolbarCollection l1ll1l11II { get { return ref m_arrToolbars; } }
 		internal ref ArrayList m_BarDocks { get { return ref m_arrDocks; } }
 
 		internal ref NCommandManager m_Contexts { get { return ref m_CommandManager; } }

@@ -114,11 +114,11 @@ namespace Nevron.UI.WinForm.Controls
 		public ArrayList GetAllCommands( bool visibleOnly )
 		{
 			ArrayList ret = new ArrayList();
-			int count = lI1l1IlII.l1ll1l11II.Count;
+			int count = lI1l1IlII.m_Toolbars.Count;
 			NToolbar tom = null;
 			for( int i = 0; i < count; i++ )
 			{
-				tom = lI1l1IlII.l1ll1l11II[i];
+				tom = lI1l1IlII.m_Toolbars[i];
 				ret.AddRange( tom.GetCommands( visibleOnly ) );
 			}
 			return ret;
@@ -220,7 +220,7 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			// Repeat calls return at once; contexts are only disposed on an explicit Dispose, not
 			// from the finalizer.
-			if(l11l11lllI)
+			if(m_bDisposing)
 				return;
 			if (disposing)
 			{
@@ -229,7 +229,7 @@ namespace Nevron.UI.WinForm.Controls
 				this.m_arrContexts.Clear();
 				this.m_arrRanges.Clear();
 			}
-			l11l11lllI = true;
+			m_bDisposing = true;
 				
 		}
 		public void Dispose()
@@ -243,7 +243,7 @@ namespace Nevron.UI.WinForm.Controls
 		[NonSerialized] internal NCommandContextCollection m_arrContexts;
 		[NonSerialized] internal NRangeCollection m_arrRanges;
 		[NonSerialized] internal NCommandBarsManager lI1l1IlII;
-		[NonSerialized] internal bool l11l11lllI;
+		[NonSerialized] internal bool m_bDisposing;
 				#endregion
 	}
 }

@@ -136,7 +136,7 @@ namespace Nevron.UI.WinForm.Controls
 			// The 2-pixel pen is centered on the rectangle, so inflating by -1 keeps the frame
 			// inside the command bounds.
 			Pen p = new Pen(SystemColors.ControlText,2);
-			Rectangle r = comm.m_State.l11lllIl1l;
+			Rectangle r = comm.m_State.m_Bounds;
 			r.Inflate(-1,-1);
 			g.DrawRectangle(p,r);
 			p.Dispose();
@@ -278,7 +278,7 @@ namespace Nevron.UI.WinForm.Controls
 				return;
 			}
 			// get a copy of the state rectangle
-			Rectangle bounds = comm.m_State.l11lllIl1l;
+			Rectangle bounds = comm.m_State.m_Bounds;
 			float fAngle = GradientAngle;
 
 			switch (comm.m_State.m_State)
@@ -319,7 +319,7 @@ namespace Nevron.UI.WinForm.Controls
 		/// <param name="g">Graphics object.</param>
 		protected internal virtual void DrawCommandBackgroundWinDef(NCommand comm, Graphics g)
 		{
-            Rectangle r = comm.m_State.l11lllIl1l;
+            Rectangle r = comm.m_State.m_Bounds;
 			// When the theme flag is off, no themed background is drawn. Only a dropped-down
 			// command gets a plain vertical fill.
 			if (!m_Palette.m_ThemeEnabled)
@@ -368,7 +368,7 @@ namespace Nevron.UI.WinForm.Controls
 				return;
 
 			// get a copy of the state rectangle
-			Rectangle r = comm.m_State.l11lllIl1l;
+			Rectangle r = comm.m_State.m_Bounds;
 
 			Rectangle s = m_Parent.ClientRectangle;
 			Rectangle t;
@@ -433,7 +433,7 @@ namespace Nevron.UI.WinForm.Controls
 		public virtual void DrawCommandBorder(NCommand comm, Graphics g)
 		{
 			// get a copy of the state rectangle
-			Rectangle r = comm.m_State.l11lllIl1l;
+			Rectangle r = comm.m_State.m_Bounds;
             bool drawBorder = false;
 			// This is the default pen color. The branches below may replace it, and only when
 			// drawBorder ends up true is anything drawn.
@@ -847,7 +847,7 @@ namespace Nevron.UI.WinForm.Controls
                 return;
             }
 
-            Rectangle r = comm.m_State.l11lllIl1l;
+            Rectangle r = comm.m_State.m_Bounds;
 
             // A LinearGradientBrush cannot be built on a rectangle with zero width or height, so
             // empty chevrons are skipped.
@@ -893,7 +893,7 @@ namespace Nevron.UI.WinForm.Controls
         }
         internal void DrawFloatingChevron(Graphics g, NMenuBarPendant comm)
         {
-            Rectangle r = comm.m_State.l11lllIl1l;
+            Rectangle r = comm.m_State.m_Bounds;
             
             ColorScheme m = m_Palette.m_Scheme;
 
@@ -920,7 +920,7 @@ namespace Nevron.UI.WinForm.Controls
         internal void DrawChevronArrows(Graphics g, NMenuBarPendant comm)
         {
             // get the bounding rectangle of the command
-            Rectangle r = comm.m_State.l11lllIl1l;
+            Rectangle r = comm.m_State.m_Bounds;
             Rectangle r2 = r;
             bool floating = comm.IsFloating();
             r2.Inflate(-3, -3);

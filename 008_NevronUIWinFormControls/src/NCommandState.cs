@@ -46,7 +46,6 @@ namespace Nevron.UI.WinForm.Controls
 		internal ref Rectangle m_CommandBounds { get { return ref m_CommandRect; } }
 		internal ref Rectangle m_measuredRect { get { return ref m_CommandRect; } }
 		internal ref Rectangle m_rcActualBounds { get { return ref m_CommandRect; } }
-		internal ref Rectangle l11lllIl1l { get { return ref m_CommandRect; } }
 
 		#endregion
 

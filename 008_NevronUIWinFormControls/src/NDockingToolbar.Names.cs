@@ -8,12 +8,9 @@ namespace Nevron.UI.WinForm.Controls
 	/// </summary>
 	public partial class NDockingToolbar
 	{
-		internal ref DockingToolbarRow l1I1IlI1 { get { return ref m_Row; } }
-		internal ref bool l111IIl1l { get { return ref m_IsGripperMove; } }
 		internal ref Point m_DragOffset { get { return ref m_MoveOffset; } }
 		/// <summary>The place in its row the toolbar was put at; neighbours pushed aside return to it.</summary>
 		internal ref Point m_DockLocation { get { return ref m_DefaultLocation; } }
-		internal ref Point l1lIIIlI1 { get { return ref m_DefaultLocation; } }
 		internal ref NCommandBarsManager lI1l1IlII { get { return ref m_Manager; } }
 		internal bool m_IsInLoop { get { return m_bUseMessageHook; } }
 		/// <summary>While non-zero, command updates wait (the parent's suspend count).</summary>
@@ -34,8 +31,5 @@ namespace Nevron.UI.WinForm.Controls
 		internal bool m_bInCustomizeMode;
 		/// <summary>The dock of the manager on the toolbar's dock edge.</summary>
 		internal NToolbarDock m_DockZone { get { return m_Manager.GetDock(m_DockStyle); } }
-		/// <summary>The size the toolbar takes with all its commands shown (set by SetSize).</summary>
-		internal ref Size lIIIIllI1 { get { return ref m_OldSize; } }
-		internal ref Size l1lIIlIl { get { return ref m_MinSize; } }
 	}
 }

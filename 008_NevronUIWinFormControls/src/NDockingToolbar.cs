@@ -1188,6 +1188,7 @@ namespace Nevron.UI.WinForm.Controls
 		internal NDockedStateBehavior m_DockedState;
 		internal NFloatingStateBehavior m_FloatingState;
 
+		/// <summary>The size the toolbar takes with all its commands shown (set by SetSize).</summary>
 		internal System.Drawing.Size m_OldSize;
 		internal System.Drawing.Point m_DefaultLocation;
 		internal System.Drawing.Point m_MoveOffset;

@@ -171,7 +171,7 @@ namespace Nevron.UI.WinForm.Controls
 				((NControlHostCommand)comm).OnSelect();
 
             // invalidate the command bounds
-			comm.m_Parent.Invalidate(comm.m_State.l11lllIl1l, true);
+			comm.m_Parent.Invalidate(comm.m_State.m_Bounds, true);
 		}
 
 		#endregion

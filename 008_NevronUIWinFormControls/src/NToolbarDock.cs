@@ -33,9 +33,9 @@ namespace Nevron.UI.WinForm.Controls
 
 			// Three counters act as reentrancy guards: ArrangeRows, SetSize and UpdateRows each
 			// return at once while their own is non-zero.
-			l11IllIl1     = 10;
-			lIII1lIl = new ArrayList();
-			lIIIIIlI1 = 0;
+			m_iSnapSize     = 10;
+			m_Rows = new ArrayList();
+			m_iSuspendCount = 0;
 
 			m_LayoutTimer = new Timer();
 			// Delayed updates run a full size and layout pass 150 ms after the last
@@ -54,7 +54,7 @@ namespace Nevron.UI.WinForm.Controls
 				return;
 			}
 
-			l11l11lllI = true;
+			m_bDisposing = true;
 
 			if (disposing)
 			{
@@ -64,9 +64,9 @@ namespace Nevron.UI.WinForm.Controls
 				}
 				// Rows are disposed last to first so removals during dispose do not shift pending
 				// indices.
-				for( int i = lIII1lIl.Count - 1 ; i >= 0 ; i-- )
+				for( int i = m_Rows.Count - 1 ; i >= 0 ; i-- )
 				{
-					DockingToolbarRow tr = (DockingToolbarRow)lIII1lIl[i];
+					DockingToolbarRow tr = (DockingToolbarRow)m_Rows[i];
 					tr.Dispose();
 				}				
 			}
@@ -83,7 +83,7 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			base.OnLocationChanged (e);
 
-			if( l11l11lllI )
+			if( m_bDisposing )
 				return;
 
 			Invalidate();
@@ -130,7 +130,7 @@ namespace Nevron.UI.WinForm.Controls
 		protected override void OnLayout( LayoutEventArgs levent )
 		{
 			// Skips sizing while SetSize is running, since setting Size raises layout again.
-			if ( this.l11ll1l1 == 0 )
+			if ( this.m_iSizeCount == 0 )
 				this.SetSize();
 
 			base.OnLayout (levent);
@@ -156,7 +156,7 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			base.OnResize (e);
 
-			if ( this.l1IllII1l == 0 )
+			if ( this.m_iArrangeCount == 0 )
 				this.ArrangeRows( true );
 		}
 		protected override void OnLoad(EventArgs e)
@@ -164,7 +164,7 @@ namespace Nevron.UI.WinForm.Controls
 			base.OnLoad (e);
 
 			this.SetSize();
-			this.lIIlIllll = true;
+			this.m_bLoaded = true;
 			
 			if ( this.Visible )
 				this.ArrangeRows( true );
@@ -174,7 +174,7 @@ namespace Nevron.UI.WinForm.Controls
 
 		protected override void WndProc(ref Message m)
 		{
-			if ( l11l11lllI )
+			if ( m_bDisposing )
 			{
 				base.WndProc (ref m);
 				return;
@@ -221,7 +221,7 @@ namespace Nevron.UI.WinForm.Controls
 						parentForm.Activate();
 						return;
 					}
-					this.lI1l1IlII.l1ll1l11II.ShowContextMenu();
+					this.lI1l1IlII.m_Toolbars.ShowContextMenu();
 					return; 
 				// Context menu messages are swallowed; the right-button-down case shows the menu
 				// instead.
@@ -305,75 +305,75 @@ namespace Nevron.UI.WinForm.Controls
 		/// </summary>
 		public void UpdateRows( bool delay )
 		{
-			if ( lIIIIIlI1 != 0 )
+			if ( m_iSuspendCount != 0 )
 				return;
 
 			if ( delay )
 			{
-				lIIIIIlI1++;
+				m_iSuspendCount++;
 				ArrangeRows( false );
-				lIIIIIlI1--;
+				m_iSuspendCount--;
 				m_LayoutTimer.Start();
 				return;
 			}
 			
-			lIIIIIlI1++;
+			m_iSuspendCount++;
 			SetSize();
 			ArrangeRows( false );
-			lIIIIIlI1--;
-			lI11lllI1();
+			m_iSuspendCount--;
+			LayoutRows();
 		}
-		internal void lI11lllI1()
+		internal void LayoutRows()
 		{
-			int count   = lIII1lIl.Count;
+			int count   = m_Rows.Count;
 			DockingToolbarRow tr  = null;
 
 			for( int i = 0 ; i < count ; i++ )
 			{
-				tr = (DockingToolbarRow)lIII1lIl[i];
+				tr = (DockingToolbarRow)m_Rows[i];
 				tr.m_Layout.PerformLayout();
 			}
 		}
-		internal void l1l1llll()
+		internal void RemoveEmptyRows()
 		{
-			int count   = lIII1lIl.Count;
+			int count   = m_Rows.Count;
 			DockingToolbarRow tr  = null;
 
 			// Walks backward so removing empty rows does not skip the next one.
 			for( int i = count - 1 ; i >= 0 ; i-- )
 			{
-				tr = (DockingToolbarRow)lIII1lIl[i];
-				if ( tr.l1ll1l11II.Count == 0 )
-					lIII1lIl.Remove( tr );
+				tr = (DockingToolbarRow)m_Rows[i];
+				if ( tr.m_Toolbars.Count == 0 )
+					m_Rows.Remove( tr );
 			}
 		}
 		protected internal virtual void ArrangeRows( bool layoutRows )
 		{
-			if ( l1IllII1l != 0 )
+			if ( m_iArrangeCount != 0 )
 				return;
 			
-			l1IllII1l++;
+			m_iArrangeCount++;
 			int totalWidth  = 0;
 			int totalHeight = 0;
 
 			DockingToolbarRow row		= null;
 			DockingToolbarRow prevRow	= null;
 
-			int count             = lIII1lIl.Count;
+			int count             = m_Rows.Count;
 	
 			for(int i = 0 ; i < count ; i++ )
 			{
-				row = lIII1lIl[i] as DockingToolbarRow;
-				if ( row.l11l11lllI )
+				row = m_Rows[i] as DockingToolbarRow;
+				if ( row.m_bDisposing )
 					continue;
 				// Each row starts where the previous one ends: below it when docked top or bottom,
 				// to its right when docked left or right.
 				if ( i > 0 )
-					prevRow = lIII1lIl[i - 1] as DockingToolbarRow;
+					prevRow = m_Rows[i - 1] as DockingToolbarRow;
 
 				if(layoutRows)
 				{
-					if ( row.l11lllIl1l != Rectangle.Empty )
+					if ( row.m_Bounds != Rectangle.Empty )
 						row.m_Layout.PerformLayout();
 				}
 
@@ -385,7 +385,7 @@ namespace Nevron.UI.WinForm.Controls
 						totalWidth = 0;
 	
 						if ( prevRow != null )
-							totalHeight = prevRow.l11lllIl1l.Bottom;
+							totalHeight = prevRow.m_Bounds.Bottom;
 						break;
 					}					
 					case DockStyle.Left:
@@ -394,13 +394,13 @@ namespace Nevron.UI.WinForm.Controls
 						totalHeight = 0;
 
 						if ( prevRow != null )
-							totalWidth = prevRow.l11lllIl1l.Right;
+							totalWidth = prevRow.m_Bounds.Right;
 						break;
 					}
 				}
 				row.SetLocation( new Point(totalWidth,totalHeight) );
 			}
-			l1IllII1l--;
+			m_iArrangeCount--;
 
 			if ( lI1l1IlII != null && lI1l1IlII.l1I11IIll )
 				lI1l1IlII.UpdateToolbarsState();
@@ -408,13 +408,13 @@ namespace Nevron.UI.WinForm.Controls
 		
 		protected internal virtual void SetSize()
 		{
-			if ( l11ll1l1 != 0 )
+			if ( m_iSizeCount != 0 )
 				return;
 
 			if( this.Parent == null )
 				return;
 
-			l11ll1l1++;
+			m_iSizeCount++;
 
 			Size newSize = Size.Empty;
 			Size prefSize;
@@ -452,12 +452,12 @@ namespace Nevron.UI.WinForm.Controls
 				}
 			}
 			this.Size		= prefSize;		
-			l11ll1l1--;
+			m_iSizeCount--;
 		}
 		public void Update( Rectangle r, bool invalidateChildren )
 		{
 			Invalidate( r, invalidateChildren );
-			if(lIIIIIlI1 > 0 )
+			if(m_iSuspendCount > 0 )
 				return;
 			Update();
 		}
@@ -467,11 +467,11 @@ namespace Nevron.UI.WinForm.Controls
 			DockingToolbarRow tr;
 			Size prefferedSize	= Size.Empty;
 
-			int count = lIII1lIl.Count;
+			int count = m_Rows.Count;
 	
 			for(int i = 0 ; i < count ; i++ )
 			{
-				tr = (DockingToolbarRow)lIII1lIl[i];
+				tr = (DockingToolbarRow)m_Rows[i];
 				tr.SetSize( newSize );
 
 				switch( Dock  )
@@ -479,7 +479,7 @@ namespace Nevron.UI.WinForm.Controls
 					case DockStyle.Top:
 					case DockStyle.Bottom:
 					{
-						prefferedSize.Height += tr.l11lllIl1l.Height;
+						prefferedSize.Height += tr.m_Bounds.Height;
 						prefferedSize.Width   = newSize.Width;
 						break;
 					}
@@ -487,7 +487,7 @@ namespace Nevron.UI.WinForm.Controls
 					case DockStyle.Left:
 					case DockStyle.Right:
 					{
-						prefferedSize.Width  += tr.l11lllIl1l.Width;
+						prefferedSize.Width  += tr.m_Bounds.Width;
 						prefferedSize.Height  = newSize.Height;
 						break;
 					}
@@ -496,32 +496,32 @@ namespace Nevron.UI.WinForm.Controls
 			}
 			return prefferedSize;
 		}
-		internal void l1I1I1l1l( DockingToolbarRow index, DockingToolbarRow with )
+		internal void SwapRows( DockingToolbarRow index, DockingToolbarRow with )
 		{
 			if ( index == null || with == null )
 				return;
 
 			// Both rows must be in the list; the swap changes order only, row index fields are not
 			// updated.
-			int i1 = lIII1lIl.IndexOf( index );
-			int i2 = lIII1lIl.IndexOf( with );
+			int i1 = m_Rows.IndexOf( index );
+			int i2 = m_Rows.IndexOf( with );
 
-			lIII1lIl[i1] = with;
-			lIII1lIl[i2] = index;
+			m_Rows[i1] = with;
+			m_Rows[i2] = index;
 
 			ArrangeRows( false );
 		}
-		internal DockingToolbarRow lI1l1IIII( Point pt ) 
+		internal DockingToolbarRow GetRowFromPoint( Point pt ) 
 		{
-			foreach( DockingToolbarRow row in lIII1lIl )
+			foreach( DockingToolbarRow row in m_Rows )
 			{
-				if ( row.l11lllIl1l.Contains(pt) )
+				if ( row.m_Bounds.Contains(pt) )
 					return row;
 			}
 
 			return null;
 		}
-		internal DockingToolbarRow lIl11llI1( int y, bool createNew )
+		internal DockingToolbarRow GetRowAtY( int y, bool createNew )
 		{
 			DockingToolbarRow row;
 			DockingToolbarRow last;
@@ -532,10 +532,10 @@ namespace Nevron.UI.WinForm.Controls
 				if ( createNew )
 				{
 					row = new DockingToolbarRow( this );
-					if ( lIII1lIl.Count > 0 )
+					if ( m_Rows.Count > 0 )
 					{
-						last = (DockingToolbarRow) lIII1lIl[lIII1lIl.Count - 1];
-						row.l11lllIl1l.Location = last.l11lllIl1l.Location;
+						last = (DockingToolbarRow) m_Rows[m_Rows.Count - 1];
+						row.m_Bounds.Location = last.m_Bounds.Location;
 					}
 					AddRow( row );
 					return row;
@@ -548,19 +548,19 @@ namespace Nevron.UI.WinForm.Controls
 				if ( createNew )
 				{
 					row = new DockingToolbarRow( this );
-					if ( lIII1lIl.Count > 0 )
+					if ( m_Rows.Count > 0 )
 					{
-						first = (DockingToolbarRow) lIII1lIl[0];
-						row.l11lllIl1l.Location = first.l11lllIl1l.Location;
+						first = (DockingToolbarRow) m_Rows[0];
+						row.m_Bounds.Location = first.m_Bounds.Location;
 					}
 					AddRow( row, 0 );
 					return row;
 				}			
 			}
 
-			foreach( DockingToolbarRow tr in lIII1lIl )
+			foreach( DockingToolbarRow tr in m_Rows )
 			{
-				Rectangle r = tr.l11lllIl1l;
+				Rectangle r = tr.m_Bounds;
 				// Bounds are inclusive, so on a shared edge the earlier row wins.
 				if ( r.Top <= y && r.Bottom >= y )
 					return tr;
@@ -568,7 +568,7 @@ namespace Nevron.UI.WinForm.Controls
 
 			return null;
 		}
-		internal DockingToolbarRow lI11Il1lI( int x, bool createNew )
+		internal DockingToolbarRow GetRowAtX( int x, bool createNew )
 		{
 			DockingToolbarRow row;
 			if ( x > Width )
@@ -576,10 +576,10 @@ namespace Nevron.UI.WinForm.Controls
 				if ( createNew )
 				{
 					row = new DockingToolbarRow(this);
-					if ( lIII1lIl.Count > 0 )
+					if ( m_Rows.Count > 0 )
 					{
-						DockingToolbarRow last = lIII1lIl[lIII1lIl.Count - 1] as DockingToolbarRow;
-						row.l11lllIl1l.Location = last.l11lllIl1l.Location;
+						DockingToolbarRow last = m_Rows[m_Rows.Count - 1] as DockingToolbarRow;
+						row.m_Bounds.Location = last.m_Bounds.Location;
 					}
 					AddRow( row );
 					return row;
@@ -591,10 +591,10 @@ namespace Nevron.UI.WinForm.Controls
 				if ( createNew )
 				{
 					row = new DockingToolbarRow(this);
-					if ( lIII1lIl.Count > 0 )
+					if ( m_Rows.Count > 0 )
 					{
-						DockingToolbarRow first = lIII1lIl[0] as DockingToolbarRow;
-						row.l11lllIl1l.Location = first.l11lllIl1l.Location;
+						DockingToolbarRow first = m_Rows[0] as DockingToolbarRow;
+						row.m_Bounds.Location = first.m_Bounds.Location;
 					}
 					AddRow( row , 0);
 					return row;
@@ -602,10 +602,10 @@ namespace Nevron.UI.WinForm.Controls
 			}
 
 			Rectangle r;
-			for( int i = 0 ; i < lIII1lIl.Count ; i++ )
+			for( int i = 0 ; i < m_Rows.Count ; i++ )
 			{
-				row = lIII1lIl[i] as DockingToolbarRow;
-				r	= row.l11lllIl1l;
+				row = m_Rows[i] as DockingToolbarRow;
+				r	= row.m_Bounds;
 				if ( r.Left <= x && r.Right >= x )
 					return row;
 			}
@@ -616,44 +616,44 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			if ( row == null )
 				return -1;
-			if ( lIII1lIl.Contains(row) )
+			if ( m_Rows.Contains(row) )
 				return -1;
 
 			// The stored index is the list position at add time; later inserts before it make it
 			// stale.
-			row.l1Il1llll = lIII1lIl.Add( row );
+			row.RowIndex = m_Rows.Add( row );
 
-			return row.l1Il1llll;
+			return row.RowIndex;
 		}
 		protected internal virtual void AddRow( DockingToolbarRow row, int index )
 		{
 			try
 			{
-				lIII1lIl.Insert( index, row );
-				row.l1Il1llll = index;
+				m_Rows.Insert( index, row );
+				row.RowIndex = index;
 			}
 			catch{}
 		}
 		protected internal virtual void RemoveRow( DockingToolbarRow row )
 		{
-			if ( !lIII1lIl.Contains( row ) )
+			if ( !m_Rows.Contains( row ) )
 				return;
 			
-			lIII1lIl.Remove( row );
-			row.l1Il1llll = -1;
+			m_Rows.Remove( row );
+			row.RowIndex = -1;
 		}
 		protected internal NMenuBar GetMenu()
 		{
-			int count = lIII1lIl.Count;
+			int count = m_Rows.Count;
 			for( int i = 0 ; i < count ; i++ )
 			{
-				DockingToolbarRow row = (DockingToolbarRow)lIII1lIl[i];
+				DockingToolbarRow row = (DockingToolbarRow)m_Rows[i];
 				// The first flagged row's first toolbar is returned, or null if it is not a menu
 				// bar.
-				if( !row.lIIlII11I )
+				if( !row.ContainsMenu )
 					continue;
-				if ( row.l1ll1l11II.Count > 0 )
-					return row.l1ll1l11II[0] as NMenuBar;
+				if ( row.m_Toolbars.Count > 0 )
+					return row.m_Toolbars[0] as NMenuBar;
 			}
 			return null;
 		}
@@ -662,7 +662,7 @@ namespace Nevron.UI.WinForm.Controls
 				#region Handlers
 		private void OnToolbarMouseDown( object sender, MouseEventArgs e )
 		{
-			if(l11l11lllI)
+			if(m_bDisposing)
 				return;
 			NDockingToolbar tb = sender as NDockingToolbar;
 			// Saves the press in this area's client coordinates for the drag that may follow.
@@ -672,25 +672,25 @@ namespace Nevron.UI.WinForm.Controls
 		private void OnToolbarMouseMove( object sender, MouseEventArgs e )
 		{
 			NDockingToolbar tb = sender as NDockingToolbar;
-			if(!tb.l111IIl1l)
+			if(!tb.m_IsGripperMove)
 				return;
 			tb.m_Row.DragState.MoveToolbar( tb );
-			l11lIll = true;
+			m_bDragging = true;
 		}
 		private void OnToolbarMouseUp( object sender, MouseEventArgs e )
 		{
-			if ( !l11lIll )
+			if ( !m_bDragging )
 				return;
-			l11lIll   = false;
-			l11lIIIII = false;
+			m_bDragging   = false;
+			m_bRowChanged = false;
 		}
 		private void OnLayoutTimerTick( object sender, EventArgs e )
 		{
-			this.lIIIIIlI1++;
+			this.m_iSuspendCount++;
 			this.SetSize();
 			this.ArrangeRows( false );
-			this.lIIIIIlI1--;
-			this.lI11lllI1();
+			this.m_iSuspendCount--;
+			this.LayoutRows();
 			this.m_LayoutTimer.Stop();
 		}
 				#endregion
@@ -707,18 +707,18 @@ namespace Nevron.UI.WinForm.Controls
 				#endregion
 
 				#region Members
-		[NonSerialized] internal ArrayList lIII1lIl;
+		[NonSerialized] internal ArrayList m_Rows;
 		[NonSerialized] private Timer m_LayoutTimer;
-		[NonSerialized] internal bool	lIIlIllll;
+		[NonSerialized] internal bool	m_bLoaded;
 		
 		[NonSerialized] internal bool	l11l1Il1Il;
 		
-		[NonSerialized] internal int		l1IllII1l;
-		[NonSerialized] internal int		l11ll1l1;
-		[NonSerialized] internal int		lIIIIIlI1;
+		[NonSerialized] internal int		m_iArrangeCount;
+		[NonSerialized] internal int		m_iSizeCount;
+		[NonSerialized] internal int		m_iSuspendCount;
 
-		[NonSerialized] internal bool l11lIll;
-		[NonSerialized] internal bool l11lIIIII;
+		[NonSerialized] internal bool m_bDragging;
+		[NonSerialized] internal bool m_bRowChanged;
 		[NonSerialized] internal NCommandBarsManager lI1l1IlII;
 				#endregion
 	}

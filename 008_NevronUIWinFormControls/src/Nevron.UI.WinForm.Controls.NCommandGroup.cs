@@ -180,7 +180,7 @@ namespace Nevron.UI.WinForm.Controls
         protected internal override void SetLocation(Point pt)
         {
             // set the bounds data
-            m_State.l11lllIl1l.Location = pt;
+            m_State.m_Bounds.Location = pt;
 
             // The pane is first placed at the command location. In menus it is then shifted right
             // by the same amount that OnMeasure added.

@@ -15,7 +15,7 @@ internal class ToolbarRowLayout
 	internal ToolbarRowLayout( DockingToolbarRow row)
 	{
 		m_Row = row;
-		m_Dock = row.l1l11111;
+		m_Dock = row.ParentDock;
 	}
 
 	#endregion
@@ -27,7 +27,7 @@ internal class ToolbarRowLayout
 	internal void RearrangeHorizontally(NDockingToolbar start)
 	{
 		// A row with one toolbar or none has no neighbours to move aside.
-		if(m_Row.lIl111ll1 <= 1)
+		if(m_Row.VisibleCount <= 1)
 			return;
 
 		NDockingToolbar tbar;
@@ -39,20 +39,20 @@ internal class ToolbarRowLayout
 		Point pt = new Point(0, start.Top);
 
 		//find the first element 
-		int index = m_Row.l1ll1l11II.IndexOf(start);
+		int index = m_Row.m_Toolbars.IndexOf(start);
 
 		//try to make space for the control being rearranged by moving the toolbars
 		//at its left as much to the left as possible
 		for(int i = index - 1; i >= 0; i--)
 		{
-			tbar = m_Row.l1ll1l11II[i] as NDockingToolbar;
+			tbar = m_Row.m_Toolbars[i] as NDockingToolbar;
 
 			//remove space between toolbars if possible
 			if(tbar.Visible)
 			{
-				p = tbar.l1lIIIlI1;
+				p = tbar.m_DefaultLocation;
 				right = m_Row.GetNext(tbar);
-				left = m_Row.l1l11l1I1l(tbar);
+				left = m_Row.GetPreviousVisible(tbar);
 
 				//apply standard algorithm for toolbar left placement
 				pt.X = Math.Min(right.Left - tbar.Width, p.X);
@@ -74,16 +74,16 @@ internal class ToolbarRowLayout
 
 		//let the space for the control being rearranged by moving the toolbars
 		//at its right as much to the right as possible
-		for(int i = index + 1; i < m_Row.l1ll1l11II.Count; i++)
+		for(int i = index + 1; i < m_Row.m_Toolbars.Count; i++)
 		{
-			tbar = m_Row.l1ll1l11II[i] as NDockingToolbar;
+			tbar = m_Row.m_Toolbars[i] as NDockingToolbar;
 
 			//remove space between toolbars if possible
 			if(tbar.Visible)
 			{
-				p = tbar.l1lIIIlI1;
+				p = tbar.m_DefaultLocation;
 				right = m_Row.GetNext(tbar);
-				left = m_Row.l1l11l1I1l(tbar);
+				left = m_Row.GetPreviousVisible(tbar);
 
 				//apply standard algorithm for toolbar left placement
 				pt.X = Math.Max(left.Right, p.X);
@@ -108,7 +108,7 @@ internal class ToolbarRowLayout
 	{
 		// Unlike the horizontal case this checks the list count, so hidden toolbars still count
 		// toward leaving early.
-		if(m_Row.l1ll1l11II.Count == 1)
+		if(m_Row.m_Toolbars.Count == 1)
 			return;
 
 		NDockingToolbar tbar;
@@ -119,20 +119,20 @@ internal class ToolbarRowLayout
 		Point pt = new Point(0, start.Top);
 
 		//find the first element 
-		int index = m_Row.l1ll1l11II.IndexOf(start);
+		int index = m_Row.m_Toolbars.IndexOf(start);
 
 		//try to make space for the control being rearranged by moving the toolbars
 		//at its left as much to the left as possible
 		for(int i = index - 1; i >= 0; i--)
 		{
-			tbar = m_Row.l1ll1l11II[i] as NDockingToolbar;
+			tbar = m_Row.m_Toolbars[i] as NDockingToolbar;
 
 			//remove space between toolbars if possible
 			if(tbar.Visible)
 			{
-				p = tbar.l1lIIIlI1;
+				p = tbar.m_DefaultLocation;
 				down = m_Row.GetNext(tbar);
-				up = m_Row.l1l11l1I1l(tbar);
+				up = m_Row.GetPreviousVisible(tbar);
 
 				//apply standard algorithm for toolbar left placement
 				pt.Y = Math.Min(down.Top - tbar.Height, p.Y);
@@ -153,16 +153,16 @@ internal class ToolbarRowLayout
 
 		//let the space for the control being rearranged by moving the toolbars
 		//at its right as much to the right as possible
-		for(int i = index + 1; i < m_Row.l1ll1l11II.Count; i++)
+		for(int i = index + 1; i < m_Row.m_Toolbars.Count; i++)
 		{
-			tbar = m_Row.l1ll1l11II[i] as NDockingToolbar;
+			tbar = m_Row.m_Toolbars[i] as NDockingToolbar;
 
 			//remove space between toolbars if possible
 			if(tbar.Visible)
 			{
-				p = tbar.l1lIIIlI1;
+				p = tbar.m_DefaultLocation;
 				down = m_Row.GetNext(tbar);
-				up = m_Row.l1l11l1I1l(tbar);
+				up = m_Row.GetPreviousVisible(tbar);
 
 				//apply standard algorithm for toolbar left placement
 				pt.Y = Math.Max(up.Bottom, p.Y);
@@ -188,22 +188,22 @@ internal class ToolbarRowLayout
 	/// </summary>
 	internal void LayoutHorizontally()
 	{
-		Point pt = new Point(0, m_Row.l11lllIl1l.Y);
+		Point pt = new Point(0, m_Row.m_Bounds.Y);
 		int pr = m_Dock.Width;
 
 		NDockingToolbar tbar;
 		Point p;
-		for(int i = m_Row.l1ll1l11II.Count - 1; i >= 0; i--)
+		for(int i = m_Row.m_Toolbars.Count - 1; i >= 0; i--)
 		{
-			tbar = m_Row.l1ll1l11II[i] as NDockingToolbar;
+			tbar = m_Row.m_Toolbars[i] as NDockingToolbar;
 
 			if(tbar.Visible)
 			{	
 				// Lower bound for this toolbar's Left; it takes precedence over the right limit
 				// when the two conflict.
-				int left = m_Row.lIlIIIII(tbar);
+				int left = m_Row.GetWidthBefore(tbar);
 
-				p = tbar.l1lIIIlI1;
+				p = tbar.m_DefaultLocation;
 
 				//determine the actual bounds of the bands in the row
 				pt.X = Math.Min(pr - tbar.Width, p.X);
@@ -222,20 +222,20 @@ internal class ToolbarRowLayout
 	/// </summary>
 	internal void LayoutVertically()
 	{
-		Point pt = new Point(m_Row.l11lllIl1l.Left, 0);
+		Point pt = new Point(m_Row.m_Bounds.Left, 0);
 		int pr = m_Dock.Height;
 
 		NDockingToolbar tbar;
 		Point p;
-		for(int i = m_Row.l1ll1l11II.Count - 1; i >= 0; i--)
+		for(int i = m_Row.m_Toolbars.Count - 1; i >= 0; i--)
 		{
-			tbar = m_Row.l1ll1l11II[i] as NDockingToolbar;
+			tbar = m_Row.m_Toolbars[i] as NDockingToolbar;
 
 			if(tbar.Visible)
 			{	
-				int left = m_Row.l1IIIl1l1(tbar);
+				int left = m_Row.GetHeightBefore(tbar);
 
-				p = tbar.l1lIIIlI1;
+				p = tbar.m_DefaultLocation;
 
 				//determine the actual bounds of the bands in the row
 				pt.Y = Math.Min(pr - tbar.Height, p.Y);
@@ -273,10 +273,10 @@ internal class ToolbarRowLayout
 		//the toolbar is larger then allowed 
 		if(diffSize > 0)
 		{
-			for(int i = 0; i < m_Row.l1ll1l11II.Count && diffSize > 0; i++)
+			for(int i = 0; i < m_Row.m_Toolbars.Count && diffSize > 0; i++)
 			{
-				tbar = m_Row.l1ll1l11II[i] as NDockingToolbar;
-				maxSize = tbar.lIIIIllI1;
+				tbar = m_Row.m_Toolbars[i] as NDockingToolbar;
+				maxSize = tbar.m_OldSize;
 
 				//caclulate the desired size
 				newWidth = Math.Min(maxSize.Width, tbar.Width + diffSize);
@@ -291,10 +291,10 @@ internal class ToolbarRowLayout
 			// Negative diffSize is excess width, taken from the last toolbar back, each kept at
 			// least at its minimum width. The loop also runs when diffSize is zero, where it
 			// changes nothing.
-			for(int i = m_Row.l1ll1l11II.Count - 1; diffSize <= 0 && i >= 0; i--)
+			for(int i = m_Row.m_Toolbars.Count - 1; diffSize <= 0 && i >= 0; i--)
 			{
-				tbar = m_Row.l1ll1l11II[i] as NDockingToolbar;
-				minSize = tbar.l1lIIlIl;
+				tbar = m_Row.m_Toolbars[i] as NDockingToolbar;
+				minSize = tbar.m_MinSize;
 
 				//caclulate the desired size
 				newWidth = Math.Max(minSize.Width, tbar.Width + diffSize);
@@ -321,10 +321,10 @@ internal class ToolbarRowLayout
 		if(diffSize > 0)
 		{
 			//distribute extra ration from top to bottom
-			for(int i = 0; i < m_Row.l1ll1l11II.Count && diffSize > 0; i++)
+			for(int i = 0; i < m_Row.m_Toolbars.Count && diffSize > 0; i++)
 			{
-				tbar = m_Row.l1ll1l11II[i] as NDockingToolbar;
-				maxSize = tbar.lIIIIllI1;
+				tbar = m_Row.m_Toolbars[i] as NDockingToolbar;
+				maxSize = tbar.m_OldSize;
 
 				//caclulate the desired size
 				newHeight = Math.Min(maxSize.Height, tbar.Height + diffSize);
@@ -335,10 +335,10 @@ internal class ToolbarRowLayout
 		}
 		else //the toolbar should be narrowed in order to fit the allowed size
 		{
-			for(int i = m_Row.l1ll1l11II.Count - 1; diffSize <= 0 && i >= 0; i--)
+			for(int i = m_Row.m_Toolbars.Count - 1; diffSize <= 0 && i >= 0; i--)
 			{
-				tbar = m_Row.l1ll1l11II[i] as NDockingToolbar;
-				minSize = tbar.l1lIIlIl;
+				tbar = m_Row.m_Toolbars[i] as NDockingToolbar;
+				minSize = tbar.m_MinSize;
 
 				//caclulate the desired size
 				newHeight = Math.Max(minSize.Height, tbar.Height + diffSize);
@@ -361,7 +361,7 @@ internal class ToolbarRowLayout
     {
         // DO NOT GATHER PREFERRED SIZE INFO IF WE'RE IN MIDST OF TOOLBAR
         // REMOVAL
-        if (m_Dock.lIIIIIlI1 > 0)
+        if (m_Dock.m_iSuspendCount > 0)
             return;
 
 
@@ -406,16 +406,16 @@ internal class ToolbarRowLayout
 		Size maxSz;
 		Size minSz;
 		Point pt;
-		int count = m_Row.l1ll1l11II.Count;
+		int count = m_Row.m_Toolbars.Count;
 		for(int i = 0; i < count; i++)
 		{
-			NDockingToolbar tbar = m_Row.l1ll1l11II[i] as NDockingToolbar;
+			NDockingToolbar tbar = m_Row.m_Toolbars[i] as NDockingToolbar;
 			
 			if(tbar.Visible)
 			{
-				maxSz = tbar.lIIIIllI1;
-				minSz = tbar.l1lIIlIl;
-				pt = tbar.l1lIIIlI1;
+				maxSz = tbar.m_OldSize;
+				minSz = tbar.m_MinSize;
+				pt = tbar.m_DefaultLocation;
 
 			
 				m_TotalWidth += tbar.Width;

@@ -52,7 +52,7 @@ namespace Nevron.UI.WinForm.Controls
 			// A dropped-down command keeps its state; only its area is repainted.
 			if (cmd.m_State.m_State == CommandState.DroppedDown)
 			{
-				this.m_Parent.Invalidate(cmd.m_State.l11lllIl1l);
+				this.m_Parent.Invalidate(cmd.m_State.m_Bounds);
 				return null;
 			}
 			this.m_Parent.SetCommandState(cmd, CommandState.Hovered);
