@@ -36,10 +36,10 @@ internal partial class CommandParentBehavior
 		if (m_Parent.lI1II11I1 == true)
 			return true;
 
-		//we should find out the topbar form. lI1lIIIII might not be the topbar
+		//we should find out the topbar form. m_ParentControl might not be the topbar
 		Form parentForm = null;
-		if (m_Parent.lI1l1IlII != null && m_Parent.lI1l1IlII.lI1lIIIII != null)
-			parentForm = m_Parent.lI1l1IlII.lI1lIIIII.FindForm();
+		if (m_Parent.m_Manager != null && m_Parent.m_Manager.m_ParentControl != null)
+			parentForm = m_Parent.m_Manager.m_ParentControl.FindForm();
 		else
 			parentForm = m_Parent.FindForm();
 		
@@ -81,12 +81,12 @@ internal partial class CommandParentBehavior
 		if (m_Parent.lI1llII)
 			return true;
 
-		if (m_Parent.lI1l1IlII == null)
+		if (m_Parent.m_Manager == null)
 			return false;
 
 		// if we aren't in design mode and the bars manager isn't set for always
 		// show commands
-		if (!NCommandBarsManager.lIIII11Il && !m_Parent.lI1l1IlII.l1I11IIll)
+		if (!NCommandBarsManager.s_bCustomizing && !m_Parent.m_Manager.m_bEditing)
 			return false;
 
 		return true;
@@ -137,13 +137,13 @@ internal partial class CommandParentBehavior
 
 		// While the bars are customized a press selects the command for the customize editor's
 		// property grid and runs nothing; a command with a menu still drops it down.
-		if (NCommandBarsManager.lIIII11Il && m_Parent.lI1l1IlII != null)
+		if (NCommandBarsManager.s_bCustomizing && m_Parent.m_Manager != null)
 		{
 			Point pt = new Point(e.X, e.Y);
 			NCommand command = m_Parent.l11I1Ill1[pt];
 			if (command == null)
 				return null;
-			m_Parent.lI1l1IlII.SetEditable(command);
+			m_Parent.m_Manager.SetEditable(command);
 			if (!command.lI111IlIl(pt, true))
 				return command;
 		}

@@ -43,10 +43,7 @@ namespace Nevron.UI.WinForm.Controls
 			return m_HostedCombo.m_List.Items.Count > 0;
 		}
 
-		internal ref NComboBox lI1llI1Il { get { return ref m_HostedCombo; } }
 		internal ref NComboBox m_comboBox { get { return ref m_HostedCombo; } }
-		internal ref int lIIl1I { get { return ref m_SelectedIndex; } }
-		internal ref int lIIlllIlI { get { return ref m_ItemCount; } }
 
 		internal NComboBox m_HostedCombo;
 		internal int m_PrefferedWidth;

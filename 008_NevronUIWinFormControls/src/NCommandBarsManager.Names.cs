@@ -16,15 +16,12 @@ namespace Nevron.UI.WinForm.Controls
 		internal ref NCommandManager m_Contexts { get { return ref m_CommandManager; } }
 		internal ref NCommandManager m_CommandBars { get { return ref m_CommandManager; } }
 		internal ref NCommandManager m_Repository { get { return ref m_CommandManager; } }
-		internal ref NCommandManager lIlII1l1I { get { return ref m_CommandManager; } }
 
 		internal ref ScrollableControl m_Parent { get { return ref m_ParentControl; } }
 		internal ref ScrollableControl m_HostControl { get { return ref m_ParentControl; } }
 		internal ref ScrollableControl SchemaBasedControl { get { return ref m_ParentControl; } }
-		internal ref ScrollableControl lI1lIIIII { get { return ref m_ParentControl; } }
 
 		internal bool IsDesignMode { get { return IsInDesignMode; } }
-		internal ref bool lI1lIl1I1 { get { return ref m_bAlwaysExpandMenus; } }
 		internal ref bool IsInitialized { get { return ref m_bInitialized; } }
 		internal ref bool m_bIsCommandBars { get { return ref m_bInDesignMode; } }
 		/// <summary>The command picked up for dragging while customizing.</summary>
@@ -58,12 +55,6 @@ namespace Nevron.UI.WinForm.Controls
 		internal static bool IsMenuMode;
 		/// <summary>The shortcut list the command contexts of the manager share.</summary>
 		internal System.Collections.ArrayList m_ShortcutList = new System.Collections.ArrayList();
-		internal static ref bool lIIII11Il { get { return ref s_bCustomizing; } }
-		internal ref bool l1I11IIll { get { return ref m_bEditing; } }
-		internal void l11l11lII(bool clearEditable)
-		{
-			HidePopup(clearEditable);
-		}
 		/// <summary>Bars and menus accept dropped commands while the bars are customized.</summary>
 		internal static bool c_AllowDrop { get { return s_bCustomizing; } }
 		/// <summary>Brings the open customize editor up to date with the toolbars.</summary>

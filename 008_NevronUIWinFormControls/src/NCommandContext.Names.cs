@@ -8,9 +8,6 @@ namespace Nevron.UI.WinForm.Controls
 	/// </summary>
 	public partial class NCommandContext
 	{
-		internal ref int l1111I1 { get { return ref m_nRangeID; } }
-		internal ref bool l1ll1III1I { get { return ref m_fEditorBrowsable; } }
-		internal ref ContextType l1ll1I1I1l { get { return ref m_Type; } }
 		internal ref ArrayList m_Commands { get { return ref m_arrCommands; } }
 		internal ref NCommandContextCollection m_Owner { get { return ref m_CCCollection; } }
 		internal ref ContextType m_CurrContext { get { return ref m_Type; } }

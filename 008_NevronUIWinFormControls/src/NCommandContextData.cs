@@ -57,7 +57,7 @@ namespace Nevron.UI.WinForm.Controls
 			NCommandBarsState.GetImageListIndex( BarsManager,
                                           m_Context.m_Properties.l1Illl1II );
 
-			ContextState = m_Context.l1111I1;
+			ContextState = m_Context.m_nRangeID;
             
 			// Nested contexts are stored as their lII11l1ll ids and turned back into objects by
 			// ResolveNestedContexts.
@@ -69,7 +69,7 @@ namespace Nevron.UI.WinForm.Controls
 			if ( m_Context == null )
 				return;
 
-            m_Context.l1111I1 = ContextState;
+            m_Context.m_nRangeID = ContextState;
             
             // copy the properties
             m_Context.m_Properties.Copy(m_Properties);
@@ -102,7 +102,7 @@ namespace Nevron.UI.WinForm.Controls
 			{
 				int id = (int)NestedContextIds[i];
 				// Ids with no matching context in the manager are skipped.
-				NCommandContext command = BarsManager.lIlII1l1I.m_arrContexts.ContextFromID( id );
+				NCommandContext command = BarsManager.m_CommandManager.m_arrContexts.ContextFromID( id );
 				if ( command != null )
 					m_Context.m_arrContexts.Add( command );
 			}
@@ -163,8 +163,8 @@ namespace Nevron.UI.WinForm.Controls
 
             // The cast throws unless m_Context is an NComboBoxCommandContext.
             NComboBoxCommandContext bc = (NComboBoxCommandContext)m_Context;
-            SelectedIndex = bc.lIIl1I;
-            ItemCount = bc.lIIlllIlI;
+            SelectedIndex = bc.m_SelectedIndex;
+            ItemCount = bc.m_ItemCount;
 
             // Without a combo box only the index and count are saved, and ComboData keeps its
             // earlier value.
@@ -185,8 +185,8 @@ namespace Nevron.UI.WinForm.Controls
             NComboBoxCommandContext bc = (NComboBoxCommandContext)m_Context;
             if (bc == null) return;
 
-            bc.lIIl1I = SelectedIndex;
-            bc.lIIlllIlI = ItemCount;
+            bc.m_SelectedIndex = SelectedIndex;
+            bc.m_ItemCount = ItemCount;
 
             if (ComboData == null)
                 return;
@@ -206,7 +206,7 @@ namespace Nevron.UI.WinForm.Controls
             // create an instance of the context at design time  
             m_Context = (NCommandContext)Activator.CreateInstance(m_Type, true);
             // Taken from the new context before LoadData so the combo data has a target.
-            this.ComboBox = ((NComboBoxCommandContext)m_Context).lI1llI1Il;
+            this.ComboBox = ((NComboBoxCommandContext)m_Context).m_HostedCombo;
 
             LoadData();
 
@@ -226,7 +226,7 @@ namespace Nevron.UI.WinForm.Controls
                 // Setting null clears the context but leaves ComboBox as it was.
                 if (m_Context == null)
                     return;
-                this.ComboBox = ((NComboBoxCommandContext)m_Context).lI1llI1Il;
+                this.ComboBox = ((NComboBoxCommandContext)m_Context).m_HostedCombo;
             }
         }
 

@@ -18,10 +18,10 @@ namespace Nevron.UI.WinForm.Controls
 			// The context collection gets a back reference to this manager right after it is
 			// built.
 			m_arrContexts = new NCommandContextCollection( null );
-			m_arrContexts.lI1l1IlII = this;
+			m_arrContexts.m_Manager = this;
 			m_arrRanges = new NRangeCollection( this );
 
-			lI1l1IlII = manager;
+			m_Manager = manager;
 		}
 		~NCommandManager()
 		{
@@ -59,11 +59,11 @@ namespace Nevron.UI.WinForm.Controls
 			for( int i = 0; i < count; i++ )
 			{
 				obj = m_arrContexts[i] as NCommandContext;
-				if ( obj.l1111I1 != rangeID )
+				if ( obj.m_nRangeID != rangeID )
 					continue;
 				// Adds the context when it passes the browsable check or when non-browsable ones
 				// are requested.
-				if ( !(!obj.l1ll1III1I && !includeNonBrowsable))
+				if ( !(!obj.m_fEditorBrowsable && !includeNonBrowsable))
 					ret.Add( obj );				
 			}
 			return ret;
@@ -77,11 +77,11 @@ namespace Nevron.UI.WinForm.Controls
 			for( int i = 0; i < count; i++ )
 			{
 				obj = m_arrContexts[i] as NCommandContext;
-				if ( !obj.l1ll1III1I )
+				if ( !obj.m_fEditorBrowsable )
 					continue;
 				// A range id of -1 stands for no range, so such contexts need only their own
 				// check.
-				if ( obj.l1111I1 == -1 || this.IsRangeEditorBrowsable( obj.l1111I1 ) )
+				if ( obj.m_nRangeID == -1 || this.IsRangeEditorBrowsable( obj.m_nRangeID ) )
 					ret.Add( obj );				
 			}
 			return ret;
@@ -114,11 +114,11 @@ namespace Nevron.UI.WinForm.Controls
 		public ArrayList GetAllCommands( bool visibleOnly )
 		{
 			ArrayList ret = new ArrayList();
-			int count = lI1l1IlII.m_Toolbars.Count;
+			int count = m_Manager.m_Toolbars.Count;
 			NToolbar tom = null;
 			for( int i = 0; i < count; i++ )
 			{
-				tom = lI1l1IlII.m_Toolbars[i];
+				tom = m_Manager.m_Toolbars[i];
 				ret.AddRange( tom.GetCommands( visibleOnly ) );
 			}
 			return ret;
@@ -131,7 +131,7 @@ namespace Nevron.UI.WinForm.Controls
 			for( int i = 0; i < count; i++ )
 			{
 				ct = m_arrContexts[i];
-				if ( ct.l1ll1I1I1l == type )
+				if ( ct.m_Type == type )
 					ret.Add( ct );						
 			}
 
@@ -177,7 +177,8 @@ namespace Nevron.UI.WinForm.Controls
 			// An id matching no range counts as not browsable.
 			return false;
 		}
-		internal void l1llI1IIIl()
+		/// <summary>Gives the combo box contexts' lists the bars manager's palette.</summary>
+		internal void RealizeCommandsPalette()
 		{
 			ArrayList arr = this.GetContexts( ContextType.ComboBox );
 			for( int i = 0; i < arr.Count; i++ )
@@ -185,7 +186,7 @@ namespace Nevron.UI.WinForm.Controls
 				NComboBoxCommandContext ctx = arr[i] as NComboBoxCommandContext;
 				// Copies the manager's palette into each combo box context's list renderer so
 				// drop-down lists match the bars.
-				ctx.lI1llI1Il.m_List.m_Renderer.m_Palette.Copy( this.lI1l1IlII.m_Palette );
+				ctx.m_HostedCombo.m_List.m_Renderer.m_Palette.Copy( this.m_Manager.m_Palette );
 			}
 		}
 		public static ArrayList GetCommandsFromID( ArrayList commands, int id )
@@ -242,7 +243,7 @@ namespace Nevron.UI.WinForm.Controls
 				#region Members
 		[NonSerialized] internal NCommandContextCollection m_arrContexts;
 		[NonSerialized] internal NRangeCollection m_arrRanges;
-		[NonSerialized] internal NCommandBarsManager lI1l1IlII;
+		[NonSerialized] internal NCommandBarsManager m_Manager;
 		[NonSerialized] internal bool m_bDisposing;
 				#endregion
 	}

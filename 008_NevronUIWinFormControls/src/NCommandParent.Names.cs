@@ -13,7 +13,6 @@ namespace Nevron.UI.WinForm.Controls
 		internal static NTooltip lIIlIIlI { get { return s_Tooltip; } }
 		internal ref bool l1llI1IIlI { get { return ref m_bShowTooltips; } }
 		internal ref System.Drawing.Size l1I1l11l { get { return ref m_ImageSize; } }
-		internal ref NCommandBarsManager lI1l1IlII { get { return ref m_Manager; } }
 		internal ref NKeyboardTool l1lIIIl1 { get { return ref m_KeyboardTool; } }
 		internal ref bool l11l11ll11 { get { return ref m_bDisposing; } }
 

@@ -11,7 +11,6 @@ namespace Nevron.UI.WinForm.Controls
 		internal ref Point m_DragOffset { get { return ref m_MoveOffset; } }
 		/// <summary>The place in its row the toolbar was put at; neighbours pushed aside return to it.</summary>
 		internal ref Point m_DockLocation { get { return ref m_DefaultLocation; } }
-		internal ref NCommandBarsManager lI1l1IlII { get { return ref m_Manager; } }
 		internal bool m_IsInLoop { get { return m_bUseMessageHook; } }
 		/// <summary>While non-zero, command updates wait (the parent's suspend count).</summary>
 		internal ref int m_ChangesPending { get { return ref m_iSuspendCount; } }

@@ -12,6 +12,5 @@ namespace Nevron.UI.WinForm.Controls
 		}
 
 		internal ref FontDisplayStyle m_FontDisplayStyle { get { return ref m_eDisplayStyle; } }
-		internal ref FontDisplayStyle l1lI111I1I { get { return ref m_eDisplayStyle; } }
 	}
 }

@@ -45,13 +45,13 @@ namespace Nevron.UI.WinForm.Controls
 
 				public FontDisplayStyle FontDisplayStyle
 		{
-			get {return ((NFontComboBox)this.lI1llI1Il).l1lI111I1I; }
+			get {return ((NFontComboBox)this.m_HostedCombo).m_eDisplayStyle; }
 			set
 			{
 				// Setting the same value does nothing.
 				if(this.FontDisplayStyle == value)
 					return;
-				((NFontComboBox)this.lI1llI1Il).DisplayStyle = value;
+				((NFontComboBox)this.m_HostedCombo).DisplayStyle = value;
 			}
 		}
 	}

@@ -33,9 +33,9 @@ namespace Nevron.UI.WinForm.Controls
 						provider.ExitLoop();
 				
 						// repaint the non-client area of the MDI parent form
-						if (m_Parent.lI1l1IlII != null && m_Parent.lI1l1IlII.lI1lIIIII != null)
+						if (m_Parent.m_Manager != null && m_Parent.m_Manager.m_ParentControl != null)
 						{
-							Form mdiParentForm = m_Parent.lI1l1IlII.lI1lIIIII.FindForm ();
+							Form mdiParentForm = m_Parent.m_Manager.m_ParentControl.FindForm ();
 							if (mdiParentForm != null) 
 							{
 								// Forces the MDI parent's frame to repaint so it does not stay
@@ -176,8 +176,8 @@ namespace Nevron.UI.WinForm.Controls
 				case NWMConstants.WM_SYSKEYDOWN:
 				// Alt alone clears this flag on the parent before the loop ends.
 				if(m.WParam.ToInt32() == (int)Keys.Menu)
-					if(this.m_Parent.lI1l1IlII != null)
-						this.m_Parent.lI1l1IlII.lI1lIl1I1 = false;
+					if(this.m_Parent.m_Manager != null)
+						this.m_Parent.m_Manager.m_bAlwaysExpandMenus = false;
 					
 					provider = (INHookProvider)m_Parent;					
 					provider.ExitLoop ();

@@ -20,7 +20,7 @@ namespace Nevron.UI.WinForm.Controls
 		internal ref int m_UndockMargin { get { return ref m_iSnapSize; } }
 
 		internal ref ArrayList Rows { get { return ref m_Rows; } }
-		internal ref NCommandBarsManager m_CommandManager { get { return ref lI1l1IlII; } }
+		internal ref NCommandBarsManager m_CommandManager { get { return ref m_Manager; } }
 		/// <summary>The UpdateRows guard: while non-zero, UpdateRows does nothing.</summary>
 		internal ref int m_SuspendCount { get { return ref m_iSuspendCount; } }
 		internal ref int m_ChangesPending { get { return ref m_iSuspendCount; } }
@@ -58,7 +58,7 @@ namespace Nevron.UI.WinForm.Controls
 			}
 
 			toolbar.Location = location;
-			lI1l1IlII.Toolbars.DockToolbar(this, toolbar, row, true);
+			m_Manager.Toolbars.DockToolbar(this, toolbar, row, true);
 		}
 	}
 }

@@ -21,7 +21,7 @@ namespace Nevron.UI.WinForm.Controls
 				#region Constructors
 		public NToolbarDock( NCommandBarsManager manager ) : this()
 		{
-			lI1l1IlII = manager;
+			m_Manager = manager;
 		}
 		public NToolbarDock()
 		{
@@ -47,7 +47,7 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			// Unless the manager's flag is set, only the child controls are cleared; timer and
 			// rows stay undisposed.
-			if( !lI1l1IlII.m_bDisposing )
+			if( !m_Manager.m_bDisposing )
 			{
 				Controls.Clear();
 				base.Dispose( disposing );
@@ -107,7 +107,7 @@ namespace Nevron.UI.WinForm.Controls
 			// for drag tracking.
 			NDockingToolbar toolbar = (NDockingToolbar)e.Control;
 			toolbar.m_Renderer.m_Palette.Copy( this.m_Renderer.m_Palette );
-			toolbar.lI1l1IlII   = this.lI1l1IlII;
+			toolbar.m_Manager   = this.m_Manager;
 			toolbar.MouseDown += new MouseEventHandler(OnToolbarMouseDown);
 			toolbar.MouseMove += new MouseEventHandler(OnToolbarMouseMove);
 			toolbar.MouseUp   += new MouseEventHandler(OnToolbarMouseUp);
@@ -169,7 +169,7 @@ namespace Nevron.UI.WinForm.Controls
 			if ( this.Visible )
 				this.ArrangeRows( true );
 
-			this.lI1l1IlII.OnLoad();
+			this.m_Manager.OnLoad();
 		}
 
 		protected override void WndProc(ref Message m)
@@ -189,9 +189,9 @@ namespace Nevron.UI.WinForm.Controls
 					return;
 				case 0x201: //WM_LBUTTONDOWN
 				case 0x203: //WM_LBUTTONDBLCLK
-					if ( this.lI1l1IlII.l1I11IIll )
+					if ( this.m_Manager.m_bEditing )
 					{
-						this.lI1l1IlII.l11l11lII( true );
+						this.m_Manager.HidePopup( true );
 						return;
 					}
 					parentForm = this.FindForm();
@@ -203,16 +203,16 @@ namespace Nevron.UI.WinForm.Controls
 						return;
 					}
 				
-					if ( NCommandBarsManager.lIIII11Il )
-						this.lI1l1IlII.l11l11lII( true );
+					if ( NCommandBarsManager.s_bCustomizing )
+						this.m_Manager.HidePopup( true );
 					// A double click also opens the editor after the plain click handling.
 					if ( m.Msg == 0x203 )
-						this.lI1l1IlII.ShowEditor();
+						this.m_Manager.ShowEditor();
 					return;
 				case 0x204: //WM_RBUTTONDOWN
-					if ( this.lI1l1IlII.l1I11IIll )
+					if ( this.m_Manager.m_bEditing )
 					{
-						this.lI1l1IlII.l11l11lII( true );
+						this.m_Manager.HidePopup( true );
 						return;
 					}
 					parentForm = this.FindForm();
@@ -221,7 +221,7 @@ namespace Nevron.UI.WinForm.Controls
 						parentForm.Activate();
 						return;
 					}
-					this.lI1l1IlII.m_Toolbars.ShowContextMenu();
+					this.m_Manager.m_Toolbars.ShowContextMenu();
 					return; 
 				// Context menu messages are swallowed; the right-button-down case shows the menu
 				// instead.
@@ -402,8 +402,8 @@ namespace Nevron.UI.WinForm.Controls
 			}
 			m_iArrangeCount--;
 
-			if ( lI1l1IlII != null && lI1l1IlII.l1I11IIll )
-				lI1l1IlII.UpdateToolbarsState();
+			if ( m_Manager != null && m_Manager.m_bEditing )
+				m_Manager.UpdateToolbarsState();
 		}
 		
 		protected internal virtual void SetSize()
@@ -719,7 +719,7 @@ namespace Nevron.UI.WinForm.Controls
 
 		[NonSerialized] internal bool m_bDragging;
 		[NonSerialized] internal bool m_bRowChanged;
-		[NonSerialized] internal NCommandBarsManager lI1l1IlII;
+		[NonSerialized] internal NCommandBarsManager m_Manager;
 				#endregion
 	}
 }
