@@ -19,7 +19,7 @@ namespace Nevron.UI.WinForm.Controls
 		/// </summary>
 		internal virtual bool HasCapture()
 		{
-			return m_Parent.l11I1Ill1.GetCapture() != null;
+			return m_Parent.m_Commands.GetCapture() != null;
 		}
 		/// <summary>
 		/// A mouse-up in design mode belongs to the design-time handler: true tells the parent to

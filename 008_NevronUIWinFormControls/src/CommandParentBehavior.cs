@@ -33,7 +33,7 @@ internal partial class CommandParentBehavior
 	/// </summary>
 	internal virtual bool IsParentFormActive()
 	{
-		if (m_Parent.lI1II11I1 == true)
+		if (m_Parent.IsDesigning == true)
 			return true;
 
 		//we should find out the topbar form. m_ParentControl might not be the topbar
@@ -72,13 +72,13 @@ internal partial class CommandParentBehavior
 	/// </summary>
 	internal bool IsDesignMode()
 	{
-		if (m_Parent.lI1lIIIIl == null)
+		if (m_Parent.m_DesignHandler == null)
 			return false;
 
-		if (m_Parent.lI1II11I1)
+		if (m_Parent.IsDesigning)
 			return true;
 
-		if (m_Parent.lI1llII)
+		if (m_Parent.m_bSited)
 			return true;
 
 		if (m_Parent.m_Manager == null)
@@ -108,7 +108,7 @@ internal partial class CommandParentBehavior
 		{
 			// we're in design mode
 			if (e.Button == MouseButtons.Left)
-				m_Parent.lI1lIIIIl.OnMouseMove(e);
+				m_Parent.m_DesignHandler.OnMouseMove(e);
 
 			return null;
 		}
@@ -140,7 +140,7 @@ internal partial class CommandParentBehavior
 		if (NCommandBarsManager.s_bCustomizing && m_Parent.m_Manager != null)
 		{
 			Point pt = new Point(e.X, e.Y);
-			NCommand command = m_Parent.l11I1Ill1[pt];
+			NCommand command = m_Parent.m_Commands[pt];
 			if (command == null)
 				return null;
 			m_Parent.m_Manager.SetEditable(command);
@@ -160,7 +160,7 @@ internal partial class CommandParentBehavior
 		m_Parent.ClearCapture();
 
 		Point pt = new Point(e.X, e.Y);
-		NCommand ActiveCommand = m_Parent.l11I1Ill1[pt];
+		NCommand ActiveCommand = m_Parent.m_Commands[pt];
 		if (ActiveCommand == null)
 		{
 			return null;
@@ -180,7 +180,7 @@ internal partial class CommandParentBehavior
 				this.m_DropDownShown = true;
 			else
 			{
-				m_Parent.l1lIll111I = false;
+				m_Parent.m_bKeepClickedHighlight = false;
 				m_Parent.SetCommandState(ActiveCommand, CommandState.Default);
 				// this value should be set to false
 				m_DropDownShown = false;
@@ -214,12 +214,12 @@ internal partial class CommandParentBehavior
 
 		// Tooltips are refreshed before hit testing so that they follow the pointer even while the
 		// mouse is captured.
-		if (m_Parent.l1llI1IIlI)
+		if (m_Parent.m_bShowTooltips)
 			this.UpdateTooltip(pt);
 
 		if (m_Parent.Capture == true)
 		{
-			NCommand command = m_Parent.l11I1Ill1.GetCapture();
+			NCommand command = m_Parent.m_Commands.GetCapture();
 
 			if (command == null)
 				return null;
@@ -234,14 +234,14 @@ internal partial class CommandParentBehavior
 			return null;
 		}
 
-		NCommand activeCommand = m_Parent.l11I1Ill1[pt];
+		NCommand activeCommand = m_Parent.m_Commands[pt];
 		if (activeCommand == null)
 		{
 			//if we have lost some command, but there is some command sticked because of clicking it but not moving the mouse while clicking on it then ignore it and do not unhighlite it unless we move the mouse on other command
-			if (m_Parent.l1lIll111I == true)
+			if (m_Parent.m_bKeepClickedHighlight == true)
 				return null;
 
-			NCommand oldCommand = m_Parent.l11I1Ill1[CommandState.Hovered];
+			NCommand oldCommand = m_Parent.m_Commands[CommandState.Hovered];
 			if (oldCommand != null)
 				m_Parent.SetCommandState(oldCommand, CommandState.Default);
 
@@ -251,7 +251,7 @@ internal partial class CommandParentBehavior
 		// don't do already hovered commands or popup state
 		if (!activeCommand.l1l1lI1lII || !activeCommand.m_Properties.l111IIIll)
 		{
-			NCommand oldCommand = m_Parent.l11I1Ill1[CommandState.Hovered];
+			NCommand oldCommand = m_Parent.m_Commands[CommandState.Hovered];
 			if (oldCommand != null)
 				m_Parent.ClearHovered(oldCommand);
 
@@ -278,7 +278,7 @@ internal partial class CommandParentBehavior
 		Point pt = new Point(e.X, e.Y);
 
 		// is there a command under the cursor ?
-		NCommand activeCommand = m_Parent.l11I1Ill1[pt];
+		NCommand activeCommand = m_Parent.m_Commands[pt];
 		if (activeCommand == null)
 			return null;
 
@@ -305,18 +305,18 @@ internal partial class CommandParentBehavior
 		// no tooltips if we are capturing the mouse..
 		if (m_Parent.Capture)
 		{
-			NCommandParent.lIIlIIlI.RemoveTooltip(false);
+			NCommandParent.m_ToolTip.RemoveTooltip(false);
 			return;
 		}
 
 		// get the text from the command
 		String text = null;
-		NCommand command = m_Parent.l11I1Ill1[pt];
+		NCommand command = m_Parent.m_Commands[pt];
 
 		// No tooltip over an open drop-down, since it would cover the popup.
 		if (command == null || command.m_State.m_State == CommandState.DroppedDown )
 		{
-			NCommandParent.lIIlIIlI.RemoveTooltip(true);
+			NCommandParent.m_ToolTip.RemoveTooltip(true);
             m_LastTooltipCommand = null; // clear the last tooltip
 			return;
 		}
@@ -325,19 +325,19 @@ internal partial class CommandParentBehavior
 		if (text == null || text.Length == 0)
 		{
             m_LastTooltipCommand = null; // clear the last command with tooltip
-			NCommandParent.lIIlIIlI.RemoveTooltip(true);
+			NCommandParent.m_ToolTip.RemoveTooltip(true);
 			return;
 		}
 
 		// If no tooltip is showing, it is always rebuilt, even for the same command as before.
-		if (NCommandParent.lIIlIIlI.l1l1lIl11l.l111llI11 == false)
+		if (NCommandParent.m_ToolTip.m_ToolTip.IsShown == false)
 		{
             m_LastTooltipCommand = null; // mark it for creating
 
 			// get the text from the command
 			SetTooltipContent(command, text);
 
-			NCommandParent.lIIlIIlI.SetTooltip(m_Parent);
+			NCommandParent.m_ToolTip.SetTooltip(m_Parent);
 			return;
 		}
 
@@ -354,13 +354,13 @@ internal partial class CommandParentBehavior
 		// get the text from the command
 		SetTooltipContent(command, text);
 
-		NCommandParent.lIIlIIlI.SetTooltip(m_Parent);
+		NCommandParent.m_ToolTip.SetTooltip(m_Parent);
 	}
 
     internal void SetTooltipContent(NCommand comm, String tooltipText)
     {
-        Nevron.UI.NUIItem headerItem = NCommandParent.lIIlIIlI.l1l1lIl11l.lIlllI1llI;
-        Nevron.UI.NUIItem bodyItem = NCommandParent.lIIlIIlI.l1l1lIl11l.l11IlII1ll;
+        Nevron.UI.NUIItem headerItem = NCommandParent.m_ToolTip.m_ToolTip.HeaderItem;
+        Nevron.UI.NUIItem bodyItem = NCommandParent.m_ToolTip.m_ToolTip.BodyItem;
 
             // Resets the layout from the previous tooltip before the bold header is added or left
             // out.
@@ -401,7 +401,7 @@ internal partial class CommandParentBehavior
 			System.Drawing.Image image = comm.GetImage();
 
 			bodyItem.Image = image;
-			bodyItem.ImageSize = m_Parent.l1I1l11l;
+			bodyItem.ImageSize = m_Parent.m_ImageSize;
 		}
 		else
 			bodyItem.Image = null;

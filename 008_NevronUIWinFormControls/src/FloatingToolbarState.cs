@@ -45,7 +45,7 @@ namespace Nevron.UI.WinForm.Controls
 			// save other properties of the tb
             IsStretched = Toolbar.lIIllIII;
             IsLocked = Toolbar.lIllI1llI;
-			IsHidden = Toolbar.l1II11;
+			IsHidden = Toolbar.m_bShowCaption;
 
 			IsSaved = true;
 		}

@@ -118,7 +118,7 @@ namespace Nevron.UI.WinForm.Controls
 	/// (BeginMessageLoop pumps them) and the filter sees them first; EndMessageLoop ends the loop
 	/// and takes the filter away.
 	/// </summary>
-	public class l1Ill11I : WndProcPreviewFilter, INHook
+	public class NMessageLoopHook : WndProcPreviewFilter, INHook
 	{
 		#region Loop
 
@@ -179,7 +179,7 @@ namespace Nevron.UI.WinForm.Controls
 		/// <summary>
 		/// Set to let Enter and Escape pass on to the menu after the loop handled them.
 		/// </summary>
-		internal bool lIll1III1;
+		internal bool m_bPassNavigationKeys;
 	}
 
 	/// <summary>The drop-down loop hook of a toolbar.</summary>
@@ -210,7 +210,7 @@ namespace Nevron.UI.WinForm.Controls
 	/// The drop-down loop hook of a combo box: a press outside the combo box and its drop-down
 	/// ends the loop.
 	/// </summary>
-	internal class NComboBoxHook : l1Ill11I
+	internal class NComboBoxHook : NMessageLoopHook
 	{
 		internal NComboBoxHook(NComboBox owner)
 		{

@@ -76,7 +76,6 @@ namespace Nevron.UI.WinForm.Controls
 		}
 
 		internal ref NCommandCollection m_CommandCollection { get { return ref m_Commands; } }
-		internal NCommandCollection l11I1Ill1 { get { return m_Commands; } }
 		internal NCommandCollection OwnerCollection { get { return m_ParentCollection; } }
 		internal ref bool m_fChecked { get { return ref m_bChecked; } }
 		internal ref bool m_fEnabled { get { return ref m_bEnabled; } }

@@ -6,21 +6,14 @@ namespace Nevron.UI.WinForm.Controls
 	public abstract partial class NCommandParent
 	{
 		internal ref NCommandCollection m_CommandCollection { get { return ref m_Commands; } }
-		internal NCommandCollection l11I1Ill1 { get { return m_Commands; } }
 		internal ref NCommandCollection m_items { get { return ref m_Commands; } }
 		internal ref NCommandCollection m_arrCommands { get { return ref m_Commands; } }
 		internal static NTooltip m_ToolTip { get { return s_Tooltip; } }
-		internal static NTooltip lIIlIIlI { get { return s_Tooltip; } }
-		internal ref bool l1llI1IIlI { get { return ref m_bShowTooltips; } }
-		internal ref System.Drawing.Size l1I1l11l { get { return ref m_ImageSize; } }
-		internal ref NKeyboardTool l1lIIIl1 { get { return ref m_KeyboardTool; } }
-		internal ref bool l11l11ll11 { get { return ref m_bDisposing; } }
 
 		internal ref CommandLayout m_iLayout { get { return ref m_CommandLayout; } }
 		internal ref CommandLayout m_eLayout { get { return ref m_CommandLayout; } }
 		internal ref CommandLayout m_layout { get { return ref m_CommandLayout; } }
 		internal ref CommandLayout LayoutMode { get { return ref m_CommandLayout; } }
-		internal ref CommandLayout l11l11I1 { get { return ref m_CommandLayout; } }
 		internal ref bool m_HasGripper { get { return ref m_bShowGripper; } }
 		internal ref bool m_HasGrip { get { return ref m_bShowGripper; } }
 		internal ref bool m_ShowGripper { get { return ref m_bShowGripper; } }
@@ -38,11 +31,8 @@ namespace Nevron.UI.WinForm.Controls
 		internal int m_iGripperSize;
 		internal ref int m_GripperSize { get { return ref m_iGripperSize; } }
 		internal ref int GripperLength { get { return ref m_iGripperSize; } }
-		internal ref int l11I1l1I { get { return ref m_iGripperSize; } }
 		internal ref int m_GripTicketSize { get { return ref m_iGripperSize; } }
 
-		internal ref int lI1I1IlI1 { get { return ref m_iCaptionHeight; } }
-		internal ref bool l1II11 { get { return ref m_bShowCaption; } }
 		internal ref bool HasCaption { get { return ref m_bShowCaption; } }
 		internal ref bool HasGripper { get { return ref m_bShowGripper; } }
 		internal ref bool m_EnableTooltips { get { return ref m_bShowTooltips; } }
@@ -51,10 +41,6 @@ namespace Nevron.UI.WinForm.Controls
 		internal ref CommandStyle m_Style { get { return ref m_DefaultCommandStyle; } }
 		internal ref int m_LockCount { get { return ref m_iSuspendCount; } }
 		internal ref NCommandCollection m_SelectedCommands { get { return ref m_Commands; } }
-		internal ref CommandParentBehavior l1llI1l { get { return ref m_MouseTool; } }
-		/// <summary>Design mode of this control or of its top-level parent.</summary>
-		internal bool lI1II11I1 { get { return IsDesigning; } }
-		internal ref bool lI1llII { get { return ref m_bSited; } }
 
 		/// <summary>
 		/// The handler that gets the mouse input at design time; only a designer sets it.
@@ -76,13 +62,11 @@ namespace Nevron.UI.WinForm.Controls
 			if (hovered != null)
 				ClearHovered(hovered);
 		}
-		internal ref CommandParentBehavior lI1lIIIIl { get { return ref m_DesignHandler; } }
 		/// <summary>
 		/// Set while a clicked command keeps its highlight until the mouse moves onto another
 		/// command.
 		/// </summary>
 		internal bool m_bKeepClickedHighlight;
-		internal ref bool l1lIll111I { get { return ref m_bKeepClickedHighlight; } }
 		/// <summary>
 		/// Whether an expand button is shown beside the commands, and its width.
 		/// </summary>

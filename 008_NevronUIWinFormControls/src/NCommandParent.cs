@@ -2001,6 +2001,7 @@ namespace Nevron.UI.WinForm.Controls
 			get{ return DesignMode; }
 		}
 
+		/// <summary>Design mode of this control or of its top-level parent.</summary>
 		internal bool IsDesigning
 		{
 			get

@@ -53,7 +53,7 @@ namespace Nevron.UI.WinForm.Controls
 			else 
 				DrawStandardParentBackground(g);
 
-			if (m_Parent.l1II11 != false)
+			if (m_Parent.m_bShowCaption != false)
 				DrawCaption(g);
 		}
 		/// <summary>
@@ -87,7 +87,7 @@ namespace Nevron.UI.WinForm.Controls
 			this.UpdateTextBrush(comm);
 			// Record whether any command is currently hovered, so later drawing steps can depend
 			// on it.
-			m_HasHoveredCommand = (m_Parent.l11I1Ill1[CommandState.Hovered] != null);
+			m_HasHoveredCommand = (m_Parent.m_Commands[CommandState.Hovered] != null);
 
 			// In design mode the designer frame replaces the normal background and border, and the
 			// method returns here.
@@ -379,7 +379,7 @@ namespace Nevron.UI.WinForm.Controls
 			Color cDark = m_Palette.m_ColorTable.m_Control.LightLight;
 			Color cLight = m_Palette.m_ColorTable.m_Control.Dark;
 
-			switch (m_Parent.l11l11I1)
+			switch (m_Parent.m_CommandLayout)
 			{
 				case CommandLayout.HorizontalSingleRow :
 					m_Pen.Color = cLight;
@@ -530,17 +530,17 @@ namespace Nevron.UI.WinForm.Controls
 		/// <param name="g">Graphics used in the drawing</param>
 		protected internal virtual void DrawCaption(Graphics g)
 		{
-			NCommand c = m_Parent.l11I1Ill1[CommandMeaning.Caption];
+			NCommand c = m_Parent.m_Commands[CommandMeaning.Caption];
 			// Reserve room on the right for the caption buttons: one height-sized slot, or two
 			// when a caption command exists.
-			int caption = m_Parent.lI1I1IlI1;
+			int caption = m_Parent.m_iCaptionHeight;
 			if (c != null)
 				caption*=2;
 
 			Color tmp = m_Brush.Color;   
 			// The band is one pixel taller than the caption height so it overlaps the edge below
 			// it.
-			Rectangle r = new Rectangle(0,0,m_Parent.Width, m_Parent.lI1I1IlI1 + 1);			
+			Rectangle r = new Rectangle(0,0,m_Parent.Width, m_Parent.m_iCaptionHeight + 1);			
 		
 			m_Brush.Color = m_Palette.m_ColorTable.m_Caption.Color;	//commands background color
 			g.FillRectangle(m_Brush,r);
@@ -584,7 +584,7 @@ namespace Nevron.UI.WinForm.Controls
 			Color c3 = NColorHelper.Dark(c1); //dark part of the gripper
 			Rectangle gripp;
 
-			switch (m_Parent.l11l11I1)
+			switch (m_Parent.m_CommandLayout)
 			{
 				case CommandLayout.HorizontalSingleRow :
 				case CommandLayout.HorizontalWrapping :
@@ -639,7 +639,7 @@ namespace Nevron.UI.WinForm.Controls
 			// draws nothing.
 			Point[] po = new Point[8];
 
-			switch (m_Parent.l11l11I1)
+			switch (m_Parent.m_CommandLayout)
 			{
 				case CommandLayout.HorizontalSingleRow :
 				case CommandLayout.HorizontalWrapping :
@@ -685,16 +685,16 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			// Layouts that are not listed return Rectangle.Empty.
 			Rectangle gripp = Rectangle.Empty;
-			switch (m_Parent.l11l11I1)
+			switch (m_Parent.m_CommandLayout)
 			{
 				case CommandLayout.HorizontalSingleRow :
 				case CommandLayout.HorizontalWrapping :
-					gripp = new Rectangle(0,0,m_Parent.l11I1l1I,m_Parent.Height);
+					gripp = new Rectangle(0,0,m_Parent.m_iGripperSize,m_Parent.Height);
 					break;
 				case CommandLayout.VerticalMaxWidth :
 				case CommandLayout.VerticalSingleColumn :
 				case CommandLayout.VerticalWrapping :
-					gripp = new Rectangle(0,0,m_Parent.Width,m_Parent.l11I1l1I);
+					gripp = new Rectangle(0,0,m_Parent.Width,m_Parent.m_iGripperSize);
 					break;
 			}
 			return gripp;			
@@ -744,7 +744,7 @@ namespace Nevron.UI.WinForm.Controls
 		/// </summary>
 		protected internal virtual void UpdateStringFormat ()
 		{
-			switch (m_Parent.l11l11I1)
+			switch (m_Parent.m_CommandLayout)
 			{
 				case CommandLayout.HorizontalSingleRow :
 				case CommandLayout.HorizontalWrapping :
@@ -771,9 +771,9 @@ namespace Nevron.UI.WinForm.Controls
 
 			int n = 0;
 			// When the caption is shown, the gradient starts below the caption height.
-			if (m_Parent.l1II11 != false)
-				n +=m_Parent.lI1I1IlI1;
-			switch (m_Parent.l11l11I1)
+			if (m_Parent.m_bShowCaption != false)
+				n +=m_Parent.m_iCaptionHeight;
+			switch (m_Parent.m_CommandLayout)
 			{
 				case CommandLayout.VerticalSingleColumn	:
 				case CommandLayout.VerticalWrapping		:
@@ -1058,7 +1058,7 @@ namespace Nevron.UI.WinForm.Controls
                 if (m_Parent == null)
                     return 90;
 
-                switch (m_Parent.l11l11I1)
+                switch (m_Parent.m_CommandLayout)
                 {
                     case CommandLayout.HorizontalSingleRow:
                     case CommandLayout.HorizontalWrapping:

@@ -160,7 +160,7 @@ namespace Nevron.UI.WinForm.Controls
 
 			// Only one command per parent may be hovered at a time, so the previous one is cleared
 			// before the new one is marked.
-			NCommand oldLastHovered = comm.m_Parent.l11I1Ill1[CommandState.Hovered];
+			NCommand oldLastHovered = comm.m_Parent.m_Commands[CommandState.Hovered];
 			if (oldLastHovered != null)
 				comm.m_Parent.ClearHovered(oldLastHovered);
 
@@ -230,12 +230,12 @@ namespace Nevron.UI.WinForm.Controls
 			NCommand comm = null;
 			// The first command whose text contains a matching '&' mnemonic wins. Later duplicates
 			// are never reached.
-			int count = m_Parent.l11I1Ill1.Count;
+			int count = m_Parent.m_Commands.Count;
 			bool hasMnemonic = false;
 
 			for (int i = 0; i < count; i++)
 			{
-				comm = m_Parent.l11I1Ill1[i];
+				comm = m_Parent.m_Commands[i];
                 if (Control.IsMnemonic(ch, comm.m_Properties.m_sText))
 				{
 					hasMnemonic = true;
@@ -247,7 +247,7 @@ namespace Nevron.UI.WinForm.Controls
 				return;
 
 			// drop down the child commands
-			if (comm.l11I1Ill1.Count > 0)
+			if (comm.m_Commands.Count > 0)
 			{
 				// A command with children is dropped down instead of clicked, and the menu loop
 				// stays active.
@@ -311,27 +311,27 @@ namespace Nevron.UI.WinForm.Controls
         {
             // The hovered command's index is passed with a search mode, and -1 means there is no
             // command to move to in that direction.
-            int index = m_Parent.l11I1Ill1.GetPreviousIndex(CommandState.Hovered, CommandFilter.Default);
+            int index = m_Parent.m_Commands.GetPreviousIndex(CommandState.Hovered, CommandFilter.Default);
             if (index == -1)
                 return;
 
-            SelectCommand(m_Parent.l11I1Ill1[index]);
+            SelectCommand(m_Parent.m_Commands[index]);
         }
 
         internal override void ProcessRightKey()
         {
-            int index = m_Parent.l11I1Ill1.GetNextIndex(CommandState.Hovered, CommandFilter.Default);
+            int index = m_Parent.m_Commands.GetNextIndex(CommandState.Hovered, CommandFilter.Default);
             if (index == -1)
                 return;
 
-            SelectCommand(m_Parent.l11I1Ill1[index]);
+            SelectCommand(m_Parent.m_Commands[index]);
         }
 
         internal override void ProcessDownKey()
         {
             // A hosted control gets the Down key itself, so its own navigation takes priority over
             // dropping down.
-            NCommand comm = m_Parent.l11I1Ill1[CommandState.Hovered];
+            NCommand comm = m_Parent.m_Commands[CommandState.Hovered];
 
             // special case for the control host
             if (comm is NControlHostCommand)
@@ -349,21 +349,21 @@ namespace Nevron.UI.WinForm.Controls
 			// The command is dropped down first, so its child list is ready before the first child
 			// is hovered.
 			m_Parent.SetCommandState(comm, CommandState.DroppedDown);
-            SelectCommand(comm.l11I1Ill1[0]);
+            SelectCommand(comm.m_Commands[0]);
         }
 
         internal override void ProcessEnterKey()
         {
-            NCommand comm = m_Parent.l11I1Ill1[CommandState.Hovered];
+            NCommand comm = m_Parent.m_Commands[CommandState.Hovered];
             if (comm == null)
                 return;
 
-            if (comm.l11I1Ill1.Count > 0)
+            if (comm.m_Commands.Count > 0)
             {
                 // On Enter, a command with children opens them and hovers the first one instead of
                 // running a click.
                 m_Parent.SetCommandState(comm, CommandState.DroppedDown);
-                SelectCommand(comm.l11I1Ill1[0]);
+                SelectCommand(comm.m_Commands[0]);
             }
             else
             {

@@ -8,7 +8,7 @@ namespace Nevron.UI.WinForm.Controls
 	/// <summary>
 	/// Hook provider for the menu loop
 	/// </summary>
-	class NMenuLoopHookProvider : l1Ill11I
+	class NMenuLoopHookProvider : NMessageLoopHook
 	{
 		#region Constructors and Destructor
 		internal System.Collections.ArrayList m_aDestinationHandles = new System.Collections.ArrayList();
@@ -26,7 +26,7 @@ namespace Nevron.UI.WinForm.Controls
 			{
 				case NWMConstants.WM_ACTIVATEAPP :
 				// exit the menu loop when the application activation changes
-					if (!m_Parent.l11l11ll11)
+					if (!m_Parent.m_bDisposing)
 					{
 						int wp = cwp.wParam.ToInt32 ();
 						INHookProvider provider = m_Parent as INHookProvider;					
@@ -53,7 +53,7 @@ namespace Nevron.UI.WinForm.Controls
 		protected override int PreviewMouse(int code, IntPtr wparam, ref NWin32.MOUSEHOOKSTRUCT hook)
 		{
 			// If the menu is destroyed, exit the loop and return
-			if (m_Parent.l11l11ll11)
+			if (m_Parent.m_bDisposing)
 			{
 				INHookProvider provider = (INHookProvider)m_Parent;					
 				provider.ExitLoop ();
@@ -135,11 +135,11 @@ namespace Nevron.UI.WinForm.Controls
 			{
 				if (isNavigationKeyDown)
 				{
-					if(m_Parent.lI1II11I1)
+					if(m_Parent.IsDesigning)
 						return true;
 
 					this.ProcessKeyDown(m);
-					if(!lIll1III1)
+					if(!m_bPassNavigationKeys)
 						return true;
 				}
 				return false;
@@ -150,7 +150,7 @@ namespace Nevron.UI.WinForm.Controls
 			}
 			else if (isKeyDown)
 			{
-				if(m_Parent.lI1II11I1)
+				if(m_Parent.IsDesigning)
 						return true;
 
 				this.ProcessKeyDown(m);			
@@ -204,7 +204,7 @@ namespace Nevron.UI.WinForm.Controls
 		#region Input Methods
 		internal NCommandParent GetDroppedDownParent()
 		{
-			NCommand currentTarget = this.m_Parent.l11I1Ill1[CommandState.DroppedDown];
+			NCommand currentTarget = this.m_Parent.m_Commands[CommandState.DroppedDown];
 
 			if (currentTarget == null)
 			{
@@ -215,10 +215,10 @@ namespace Nevron.UI.WinForm.Controls
 			// deepest open command.
 			while (true)
 			{
-				NCommand command = currentTarget.l11I1Ill1[CommandState.DroppedDown];
+				NCommand command = currentTarget.m_Commands[CommandState.DroppedDown];
 				if (command == null)
 				{
-					return currentTarget.l11I1Ill1.m_Parent;
+					return currentTarget.m_Commands.m_Parent;
 				}
 				currentTarget = command;
 			}
@@ -230,7 +230,7 @@ namespace Nevron.UI.WinForm.Controls
 			{
 				return;
 			}
-			parent.l1lIIIl1.OnKeyDown(m);
+			parent.m_KeyboardTool.OnKeyDown(m);
 		}
 		#endregion
 

@@ -19,7 +19,6 @@ namespace Nevron.UI.WinForm.Controls
 		internal ref bool l1I1IlI1I { get { return ref m_ColumnOnLeft; } }
 		internal ref bool ShowColumn { get { return ref m_ColumnOnLeft; } }
 		internal ref bool m_bImageAlignment { get { return ref m_ColumnOnLeft; } }
-		internal ref System.Drawing.Size l1I1l11l { get { return ref m_ImageSize; } }
 		internal ref System.Drawing.Size CustomImageSize { get { return ref m_ImageSize; } }
 		internal ref System.Drawing.Size m_szImage { get { return ref m_ImageSize; } }
 		internal ref System.Drawing.Size lIll1lIll { get { return ref m_CommandSize; } }

@@ -90,8 +90,8 @@ namespace Nevron.UI.WinForm.Controls
 
 			// Image sizes must lie within 16..300 and command sizes within 20..500, the ranges set
 			// on these up-downs. Values outside them throw when assigned.
-			m_ImageWidthUpDown.Value = m_Options.l1I1l11l.Width;
-			m_ImageHeightUpDown.Value = m_Options.l1I1l11l.Height;
+			m_ImageWidthUpDown.Value = m_Options.m_ImageSize.Width;
+			m_ImageHeightUpDown.Value = m_Options.m_ImageSize.Height;
 			m_CommandWidthUpDown.Value = m_Options.lIll1lIll.Width;
 			m_CommandHeightUpDown.Value = m_Options.lIll1lIll.Height;
 
@@ -125,7 +125,7 @@ namespace Nevron.UI.WinForm.Controls
 			m_Options.l1lIlII1	= false;
 
 			m_Options.lIll1lIll		= new Size(20, 20);
-			m_Options.l1I1l11l		= new Size(16, 16);
+			m_Options.m_ImageSize		= new Size(16, 16);
 
 			m_Options.lI1IIl1Il.l1l1Il1l1I	= false;
 			m_Options.lI1IIl1Il.lI11ll1ll		= 1;

@@ -291,7 +291,7 @@ namespace Nevron.UI.WinForm.Controls
 
 			NDockingToolbar ntb = control as NDockingToolbar;
 			// Toolbars with this flag set refuse to float.
-			if ( ntb.lI1II11I1 )
+			if ( ntb.IsDesigning )
 				return false;
 			ntb.MakeFloating( Control.MousePosition, true );
 			Update( ntb.Bounds, false );

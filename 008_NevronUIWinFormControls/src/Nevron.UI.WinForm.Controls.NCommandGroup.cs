@@ -59,9 +59,9 @@ namespace Nevron.UI.WinForm.Controls
 			newPane.l1lIl1II1I = tsp.l1lIl1II1I;
 			newPane.lIII1IlIl = tsp.lIII1IlIl;
 
-			foreach (NCommand com in tsp.l11I1Ill1)
+			foreach (NCommand com in tsp.m_Commands)
 			{
-				newPane.l11I1Ill1.Add(com.Clone() as NCommand);
+				newPane.m_Commands.Add(com.Clone() as NCommand);
 			}
 
 			return newGroup;
@@ -76,7 +76,7 @@ namespace Nevron.UI.WinForm.Controls
 		protected internal override bool FilterControlMessage(ref Message m)
 		{
 			// While the parent has its flag set, messages go on to the hosted pane unfiltered.
-			if (m_Parent == null || m_Parent.l11l11ll11)
+			if (m_Parent == null || m_Parent.m_bDisposing)
 				return false;
 			
 			switch (m.Msg)
@@ -85,30 +85,30 @@ namespace Nevron.UI.WinForm.Controls
 				{
 					// Moving the mouse over the group closes any sibling that is dropped down, so
 					// only one menu stays open.
-					NCommand dd = m_Parent.l11I1Ill1[CommandState.DroppedDown];
+					NCommand dd = m_Parent.m_Commands[CommandState.DroppedDown];
 					if (dd != null)
 						m_Parent.ClearDropped(dd);
 
-					if (!m_Parent.l1llI1l.IsDesignMode())
+					if (!m_Parent.m_MouseTool.IsDesignMode())
 						return false;
 
 					// Mouse moves and left presses are passed on to the parent in its own
 					// coordinates. Returning true stops the pane from also handling them.
 					Point ptControl = m_Parent.PointToClient(Control.MousePosition);
 					MouseEventArgs e = new MouseEventArgs(Control.MouseButtons, 1, ptControl.X, ptControl.Y, 0);
-					m_Parent.lI1lIIIIl.OnMouseMove(e);
+					m_Parent.m_DesignHandler.OnMouseMove(e);
 
 					return true;
 				}
 
 				case 0x201: // WM_LBUTTONDOWN
 				{
-					if (!m_Parent.l1llI1l.IsDesignMode())
+					if (!m_Parent.m_MouseTool.IsDesignMode())
 						return false;
 
 					Point ptControl = m_Parent.PointToClient(Control.MousePosition);
 					MouseEventArgs e = new MouseEventArgs(MouseButtons.Left, 1, ptControl.X, ptControl.Y, 0);
-                    m_Parent.lI1lIIIIl.OnMouseDown(e);
+                    m_Parent.m_DesignHandler.OnMouseDown(e);
 
 					return true;
 				}
@@ -157,7 +157,7 @@ namespace Nevron.UI.WinForm.Controls
             // In a menu that shows images, extra width equal to the image width plus 10 is added,
             // and it is doubled when the second flag is set. For example, 16 gives 26, or 52 when
             // doubled.
-            Size ls = m_Parent.l1I1l11l;
+            Size ls = m_Parent.m_ImageSize;
             int space = ls.Width + 10;
 
             if (parentMenuWindow.l1I1IlIl1.l1lIlII1)
@@ -192,13 +192,13 @@ namespace Nevron.UI.WinForm.Controls
                 return;
 
             NMenuWindow menuWindow = m_Parent as NMenuWindow;
-            if (menuWindow.l11l11ll11)
+            if (menuWindow.m_bDisposing)
                 return;
 
             if (!menuWindow.l1I1IlIl1.l1llIl1Il1)
                 return;
 
-            Size ls = m_Parent.l1I1l11l;
+            Size ls = m_Parent.m_ImageSize;
             // This offset must match the extra width added in OnMeasure, or the pane will not fit
             // the space measured for it.
             int ir = ls.Width + 10;
@@ -234,7 +234,7 @@ namespace Nevron.UI.WinForm.Controls
         protected virtual void OnPaneMouseUp(Point pt)
         {
             NCommandPane pane = m_Control as NCommandPane;
-            if (pane == null || pane.l11l11ll11)
+            if (pane == null || pane.m_bDisposing)
                 return;
 
             // Releasing the mouse over empty pane space does nothing. A click on a command also
@@ -246,7 +246,7 @@ namespace Nevron.UI.WinForm.Controls
             com.PerformClick();
 
 			NCommandParent top = TopLevelParent;
-			if (!top.l11l11ll11 && top is INHookProvider)
+			if (!top.m_bDisposing && top is INHookProvider)
 				((INHookProvider)top).ExitLoop();
         }
 		#endregion
@@ -261,7 +261,7 @@ namespace Nevron.UI.WinForm.Controls
 			get
 			{
                 NCommandPane pane = m_Control as NCommandPane;
-                return pane.l11I1Ill1;
+                return pane.m_Commands;
 			}
 		}
 
@@ -300,7 +300,7 @@ namespace Nevron.UI.WinForm.Controls
 			get
 			{
                 NCommandPane pane = m_Control as NCommandPane;
-                return pane.l1I1l11l;
+                return pane.m_ImageSize;
 			}
 			set
 			{
@@ -309,7 +309,7 @@ namespace Nevron.UI.WinForm.Controls
 					throw new ArgumentException("Minimum command group image size is (4, 4)");
 
                 NCommandPane pane = m_Control as NCommandPane;
-                pane.l1I1l11l = value;
+                pane.m_ImageSize = value;
 			}
 		}
 		#endregion
@@ -321,7 +321,7 @@ namespace Nevron.UI.WinForm.Controls
             NCommandPane pane = m_Control as NCommandPane;
             // Only command sizes other than the 16x16 default set in CreatePaneCore are written by
             // the designer.
-            return pane.l1I1l11l != new Size(16, 16);
+            return pane.m_ImageSize != new Size(16, 16);
         }
         #endregion
     }

@@ -86,7 +86,7 @@ namespace Nevron.UI.WinForm.Controls
 
 				m_Parent = null;
 				// Clears the hook's reference back to this control.
-				MouseHook.lIIlIIlI = null;
+				MouseHook.m_ToolTip = null;
 
 				m_Timer.Dispose();
 				HideDelayTimer.Dispose();

@@ -11,7 +11,7 @@ namespace Nevron.UI.WinForm.Controls
 	{
 		internal TooltipMouseHook(TooltipControl tooltip)
 		{
-			lIIlIIlI = tooltip;
+			m_ToolTip = tooltip;
 		}
 
 		internal void MouseHook()
@@ -34,7 +34,7 @@ namespace Nevron.UI.WinForm.Controls
 
 		public bool PreFilterMessage(ref Message m)
 		{
-			TooltipControl tooltip = lIIlIIlI;
+			TooltipControl tooltip = m_ToolTip;
 			if (tooltip == null)
 			{
 				MouseUnhook();
@@ -61,7 +61,7 @@ namespace Nevron.UI.WinForm.Controls
 		}
 
 		/// <summary>The tooltip the hook works for.</summary>
-		internal TooltipControl lIIlIIlI;
+		internal TooltipControl m_ToolTip;
 		bool m_bHooked;
 
 		const int WM_NCMOUSEMOVE = 0x00A0;

@@ -23,23 +23,23 @@ namespace Nevron.UI.WinForm.Controls
 			{
 				if (e.Button == System.Windows.Forms.MouseButtons.Left)
 				{
-					this.m_Parent.lI1lIIIIl.OnMouseMove(e);
+					this.m_Parent.m_DesignHandler.OnMouseMove(e);
 				}
 				return null;
 			}
 			System.Drawing.Point pt = new System.Drawing.Point(e.X, e.Y);
-			if (this.m_Parent.l1llI1IIlI)
+			if (this.m_Parent.m_bShowTooltips)
 			{
 				this.UpdateTooltip(pt);
 			}
-			NCommand cmd = this.m_Parent.l11I1Ill1[pt];
+			NCommand cmd = this.m_Parent.m_Commands[pt];
 			// Moves over empty space or over a command failing this property check leave hover
 			// state untouched.
 			if (cmd == null || !cmd.m_Properties.l111IIIll)
 			{
 				return null;
 			}
-			NCommand cmdHover = this.m_Parent.l11I1Ill1[CommandState.Hovered];
+			NCommand cmdHover = this.m_Parent.m_Commands[CommandState.Hovered];
 			// Clear the previous hover first, so at most one command is shown hovered at a time.
 			if (cmdHover != null && cmdHover != cmd)
 			{
@@ -69,7 +69,7 @@ namespace Nevron.UI.WinForm.Controls
 				return null;
 			}
 			System.Drawing.Point pt = new System.Drawing.Point(e.X, e.Y);
-			NCommand cmd = this.m_Parent.l11I1Ill1[pt];
+			NCommand cmd = this.m_Parent.m_Commands[pt];
 			if (cmd == null)
 			{
 				return null;
@@ -88,13 +88,13 @@ namespace Nevron.UI.WinForm.Controls
 			{
 				// For commands passing this check, a press with children opens the drop-down; one
 				// with none closes any open drop-down and resets to Default.
-				if (cmd.l11I1Ill1.Count > 0)
+				if (cmd.m_Commands.Count > 0)
 				{
 					this.m_Parent.SetCommandState(cmd, CommandState.DroppedDown);
 				}
 				else
 				{
-					NCommand cmdDropped = this.m_Parent.l11I1Ill1[CommandState.DroppedDown];
+					NCommand cmdDropped = this.m_Parent.m_Commands[CommandState.DroppedDown];
 					if (cmdDropped != null)
 					{
 						this.m_Parent.ClearDropped(cmdDropped);
@@ -105,7 +105,7 @@ namespace Nevron.UI.WinForm.Controls
 			}
 			// A leaf command returns itself so the caller can run it; it stays hovered until mouse
 			// up.
-			if (cmd.l11I1Ill1.Count == 0)
+			if (cmd.m_Commands.Count == 0)
 			{
 				if (cmd.m_State.m_State != CommandState.Hovered)
 				{
@@ -123,7 +123,7 @@ namespace Nevron.UI.WinForm.Controls
 				internal override NCommand OnMouseUp(System.Windows.Forms.MouseEventArgs e)
 		{
 			System.Drawing.Point pt = new System.Drawing.Point(e.X, e.Y);
-			NCommand cmd = this.m_Parent.l11I1Ill1[pt];
+			NCommand cmd = this.m_Parent.m_Commands[pt];
 			if (cmd == null || !cmd.l1l1lI1lII || !cmd.m_Properties.l111IIIll)
 			{
 				return null;
@@ -134,7 +134,7 @@ namespace Nevron.UI.WinForm.Controls
 				return null;
 			}
 			// Commands with children act on press, not release, so mouse up does nothing for them.
-			if (cmd.l11I1Ill1.Count > 0)
+			if (cmd.m_Commands.Count > 0)
 			{
 				return null;
 			}
