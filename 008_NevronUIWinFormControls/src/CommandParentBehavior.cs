@@ -144,7 +144,7 @@ internal partial class CommandParentBehavior
 			if (command == null)
 				return null;
 			m_Parent.m_Manager.SetEditable(command);
-			if (!command.lI111IlIl(pt, true))
+			if (!command.ShouldDropDown(pt, true))
 				return command;
 		}
 
@@ -167,7 +167,7 @@ internal partial class CommandParentBehavior
 		}
 
 		// Disabled or hidden commands never respond to a mouse release.
-		if (!ActiveCommand.l1l1lI1lII || !ActiveCommand.m_Properties.l111IIIll)
+		if (!ActiveCommand.m_bEnabled || !ActiveCommand.m_Properties.m_bSelectable)
 		{
 			return null;
 		}
@@ -249,7 +249,7 @@ internal partial class CommandParentBehavior
 		}
 
 		// don't do already hovered commands or popup state
-		if (!activeCommand.l1l1lI1lII || !activeCommand.m_Properties.l111IIIll)
+		if (!activeCommand.m_bEnabled || !activeCommand.m_Properties.m_bSelectable)
 		{
 			NCommand oldCommand = m_Parent.m_Commands[CommandState.Hovered];
 			if (oldCommand != null)
@@ -282,12 +282,12 @@ internal partial class CommandParentBehavior
 		if (activeCommand == null)
 			return null;
 
-		if (!activeCommand.l1l1lI1lII || !activeCommand.m_Properties.l111IIIll)
+		if (!activeCommand.m_bEnabled || !activeCommand.m_Properties.m_bSelectable)
 			return null;
 
 		// True when the press lands on the drop-down part of the command, so it opens instead of
 		// being pushed.
-		bool poppedUp = activeCommand.lI111IlIl(pt, true);
+		bool poppedUp = activeCommand.ShouldDropDown(pt, true);
 
 		if (!poppedUp)
 			m_Parent.SetCommandState(activeCommand, CommandState.Pushed);
@@ -370,7 +370,7 @@ internal partial class CommandParentBehavior
             bodyItem.TextMargins.Top = 0;
 
         // get the text and the shortcut and make a bold entry 
-		if (comm.m_Properties.l1III1lI11)
+		if (comm.m_Properties.m_bTooltipHeading)
 		{
 			String cmdText = comm.m_Properties.m_sText;
 
@@ -379,7 +379,7 @@ internal partial class CommandParentBehavior
 				string sTag = "<b>" + cmdText + "</b>";
 
 				// should we show the shortcut, and do we have one
-				if ((comm.m_Properties.lIll1II111 == true) && (comm.m_Properties.m_Shortcut.IsEmpty() == false))
+				if ((comm.m_Properties.m_bTooltipShortcut == true) && (comm.m_Properties.m_Shortcut.IsEmpty() == false))
 					sTag += "<b> (" + comm.m_Properties.m_Shortcut.ToString() + ")</b>";
 
 				// Removes the ampersand mnemonic markers from the command text before it is shown.
@@ -396,7 +396,7 @@ internal partial class CommandParentBehavior
 		bodyItem.Text = tooltipText;
 
 		// add the glyph
-		if (comm.m_Properties.l1IIIlIIII)
+		if (comm.m_Properties.m_bTooltipImage)
 		{
 			System.Drawing.Image image = comm.GetImage();
 

@@ -70,23 +70,12 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			return ShouldDropDown(pt, checkArrow);
 		}
-		internal bool lI111IlIl(System.Drawing.Point pt, bool checkArrow)
-		{
-			return ShouldDropDown(pt, checkArrow);
-		}
 
 		internal ref NCommandCollection m_CommandCollection { get { return ref m_Commands; } }
 		internal NCommandCollection OwnerCollection { get { return m_ParentCollection; } }
 		internal ref bool m_fChecked { get { return ref m_bChecked; } }
 		internal ref bool m_fEnabled { get { return ref m_bEnabled; } }
-		internal ref bool l1l1lI1lII { get { return ref m_bEnabled; } }
-		internal ref bool l1I1lll { get { return ref m_bChecked; } }
 
-		internal bool l1II11Il()
-		{
-			return ShouldShowArrow();
-		}
-		internal bool l1l1I11I11 { get { return IsDesignMode; } }
 		/// <summary>A command being disposed takes no shortcut.</summary>
 		internal bool m_bAvailable { get { return !m_bDisposing; } }
 		/// <summary>

@@ -55,11 +55,11 @@ namespace Nevron.UI.WinForm.Controls
 			// get the key for the context
             ImageListId =
 			NCommandBarsState.GetImageListIndex( BarsManager,
-                                          m_Context.m_Properties.l1Illl1II );
+                                          m_Context.m_Properties.m_ImageList );
 
 			ContextState = m_Context.m_nRangeID;
             
-			// Nested contexts are stored as their lII11l1ll ids and turned back into objects by
+			// Nested contexts are stored as their m_nID ids and turned back into objects by
 			// ResolveNestedContexts.
 			SaveNestedContextsIds();
 		}
@@ -123,7 +123,7 @@ namespace Nevron.UI.WinForm.Controls
 			for ( int i = 0; i < count; i++ )
 			{
 				NCommandContext command = m_Context.m_arrContexts[i];
-				NestedContextIds.Add( command.m_Properties.lII11l1ll );
+				NestedContextIds.Add( command.m_Properties.m_nID );
 			}
 		}
 

@@ -45,7 +45,7 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			foreach( NCommandContext context in m_arrContexts )
 			{
-				if ( context.m_Properties.lII11l1ll == id )
+				if ( context.m_Properties.m_nID == id )
 					return context;
 			}
 			return null;
@@ -100,7 +100,7 @@ namespace Nevron.UI.WinForm.Controls
 			for( int i = 0; i < count; i++ )
 			{
 				item = (NCommand)commands[i];
-				if ( item.m_Properties.lII11l1ll != id )
+				if ( item.m_Properties.m_nID != id )
 					continue;
 
 				arr.Add( item );
@@ -195,7 +195,7 @@ namespace Nevron.UI.WinForm.Controls
 			
 			foreach( NCommand command in commands )
 			{
-				if ( command.m_Properties.lII11l1ll != id )
+				if ( command.m_Properties.m_nID != id )
 					continue;
 
 				arr.Add( command );

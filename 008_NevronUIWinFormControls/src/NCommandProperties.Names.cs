@@ -12,12 +12,10 @@ namespace Nevron.UI.WinForm.Controls
 		internal ref bool m_BeginGroup { get { return ref m_bBeginGroup; } }
 		internal ref bool m_fBeginGroup { get { return ref m_bBeginGroup; } }
 		internal ref bool m_bItemStartGroup { get { return ref m_bBeginGroup; } }
-		internal ref bool l1l1llI1l { get { return ref m_bBeginGroup; } }
 
 		internal ref int m_uiIdentifier { get { return ref m_nID; } }
 		internal ref int m_ID { get { return ref m_nID; } }
 		internal ref int m_nId { get { return ref m_nID; } }
-		internal ref int lII11l1ll { get { return ref m_nID; } }
 
 		internal ref int m_ImageIndex { get { return ref m_nImageIndex; } }
 		internal ref int m_iImageIndex { get { return ref m_nImageIndex; } }
@@ -29,9 +27,7 @@ namespace Nevron.UI.WinForm.Controls
 		internal ref string m_sTooltip { get { return ref m_sTooltipText; } }
 		internal ref ImageList m_oImageList { get { return ref m_ImageList; } }
 		internal ref ImageList m_Image { get { return ref m_ImageList; } }
-		internal ref ImageList l1Illl1II { get { return ref m_ImageList; } }
 		internal ref bool m_Selectable { get { return ref m_bSelectable; } }
-		internal ref bool l111IIIll { get { return ref m_bSelectable; } }
 
 		internal ref ShowArrowStyle m_eShowArrowStyle { get { return ref m_ShowArrowStyle; } }
 		internal ref ShowArrowStyle m_ShowArrow { get { return ref m_ShowArrowStyle; } }
@@ -42,14 +38,6 @@ namespace Nevron.UI.WinForm.Controls
 		internal ref NMenuOptions m_MenuProperties { get { return ref m_MenuOptions; } }
 		internal ref Type m_MenuType { get { return ref m_MenuWindowType; } }
 		internal ref bool ExitLoopOnClick { get { return ref m_bCloseMenuOnClick; } }
-
-		internal ref bool l1III1lI11 { get { return ref m_bTooltipHeading; } }
-		internal ref bool lIll1II111 { get { return ref m_bTooltipShortcut; } }
-		internal ref bool l1IIIlIIII { get { return ref m_bTooltipImage; } }
-		internal ref bool l1ll1I1Ill { get { return ref m_bFadeImage; } }
-		internal ref bool l11l1Il1l { get { return ref m_bImageShadow; } }
-		internal ref NDrawImageInfo l1lI1I11l1 { get { return ref m_ImageInfo; } }
-		internal ref CommonGlyphs l11ll11II1 { get { return ref m_CommonImage; } }
 
 		/// <summary>
 		/// The command a pendant (or hidden-list) copy stands for: its clicks and UI state go to

@@ -91,18 +91,18 @@ namespace Nevron.UI.WinForm.Controls
 
 			// In design mode the designer frame replaces the normal background and border, and the
 			// method returns here.
-			if (comm.l1l1I11I11)
+			if (comm.IsDesignMode)
 			{
 				DrawDesigning(comm,g);
 				return;
 			}
 			
-			if (comm.m_Properties.l1l1llI1l)
+			if (comm.m_Properties.m_bBeginGroup)
 				this.DrawSeparator(comm,g);
 
             // The background and border are drawn only when one of these two flags is set. They
             // are drawn before the image and text so those paint on top.
-            bool drawBackground = comm.l1l1lI1lII || comm.l1I1lll;
+            bool drawBackground = comm.m_bEnabled || comm.m_bChecked;
 			if (drawBackground)
 			{
 				DrawCommandBackground(comm,g);
@@ -112,7 +112,7 @@ namespace Nevron.UI.WinForm.Controls
 				this.DrawImage(comm, g);
 			if (comm.m_State.m_CurrStyle != CommandStyle.Image)
 				this.DrawText(comm,g);
-			if (comm.l1II11Il())
+			if (comm.ShouldShowArrow())
 				DrawArrow(comm,g);
 		}
 		/// <summary>
@@ -122,16 +122,16 @@ namespace Nevron.UI.WinForm.Controls
 		/// <param name="g">Graphics object</param>
 		protected internal virtual void DrawDesigning(NCommand comm,Graphics g)
 		{
-			if (comm.m_Properties.l1l1llI1l)
+			if (comm.m_Properties.m_bBeginGroup)
 				this.DrawSeparator(comm,g);
 
-            if (comm.l1l1lI1lII)
+            if (comm.m_bEnabled)
 				DrawCommandBackground(comm,g);
 			if (comm.m_State.m_CurrStyle != CommandStyle.Text)
 				this.DrawImage(comm, g);
 			if (comm.m_State.m_CurrStyle != CommandStyle.Image)
 				this.DrawText(comm,g);
-			if (comm.l1II11Il())
+			if (comm.ShouldShowArrow())
 				DrawArrow(comm,g);
 			// The 2-pixel pen is centered on the rectangle, so inflating by -1 keeps the frame
 			// inside the command bounds.
@@ -155,7 +155,7 @@ namespace Nevron.UI.WinForm.Controls
             if (image == null)
             {
                 // if the command has no image and there ain't a caption button return 
-                if (comm.m_Properties.l11ll11II1 == CommonGlyphs.None)
+                if (comm.m_Properties.m_CommonImage == CommonGlyphs.None)
                     return;
 
                 // draw a caption button
@@ -168,12 +168,12 @@ namespace Nevron.UI.WinForm.Controls
 									
                 // A disabled command gets a gray version of the text color. A hovered or pushed
                 // command uses the alternate color.
-                if (!comm.l1l1lI1lII)
+                if (!comm.m_bEnabled)
                     c = NColorHelper.ToGrayScale(c, 0.6f);
                 else if(comm.m_State.m_State == CommandState.Hovered || comm.m_State.m_State == CommandState.Pushed)
                     c = m_Palette.m_ColorTable.m_HighlightText.Color;
 
-                switch (comm.m_Properties.l11ll11II1)
+                switch (comm.m_Properties.m_CommonImage)
                 {
                     case CommonGlyphs.Close:
                         NGlyphRenderer.DrawCloseGlyph(g, r, c);
@@ -201,19 +201,19 @@ namespace Nevron.UI.WinForm.Controls
 
             // The reduced opacity of 0.65 is used only in the default state and never while
             // designing. Otherwise the opacity from the command's own image settings is kept.
-            bool useOpacity = comm.m_Properties.l1ll1I1Ill &&
+            bool useOpacity = comm.m_Properties.m_bFadeImage &&
                 comm.m_State.m_State == CommandState.Default;
 
-            if (comm.l1l1I11I11)
+            if (comm.IsDesignMode)
                 useOpacity = false;
 
-            NDrawImageInfo props = comm.m_Properties.l1lI1I11l1;
-            bool highlight = comm.m_Properties.l11l1Il1l &&
+            NDrawImageInfo props = comm.m_Properties.m_ImageInfo;
+            bool highlight = comm.m_Properties.m_bImageShadow &&
                 (comm.m_State.m_State == CommandState.Hovered || comm.m_State.m_State == CommandState.DroppedDown);
 
             NDrawImageInfo drawInfo = new NDrawImageInfo();
             // A disabled command forces this flag on. Otherwise the command's own setting is used.
-            drawInfo.m_Disabled = !comm.l1l1lI1lII || props.m_Disabled;
+            drawInfo.m_Disabled = !comm.m_bEnabled || props.m_Disabled;
             drawInfo.m_Alpha = useOpacity ? 0.65f : props.m_Alpha;
             drawInfo.m_Image = image;
             drawInfo.m_Shadow = highlight || props.m_Shadow;
@@ -284,11 +284,11 @@ namespace Nevron.UI.WinForm.Controls
 			switch (comm.m_State.m_State)
 			{
 				case CommandState.Default :			// comm is in default state
-					if (comm.l1I1lll)	// draw a fill check back
+					if (comm.m_bChecked)	// draw a fill check back
 						FillCheck(g,bounds,fAngle);
 					break;
 				case CommandState.Hovered :			// mouse is hovering over comm					
-					if (comm.l1I1lll)	// draw a fill check back
+					if (comm.m_bChecked)	// draw a fill check back
 						FillPush(g,bounds,fAngle);						
 					else
 						FillHover(g,bounds,fAngle);
@@ -297,7 +297,7 @@ namespace Nevron.UI.WinForm.Controls
 					FillPush(g,bounds,fAngle);
 					// When the command has an arrow, its arrow area is also filled in the hover
 					// style on top of the pushed fill.
-					if (comm.l1II11Il())
+					if (comm.ShouldShowArrow())
 					{
 						bounds = m_Parent.GetArrowRect(comm);
 						FillHover(g,bounds,fAngle);
@@ -337,11 +337,11 @@ namespace Nevron.UI.WinForm.Controls
 			switch (comm.m_State.m_State)
 			{
 				case CommandState.Default :			// comm is in default state
-					if (comm.l1I1lll)				// draw a fill check back
+					if (comm.m_bChecked)				// draw a fill check back
 						iPaintState = 5;
 					break;
 				case CommandState.Hovered :			// mouse is hovering over comm					
-					if (comm.l1I1lll)				// draw a fill check back
+					if (comm.m_bChecked)				// draw a fill check back
 						iPaintState = 6;
 					else
 						iPaintState = 2;
@@ -364,7 +364,7 @@ namespace Nevron.UI.WinForm.Controls
 		public virtual void DrawSeparator(NCommand comm, Graphics g)
 		{
 			// The separator is skipped when the state flag is set.
-			if (comm.m_State.l1lIllI1)
+			if (comm.m_State.m_bHideSeparator)
 				return;
 
 			// get a copy of the state rectangle
@@ -450,12 +450,12 @@ namespace Nevron.UI.WinForm.Controls
                 {
                     case CommandState.Default:
                         {
-                            if (comm.l1I1lll)	// draw a fill check back
+                            if (comm.m_bChecked)	// draw a fill check back
                                 ControlPaint.DrawBorder3D(g, r, Border3DStyle.SunkenOuter);
                             break;
                         }
                     case CommandState.Hovered:
-                        if (comm.l1I1lll)	// draw a fill check back
+                        if (comm.m_bChecked)	// draw a fill check back
                             ControlPaint.DrawBorder3D(g, r, Border3DStyle.SunkenOuter);
                         else
                             ControlPaint.DrawBorder3D(g, r, Border3DStyle.RaisedInner);
@@ -475,7 +475,7 @@ namespace Nevron.UI.WinForm.Controls
                     case CommandState.Default:
                         {
                             m_Pen.Color = m_Palette.m_ColorTable.m_Border.Color;
-                            if (comm.l1I1lll)	// draw a fill check back
+                            if (comm.m_bChecked)	// draw a fill check back
                                 drawBorder = true;
                             break;
                         }
@@ -716,7 +716,7 @@ namespace Nevron.UI.WinForm.Controls
 		///<param name="comm">NCommand whose button rectangle we are calculating</param>
 		protected internal virtual void UpdateTextBrush(NCommand comm)
 		{
-			if (!comm.l1l1lI1lII)
+			if (!comm.m_bEnabled)
 			{
 				m_Brush.Color = NColorHelper.ToGrayScale(m_Palette.m_ColorTable.m_ControlText.Color, 0.6f);
 				return;

@@ -71,7 +71,7 @@ namespace Nevron.UI.WinForm.Controls
 		internal bool m_bForceValid;
 		internal bool m_bControlVisible;
 		internal bool m_bFitsInParent = true;
-		internal bool l1lIllI1;
+		internal bool m_bHideSeparator;
 
 		#endregion
 	}

@@ -19,8 +19,6 @@ namespace Nevron.UI.WinForm.Controls
 		/// <summary>Set while the hosted control is laid out in a column.</summary>
 		internal bool m_bVerticalLayout;
 		internal bool m_Default;
-		/// <summary>A command group measures itself (its OnMeasure sizes it to its pane).</summary>
-		internal ref bool l1ll1IlI { get { return ref m_bOwnMeasure; } }
 		/// <summary>Other flags a command group sets on itself; nothing in this version reads them.</summary>
 		internal bool l11II1ll, l1lIll1l1;
 		/// <summary>How the command is drawn by default.</summary>

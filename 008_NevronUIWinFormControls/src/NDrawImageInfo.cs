@@ -197,6 +197,7 @@ namespace Nevron.UI.WinForm.Controls
 		internal ImageDrawMode m_DrawMode;
 		internal float m_Alpha;
 		internal bool m_Reserved;
+		/// <summary>A disabled image is drawn in gray scale.</summary>
 		internal bool m_Disabled;
 		internal bool m_Shadow;
 		internal Image m_Image;

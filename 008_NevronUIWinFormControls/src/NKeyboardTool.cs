@@ -152,7 +152,7 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			// Commands whose property flag is off are never selected. NCommandGroup turns this
 			// flag off in its constructor.
-			if (!comm.m_Properties.l111IIIll)
+			if (!comm.m_Properties.m_bSelectable)
 				return;
 
 			if (comm.m_Parent == null)
@@ -343,7 +343,7 @@ namespace Nevron.UI.WinForm.Controls
             if (comm == null)
                 return;
 
-            if (!comm.lI111IlIl(Point.Empty, false))
+            if (!comm.ShouldDropDown(Point.Empty, false))
                 return;
 
 			// The command is dropped down first, so its child list is ready before the first child

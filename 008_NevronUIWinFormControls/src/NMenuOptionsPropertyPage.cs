@@ -80,12 +80,12 @@ namespace Nevron.UI.WinForm.Controls
 			m_nUpdateLock++;
 			// The up-down holds 0 to 1 in steps of 0.1, so a stored value outside that range makes
 			// this assignment throw.
-			m_AlphaUpDown.Value = (decimal)m_Options.lI1IIl1Il.lI11ll1ll;
+			m_AlphaUpDown.Value = (decimal)m_Options.lI1IIl1Il.m_Alpha;
 
 			// Load the image options
 			m_ImageSpaceCheck.Checked = m_Options.l1llIl1Il1;
 			m_ImageAndCheckCheck.Checked = m_Options.l1lIlII1;
-			m_GrayScaleCheck.Checked = m_Options.lI1IIl1Il.l1l1Il1l1I;
+			m_GrayScaleCheck.Checked = m_Options.lI1IIl1Il.m_Disabled;
 			m_ColumnOnLeftCheck.Checked = m_Options.l1I1IlI1I;
 
 			// Image sizes must lie within 16..300 and command sizes within 20..500, the ranges set
@@ -107,7 +107,7 @@ namespace Nevron.UI.WinForm.Controls
 
 			// 3. Select current
 
-			m_DrawModeCombo.SelectedItem = m_Options.lI1IIl1Il.l1IIIl1lI;
+			m_DrawModeCombo.SelectedItem = m_Options.lI1IIl1Il.m_DrawMode;
 
 			// The preview is repainted only after the lock is released, so it shows the fully
 			// loaded state.
@@ -127,10 +127,10 @@ namespace Nevron.UI.WinForm.Controls
 			m_Options.lIll1lIll		= new Size(20, 20);
 			m_Options.m_ImageSize		= new Size(16, 16);
 
-			m_Options.lI1IIl1Il.l1l1Il1l1I	= false;
-			m_Options.lI1IIl1Il.lI11ll1ll		= 1;
+			m_Options.lI1IIl1Il.m_Disabled	= false;
+			m_Options.lI1IIl1Il.m_Alpha		= 1;
 			m_Options.lI1IIl1Il.m_Image		= null;
-			m_Options.lI1IIl1Il.l1IIIl1lI	= ImageDrawMode.Normal;
+			m_Options.lI1IIl1Il.m_DrawMode	= ImageDrawMode.Normal;
 			
 			// The palette reference is dropped here without being disposed.
 			m_Options.m_Palette				= null;
@@ -224,7 +224,7 @@ namespace Nevron.UI.WinForm.Controls
 			if(m_nUpdateLock != 0)
 				return;
 
-			m_Options.lI1IIl1Il.lI11ll1ll = (float)m_AlphaUpDown.Value;
+			m_Options.lI1IIl1Il.m_Alpha = (float)m_AlphaUpDown.Value;
 			m_PreviewLabel.Refresh();
 		}
 		
@@ -236,7 +236,7 @@ namespace Nevron.UI.WinForm.Controls
 			if(m_nUpdateLock != 0)
 				return;
 
-			m_Options.lI1IIl1Il.l1l1Il1l1I = m_GrayScaleCheck.Checked;
+			m_Options.lI1IIl1Il.m_Disabled = m_GrayScaleCheck.Checked;
 			m_PreviewLabel.Refresh();
 		}
 		#endregion

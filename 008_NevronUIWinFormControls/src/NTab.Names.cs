@@ -32,7 +32,6 @@ namespace Nevron.UI.WinForm.Controls
 		internal ref int Index { get { return ref m_iIndex; } }
 		internal ref int m_ImageIndex { get { return ref m_iImageIndex; } }
 		internal ref object m_Object { get { return ref m_Param; } }
-		internal ref object l1II1lIIl { get { return ref m_Param; } }
 		internal ref string m_ToolTip { get { return ref m_sTooltipText; } }
 		internal ref string m_ToolTipText { get { return ref m_sTooltipText; } }
 		internal ref bool m_bHot { get { return ref m_bHovered; } }

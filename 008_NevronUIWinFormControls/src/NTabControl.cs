@@ -439,7 +439,7 @@ protected virtual void OnSelectedTabChanged()
 	if ((this.IsHandleCreated)&&(isPainted))
 		NControlHelper.BeginUpdate(this);
 
-	NTabPage page = currentTab.l1II1lIIl as NTabPage;
+	NTabPage page = currentTab.m_Param as NTabPage;
 
 	if (page != null)
 	{
@@ -996,7 +996,7 @@ public NTabPage SelectedTab
 		if (currentTab == null)
 			return null;
 
-		return currentTab.l1II1lIIl as NTabPage;
+		return currentTab.m_Param as NTabPage;
 	}
 	set
 	{

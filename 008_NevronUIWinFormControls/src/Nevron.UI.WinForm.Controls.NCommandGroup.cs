@@ -25,13 +25,13 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			// The group hosts its own pane and turns off the property flag that SelectCommand
 			// checks, so keyboard navigation never selects the group as a whole.
-			l1ll1IlI = true;
+			m_bOwnMeasure = true;
 
 			l11II1ll = true;
 
 			l1lIll1l1 = false;
 
-			m_Properties.l111IIIll = false;
+			m_Properties.m_bSelectable = false;
 			
 			// The base SetControl is called directly because this class overrides SetControl to
 			// always throw.

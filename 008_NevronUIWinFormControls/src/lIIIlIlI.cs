@@ -35,7 +35,7 @@ namespace Nevron.UI.WinForm.Controls
 			NCommand cmd = this.m_Parent.m_Commands[pt];
 			// Moves over empty space or over a command failing this property check leave hover
 			// state untouched.
-			if (cmd == null || !cmd.m_Properties.l111IIIll)
+			if (cmd == null || !cmd.m_Properties.m_bSelectable)
 			{
 				return null;
 			}
@@ -45,7 +45,7 @@ namespace Nevron.UI.WinForm.Controls
 			{
 				this.m_Parent.ClearHovered(cmdHover);
 			}
-			if (!cmd.l1l1lI1lII)
+			if (!cmd.m_bEnabled)
 			{
 				return null;
 			}
@@ -74,7 +74,7 @@ namespace Nevron.UI.WinForm.Controls
 			{
 				return null;
 			}
-			if (!cmd.l1l1lI1lII || !cmd.m_Properties.l111IIIll)
+			if (!cmd.m_bEnabled || !cmd.m_Properties.m_bSelectable)
 			{
 				return null;
 			}
@@ -84,7 +84,7 @@ namespace Nevron.UI.WinForm.Controls
 				((NControlHostCommand)cmd).OnMouseDown(e);
 				return null;
 			}
-			if (cmd.l1l1I11I11)
+			if (cmd.IsDesignMode)
 			{
 				// For commands passing this check, a press with children opens the drop-down; one
 				// with none closes any open drop-down and resets to Default.
@@ -124,7 +124,7 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			System.Drawing.Point pt = new System.Drawing.Point(e.X, e.Y);
 			NCommand cmd = this.m_Parent.m_Commands[pt];
-			if (cmd == null || !cmd.l1l1lI1lII || !cmd.m_Properties.l111IIIll)
+			if (cmd == null || !cmd.m_bEnabled || !cmd.m_Properties.m_bSelectable)
 			{
 				return null;
 			}
