@@ -10,10 +10,7 @@ namespace Nevron.UI.WinForm.Controls
 	public partial class NCommandPane
 	{
 		internal ref Size m_ButtonSize { get { return ref m_CommandSize; } }
-		internal ref Size lIll1lIll { get { return ref m_CommandSize; } }
-		internal ref Margins l1lIl1II1I { get { return ref m_Margins; } }
 		internal ref Margins m_padding { get { return ref m_Margins; } }
-		internal ref int lIII1IlIl { get { return ref m_nElementsPerStart; } }
 
 		/// <summary>Whether the pane draws a one pixel border in the dock pane border colour.</summary>
 		internal bool m_bDrawThinFlatBorder;

@@ -8,20 +8,15 @@ namespace Nevron.UI.WinForm.Controls
 	{
 		/// <summary>The animation a menu with these options opens with.</summary>
 		internal MenuAnimation m_Animation;
-		internal ref NDrawImageInfo lI1IIl1Il { get { return ref m_BackgroundImageInfo; } }
 		internal ref NDrawImageInfo Image { get { return ref m_BackgroundImageInfo; } }
-		internal ref bool l1llIl1Il1 { get { return ref m_ImageSpace; } }
 		internal ref bool UseColumn { get { return ref m_ImageSpace; } }
 		internal ref bool m_bDrawImageSkin { get { return ref m_ImageSpace; } }
-		internal ref bool l1lIlII1 { get { return ref m_ImageAndCheck; } }
 		internal ref bool ShowCheckMark { get { return ref m_ImageAndCheck; } }
 		internal ref bool m_bImageSkin { get { return ref m_ImageAndCheck; } }
-		internal ref bool l1I1IlI1I { get { return ref m_ColumnOnLeft; } }
 		internal ref bool ShowColumn { get { return ref m_ColumnOnLeft; } }
 		internal ref bool m_bImageAlignment { get { return ref m_ColumnOnLeft; } }
 		internal ref System.Drawing.Size CustomImageSize { get { return ref m_ImageSize; } }
 		internal ref System.Drawing.Size m_szImage { get { return ref m_ImageSize; } }
-		internal ref System.Drawing.Size lIll1lIll { get { return ref m_CommandSize; } }
 		internal ref System.Drawing.Size m_szArrow { get { return ref m_CommandSize; } }
 		internal ref bool m_bAdjustLocation { get { return ref m_FitInWorkingArea; } }
 		internal ref bool m_drawShadow { get { return ref m_Shadow; } }

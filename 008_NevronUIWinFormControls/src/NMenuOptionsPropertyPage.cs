@@ -80,20 +80,20 @@ namespace Nevron.UI.WinForm.Controls
 			m_nUpdateLock++;
 			// The up-down holds 0 to 1 in steps of 0.1, so a stored value outside that range makes
 			// this assignment throw.
-			m_AlphaUpDown.Value = (decimal)m_Options.lI1IIl1Il.m_Alpha;
+			m_AlphaUpDown.Value = (decimal)m_Options.m_BackgroundImageInfo.m_Alpha;
 
 			// Load the image options
-			m_ImageSpaceCheck.Checked = m_Options.l1llIl1Il1;
-			m_ImageAndCheckCheck.Checked = m_Options.l1lIlII1;
-			m_GrayScaleCheck.Checked = m_Options.lI1IIl1Il.m_Disabled;
-			m_ColumnOnLeftCheck.Checked = m_Options.l1I1IlI1I;
+			m_ImageSpaceCheck.Checked = m_Options.m_ImageSpace;
+			m_ImageAndCheckCheck.Checked = m_Options.m_ImageAndCheck;
+			m_GrayScaleCheck.Checked = m_Options.m_BackgroundImageInfo.m_Disabled;
+			m_ColumnOnLeftCheck.Checked = m_Options.m_ColumnOnLeft;
 
 			// Image sizes must lie within 16..300 and command sizes within 20..500, the ranges set
 			// on these up-downs. Values outside them throw when assigned.
 			m_ImageWidthUpDown.Value = m_Options.m_ImageSize.Width;
 			m_ImageHeightUpDown.Value = m_Options.m_ImageSize.Height;
-			m_CommandWidthUpDown.Value = m_Options.lIll1lIll.Width;
-			m_CommandHeightUpDown.Value = m_Options.lIll1lIll.Height;
+			m_CommandWidthUpDown.Value = m_Options.m_CommandSize.Width;
+			m_CommandHeightUpDown.Value = m_Options.m_CommandSize.Height;
 
 			// Load the image draw mode combo
 
@@ -107,7 +107,7 @@ namespace Nevron.UI.WinForm.Controls
 
 			// 3. Select current
 
-			m_DrawModeCombo.SelectedItem = m_Options.lI1IIl1Il.m_DrawMode;
+			m_DrawModeCombo.SelectedItem = m_Options.m_BackgroundImageInfo.m_DrawMode;
 
 			// The preview is repainted only after the lock is released, so it shows the fully
 			// loaded state.
@@ -120,17 +120,17 @@ namespace Nevron.UI.WinForm.Controls
 			// Fields are written directly here. LoadContent then brings the controls back in line
 			// with them. The 16x16 and 20x20 defaults equal the up-down minimums, so loading them
 			// cannot throw.
-			m_Options.l1I1IlI1I	= true;
-			m_Options.l1llIl1Il1		= true;
-			m_Options.l1lIlII1	= false;
+			m_Options.m_ColumnOnLeft	= true;
+			m_Options.m_ImageSpace		= true;
+			m_Options.m_ImageAndCheck	= false;
 
-			m_Options.lIll1lIll		= new Size(20, 20);
+			m_Options.m_CommandSize		= new Size(20, 20);
 			m_Options.m_ImageSize		= new Size(16, 16);
 
-			m_Options.lI1IIl1Il.m_Disabled	= false;
-			m_Options.lI1IIl1Il.m_Alpha		= 1;
-			m_Options.lI1IIl1Il.m_Image		= null;
-			m_Options.lI1IIl1Il.m_DrawMode	= ImageDrawMode.Normal;
+			m_Options.m_BackgroundImageInfo.m_Disabled	= false;
+			m_Options.m_BackgroundImageInfo.m_Alpha		= 1;
+			m_Options.m_BackgroundImageInfo.m_Image		= null;
+			m_Options.m_BackgroundImageInfo.m_DrawMode	= ImageDrawMode.Normal;
 			
 			// The palette reference is dropped here without being disposed.
 			m_Options.m_Palette				= null;
@@ -203,7 +203,7 @@ namespace Nevron.UI.WinForm.Controls
 			if( dlg.ShowDialog() != DialogResult.OK )
 				return;
 
-			m_Options.lI1IIl1Il.m_Image = Image.FromFile( dlg.FileName );
+			m_Options.m_BackgroundImageInfo.m_Image = Image.FromFile( dlg.FileName );
 			m_PreviewLabel.Refresh();
 		}
 		
@@ -212,7 +212,7 @@ namespace Nevron.UI.WinForm.Controls
 		/// </summary>
 		private void OnClearImageClick( object sender, System.EventArgs e )
 		{
-			m_Options.lI1IIl1Il.m_Image = null;
+			m_Options.m_BackgroundImageInfo.m_Image = null;
 			m_PreviewLabel.Refresh();
 		}
 
@@ -224,7 +224,7 @@ namespace Nevron.UI.WinForm.Controls
 			if(m_nUpdateLock != 0)
 				return;
 
-			m_Options.lI1IIl1Il.m_Alpha = (float)m_AlphaUpDown.Value;
+			m_Options.m_BackgroundImageInfo.m_Alpha = (float)m_AlphaUpDown.Value;
 			m_PreviewLabel.Refresh();
 		}
 		
@@ -236,7 +236,7 @@ namespace Nevron.UI.WinForm.Controls
 			if(m_nUpdateLock != 0)
 				return;
 
-			m_Options.lI1IIl1Il.m_Disabled = m_GrayScaleCheck.Checked;
+			m_Options.m_BackgroundImageInfo.m_Disabled = m_GrayScaleCheck.Checked;
 			m_PreviewLabel.Refresh();
 		}
 		#endregion
@@ -276,14 +276,14 @@ namespace Nevron.UI.WinForm.Controls
 		#region Misc Event Handlers
 		private void OnPreviewPaint( object sender, System.Windows.Forms.PaintEventArgs e )
 		{
-			if( m_Options.lI1IIl1Il == null )
+			if( m_Options.m_BackgroundImageInfo == null )
 				return;
 
 			// The destination is reset on every paint, so the image always fills the preview
 			// label, whatever its current size.
 			Rectangle rect = m_PreviewLabel.ClientRectangle;
-			m_Options.lI1IIl1Il.m_DestRect = rect;
-			NUIRenderer.DrawImage( e.Graphics, m_Options.lI1IIl1Il );
+			m_Options.m_BackgroundImageInfo.m_DestRect = rect;
+			NUIRenderer.DrawImage( e.Graphics, m_Options.m_BackgroundImageInfo );
 		}
 
 		/// <summary>

@@ -11,7 +11,6 @@ namespace Nevron.UI.WinForm.Controls
 		internal ref NMenuOptions m_Properties { get { return ref m_menuOptions; } }
 		internal ref NMenuOptions m_MenuOptions { get { return ref m_menuOptions; } }
 		internal ref NMenuOptions m_MenuProperties { get { return ref m_menuOptions; } }
-		internal ref NMenuOptions l1I1IlIl1 { get { return ref m_menuOptions; } }
 		internal ref NCommand m_ParentItem { get { return ref m_parentCommand; } }
 		internal ref NCommand OwnerCommand { get { return ref m_parentCommand; } }
 		/// <summary>The manager the menu belongs to; a context menu made for a manager sets it.</summary>

@@ -56,8 +56,8 @@ namespace Nevron.UI.WinForm.Controls
 			NCommandPane newPane = newGroup.m_Control as NCommandPane;
 
 			// copy all properties
-			newPane.l1lIl1II1I = tsp.l1lIl1II1I;
-			newPane.lIII1IlIl = tsp.lIII1IlIl;
+			newPane.m_Margins = tsp.m_Margins;
+			newPane.m_nElementsPerStart = tsp.m_nElementsPerStart;
 
 			foreach (NCommand com in tsp.m_Commands)
 			{
@@ -151,7 +151,7 @@ namespace Nevron.UI.WinForm.Controls
             NMenuWindow parentMenuWindow = m_Parent as NMenuWindow;
 
             // we have no images so no need to do anything
-            if (!parentMenuWindow.l1I1IlIl1.l1llIl1Il1)
+            if (!parentMenuWindow.m_menuOptions.m_ImageSpace)
                 return;								
 
             // In a menu that shows images, extra width equal to the image width plus 10 is added,
@@ -160,7 +160,7 @@ namespace Nevron.UI.WinForm.Controls
             Size ls = m_Parent.m_ImageSize;
             int space = ls.Width + 10;
 
-            if (parentMenuWindow.l1I1IlIl1.l1lIlII1)
+            if (parentMenuWindow.m_menuOptions.m_ImageAndCheck)
                 space <<= 1;
 
             args.m_Size.Width += space;
@@ -195,14 +195,14 @@ namespace Nevron.UI.WinForm.Controls
             if (menuWindow.m_bDisposing)
                 return;
 
-            if (!menuWindow.l1I1IlIl1.l1llIl1Il1)
+            if (!menuWindow.m_menuOptions.m_ImageSpace)
                 return;
 
             Size ls = m_Parent.m_ImageSize;
             // This offset must match the extra width added in OnMeasure, or the pane will not fit
             // the space measured for it.
             int ir = ls.Width + 10;
-            if (menuWindow.l1I1IlIl1.l1lIlII1)
+            if (menuWindow.m_menuOptions.m_ImageAndCheck)
                 ir <<= 1; 
 
             // set the pane location
@@ -217,8 +217,8 @@ namespace Nevron.UI.WinForm.Controls
             // A new pane has 1 pixel margins and 16x16 commands. Its starting minimum size is
             // saved in two fields of the group.
             NCommandPane pane = new NCommandPane();
-            pane.l1lIl1II1I = new System.Drawing.Printing.Margins(1, 1, 1, 1);
-            pane.lIll1lIll = new Size(16, 16);
+            pane.m_Margins = new System.Drawing.Printing.Margins(1, 1, 1, 1);
+            pane.m_CommandSize = new Size(16, 16);
 
             //minimum size
             Size minSize = pane.GetMinSize();
@@ -276,12 +276,12 @@ namespace Nevron.UI.WinForm.Controls
 			get
 			{
                 NCommandPane pane = m_Control as NCommandPane;
-                return pane.lIII1IlIl;
+                return pane.m_nElementsPerStart;
 			}
 			set
 			{
                 NCommandPane pane = m_Control as NCommandPane;
-                pane.lIII1IlIl = value;
+                pane.m_nElementsPerStart = value;
 
                 // Changing the column count changes the pane's size, so the parent's command
                 // layout is recalculated.
