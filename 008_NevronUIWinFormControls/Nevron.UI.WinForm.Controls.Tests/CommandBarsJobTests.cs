@@ -355,13 +355,13 @@ namespace Nevron.UI.WinForm.Controls.Tests
 
 				Assert.True(mail.Visible);
 				Assert.False(calendar.Visible);
-				Assert.Equal(mail.Bottom, pane.l11lI1lIII.Top);
+				Assert.Equal(mail.Bottom, pane.m_Strip.Top);
 
 				// Hiding a band's button takes it off the strip; the other band is shown.
-				mail.lIlllIIll1.Visible = false;
+				mail.m_ButtonItem.Visible = false;
 				pane.PerformLayout();
 				Assert.True(calendar.Visible);
-				Assert.Equal(pane.m_iItemHeight, pane.l11lI1lIII.Height);
+				Assert.Equal(pane.m_iItemHeight, pane.m_Strip.Height);
 
 				using (NavigationPaneOptionsDialog dialog = new NavigationPaneOptionsDialog(pane))
 				{

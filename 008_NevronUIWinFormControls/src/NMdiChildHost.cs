@@ -38,7 +38,7 @@ namespace Nevron.UI.WinForm.Controls
 			
 			// create the document container and add it as a control
 			m_DocumentContainer = new NMdiClientArea();
-			m_DocumentContainer.l1lIll1111 = this;
+			m_DocumentContainer.m_Frame = this;
 			m_DocumentContainer.Dock = DockStyle.Fill;
 			this.Controls.Add(m_DocumentContainer);
 
@@ -63,11 +63,11 @@ namespace Nevron.UI.WinForm.Controls
 		internal INPaletteProvider m_PaletteProvider;
 		public void AddDocument(NUIDocument doc)
 		{
-			m_DocumentContainer.lIlIl1I1I(doc, true);
+			m_DocumentContainer.AddDocument(doc, true);
 		}
 		public void AddDocument(NUIDocument doc, bool activate)
 		{
-			m_DocumentContainer.lIlIl1I1I(doc, activate);
+			m_DocumentContainer.AddDocument(doc, activate);
 		}
 		public void BatchAdd(System.Collections.ArrayList documents)
 		{
@@ -172,11 +172,11 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			get
 			{
-				return m_DocumentContainer.lIlIllI1Il;
+				return m_DocumentContainer.m_StickyChildren;
 			}
 			set
 			{
-				m_DocumentContainer.lIlIllI1Il = value;
+				m_DocumentContainer.m_StickyChildren = value;
 			}
 		}
 
@@ -191,11 +191,11 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			get
 			{
-				return m_DocumentContainer.lIl11I1IIl;
+				return m_DocumentContainer.m_StickToClient;
 			}
 			set
 			{
-				m_DocumentContainer.lIl11I1IIl = value;
+				m_DocumentContainer.m_StickToClient = value;
 			}
 		}
 
@@ -262,7 +262,7 @@ namespace Nevron.UI.WinForm.Controls
 			if(m_DocumentContainer == null)
 				return;
 
-			m_DocumentContainer.l1lIl1lI1(oldCilentHeight);
+			m_DocumentContainer.UpdateMinimizedPositions(oldCilentHeight);
 		}
 
 		protected override void OnGotFocus(EventArgs e)

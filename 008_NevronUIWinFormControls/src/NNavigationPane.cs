@@ -21,10 +21,10 @@ namespace Nevron.UI.WinForm.Controls
 			m_ItemsFont = Font;
 			m_iItemHeight = 32;
 
-			l11lI1lIII = new Panel();
-			l11lI1lIII.Paint += new PaintEventHandler(OnStripPaint);
-			l11lI1lIII.MouseUp += new MouseEventHandler(OnStripMouseUp);
-			Controls.Add(l11lI1lIII);
+			m_Strip = new Panel();
+			m_Strip.Paint += new PaintEventHandler(OnStripPaint);
+			m_Strip.MouseUp += new MouseEventHandler(OnStripMouseUp);
+			Controls.Add(m_Strip);
 		}
 
 		#region Layout
@@ -38,7 +38,7 @@ namespace Nevron.UI.WinForm.Controls
 			foreach (Control c in Controls)
 			{
 				NNavigationPaneBand band = c as NNavigationPaneBand;
-				if (band != null && band.lIlllIIll1.Visible)
+				if (band != null && band.m_ButtonItem.Visible)
 					bands.Add(band);
 			}
 			return bands.ToArray();
@@ -51,7 +51,7 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			m_SelectedBand = band;
 			PerformLayout();
-			l11lI1lIII.Invalidate();
+			m_Strip.Invalidate();
 		}
 
 		protected override void OnLayout(LayoutEventArgs levent)
@@ -67,7 +67,7 @@ namespace Nevron.UI.WinForm.Controls
 			Rectangle r = ClientRectangle;
 			r.Inflate(-1, -1);
 			int stripHeight = Math.Min(r.Height, bands.Length * m_iItemHeight);
-			l11lI1lIII.SetBounds(r.Left, r.Bottom - stripHeight, r.Width, stripHeight);
+			m_Strip.SetBounds(r.Left, r.Bottom - stripHeight, r.Width, stripHeight);
 
 			foreach (Control c in Controls)
 			{
@@ -101,7 +101,7 @@ namespace Nevron.UI.WinForm.Controls
 			NNavigationPaneBand[] bands = GetShownBands();
 			for (int i = 0; i < bands.Length; i++)
 			{
-				Rectangle r = new Rectangle(0, i * m_iItemHeight, l11lI1lIII.Width, m_iItemHeight);
+				Rectangle r = new Rectangle(0, i * m_iItemHeight, m_Strip.Width, m_iItemHeight);
 				if (bands[i] == m_SelectedBand)
 					e.Graphics.FillRectangle(SystemBrushes.Highlight, r);
 				e.Graphics.DrawLine(SystemPens.ControlDark, r.Left, r.Top, r.Right, r.Top);
@@ -126,7 +126,7 @@ namespace Nevron.UI.WinForm.Controls
 		/// <summary>
 		/// The strip of band buttons at the bottom of the pane.
 		/// </summary>
-		internal Panel l11lI1lIII;
+		internal Panel m_Strip;
 	}
 
 	/// <summary>
@@ -138,19 +138,19 @@ namespace Nevron.UI.WinForm.Controls
 	{
 		public NNavigationPaneBand()
 		{
-			lIlllIIll1 = new NButtonItem();
+			m_ButtonItem = new NButtonItem();
 		}
 
 		protected override void OnTextChanged(EventArgs e)
 		{
 			base.OnTextChanged(e);
-			lIlllIIll1.Text = Text;
+			m_ButtonItem.Text = Text;
 		}
 
 		/// <summary>
 		/// The band's button in the pane's strip; a hidden button leaves the band out of the strip.
 		/// </summary>
-		internal NButtonItem lIlllIIll1;
+		internal NButtonItem m_ButtonItem;
 	}
 
 	/// <summary>

@@ -53,7 +53,7 @@ namespace Nevron.UI.WinForm.Controls
 			// Points inside this element's bounds reach the control at design time instead of
 			// being taken as a designer selection; the bounds are mapped to screen coordinates
 			// because the point is in screen coordinates.
-			if (this.m_NavigationPane.RectangleToScreen (this.m_NavigationPane.l11lI1lIII.Bounds).Contains(point))
+			if (this.m_NavigationPane.RectangleToScreen (this.m_NavigationPane.m_Strip.Bounds).Contains(point))
 				return true;
 
 			return base.GetHitTest (point);

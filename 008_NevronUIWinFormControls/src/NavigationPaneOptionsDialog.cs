@@ -74,7 +74,7 @@ namespace Nevron.UI.WinForm.Controls
 					// Create a list box item
 					NListBoxItem item = new NListBoxItem((object)band);
 					item.Text = band.Text;
-					item.Checked = band.lIlllIIll1.Visible;
+					item.Checked = band.m_ButtonItem.Visible;
 
 					// Add item
 					BandList.Items.Add(item);
