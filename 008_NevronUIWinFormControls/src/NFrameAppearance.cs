@@ -113,37 +113,37 @@ namespace Nevron.UI.WinForm.Controls
 
 	// The predefined frames NUIManager.GetPredefinedFrame hands out.
 
-	internal class l11ll1lIII : NFrameAppearance
+	internal class NVistaRoyalFrameAppearance : NFrameAppearance
 	{
 		public override PredefinedFrame PredefinedFrame { get { return PredefinedFrame.VistaRoyal; } }
 	}
 
-	internal class l11lI1IIll : NFrameAppearance
+	internal class NVistaSlateFrameAppearance : NFrameAppearance
 	{
 		public override PredefinedFrame PredefinedFrame { get { return PredefinedFrame.VistaSlate; } }
 	}
 
-	internal class l11lI1111l : NFrameAppearance
+	internal class NOpusAlphaFrameAppearance : NFrameAppearance
 	{
 		public override PredefinedFrame PredefinedFrame { get { return PredefinedFrame.OpusAlpha; } }
 	}
 
-	internal class l11l11Ill1 : NFrameAppearance
+	internal class NInspiratFrameAppearance : NFrameAppearance
 	{
 		public override PredefinedFrame PredefinedFrame { get { return PredefinedFrame.Inspirat; } }
 	}
 
-	internal class l1lI1IllII : NFrameAppearance
+	internal class NSimpleFrameAppearance : NFrameAppearance
 	{
 		public override PredefinedFrame PredefinedFrame { get { return PredefinedFrame.Simple; } }
 	}
 
-	internal class lIlIlIll1I : NFrameAppearance
+	internal class NOffice2007BlueFrameAppearance : NFrameAppearance
 	{
 		public override PredefinedFrame PredefinedFrame { get { return PredefinedFrame.Office2007Blue; } }
 	}
 
-	internal class lIlI1ll1I1 : NFrameAppearance
+	internal class NOffice2007AquaFrameAppearance : NFrameAppearance
 	{
 		public override PredefinedFrame PredefinedFrame { get { return PredefinedFrame.Office2007Aqua; } }
 	}
@@ -151,12 +151,12 @@ namespace Nevron.UI.WinForm.Controls
 	/// <summary>
 	/// Keeps the application's top-level windows that the palette and frame changes go to.
 	/// </summary>
-	internal class l11llI11l
+	internal class NWindowTracker
 	{
 		/// <summary>
 		/// The open top-level windows, in the order they opened.
 		/// </summary>
-		internal ArrayList l1l1IIIl1()
+		internal ArrayList GetWindows()
 		{
 			ArrayList windows = new ArrayList();
 			FormCollection forms = Application.OpenForms;

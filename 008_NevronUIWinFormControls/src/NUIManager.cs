@@ -35,7 +35,7 @@ namespace Nevron.UI.WinForm.Controls
 			m_Components		= new ArrayList();
 			m_MdiMenuTargets	= new ArrayList();
 			m_FrameControls		= new ArrayList();
-			m_WindowTracker		= new l11llI11l();
+			m_WindowTracker		= new NWindowTracker();
 			// Called only after the frame control list exists, because it walks that list.
 			SetPredefinedFrame (PredefinedFrame.Office2007Blue);
 
@@ -316,25 +316,25 @@ namespace Nevron.UI.WinForm.Controls
 			switch (frame)
 			{
 				case PredefinedFrame.VistaRoyal:
-					result = new l11ll1lIII();
+					result = new NVistaRoyalFrameAppearance();
 					break;
 				case PredefinedFrame.VistaSlate:
-					result = new l11lI1IIll();
+					result = new NVistaSlateFrameAppearance();
 					break;
 				case PredefinedFrame.OpusAlpha:
-					result = new l11lI1111l();
+					result = new NOpusAlphaFrameAppearance();
 					break;
 				case PredefinedFrame.Inspirat:
-					result = new l11l11Ill1();
+					result = new NInspiratFrameAppearance();
 					break;
 				case PredefinedFrame.Simple:
-					result = new l1lI1IllII();
+					result = new NSimpleFrameAppearance();
 					break;
 				case PredefinedFrame.Office2007Blue:
-					result = new lIlIlIll1I();
+					result = new NOffice2007BlueFrameAppearance();
 					break;
 				case PredefinedFrame.Office2007Aqua:
-					result = new lIlI1ll1I1();
+					result = new NOffice2007AquaFrameAppearance();
 					break;
 				// None, and any value not listed, gives null, which means no frame appearance.
 				case PredefinedFrame.None:
@@ -551,7 +551,7 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			get
 			{
-				ArrayList windows = m_WindowTracker.l1l1IIIl1();
+				ArrayList windows = m_WindowTracker.GetWindows();
 				int count = windows.Count;
 				// Only a focused form counts as the main window; with none focused this gives
 				// null.
@@ -578,7 +578,7 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			get
 			{
-				ArrayList windows = m_WindowTracker.l1l1IIIl1();
+				ArrayList windows = m_WindowTracker.GetWindows();
 				// Copies into a new array so callers cannot change the tracker's list.
 				Control[] result = new Control[windows.Count];
 				windows.CopyTo(result);
@@ -663,7 +663,7 @@ namespace Nevron.UI.WinForm.Controls
 			ApplyPaletteToComponents();
 
 			// apply palette to all windows and update all forms
-			ArrayList windows = m_WindowTracker.l1l1IIIl1();
+			ArrayList windows = m_WindowTracker.GetWindows();
 			int count = windows.Count;
 
 			for (int i = 0; i < count; i++)
@@ -720,7 +720,7 @@ namespace Nevron.UI.WinForm.Controls
 			// create the warning box
 			lIl1lIlll warningBox = new lIl1lIlll();
 
-			warningBox.l1I1IlllI.Text = message;
+			warningBox.m_MessageLabel.Text = message;
 			warningBox.TopMost = true;
 
 			warningBox.ShowDialog();
@@ -798,7 +798,7 @@ namespace Nevron.UI.WinForm.Controls
 		internal static ArrayList m_Components;
 		internal static ArrayList m_MdiMenuTargets;
 		internal static ArrayList m_FrameControls;
-		internal static l11llI11l m_WindowTracker;
+		internal static NWindowTracker m_WindowTracker;
 		internal static Rectangle m_VirtualScreen;
 		/// <summary>Whether the library runs under Mono, whose window system some controls meet in their own way.</summary>
 		internal static readonly bool m_bMono = Type.GetType("Mono.Runtime") != null;

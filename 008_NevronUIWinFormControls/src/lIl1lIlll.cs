@@ -6,20 +6,20 @@ namespace Nevron.UI.WinForm.Controls
 {
 	/// <summary>
 	/// The licence warning box NUIManager.ShowLicenseWarning shows modally: the message goes into
-	/// the label l1I1IlllI, and OK closes it.
+	/// the label m_MessageLabel, and OK closes it.
 	/// </summary>
 	internal class lIl1lIlll : Form
 	{
-		internal Label l1I1IlllI;
+		internal Label m_MessageLabel;
 		internal Button m_OKButton;
 
 		public lIl1lIlll()
 		{
-			l1I1IlllI = new Label();
+			m_MessageLabel = new Label();
 			m_OKButton = new Button();
 
-			l1I1IlllI.Location = new Point(12, 12);
-			l1I1IlllI.Size = new Size(336, 60);
+			m_MessageLabel.Location = new Point(12, 12);
+			m_MessageLabel.Size = new Size(336, 60);
 
 			m_OKButton.Text = "OK";
 			m_OKButton.DialogResult = DialogResult.OK;
@@ -33,7 +33,7 @@ namespace Nevron.UI.WinForm.Controls
 			ShowInTaskbar = false;
 			StartPosition = FormStartPosition.CenterScreen;
 			AcceptButton = m_OKButton;
-			Controls.Add(l1I1IlllI);
+			Controls.Add(m_MessageLabel);
 			Controls.Add(m_OKButton);
 		}
 	}
