@@ -32,7 +32,7 @@ namespace Nevron.UI.WinForm.Controls
 	public class NScrollableControlDesigner : ScrollableControlDesigner { }
 
 	/// <summary>Designer of the colour bars.</summary>
-	public class l1l11I11ll : ControlDesigner { }
+	public class NControlDesigner : ControlDesigner { }
 
 	#endregion
 
@@ -103,12 +103,12 @@ namespace Nevron.UI.WinForm.Controls
 
 	public class NImageIndexEditor : ImageIndexEditor { }
 	public class ImageSelectionUIIndxTypeEditor : ImageIndexEditor { }
-	public class l1l1IlIlI : ImageIndexEditor { }
+	public class NListBoxItemImageIndexEditor : ImageIndexEditor { }
 
 	/// <summary>Edits the items of an NListBoxItemCollection.</summary>
-	public class l1l1lI1lIl : CollectionEditor
+	public class NListBoxItemCollectionEditor : CollectionEditor
 	{
-		public l1l1lI1lIl(Type type) : base(type) { }
+		public NListBoxItemCollectionEditor(Type type) : base(type) { }
 	}
 
 	/// <summary>Edits the command contexts of a command bars manager.</summary>

@@ -19,7 +19,7 @@ namespace Nevron.UI.WinForm.Controls
 	/// </summary>
 	[ToolboxBitmap(typeof(NColorBar), "Resources.ToolboxBitmaps.NColorBar.bmp")]
 	[LicenseProvider(typeof(l11IIIII))]
-	[Designer(typeof(l1l11I11ll))]
+	[Designer(typeof(NControlDesigner))]
 	public class NColorBar : Control
 	{
 		#region Constructors/Destructor

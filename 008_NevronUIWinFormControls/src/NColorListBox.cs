@@ -92,7 +92,7 @@ namespace Nevron.UI.WinForm.Controls
 		protected override NListBoxRenderer CreateRendererCore()
 		{	 	
 			// return the look specific renderer
-			return new l11IIIl11(this);
+			return new NColorListBoxRenderer(this);
 		}		
 
 		#endregion

@@ -8,9 +8,9 @@ namespace Nevron.UI.WinForm.Controls
 	/// Draws the items of an NColorListBox: the colour the item holds as a swatch in the image
 	/// column, then the item as the list draws it.
 	/// </summary>
-	internal class l11IIIl11 : NListBoxRenderer
+	internal class NColorListBoxRenderer : NListBoxRenderer
 	{
-		internal l11IIIl11(NListBox list) : base(list)
+		internal NColorListBoxRenderer(NListBox list) : base(list)
 		{
 		}
 

@@ -11,7 +11,7 @@ namespace Nevron.UI.WinForm.Controls
 	}
 
 	/// <summary>Default renderer: window-coloured body, gradient header with a border.</summary>
-	internal class l1lI1IlI11 : NExpanderRenderer
+	internal class NDefaultExpanderRenderer : NExpanderRenderer
 	{
 		protected internal override void DrawBackground(Graphics g)
 		{
@@ -32,12 +32,12 @@ namespace Nevron.UI.WinForm.Controls
 	}
 
 	/// <summary>Renderer of the Office-like schemes.</summary>
-	internal class l1lI11Ill1 : l1lI1IlI11
+	internal class NAlternateExpanderRenderer : NDefaultExpanderRenderer
 	{
 	}
 
 	/// <summary>Renderer for the classic Windows scheme: flat control-coloured header.</summary>
-	internal class l1lIII111l : l1lI1IlI11
+	internal class NExtendedExpanderRenderer : NDefaultExpanderRenderer
 	{
 		protected internal override void DrawHeaderBackground(Graphics g)
 		{

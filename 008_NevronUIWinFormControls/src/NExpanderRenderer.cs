@@ -23,9 +23,9 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			// The static constructor builds the three shared renderer instances once per
 			// application domain, before any of them is first used.
-			Default = new l1lI1IlI11();
-			Alternate = new l1lI11Ill1();
-			Extended = new l1lIII111l();
+			Default = new NDefaultExpanderRenderer();
+			Alternate = new NAlternateExpanderRenderer();
+			Extended = new NExtendedExpanderRenderer();
 		}
 		
 		#endregion

@@ -189,7 +189,7 @@ public partial class NListBoxItem : INImageListProvider, System.ICloneable
 	}
 
 	[System.ComponentModel.Category("Nevron.ListBoxItem")]
-	[System.ComponentModel.Editor(typeof(Nevron.UI.WinForm.Controls.l1l1IlIlI), typeof(System.Drawing.Design.UITypeEditor))]
+	[System.ComponentModel.Editor(typeof(Nevron.UI.WinForm.Controls.NListBoxItemImageIndexEditor), typeof(System.Drawing.Design.UITypeEditor))]
 	[System.ComponentModel.DefaultValue(-1)]
 	[System.ComponentModel.Description("Gets or sets the image index that is accosiated with this item.")]
 	public int ImageIndex

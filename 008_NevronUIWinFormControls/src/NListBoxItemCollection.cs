@@ -10,7 +10,7 @@ namespace Nevron.UI.WinForm.Controls
 	/// <summary>
 	/// A collection class representing NListBoxItems.
 	/// </summary>
-	[Editor(typeof(l1l1lI1lIl), typeof(UITypeEditor))]
+	[Editor(typeof(NListBoxItemCollectionEditor), typeof(UITypeEditor))]
     public class NListBoxItemCollection : ListBox.ObjectCollection
     {
         [NonSerialized]

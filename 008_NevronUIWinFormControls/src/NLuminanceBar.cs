@@ -12,7 +12,7 @@ namespace Nevron.UI.WinForm.Controls
 	/// </summary>
 	[ToolboxBitmap(typeof(NLuminanceBar), "Resources.ToolboxBitmaps.NLuminanceBar.bmp")]
 	[LicenseProvider(typeof(l11IIIII))]
-	[Designer(typeof(l1l11I11ll))]
+	[Designer(typeof(NControlDesigner))]
 	public class NLuminanceBar: NColorBar
 	{
 		#region Constructors/Destructor

@@ -13,7 +13,7 @@ namespace Nevron.UI.WinForm.Controls
 	/// <summary>
 	/// Defines the design time behavior of the NNavigationPane
 	/// </summary>
-	class NNavigationPaneDesigner : l1l11I11ll
+	class NNavigationPaneDesigner : NControlDesigner
 	{
 		internal NNavigationPane m_NavigationPane;
 
