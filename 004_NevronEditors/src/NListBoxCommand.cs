@@ -34,7 +34,7 @@ namespace Nevron.Editors
 	/// A command of NDomListViewEditorUC: it changes the listed composite and its list box alike.
 	/// </summary>
 	[EditorBrowsable(EditorBrowsableState.Never)]
-	public abstract class NListBoxCommand : lI1I11Il
+	public abstract class NListBoxCommand : NStudioCommand
 	{
 		public NListBoxCommand(string tooltipText) : base(tooltipText)
 		{

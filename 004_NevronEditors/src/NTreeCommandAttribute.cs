@@ -47,7 +47,7 @@ namespace Nevron.Editors
 	/// methods.
 	/// </summary>
     [EditorBrowsable(EditorBrowsableState.Never)]
-	public abstract class NTreeCommand : lI1I11Il
+	public abstract class NTreeCommand : NStudioCommand
 	{
 		/// <summary>
 		/// Called by the associated NDomTreeEditorUC to determine whether this command can be executed.

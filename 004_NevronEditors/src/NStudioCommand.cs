@@ -6,9 +6,9 @@ namespace Nevron.Editors
 	/// Base of the editors' commands: the tooltip text they are shown with.
 	/// </summary>
 	[EditorBrowsable(EditorBrowsableState.Never)]
-	public abstract class lI1I11Il : INStudioCommand
+	public abstract class NStudioCommand : INStudioCommand
 	{
-		public lI1I11Il(string tooltipText)
+		public NStudioCommand(string tooltipText)
 		{
 			m_TooltipText = tooltipText;
 		}
