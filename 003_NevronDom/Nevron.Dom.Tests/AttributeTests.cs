@@ -8,7 +8,7 @@ namespace Nevron.Dom.Tests
 	public class AttributeTests
 	{
 		[Fact]
-		public void Job2_DottedPathsChangeProtocolAndDeepClone()
+		public void DottedPathsChangeProtocolAndDeepClone()
 		{
 			TElement e = new TElement("E");
 

@@ -7,7 +7,7 @@ namespace Nevron.Dom.Tests
 	public class HistoryTests
 	{
 		[Fact]
-		public void Job3_RecordsUndoesAndRedoesChanges()
+		public void RecordsUndoesAndRedoesChanges()
 		{
 			TElement e = new TElement("E");
 			TDocument doc = new TDocument(e);

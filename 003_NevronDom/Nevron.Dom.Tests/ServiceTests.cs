@@ -8,7 +8,7 @@ namespace Nevron.Dom.Tests
 	public class ServiceTests
 	{
 		[Fact]
-		public void Job4_ServicesChangeStatusAndTheSinkFiresToListeners()
+		public void ServicesChangeStatusAndTheSinkFiresToListeners()
 		{
 			TElement e = new TElement("E");
 			TDocument doc = new TDocument(e);
@@ -45,7 +45,7 @@ namespace Nevron.Dom.Tests
 		}
 
 		[Fact]
-		public void Job8_ElementIndexAndServiceManager()
+		public void ElementIndexAndServiceManager()
 		{
 			TElement a = new TElement("A"), b = new TElement("B");
 			TDocument doc = new TDocument(a, b);

@@ -37,7 +37,7 @@ namespace Nevron.Dom.Tests
 		}
 
 		[Fact]
-		public void Job1_BuildsReordersAndEnumeratesTrees()
+		public void BuildsReordersAndEnumeratesTrees()
 		{
 			TElement a, a1, b;
 			TElement r = Tree(out a, out a1, out b);

@@ -9,7 +9,7 @@ namespace Nevron.Dom.Tests
 	public class ValueTests
 	{
 		[Fact]
-		public void Job5_SequentialPropertyStorage()
+		public void SequentialPropertyStorage()
 		{
 			NSequentialPropertyStorage s = new NSequentialPropertyStorage();
 			Assert.True(s.IsEmpty);
@@ -45,7 +45,7 @@ namespace Nevron.Dom.Tests
 		}
 
 		[Fact]
-		public void Job6_ValueFormatters()
+		public void ValueFormatters()
 		{
 			NNumericValueFormatter numeric = new NNumericValueFormatter("0.0");
 			numeric.CultureInfo = CultureInfo.InvariantCulture;
@@ -63,7 +63,7 @@ namespace Nevron.Dom.Tests
 		}
 
 		[Fact]
-		public void Job7_IdentifiersFindTheirObjects()
+		public void IdentifiersFindTheirObjects()
 		{
 			TElement a1 = new TElement("A1");
 			TElement a = new TElement("A", new TElement("A0"), a1);
