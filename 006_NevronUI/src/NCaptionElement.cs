@@ -566,7 +566,7 @@ namespace Nevron.UI
 				this.m_ButtonsAlign = (ContentAlignment)captionAlign.NewValue;
 
 				// The number passed here becomes the PropId of the changed event.
-				this.OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropButtonsAlign, 8009));
+				this.OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropButtonsAlign, PropertyConstants.ButtonsAlign));
 
 				this.PerformLayout();
 				this.Invalidate();

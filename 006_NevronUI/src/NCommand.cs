@@ -69,7 +69,7 @@ namespace Nevron.UI {
 				}
 
 				m_strName = (string)e.NewValue;
-				this.OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropName, 37));
+				this.OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropName, PropertyConstants.Name));
 			}
 		}
 		public event System.ComponentModel.CancelEventHandler Executing {

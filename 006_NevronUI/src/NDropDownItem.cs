@@ -594,7 +594,7 @@ namespace Nevron.UI
 
 				// Lookup order: local value, then a style value other than None, then the
 				// container default, then BelowLeft.
-				object val = m_Properties.GetValue(25,
+				object val = m_Properties.GetValue(PropertyConstants.DropDownDirection,
 					out hasLocalValue);
 
 				if(hasLocalValue)
@@ -602,7 +602,7 @@ namespace Nevron.UI
 
 				if(m_PropertySource != null)
 				{
-					val = m_PropertySource.GetProperty(25);
+					val = m_PropertySource.GetProperty(PropertyConstants.DropDownDirection);
 					if(val is DropDownDirection)
 					{
 						DropDownDirection ddd = (DropDownDirection)val;
@@ -634,15 +634,15 @@ namespace Nevron.UI
 
 				// None removes the local value, so the style or container default applies again.
 				if(value == DropDownDirection.Automatic)
-					m_Properties.Remove(25);
+					m_Properties.Remove(PropertyConstants.DropDownDirection);
 				else
-					m_Properties.SetValue(25, value);
+					m_Properties.SetValue(PropertyConstants.DropDownDirection, value);
 
 				OnDropDownDirectionChanged(EventArgs.Empty);
 
 
 				NPropertyChangedEventArgs args2 = new NPropertyChangedEventArgs(
-					PropertyNames.PropDropDownDirection, 25);
+					PropertyNames.PropDropDownDirection, PropertyConstants.DropDownDirection);
 
 				OnPropertyChanged(args2);
 			}
@@ -656,7 +656,7 @@ namespace Nevron.UI
 			{
 				bool hasLocalValue;
 
-				object val = m_Properties.GetValue(26, 
+				object val = m_Properties.GetValue(PropertyConstants.ShowArrow, 
 					out hasLocalValue);
 
 				if(hasLocalValue)
@@ -664,7 +664,7 @@ namespace Nevron.UI
 
 				if(m_PropertySource != null)
 				{
-					val = m_PropertySource.GetProperty(26);
+					val = m_PropertySource.GetProperty(PropertyConstants.ShowArrow);
 					if(val is bool) 
 						return (bool)val;
 				}
@@ -689,13 +689,13 @@ namespace Nevron.UI
 				// True equals the default, so the local value is removed instead of stored; a
 				// style value then applies if present.
 				if(newValue == true)
-					m_Properties.Remove(26);
+					m_Properties.Remove(PropertyConstants.ShowArrow);
 				else
-					m_Properties.SetValue(26, newValue);
+					m_Properties.SetValue(PropertyConstants.ShowArrow, newValue);
 
 
 				NPropertyChangedEventArgs args2 = new NPropertyChangedEventArgs(
-					PropertyNames.PropShowArrow, 26);
+					PropertyNames.PropShowArrow, PropertyConstants.ShowArrow);
 
 				OnPropertyChanged(args2);
 			}
@@ -709,13 +709,13 @@ namespace Nevron.UI
 			{
 				bool hasLocalValue;
 
-				object val = m_Properties.GetValue(27, out hasLocalValue);
+				object val = m_Properties.GetValue(PropertyConstants.ArrowWidth, out hasLocalValue);
 				if(hasLocalValue)
 					return (int)val;
 				
 				if(m_PropertySource != null)
 				{
-					val = m_PropertySource.GetProperty(27);
+					val = m_PropertySource.GetProperty(PropertyConstants.ArrowWidth);
 					if(val is int) return (int)val;
 				}
 			
@@ -739,13 +739,13 @@ namespace Nevron.UI
 				// Storing the default width drops the local value, so a style width, if any,
 				// applies again.
 				if(newValue == s_DefaultArrowWidth)
-					m_Properties.Remove(27);
+					m_Properties.Remove(PropertyConstants.ArrowWidth);
 				else
-					m_Properties.SetValue(27, newValue);
+					m_Properties.SetValue(PropertyConstants.ArrowWidth, newValue);
 
 
 				NPropertyChangedEventArgs args2 = new NPropertyChangedEventArgs(
-					PropertyNames.PropArrowWidth, 27);
+					PropertyNames.PropArrowWidth, PropertyConstants.ArrowWidth);
 
 				OnPropertyChanged(args2);
 			}
@@ -759,13 +759,13 @@ namespace Nevron.UI
 			{
 				bool hasLocalValue;
 
-				object val = m_Properties.GetValue(28, out hasLocalValue);
+				object val = m_Properties.GetValue(PropertyConstants.ArrowPadding, out hasLocalValue);
 				if(hasLocalValue)
 					return (int)val;
 				
 				if(m_PropertySource != null)
 				{
-					val = m_PropertySource.GetProperty(28);
+					val = m_PropertySource.GetProperty(PropertyConstants.ArrowPadding);
 					if(val is int) return (int)val;
 				}
 			
@@ -788,12 +788,12 @@ namespace Nevron.UI
 
 				// As with ArrowWidth, the default padding is not stored locally.
 				if(newValue == s_DefaultArrowPadding)
-					m_Properties.Remove(28);
+					m_Properties.Remove(PropertyConstants.ArrowPadding);
 				else
-					m_Properties.SetValue(28, newValue);
+					m_Properties.SetValue(PropertyConstants.ArrowPadding, newValue);
 
 				NPropertyChangedEventArgs args2 = new NPropertyChangedEventArgs(
-					PropertyNames.PropArrowPadding, 28);
+					PropertyNames.PropArrowPadding, PropertyConstants.ArrowPadding);
 
 				OnPropertyChanged(args2);
 			}

@@ -206,7 +206,7 @@ namespace Nevron.UI
 
                 // Key 6007 holds an explicit button width. When it is absent, the system arrow
                 // width is used.
-                object obj = m_Properties.GetValue(6007, out exist);
+                object obj = m_Properties.GetValue(PropertyConstants.ButtonWidth, out exist);
                 
                 if (exist && obj is int)
                 {
@@ -240,17 +240,17 @@ namespace Nevron.UI
 				// A value equal to the system arrow width removes the key, so the property follows
 				// the system width and is not serialized.
 				if (newValue == SystemInformation.HorizontalScrollBarArrowWidth)
-					m_Properties.Remove(6007);
+					m_Properties.Remove(PropertyConstants.ButtonWidth);
 				else	
-					m_Properties.SetValue(6007, newValue);
+					m_Properties.SetValue(PropertyConstants.ButtonWidth, newValue);
 
-				OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropButtonWidth, 6007));
+				OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropButtonWidth, PropertyConstants.ButtonWidth));
             }
         }
 
         protected virtual bool ShouldSerializeButtonWidth()
         {
-            return m_Properties.Contains(6007);
+            return m_Properties.Contains(PropertyConstants.ButtonWidth);
         }
 
         #endregion

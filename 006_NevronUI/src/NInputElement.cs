@@ -39,7 +39,7 @@ namespace Nevron.UI
 				bool propSet;
 				// A local false always wins; a local true or no entry still defers to the parent,
 				// so a child is enabled only if every ancestor is.
-				object val = m_Properties.GetValue(3, out propSet);
+				object val = m_Properties.GetValue(PropertyConstants.Enabled, out propSet);
 				if (propSet)
 				{
 					bool bRes = (bool)val;
@@ -53,7 +53,7 @@ namespace Nevron.UI
 			set
 			{
 				bool localSet;
-				object localVal = m_Properties.GetValue(3, out localSet);
+				object localVal = m_Properties.GetValue(PropertyConstants.Enabled, out localSet);
 				if ((!localSet || (bool)localVal) == value)
 					return;
 						
@@ -66,16 +66,16 @@ namespace Nevron.UI
 				// parent.
 				bool newValue = (bool)args.NewValue;
 				if (newValue)
-					m_Properties.Remove(3);
+					m_Properties.Remove(PropertyConstants.Enabled);
 				else
-					m_Properties.SetValue(3, newValue);
+					m_Properties.SetValue(PropertyConstants.Enabled, newValue);
 				
 				// SetEnabled stores the value again, so after this call entry 3 holds the new
 				// value even when it is true.
 				SetEnabled(newValue);
 
 				OnEnabledChanged(EventArgs.Empty);
-				OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropEnabled, 3));
+				OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropEnabled, PropertyConstants.Enabled));
 			}
 		}
 		/// <summary>
@@ -134,7 +134,7 @@ namespace Nevron.UI
 		#region Implementation
 		protected virtual void SetEnabled(bool value)
 		{
-			m_Properties.SetValue(3, value);
+			m_Properties.SetValue(PropertyConstants.Enabled, value);
 
 			Invalidate();
 		}
@@ -215,7 +215,7 @@ namespace Nevron.UI
 		{
 			// Enabled is the default, so only an element disabled locally writes the property.
 			bool propSet;
-			object val = m_Properties.GetValue(3, out propSet);
+			object val = m_Properties.GetValue(PropertyConstants.Enabled, out propSet);
 			return propSet && !(bool)val;
 		}
 

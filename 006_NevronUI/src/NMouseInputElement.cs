@@ -182,7 +182,7 @@ namespace Nevron.UI
 			{ 
 				bool propSet;
 				// Only a non-default cursor is stored; an absent entry means Cursors.Default.
-				object val = m_Properties.GetValue(3004, out propSet);
+				object val = m_Properties.GetValue(PropertyConstants.Cursor, out propSet);
 				if (propSet)
 					return (Cursor)val;
 				return Cursors.Default;
@@ -203,11 +203,11 @@ namespace Nevron.UI
 				// back from the args.
 				Cursor newValue = (Cursor)args.NewValue;
 				if (newValue == Cursors.Default)
-					m_Properties.Remove(3004);
+					m_Properties.Remove(PropertyConstants.Cursor);
 				else
-					m_Properties.SetValue(3004, newValue);
+					m_Properties.SetValue(PropertyConstants.Cursor, newValue);
 
-				OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropCursor, 3004));
+				OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropCursor, PropertyConstants.Cursor));
 			}
 		}
 		/// <summary>
@@ -221,7 +221,7 @@ namespace Nevron.UI
 				bool propSet;
 				// Unset values inherit from the parent mouse-input element, and Left is used only
 				// when no such parent exists.
-				object val = m_Properties.GetValue(29, out propSet);
+				object val = m_Properties.GetValue(PropertyConstants.ActionButton, out propSet);
 				if (propSet)
 					return (MouseButtons)val;
 
@@ -245,11 +245,11 @@ namespace Nevron.UI
 				// Assigning Left removes the local entry, which makes the element inherit again; a
 				// child under a parent set to Right then reports Right, not Left.
 				if (newValue == MouseButtons.Left)
-					m_Properties.Remove(29);
+					m_Properties.Remove(PropertyConstants.ActionButton);
 				else
-					m_Properties.SetValue(29, newValue);
+					m_Properties.SetValue(PropertyConstants.ActionButton, newValue);
 
-				OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropActionButton, 29));
+				OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropActionButton, PropertyConstants.ActionButton));
 			}
 		}
 		/// <summary>

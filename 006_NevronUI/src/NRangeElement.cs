@@ -223,28 +223,26 @@ namespace Nevron
 				// Resume raises the ValueChanged of a Value change.
 				if(this.m_SuspendCount > 0)
 				{
-					if(e.PropId == 5010)
+					if(e.PropId == PropertyConstants.Value)
 						this.m_ValueChangedWhileSuspended = true;
 					return;
 				}
 
-				// These IDs match the ones passed by the property setters below: 5006 for Minimum
-				// through 5010 for Value.
 				switch (e.PropId)
 				{
-					case 5006:
+					case PropertyConstants.Minimum:
 						this.OnMinimumChanged (EventArgs.Empty);
 						return;
-					case 5007:
+					case PropertyConstants.Maximum:
 						this.OnMaximumChanged (EventArgs.Empty);
 						return;
-					case 5008:
+					case PropertyConstants.SmallChange:
 						this.OnSmallChangeChanged (EventArgs.Empty);
 						return;
-					case 5009:
+					case PropertyConstants.LargeChange:
 						this.OnLargeChangeChanged (EventArgs.Empty);
 						return;
-					case 5010:
+					case PropertyConstants.Value:
 						this.OnValueChanged (EventArgs.Empty);
 						return;			
 				}
@@ -312,7 +310,7 @@ namespace Nevron
 					if(value > this.m_Value)
 						this.Value = value;
 
-					this.OnPropertyChanged (new NPropertyChangedEventArgs(PropertyNames.PropMinimum, 5006));
+					this.OnPropertyChanged (new NPropertyChangedEventArgs(PropertyNames.PropMinimum, PropertyConstants.Minimum));
 				}
 			}
 			/// <summary>
@@ -344,7 +342,7 @@ namespace Nevron
 					if(value < this.m_Value)
 						this.Value = value;
 
-					this.OnPropertyChanged (new NPropertyChangedEventArgs(PropertyNames.PropMaximum, 5007));
+					this.OnPropertyChanged (new NPropertyChangedEventArgs(PropertyNames.PropMaximum, PropertyConstants.Maximum));
 				}
 			}
 			/// <summary>
@@ -375,7 +373,7 @@ namespace Nevron
 			
 					this.m_SmallChange = value;
 
-					this.OnPropertyChanged (new NPropertyChangedEventArgs(PropertyNames.PropSmallChange, 5008));
+					this.OnPropertyChanged (new NPropertyChangedEventArgs(PropertyNames.PropSmallChange, PropertyConstants.SmallChange));
 				}
 			}
 			/// <summary>
@@ -407,7 +405,7 @@ namespace Nevron
 			
 					this.m_LargeChange = value;
 
-					this.OnPropertyChanged (new NPropertyChangedEventArgs(PropertyNames.PropLargeChange, 5009));
+					this.OnPropertyChanged (new NPropertyChangedEventArgs(PropertyNames.PropLargeChange, PropertyConstants.LargeChange));
 				}
 			}
 			/// <summary>
@@ -446,7 +444,7 @@ namespace Nevron
 					
 					// Finally Set Value
 					this.m_Value = value;
-					this.OnPropertyChanged (new NPropertyChangedEventArgs(PropertyNames.PropValue, 5010));
+					this.OnPropertyChanged (new NPropertyChangedEventArgs(PropertyNames.PropValue, PropertyConstants.Value));
 				}
 			}
 

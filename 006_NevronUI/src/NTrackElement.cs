@@ -628,7 +628,7 @@ namespace Nevron
 			{
 				base.OnPropertyChanged (e);
 
-				if(e.PropId == 5011)
+				if(e.PropId == PropertyConstants.Orientation)
 					this.OnOrientationChanged(EventArgs.Empty);
 			}
 			/// <summary>
@@ -692,7 +692,7 @@ namespace Nevron
 					value = (Orientation)ea.NewValue;
 				
 					this.m_Orientation = value;
-					this.OnPropertyChanged (new NPropertyChangedEventArgs(PropertyNames.PropOrientation, 5011));
+					this.OnPropertyChanged (new NPropertyChangedEventArgs(PropertyNames.PropOrientation, PropertyConstants.Orientation));
 				}
 			}
 			/// <summary>

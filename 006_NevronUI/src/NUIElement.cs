@@ -227,7 +227,7 @@ namespace Nevron.UI
 			get
 			{ 
 				bool propSet;
-				object val = m_Properties.GetValue(2, out propSet);
+				object val = m_Properties.GetValue(PropertyConstants.FocusCues, out propSet);
 				if (propSet)
 					return (FocusCues)val;
 
@@ -259,11 +259,11 @@ namespace Nevron.UI
 				// Inherit is never stored; assigning it removes the local entry so the value is
 				// resolved from the parent or host again.
 				if (value == FocusCues.Inherit)
-					m_Properties.Remove(2);
+					m_Properties.Remove(PropertyConstants.FocusCues);
 				else
-					m_Properties.SetValue(2, value);
+					m_Properties.SetValue(PropertyConstants.FocusCues, value);
 
-				OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropFocusCues, 2));
+				OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropFocusCues, PropertyConstants.FocusCues));
 			}
 		}
 
@@ -273,7 +273,7 @@ namespace Nevron.UI
 			get
 			{
 				bool propSet;
-				object val = m_Properties.GetValue(1, out propSet);
+				object val = m_Properties.GetValue(PropertyConstants.Rtl, out propSet);
 				if (propSet)
 					return (RightToLeft)val;
 
@@ -298,11 +298,11 @@ namespace Nevron.UI
 				
 				value = (RightToLeft)args.NewValue;
 				if (value == RightToLeft.Inherit)
-					m_Properties.Remove(1);
+					m_Properties.Remove(PropertyConstants.Rtl);
 				else
-					m_Properties.SetValue(1, value);
+					m_Properties.SetValue(PropertyConstants.Rtl, value);
 
-				OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropRightToLeft, 1));
+				OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropRightToLeft, PropertyConstants.Rtl));
 			}
 		}
 
@@ -473,11 +473,11 @@ namespace Nevron.UI
 		protected virtual bool ShouldSerializeFocusCues()
 		{
 			// Serialized only when set locally, so inherited values are not written out.
-			return m_Properties.Contains(2);
+			return m_Properties.Contains(PropertyConstants.FocusCues);
 		}
 		protected virtual bool ShouldSerializeRightToLeft()
 		{
-			return m_Properties.Contains(1);
+			return m_Properties.Contains(PropertyConstants.Rtl);
 		}
 
 		#endregion

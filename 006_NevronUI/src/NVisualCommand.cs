@@ -151,7 +151,7 @@ namespace Nevron.UI {
 		public virtual Image Image {
 			get {
 				bool has;
-				object val = m_Properties.GetValue(4, out has);
+				object val = m_Properties.GetValue(PropertyConstants.Image, out has);
 
 				if (has) {
 					return (Image)val;
@@ -174,20 +174,20 @@ namespace Nevron.UI {
 				// set.
 				if (e.NewValue == null)
 				{
-					m_Properties.Remove(4);
+					m_Properties.Remove(PropertyConstants.Image);
 				}
 				else
 				{
-					m_Properties.SetValue(4, (Image)e.NewValue);
+					m_Properties.SetValue(PropertyConstants.Image, (Image)e.NewValue);
 				}
 
-				this.OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropImage, 4));
+				this.OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropImage, PropertyConstants.Image));
 			}
 		}
         public virtual int ImageIndex {
             get {
                 bool has;
-                object val = m_Properties.GetValue(6, out has);
+                object val = m_Properties.GetValue(PropertyConstants.ImageIndex, out has);
 
                 if (has)
                     return (int)val;
@@ -206,17 +206,17 @@ namespace Nevron.UI {
                 int newVal = (int)e.NewValue;
                 // -1 means no index and is both the removed state and the getter's fallback.
                 if (newVal == -1)
-                    m_Properties.Remove(6);
+                    m_Properties.Remove(PropertyConstants.ImageIndex);
                 else
-                    m_Properties.SetValue(6, newVal);
+                    m_Properties.SetValue(PropertyConstants.ImageIndex, newVal);
 
-                OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropImageIndex, 6));
+                OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropImageIndex, PropertyConstants.ImageIndex));
             }
         }
 		public virtual int ImageTextSpacing {
 			get {
 				bool has;
-				object val = m_Properties.GetValue(23, out has);
+				object val = m_Properties.GetValue(PropertyConstants.ImageTextSpacing, out has);
 
 				if (has) {
 					return (int)val;
@@ -238,19 +238,19 @@ namespace Nevron.UI {
 				int newVal = (int)e.NewValue;
 				// 4 is the default spacing; storing it would be redundant, so the key is dropped.
 				if (newVal == 4) {
-					m_Properties.Remove(23);
+					m_Properties.Remove(PropertyConstants.ImageTextSpacing);
 				}
 				else {
-					m_Properties.SetValue(23, newVal);
+					m_Properties.SetValue(PropertyConstants.ImageTextSpacing, newVal);
 				}
 
-				this.OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropImageTextSpacing, 23));
+				this.OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropImageTextSpacing, PropertyConstants.ImageTextSpacing));
 			}
 		}
         public virtual ImageList ImageList {
             get {
                 bool has;
-                object val = m_Properties.GetValue(5, out has);
+                object val = m_Properties.GetValue(PropertyConstants.ImageList, out has);
 
                 if (has) 
                     return (ImageList)val;
@@ -267,17 +267,17 @@ namespace Nevron.UI {
                     return;
 
                 if (e.NewValue == null) 
-                    m_Properties.Remove(5);
+                    m_Properties.Remove(PropertyConstants.ImageList);
                 else
-                    m_Properties.SetValue(5, (ImageList)e.NewValue);
+                    m_Properties.SetValue(PropertyConstants.ImageList, (ImageList)e.NewValue);
 
-                OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropImageList, 5));
+                OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropImageList, PropertyConstants.ImageList));
             }
         }
         public virtual Size ImageSize {
             get {
                 bool has;
-                object val = m_Properties.GetValue(7, out has);
+                object val = m_Properties.GetValue(PropertyConstants.ImageSize, out has);
 
                 if (has) 
                     return (Size)val;
@@ -297,17 +297,17 @@ namespace Nevron.UI {
                 // Compared by value with the Size equality operator, so an equal Size from
                 // elsewhere also clears the entry.
                 if (newVal == NUIItem.DefaultImageSize)
-                    m_Properties.Remove(7);
+                    m_Properties.Remove(PropertyConstants.ImageSize);
                 else
-                    m_Properties.SetValue(7, newVal);
+                    m_Properties.SetValue(PropertyConstants.ImageSize, newVal);
 
-                OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropImageSize, 7));
+                OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropImageSize, PropertyConstants.ImageSize));
             }
         }
         public virtual Rectangle SourceRect {
             get {
                 bool has;
-                object val = m_Properties.GetValue(8, out has);
+                object val = m_Properties.GetValue(PropertyConstants.ImageSourceRect, out has);
 
                 if (has) 
                     return (Rectangle)val;
@@ -326,17 +326,17 @@ namespace Nevron.UI {
                 Rectangle newVal = (Rectangle)e.NewValue;
                 // Rectangle.Empty means no source rectangle and is the unset state.
                 if (newVal == Rectangle.Empty)
-                    m_Properties.Remove(8);
+                    m_Properties.Remove(PropertyConstants.ImageSourceRect);
                 else
-                    m_Properties.SetValue(8, newVal);
+                    m_Properties.SetValue(PropertyConstants.ImageSourceRect, newVal);
 
-                OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropSourceRect, 8));
+                OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropSourceRect, PropertyConstants.ImageSourceRect));
             }
         }
         public virtual NGdiTextFormat GdiTextFormat {
             get {
                 bool has;
-                object val = m_Properties.GetValue(19, out has);
+                object val = m_Properties.GetValue(PropertyConstants.GdiTextFormat, out has);
 
                 if (has)
                     return (NGdiTextFormat)val;
@@ -354,17 +354,17 @@ namespace Nevron.UI {
 
                 NGdiTextFormat newVal = (NGdiTextFormat)e.NewValue;
                 if (newVal == NGdiTextFormat.Default)
-                    m_Properties.Remove(19);
+                    m_Properties.Remove(PropertyConstants.GdiTextFormat);
                 else
-                    m_Properties.SetValue(19, newVal);
+                    m_Properties.SetValue(PropertyConstants.GdiTextFormat, newVal);
 
-                OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropGdiTextFormat, 19));
+                OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropGdiTextFormat, PropertyConstants.GdiTextFormat));
             }
         }
         public virtual NGdiPlusTextFormat GdiPlusTextFormat {
             get {
                 bool has;
-                object val = m_Properties.GetValue(20, out has);
+                object val = m_Properties.GetValue(PropertyConstants.GdiPlusTextFormat, out has);
 
                 if (has)
                     return (NGdiPlusTextFormat)val;
@@ -382,17 +382,17 @@ namespace Nevron.UI {
 
                 NGdiPlusTextFormat newVal = (NGdiPlusTextFormat)e.NewValue;
                 if (newVal == NGdiPlusTextFormat.Empty)
-                    m_Properties.Remove(20);
+                    m_Properties.Remove(PropertyConstants.GdiPlusTextFormat);
                 else
-                    m_Properties.SetValue(20, newVal);
+                    m_Properties.SetValue(PropertyConstants.GdiPlusTextFormat, newVal);
 
-                OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropGdiPlusTextFormat, 20));
+                OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropGdiPlusTextFormat, PropertyConstants.GdiPlusTextFormat));
             }
         }
         public virtual float Alpha {
             get {
                 bool has;
-                object val = m_Properties.GetValue(10, out has);
+                object val = m_Properties.GetValue(PropertyConstants.ImageAlpha, out has);
 
                 if (has)
                     return (float)val;
@@ -412,17 +412,17 @@ namespace Nevron.UI {
                 // stores it, and setting -1 makes the getter return 1f.
                 float newVal = (float)e.NewValue;
                 if (newVal == -1f)
-                    m_Properties.Remove(10);
+                    m_Properties.Remove(PropertyConstants.ImageAlpha);
                 else
-                    m_Properties.SetValue(10, newVal);
+                    m_Properties.SetValue(PropertyConstants.ImageAlpha, newVal);
 
-                OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropAlpha, 10));
+                OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropAlpha, PropertyConstants.ImageAlpha));
             }
         }
         public virtual bool GrayScale {
             get {
                 bool has;
-                object val = m_Properties.GetValue(11, out has);
+                object val = m_Properties.GetValue(PropertyConstants.ImageGrayScale, out has);
 
                 return has && (bool)val;
             }
@@ -438,17 +438,17 @@ namespace Nevron.UI {
                 bool newVal = (bool)e.NewValue;
                 // Only true is stored; false matches the getter's result for a missing key.
                 if (!newVal)
-                    m_Properties.Remove(11);
+                    m_Properties.Remove(PropertyConstants.ImageGrayScale);
                 else
-                    m_Properties.SetValue(11, newVal);
+                    m_Properties.SetValue(PropertyConstants.ImageGrayScale, newVal);
 
-                OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropGrayScale, 11));
+                OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropGrayScale, PropertyConstants.ImageGrayScale));
             }
         }
         public virtual System.Drawing.Drawing2D.WrapMode WrapMode {
             get {
                 bool has;
-                object val = m_Properties.GetValue(12, out has);
+                object val = m_Properties.GetValue(PropertyConstants.ImageWrapMode, out has);
 
                 if (has) 
                     return (System.Drawing.Drawing2D.WrapMode)val;
@@ -466,17 +466,17 @@ namespace Nevron.UI {
 
                 System.Drawing.Drawing2D.WrapMode newVal = (System.Drawing.Drawing2D.WrapMode)e.NewValue;
                 if (newVal == System.Drawing.Drawing2D.WrapMode.Clamp)
-                    m_Properties.Remove(12);
+                    m_Properties.Remove(PropertyConstants.ImageWrapMode);
                 else
-                    m_Properties.SetValue(12, newVal);
+                    m_Properties.SetValue(PropertyConstants.ImageWrapMode, newVal);
                 
-                OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropWrapMode, 12));
+                OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropWrapMode, PropertyConstants.ImageWrapMode));
             }
         }
         public virtual ContentAlignment ImageAlign {
             get {
                 bool has;
-                object val = m_Properties.GetValue(14, out has);
+                object val = m_Properties.GetValue(PropertyConstants.ImageAlign, out has);
 
                 if (has) 
                     return (ContentAlignment)val;
@@ -496,17 +496,17 @@ namespace Nevron.UI {
                 // MiddleCenter is the default for ImageAlign, TextAlign and ContentAlign, each
                 // under its own key.
                 if (newVal == ContentAlignment.MiddleCenter)
-                    m_Properties.Remove(14);
+                    m_Properties.Remove(PropertyConstants.ImageAlign);
                 else
-                    m_Properties.SetValue(14, newVal);
+                    m_Properties.SetValue(PropertyConstants.ImageAlign, newVal);
 
-                OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropImageAlign, 14));
+                OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropImageAlign, PropertyConstants.ImageAlign));
             }
         }
 		public virtual TextOrientation TextOrientation {
 			get {
 				bool has;
-				object val = m_Properties.GetValue(17, out has);
+				object val = m_Properties.GetValue(PropertyConstants.TextOrientation, out has);
 
 				if (has) {
 					return (TextOrientation)val;
@@ -527,19 +527,19 @@ namespace Nevron.UI {
 
 				TextOrientation newVal = (TextOrientation)e.NewValue;
 				if (newVal == TextOrientation.Horizontal) {
-					m_Properties.Remove(17);
+					m_Properties.Remove(PropertyConstants.TextOrientation);
 				}
 				else {
-					m_Properties.SetValue(17, newVal);
+					m_Properties.SetValue(PropertyConstants.TextOrientation, newVal);
 				}
 
-				this.OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropTextOrientation, 17));
+				this.OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropTextOrientation, PropertyConstants.TextOrientation));
 			}
 		}
         public virtual string Text {
             get {
                 bool has;
-                object val = m_Properties.GetValue(13, out has);
+                object val = m_Properties.GetValue(PropertyConstants.Text, out has);
 
                 if (has) 
                     return (string)val;
@@ -556,17 +556,17 @@ namespace Nevron.UI {
                     return;
 
                 if (e.NewValue == null)
-                    m_Properties.Remove(13);
+                    m_Properties.Remove(PropertyConstants.Text);
                 else
-                    m_Properties.SetValue(13, (string)e.NewValue);
+                    m_Properties.SetValue(PropertyConstants.Text, (string)e.NewValue);
 
-                OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropText, 13));
+                OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropText, PropertyConstants.Text));
             }
         }
         public virtual ContentAlignment TextAlign {
             get {
                 bool has;
-                object val = m_Properties.GetValue(15, out has);
+                object val = m_Properties.GetValue(PropertyConstants.TextAlign, out has);
 
                 if (has) 
                     return (ContentAlignment)val;
@@ -584,17 +584,17 @@ namespace Nevron.UI {
 
                 ContentAlignment newVal = (ContentAlignment)e.NewValue;
                 if (newVal == ContentAlignment.MiddleCenter)
-                    m_Properties.Remove(15);
+                    m_Properties.Remove(PropertyConstants.TextAlign);
                 else
-                    m_Properties.SetValue(15, newVal);
+                    m_Properties.SetValue(PropertyConstants.TextAlign, newVal);
 
-                OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropTextAlign, 15));
+                OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropTextAlign, PropertyConstants.TextAlign));
             }
         }
         public virtual ContentAlignment ContentAlign {
             get {
                 bool has;
-                object val = m_Properties.GetValue(22, out has);
+                object val = m_Properties.GetValue(PropertyConstants.ContentAlign, out has);
 
                 if (has) 
                     return (ContentAlignment)val;
@@ -612,17 +612,17 @@ namespace Nevron.UI {
 
                 ContentAlignment newVal = (ContentAlignment)e.NewValue;
                 if (newVal == ContentAlignment.MiddleCenter)
-                    m_Properties.Remove(22);
+                    m_Properties.Remove(PropertyConstants.ContentAlign);
                 else
-                    m_Properties.SetValue(22, newVal);
+                    m_Properties.SetValue(PropertyConstants.ContentAlign, newVal);
 
-                OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropContentAlign, 22));
+                OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropContentAlign, PropertyConstants.ContentAlign));
             }
         }
 		public virtual ImageTextRelation ImageTextRelation {
             get {
                 bool has;
-                object val = m_Properties.GetValue(16, out has);
+                object val = m_Properties.GetValue(PropertyConstants.ImageTextRelation, out has);
 
                 if (has) 
                     return (ImageTextRelation)val;
@@ -640,19 +640,19 @@ namespace Nevron.UI {
 
 				ImageTextRelation newVal = (ImageTextRelation)e.NewValue;
 				if (newVal == ImageTextRelation.ImageBeforeText) {
-                    m_Properties.Remove(16);
+                    m_Properties.Remove(PropertyConstants.ImageTextRelation);
                 }
                 else {
-                    m_Properties.SetValue(16, newVal);
+                    m_Properties.SetValue(PropertyConstants.ImageTextRelation, newVal);
                 }
 
-                OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropImageTextRelation, 16));
+                OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropImageTextRelation, PropertyConstants.ImageTextRelation));
             }
         }
         public virtual Font Font {
             get {
                 bool has;
-                object val = m_Properties.GetValue(18, out has);
+                object val = m_Properties.GetValue(PropertyConstants.Font, out has);
 
                 if (has) 
                     return (Font)val;
@@ -672,17 +672,17 @@ namespace Nevron.UI {
 
                 Font newVal = (Font)e.NewValue;
                 if (newVal == null)
-                    m_Properties.Remove(18);
+                    m_Properties.Remove(PropertyConstants.Font);
                 else
-                    m_Properties.SetValue(18, newVal);
+                    m_Properties.SetValue(PropertyConstants.Font, newVal);
 
-                OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropFont, 18));
+                OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropFont, PropertyConstants.Font));
             }
         }
         public virtual TextRenderMode TextRenderMode {
             get {
                 bool has;
-                object val = m_Properties.GetValue(21, out has);
+                object val = m_Properties.GetValue(PropertyConstants.TextRenderMode, out has);
 
                 if (has) 
                     return (TextRenderMode)val;
@@ -700,17 +700,17 @@ namespace Nevron.UI {
 
                 TextRenderMode newVal = (TextRenderMode)e.NewValue;
                 if (newVal == Nevron.UI.TextRenderMode.Gdi)
-                    m_Properties.Remove(21);
+                    m_Properties.Remove(PropertyConstants.TextRenderMode);
                 else
-                    m_Properties.SetValue(21, newVal);
+                    m_Properties.SetValue(PropertyConstants.TextRenderMode, newVal);
 
-                OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropTextRenderMode, 21));
+                OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropTextRenderMode, PropertyConstants.TextRenderMode));
             }
         }
 		public virtual ItemStyle ItemStyle {
 			get {
 				bool has;
-				object val = m_Properties.GetValue(9, out has);
+				object val = m_Properties.GetValue(PropertyConstants.ItemStyle, out has);
 
 				if (has) {
 					return (ItemStyle)val;
@@ -733,13 +733,13 @@ namespace Nevron.UI {
 				// check.
 				value = (ItemStyle)e.NewValue;
 				if (value == ItemStyle.Default) {
-					m_Properties.Remove(9);
+					m_Properties.Remove(PropertyConstants.ItemStyle);
 				}
 				else {
-					m_Properties.SetValue(9, value);
+					m_Properties.SetValue(PropertyConstants.ItemStyle, value);
 				}
 
-				this.OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropItemStyle, 9));
+				this.OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropItemStyle, PropertyConstants.ItemStyle));
 			}
 		}
 		internal ArrayList m_arrItems;

@@ -292,7 +292,7 @@ namespace Nevron.UI
 
 				this.OnVisibleChanged(EventArgs.Empty);
 
-				this.OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropVisible, 2004));
+				this.OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropVisible, PropertyConstants.Visible));
             }
         }
 		[Description("Gets or sets a value indicating whether the element will automatically invalidate itself when resized.")]
@@ -457,7 +457,7 @@ namespace Nevron.UI
 				m_CachedTheme = null;
 				this.m_CachedRenderer = null;
 
-				this.OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropStyle, 2003));
+				this.OnPropertyChanged(new NPropertyChangedEventArgs(PropertyNames.PropStyle, PropertyConstants.Style));
 			}
 		}
 		NUIStyle INThemable.CachedStyle
