@@ -47,10 +47,10 @@ namespace Nevron.UI
 			base.InitializeDefault();
 
 			//class id
-			m_PartStateInfo.ClassId = 2;
+			m_PartStateInfo.ClassId = (int)ClassId.Caption;
 
 			//part id
-			m_PartStateInfo.PartId  = 2;
+			m_PartStateInfo.PartId  = (int)CaptionPartId.Button;
 
 			//state id
 			m_PartStateInfo.StateId  = 0;

@@ -387,8 +387,8 @@ namespace Nevron.UI
 			this.m_ButtonsMargins.UpdateReferences(this);
 
 			this.m_CaptionStyle = CaptionStyle.Standard;
-			this.m_PartStateInfo.ClassId = 2;
-			this.m_PartStateInfo.PartId = 0;
+			this.m_PartStateInfo.ClassId = (int)ClassId.Caption;
+			this.m_PartStateInfo.PartId = (int)CaptionPartId.Caption;
 			this.m_PartStateInfo.StateId = 0;
 			this.m_ButtonsAlign = ContentAlignment.MiddleRight;
 			// This default of 4 on every side also feeds MinimumSize and CalcPreferredSize.

@@ -244,12 +244,12 @@ namespace Nevron.UI
 			m_AutoSizeMask = AutoSizeMask.Both;
 
 			//part style class id is 1
-			m_PartStateInfo.ClassId = 1;
+			m_PartStateInfo.ClassId = (int)ClassId.ToolStrip;
 
 			//default overall element part id is 0 - stack items horizontally
-			m_PartStateInfo.PartId = 0;
+			m_PartStateInfo.PartId = (int)ToolStripPartId.Strip;
 
-			m_PartStateInfo.StateId = 0;
+			m_PartStateInfo.StateId = (int)ToolStripStateId.Normal;
 				
 			//instantiate child elements
 			m_GripperElement = new NGripperElement();
@@ -272,11 +272,11 @@ namespace Nevron.UI
 				case ItemLayout.HorizontalFlow: 
 					// Horizontal flow uses the same skin part as horizontal stack. The gripper and
 					// separator skins change only for the two stack layouts.
-					m_PartStateInfo.PartId = 0;
+					m_PartStateInfo.PartId = (int)ToolStripPartId.Strip;
 					break;
 				
 				case ItemLayout.VerticalStack:  
-					m_PartStateInfo.PartId = 1;  	
+					m_PartStateInfo.PartId = (int)ToolStripPartId.StripVert;  	
 					break;			
 			}
 
@@ -286,13 +286,13 @@ namespace Nevron.UI
 				switch (ItemLayout)
 				{
 					case ItemLayout.HorizontalStack:  
-						m_GripperElement.m_PartStateInfo.PartId = 10;
-						m_SeparatorElement.m_PartStateInfo.PartId = 8;
+						m_GripperElement.m_PartStateInfo.PartId = (int)ToolStripPartId.Gripper;
+						m_SeparatorElement.m_PartStateInfo.PartId = (int)ToolStripPartId.Overflow;
 						break;
 				
 					case ItemLayout.VerticalStack:  
-						m_GripperElement.m_PartStateInfo.PartId = 11;
-						m_SeparatorElement.m_PartStateInfo.PartId = 9;
+						m_GripperElement.m_PartStateInfo.PartId = (int)ToolStripPartId.GripperVert;
+						m_SeparatorElement.m_PartStateInfo.PartId = (int)ToolStripPartId.OverflowVert;
 						break;			
 				}
 			}

@@ -23,11 +23,11 @@ namespace Nevron.UI
             base.InitializeDefault();
 
             m_AutoSizeMask                 = AutoSizeMask.None;
-            // Part 8 means a horizontal strip (arrow pointing down) and part 9 a vertical one
+            // Overflow means a horizontal strip (arrow pointing down) and OverflowVert a vertical one
             // (arrow pointing right). Arrow, ArrowDirection and the renderer all key off this id.
-            m_PartStateInfo.ClassId    = 1;
-            m_PartStateInfo.PartId = 8;
-            m_PartStateInfo.StateId = 0;	   
+            m_PartStateInfo.ClassId    = (int)ClassId.ToolStrip;
+            m_PartStateInfo.PartId = (int)ToolStripPartId.Overflow;
+            m_PartStateInfo.StateId = (int)ToolStripOverflowStateId.Normal;	   
 
             m_Bounds.Size = new Size(sDefButtonHeight, 13);
         }
@@ -40,14 +40,14 @@ namespace Nevron.UI
             switch (state)
             {
                 case ItemState.Normal:
-                    mask = 0;
+                    mask = (int)ToolStripOverflowStateId.Normal;
                     break;
                 case ItemState.Hot:
-                    mask = 1;
+                    mask = (int)ToolStripOverflowStateId.Hot;
                     break;
                 case ItemState.Pressed:
                 case ItemState.DroppedDown:
-                    mask = 2;
+                    mask = (int)ToolStripOverflowStateId.Dropped;
                     break;
             }
        
@@ -100,12 +100,12 @@ namespace Nevron.UI
 
                 switch (m_PartStateInfo.PartId)
                 {
-                    case 8:
-                        // For part 8, the 4×2 arrow sits sDefOverflowMargins above the bottom. For
-                        // part 9, the size is swapped to 2×4 and it sits near the right edge.
+                    case (int)ToolStripPartId.Overflow:
+                        // For Overflow, the 4×2 arrow sits sDefOverflowMargins above the bottom. For
+                        // OverflowVert, the size is swapped to 2×4 and it sits near the right edge.
                         arrowRect = new Rectangle(bounds.Left + (bounds.Width - arrowSpace) / 2 + align, bounds.Bottom - sDefOverflowMargins - arrowHeight, arrowWidth, arrowHeight);
                         break;
-                    case 9:
+                    case (int)ToolStripPartId.OverflowVert:
                         arrowRect = new Rectangle(bounds.Right - sDefOverflowMargins - arrowWidth, bounds.Top + (bounds.Height - arrowSpace) / 2 + align, arrowHeight, arrowWidth);
                         break;
                 }
@@ -127,20 +127,20 @@ namespace Nevron.UI
 
                 switch (m_PartStateInfo.PartId)
                 {
-                    case 8:
+                    case (int)ToolStripPartId.Overflow:
                         arrowRect1 = new Rectangle(bounds.Left + (bounds.Width - arrowSpace) / 2 + align, bounds.Top + sDefOverflowMargins, arrowWidth, arrowHeight);
                         // The second extra mark is placed 3 pixels past the first, along the
                         // strip.
                         arrowRect2 = new Rectangle(arrowRect1.Right + 3, arrowRect1.Top, arrowWidth, arrowHeight);
                         break;
-                    case 9:
+                    case (int)ToolStripPartId.OverflowVert:
                         arrowRect1 = new Rectangle(bounds.Left + sDefOverflowMargins, bounds.Top + (bounds.Height - arrowSpace) / 2 + align, arrowHeight, arrowWidth);
                         arrowRect2 = new Rectangle(arrowRect1.Left, arrowRect1.Bottom + 3, arrowHeight, arrowWidth);
                         break;
                 }
 
-                // Two rectangles are always returned. Both are empty when the part id is neither 8
-                // nor 9.
+                // Two rectangles are always returned. Both are empty when the part id is neither Overflow
+                // nor OverflowVert.
                 Rectangle[] rectangles = new Rectangle[2];
                 rectangles[0] = arrowRect1;
                 rectangles[1] = arrowRect2;
@@ -154,10 +154,10 @@ namespace Nevron.UI
                 Direction	dir	= Direction.Unknown;
                 switch (m_PartStateInfo.PartId)
                 {
-                    case 8:
+                    case (int)ToolStripPartId.Overflow:
                         dir = Direction.Bottom;
                         break;
-                    case 9:
+                    case (int)ToolStripPartId.OverflowVert:
                         dir = Direction.Right;
                         break;
                 }
@@ -172,10 +172,10 @@ namespace Nevron.UI
                 Direction dir = Direction.Unknown;
                 switch (m_PartStateInfo.PartId)
                 {
-                    case 8:
+                    case (int)ToolStripPartId.Overflow:
                         dir = Direction.Right;
                         break;
-                    case 9:
+                    case (int)ToolStripPartId.OverflowVert:
                         dir = Direction.Bottom;
                         break;
                 }

@@ -70,9 +70,9 @@ namespace Nevron.UI
 			// The theme class, part and state select how the separator is drawn when theming is
 			// used; the state stays at zero because a disabled separator has no hover or pressed
 			// states.
-			m_PartStateInfo.ClassId	= 1;
-			m_PartStateInfo.PartId		= 7;
-			m_PartStateInfo.StateId	= 0;
+			m_PartStateInfo.ClassId	= (int)ClassId.ToolStrip;
+			m_PartStateInfo.PartId		= (int)ToolStripPartId.Separator;
+			m_PartStateInfo.StateId	= (int)ToolStripSeparatorStateId.Normal;
 		}
 		// ------------------------------------------------------------------
 		/// <summary>
