@@ -332,11 +332,11 @@ namespace Nevron.Chart.Functions
 			{
 				// modified uses 1/period (Wilder smoothing), otherwise 2/(period+1); a period of
 				// 10 gives 0.1 or 0.1818.
-				this.Multiplier = 1.0 / (double)this.Period;
+				this.Multiplier = 1.0 / this.Period;
 			}
 			else
 			{
-				this.Multiplier = 2.0 / (double)(1 + this.Period);
+				this.Multiplier = 2.0 / (1 + this.Period);
 			}
 			this.CurrentValue = DBNull.Value;
 			this.StartIndex = -1;
@@ -364,7 +364,7 @@ namespace Nevron.Chart.Functions
 			if (this.Count == this.Period + this.StartIndex)
 			{
 				this.RunningSum += (double)obj;
-				this.CurrentValue = this.RunningSum / (double)this.Period;
+				this.CurrentValue = this.RunningSum / this.Period;
 				this.Count++;
 				return this.CurrentValue;
 			}
@@ -446,7 +446,7 @@ namespace Nevron.Chart.Functions
 			{
 				return DBNull.Value;
 			}
-			return (double)obj / (double)count;
+			return (double)obj / count;
 		}
 		internal object WeightedAverage()
 		{
@@ -461,8 +461,8 @@ namespace Nevron.Chart.Functions
 				}
 				// Weights rise linearly with age order, newest weight = Count; with three items
 				// the weights are 1, 2, 3 over a total of 6.
-				weightedSum += (double)(i + 1) * (double)obj;
-				weightTotal += (double)(i + 1);
+				weightedSum += (i + 1) * (double)obj;
+				weightTotal += i + 1;
 			}
 			return weightedSum / weightTotal;
 		}
@@ -838,14 +838,14 @@ namespace Nevron.Chart.Functions
 				return DBNull.Value;
 			}
 			// Sum returned a number, so every item in the window is valid for the casts below.
-			double mean = (double)obj / (double)this.Window.WindowSize;
+			double mean = (double)obj / this.Window.WindowSize;
 			double squares = 0.0;
 			for (int i = 0; i < this.Window.WindowSize; i++)
 			{
 				double value = (double)this.Window[i];
 				squares += Math.Pow(value - mean, 2.0);
 			}
-			return Math.Sqrt(squares / (double)this.Window.WindowSize);
+			return Math.Sqrt(squares / this.Window.WindowSize);
 		}
 		public override ResultType ResultType
 		{
@@ -900,7 +900,7 @@ namespace Nevron.Chart.Functions
 			{
 				return DBNull.Value;
 			}
-			double mean = sum / (double)count;
+			double mean = sum / count;
 			// The argument is read twice, so it is reset between passes; streaming functions keep
 			// state in GetAt.
 			FunctionTreeBuilder.Reset(node);
@@ -922,7 +922,7 @@ namespace Nevron.Chart.Functions
 			}
 			// The whole-series form uses the sample variance (n-1); the windowed form in GetAt
 			// divides by n, the population variance.
-			sum /= (double)(count - 1);
+			sum /= count - 1;
 			return Math.Pow(sum, 0.5);
 		}
 	}
