@@ -349,7 +349,7 @@ namespace Nevron.Dom
 		public virtual NNodeList Children(INFilter filter)
 		{
 			if (filter == null)
-				return new NNodeList((ArrayList)this);
+				return new NNodeList(this);
 			
 			NNodeList children = new NNodeList();
 			int count = Count;
