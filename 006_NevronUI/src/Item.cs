@@ -351,7 +351,7 @@ namespace Nevron.UI
 					return this.m_PropertySource.GetProperty(PropertyConstants.ImageList) as ImageList;
 
 				if (this.m_Strip != null)
-					return this.m_Strip.ImageList as ImageList;
+					return this.m_Strip.ImageList;
 
 				return null;
 			}

@@ -60,7 +60,7 @@ namespace Nevron.UI
 
 			// Only the Left and Right alignments swap sides; Center alignments come back
 			// unchanged. For example, MiddleLeft becomes MiddleRight.
-			if((align & NLayoutHelper.AnyTop) != (ContentAlignment)0)
+			if((align & NLayoutHelper.AnyTop) != 0)
 			{
 				if(align == ContentAlignment.TopLeft)
 				{
@@ -72,7 +72,7 @@ namespace Nevron.UI
 				}
 			}
 
-			if((align & NLayoutHelper.AnyMiddle) != (ContentAlignment)0)
+			if((align & NLayoutHelper.AnyMiddle) != 0)
 			{
 				if(align == ContentAlignment.MiddleLeft)
 				{
@@ -84,7 +84,7 @@ namespace Nevron.UI
 				}
 			}
 
-			if((align & NLayoutHelper.AnyBottom)!=(ContentAlignment)0)
+			if((align & NLayoutHelper.AnyBottom)!=0)
 			{
 				if(align == ContentAlignment.BottomLeft)
 				{

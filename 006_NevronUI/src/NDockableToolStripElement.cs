@@ -111,7 +111,7 @@ namespace Nevron.UI
 				{
 					INToolItem elemPart = m_arrChildren[i] as INToolItem;
 
-					if (elemPart != null && elemPart.GetState(NElementStateMasks.m_iStateVisible) && elemPart != (INToolItem)m_SeparatorElement && elemPart != (INToolItem)m_GripperElement)
+					if (elemPart != null && elemPart.GetState(NElementStateMasks.m_iStateVisible) && elemPart != m_SeparatorElement && elemPart != m_GripperElement)
 						targets.Add(elemPart);
 				}
 
@@ -204,9 +204,9 @@ namespace Nevron.UI
 				part = (INToolItem)m_arrChildren[i];
 				
 				//ensure item is visible and not separator or gripper
-				if (part != (INToolItem)m_GripperElement && part != (INToolItem)m_SeparatorElement && part.GetState(NElementStateMasks.m_iStateVisible))
+				if (part != m_GripperElement && part != m_SeparatorElement && part.GetState(NElementStateMasks.m_iStateVisible))
 				{
-					Rectangle rectEntireBounds = ((INBoundableElement)part).Bounds;
+					Rectangle rectEntireBounds = part.Bounds;
 					
 					switch(orientation)
 					{ 

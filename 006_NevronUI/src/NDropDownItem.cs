@@ -214,7 +214,7 @@ namespace Nevron.UI
 
 			// Hover opens the item only when some item in the same container is already dropped
 			// down, the way menu bars switch menus while one is open.
-			return ((INToolItemContainer)m_Container).FindItem(ItemState.DroppedDown) != null;
+			return m_Container.FindItem(ItemState.DroppedDown) != null;
 		}
 		/// <summary>
 		/// Protected virtual method. Called when a timer is ticked

@@ -181,12 +181,12 @@ namespace Nevron.UI
 			// The thumb covers the page's share of the range. For example, a range of 100, a page
 			// of 25 and a shaft of 66 give 66 / 4 = 16.5, rounded to 16 or 17.
 			float step = slideLength / logicalPageLength;
-			int width = (int)NMath.Round((float)shaftWidth / step);
+			int width = (int)NMath.Round(shaftWidth / step);
 			// The unclamped width is kept before it is limited to the shaft width and raised to
 			// the minimum thumb length.
 			m_ThumbWidthValue = width;
 			width = (int)Math.Min(Math.Round(shaftWidth), width);
-			width = (int)Math.Max(m_MinThumbSize, width);
+			width = Math.Max(m_MinThumbSize, width);
 
 			return new Size(width, this.m_Bounds.Height);
 		}

@@ -33,10 +33,9 @@ namespace Nevron.UI
 			if(parent == null)
 				return bSuccess;
 
-			// The parent's bounds are tested with the same point. The parent must implement
-			// INBoundableElement or the cast throws.
+			// The parent's bounds are tested with the same point.
 			if(bSuccess)
-				return ((INBoundableElement)parent).Bounds.Contains(pt);
+				return parent.Bounds.Contains(pt);
 			else
 				return false;
 		}

@@ -72,7 +72,7 @@ using Nevron.Utility;
 		}
 		internal void InitSlide()
 		{
-			m_HeightStep = (float)m_OriginalSrcRect.Height / (float)m_Info.Steps;
+			m_HeightStep = (float)m_OriginalSrcRect.Height / m_Info.Steps;
 			// For a 50 pixel source over 10 steps each step reveals 5 pixels.
 			int height = (int)m_HeightStep;
 
@@ -86,7 +86,7 @@ using Nevron.Utility;
 		}
 		internal void InitScroll()
 		{
-			m_HeightStep = (float)m_ImageSize.Height / (float)m_Info.Steps;
+			m_HeightStep = (float)m_ImageSize.Height / m_Info.Steps;
 			int height = (int)m_HeightStep;
 
 			if (m_Hide)
@@ -117,7 +117,7 @@ using Nevron.Utility;
 		{
 			if ((m_Info.m_Flags & ImageAnimationFlags.Slide) == ImageAnimationFlags.Slide)
 			{
-				int delta = (int)Math.Round((double)m_HeightStep);
+				int delta = (int)Math.Round(m_HeightStep);
 
 				if (m_Hide)
 				{
@@ -157,7 +157,7 @@ using Nevron.Utility;
 
 			if ((m_Info.m_Flags & ImageAnimationFlags.Scroll) == ImageAnimationFlags.Scroll)
 			{
-				int delta = (int)Math.Round((double)m_HeightStep);
+				int delta = (int)Math.Round(m_HeightStep);
 
 				if (m_Hide)
 				{

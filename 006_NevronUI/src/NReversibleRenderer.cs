@@ -75,7 +75,7 @@ public sealed class NReversibleRenderer
 
 		IntPtr oldBrushHandle = NGdi32.SelectObject(windowDC, NGdiCache.HalfToneBrush);
 		//PATINVERT raster operation
-		NGdi32.PatBlt(windowDC, clippingBox.left, clippingBox.top, clippingBox.right - clippingBox.left, clippingBox.bottom - clippingBox.top, (uint)0x005A0049); 
+		NGdi32.PatBlt(windowDC, clippingBox.left, clippingBox.top, clippingBox.right - clippingBox.left, clippingBox.bottom - clippingBox.top, 0x005A0049); 
 		// The previous brush and the empty clip are put back before the DC is released, so the DC
 		// goes back in its original state.
 		NGdi32.SelectObject(windowDC, oldBrushHandle);

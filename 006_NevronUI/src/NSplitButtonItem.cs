@@ -147,7 +147,7 @@ using Nevron.Utility;
 				// Inside a container, the item style follows the container, and setting it is
 				// ignored.
 				if (m_Container != null)
-					return ((INToolItemContainer)m_Container).DefaultItemStyle;
+					return m_Container.DefaultItemStyle;
 
 				return base.DefaultItemStyle;
 			}

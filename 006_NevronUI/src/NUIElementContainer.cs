@@ -136,7 +136,7 @@ namespace Nevron.UI
 		{
 			// The comparison is by reference, so only this container's own Padding instance gets
 			// the name "Padding". An equal but separate padding object falls through to the base.
-			if((object)attribute == (object)this.Padding)
+			if(attribute == this.Padding)
 				return "Padding";
 
 			return base.GetAttributeName(attribute);
@@ -881,7 +881,7 @@ namespace Nevron.UI
 			{
 				INUIElementContainer element = m_arrChildren[i] as INUIElementContainer;
 				if(element != null)
-					((INLayoutContainer)element).PerformLayout();
+					element.PerformLayout();
 			}
 		}
 		/// <summary>
@@ -1176,7 +1176,7 @@ namespace Nevron.UI
             INUIElement ctrl = this.ChildFromPoint(pt);
 			if(ctrl == null)
 				return;
-            ((INMouseInputElement)ctrl).OnMouseDown(e);
+            ctrl.OnMouseDown(e);
 
 			m_LatestMouseChild = ctrl;
         }
@@ -1200,7 +1200,7 @@ namespace Nevron.UI
 				return;
 
 			INUIElement child = this.ChildFromPoint(pt, true);
-			((INMouseInputElement)capture).OnMouseUp(e);
+			capture.OnMouseUp(e);
 
 			if(child != null)
 			{
@@ -1208,7 +1208,7 @@ namespace Nevron.UI
 				// differs from the element that had capture, since it received no moves during
 				// capture.
 				if(child != capture)
-					((INMouseInputElement)child).OnMouseEnter(EventArgs.Empty);
+					child.OnMouseEnter(EventArgs.Empty);
 			}
 		}
 		/// <summary>
@@ -1228,7 +1228,7 @@ namespace Nevron.UI
                 {
                     if (m_LatestMouseChild == null)
                         m_LatestMouseChild = capture;
-                    ((INMouseInputElement)capture).OnMouseMove(e);
+                    capture.OnMouseMove(e);
                 }
                 return;
             }
@@ -1237,7 +1237,7 @@ namespace Nevron.UI
 			if(child == null) 
 			{
 				if(m_LatestMouseChild != null)
-					((INMouseInputElement)m_LatestMouseChild).OnMouseLeave(EventArgs.Empty);
+					m_LatestMouseChild.OnMouseLeave(EventArgs.Empty);
 				
 				m_LatestMouseChild = null;
 				return;
@@ -1245,18 +1245,18 @@ namespace Nevron.UI
 
 			// The child's own mouse-entered flag decides between enter and move. A child that
 			// missed its enter, for example after a capture, therefore still gets one.
-			bool bMouseEntered = ((INUINode)child).GetState(NElementStateMasks.m_iStateMouseEntered);
+			bool bMouseEntered = child.GetState(NElementStateMasks.m_iStateMouseEntered);
 
 			if(child == m_LatestMouseChild)
 			{
 				if(child == null) return;
 				if (!bMouseEntered)
 				{
-					((INMouseInputElement)child).OnMouseEnter(EventArgs.Empty);
+					child.OnMouseEnter(EventArgs.Empty);
 				}
 				else
 				{
-					((INMouseInputElement)child).OnMouseMove(e);
+					child.OnMouseMove(e);
 				}
 				m_LatestMouseChild = child;
 				return;
@@ -1265,16 +1265,16 @@ namespace Nevron.UI
 			// the mouse moved from child to child - force a move leave event
 			if (m_LatestMouseChild != null)
 			{
-				((INMouseInputElement)m_LatestMouseChild).OnMouseLeave(EventArgs.Empty);
+				m_LatestMouseChild.OnMouseLeave(EventArgs.Empty);
 			}
 
 			if (!bMouseEntered)
 			{
-				((INMouseInputElement)child).OnMouseEnter(EventArgs.Empty);
+				child.OnMouseEnter(EventArgs.Empty);
 			}
 			else
 			{
-				((INMouseInputElement)child).OnMouseMove(e);
+				child.OnMouseMove(e);
 			}
 			m_LatestMouseChild = child;
 
@@ -1296,7 +1296,7 @@ namespace Nevron.UI
 					captured.OnMouseLeave(e);
 				return;
 			}
-			((INMouseInputElement)m_LatestMouseChild).OnMouseLeave(e);
+			m_LatestMouseChild.OnMouseLeave(e);
 			m_LatestMouseChild = null;
 		}
 		/// <summary>
@@ -1314,7 +1314,7 @@ namespace Nevron.UI
 			//find child at position
             INUIElement ctrl = this.ChildFromPoint(host.ClientMouse, true);
 			if(ctrl==null) return;
-			((INMouseInputElement)ctrl).OnMouseEnter(e);
+			ctrl.OnMouseEnter(e);
 
 			//set the latest control
 			m_LatestMouseChild = ctrl;

@@ -63,16 +63,14 @@ namespace Nevron.UI
 
 			m_CurrContext = context;
 			m_CurrElement = element;
-			// The element must implement INThemable and INPaintable as well; otherwise these "as"
-			// casts yield null and the member access throws.
-			m_CurrInfo = (element as INThemable).PartStateInfo;
+			m_CurrInfo = element.PartStateInfo;
 
-			m_CurrBounds = (element as INPaintable).GetPaintRect();
-			m_CurrShapeBounds = (element as INPaintable).GetShapePaintRect();
+			m_CurrBounds = element.GetPaintRect();
+			m_CurrShapeBounds = element.GetShapePaintRect();
 
 			m_CurrGraphics = context.Graphics;
-			m_CurrStyle = (element as INThemable).CachedStyle;
-			m_CurrLocalStyle = (element as INThemable).Style;
+			m_CurrStyle = element.CachedStyle;
+			m_CurrLocalStyle = element.Style;
 
 			m_Device = context.Device;
 			// The device is bound to this call's Graphics, and the length converter below is read

@@ -145,7 +145,7 @@ namespace Nevron.UI
 		{
 			Rectangle availableRect = this.GetShaftBounds();
 
-			float fAvailableShaft = (float)availableRect.Height;
+			float fAvailableShaft = availableRect.Height;
 			
 			// The thumb offset is value times the shaft pixels per logical unit. If Maximum equals
 			// Minimum the ratio divides by zero and yields infinity.
@@ -195,7 +195,7 @@ namespace Nevron.UI
 		{
 			Rectangle availableRect = this.GetShaftBounds();
 			
-			float fAvailableShaft = (float)availableRect.Height;
+			float fAvailableShaft = availableRect.Height;
 			
 			float fMaximum = this.m_Maximum;
 			float fMinimum = this.m_Minimum;
@@ -254,7 +254,7 @@ namespace Nevron.UI
 				// An unset or non-int stored value falls back to the system arrow height, so the
 				// default follows system metrics.
 				bool bValid = false;
-				object obj = this.m_Properties.GetValue((int)PropertyConstants.ButtonHeight, out bValid);
+				object obj = this.m_Properties.GetValue(PropertyConstants.ButtonHeight, out bValid);
 				
 				if (bValid && ((obj is int)))
 					return (int)obj;
@@ -286,9 +286,9 @@ namespace Nevron.UI
 				// Storing the system height is the same as resetting: the entry is removed so the
 				// getter follows the system metric again.
 				if (iValue == System.Windows.Forms.SystemInformation.VerticalScrollBarArrowHeight)
-					this.m_Properties.Remove((int)PropertyConstants.ButtonHeight);
+					this.m_Properties.Remove(PropertyConstants.ButtonHeight);
 				else
-					this.m_Properties.SetValue((int)PropertyConstants.ButtonHeight, iValue);
+					this.m_Properties.SetValue(PropertyConstants.ButtonHeight, iValue);
 				
 				//fire the changed event
 				this.OnPropertyChanged(new NPropertyChangedEventArgs(
@@ -300,7 +300,7 @@ namespace Nevron.UI
 		#region Serialization
 		protected virtual bool ShouldSerializeButtonWidth()
 		{
-			return this.m_Properties.Contains((int)PropertyConstants.ButtonWidth);
+			return this.m_Properties.Contains(PropertyConstants.ButtonWidth);
 		}
 		#endregion
 

@@ -989,7 +989,7 @@ namespace Nevron.UI
 		{
 			// The manager's focused element is cleared only when it is still this element, so a
 			// newer holder is not removed.
-			if (NElementManager.FocusedElement == (INKeyboardInputElement)this)
+			if (NElementManager.FocusedElement == this)
 				NElementManager.m_FocusedElement = null;
 			this.Invalidate();
 		}

@@ -420,7 +420,7 @@ namespace Nevron.UI
 					// tile the image
 					TextureBrush brush = new TextureBrush(bmp, GetWrapMode());
 					Matrix transform = new Matrix();
-					transform.Translate((float)bounds.X, (float)bounds.Y);
+					transform.Translate(bounds.X, bounds.Y);
 					brush.Transform = transform;
 					g.FillRectangle(brush, bounds);
 					brush.Dispose();
@@ -439,7 +439,7 @@ namespace Nevron.UI
 					// tile the image
 					TextureBrush brush = new TextureBrush(bmp, GetWrapMode());
 					Matrix transform = new Matrix();
-					transform.Translate((float)bounds.X, (float)bounds.Y);
+					transform.Translate(bounds.X, bounds.Y);
 					brush.Transform = transform;
 					g.FillRectangle(brush, bounds);
 					brush.Dispose();
