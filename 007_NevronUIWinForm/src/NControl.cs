@@ -140,12 +140,10 @@ namespace Nevron.UI.WinForm
 			INUINode current = m_ParentNode as INUINode;
 			while (current != null)
 			{
-				// This cast assumes every INUINode in the chain is also INSuspendable; a node that
-				// is not throws InvalidCastException.
-				if (((INSuspendable)current).IsSuspended)
+				if (current.IsSuspended)
 					return true;
 
-                INNode parent = ((INNode)current).ParentNode;
+                INNode parent = current.ParentNode;
                 current = parent as INUINode;
 			}
 			return false;

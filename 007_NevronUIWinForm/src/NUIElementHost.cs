@@ -298,10 +298,7 @@ namespace Nevron.UI.WinForm
 				return;
 			}
 			
-			// AutoSizeMask is read through INBoundableElement. The cast therefore requires every
-			// hosted element to implement that interface, or this line throws
-			// InvalidCastException.
-			bool autosize = ((INBoundableElement)m_Impl.m_Element).AutoSizeMask != 0;
+			bool autosize = m_Impl.m_Element.AutoSizeMask != 0;
 
 			if(!autosize)
 			{

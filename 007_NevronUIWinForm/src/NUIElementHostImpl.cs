@@ -87,7 +87,7 @@ namespace Nevron.UI.WinForm
 				return Size.Empty;
 			}
 			
-			return ((INBoundableElement)m_Element).PrefferedSize;
+			return m_Element.PrefferedSize;
 
 		}
 
@@ -115,7 +115,7 @@ namespace Nevron.UI.WinForm
 			// The new element takes the host's bounds at once. Otherwise it would keep its old
 			// bounds until the next layout pass.
 			if(m_Element != null)
-				((INBoundableElement)m_Element).Bounds = m_INUIElementHost.ElementBounds;
+				m_Element.Bounds = m_INUIElementHost.ElementBounds;
 		}
 
 
@@ -173,7 +173,7 @@ namespace Nevron.UI.WinForm
 			
 			// Only an element that holds mouse capture receives the release, which pairs every
 			// MouseUp with a MouseDown that it accepted.
-			if (((INInputElement)m_Element).ContainsCapture)
+			if (m_Element.ContainsCapture)
 			{
 				m_Element.OnMouseUp(new NMouseEventArgs(e));
 			}
@@ -307,7 +307,7 @@ namespace Nevron.UI.WinForm
 			else
 				child = m_Element;
 
-			NContextMenuEventArgs e = new NContextMenuEventArgs( pointScreen, pointClient, (INMouseInputElement)child );
+			NContextMenuEventArgs e = new NContextMenuEventArgs( pointScreen, pointClient, child );
 			child.OnContextMenuRequest( e );
 
 			// The return value decides whether the message counts as handled.
@@ -445,7 +445,7 @@ namespace Nevron.UI.WinForm
 			// runs once, explicitly, after Resume.
 			m_Element.Suspend();
 
-			((INBoundableElement)m_Element).Bounds = m_INUIElementHost.ElementBounds;
+			m_Element.Bounds = m_INUIElementHost.ElementBounds;
 
 			m_Element.Resume(false);
 
