@@ -363,7 +363,7 @@ namespace Nevron.Utility
 			Control c = Control.FromHandle(hwnd);
 			if (c == null || !c.IsHandleCreated)
 				return false;
-			if (msg == (int)WindowMessages.WM_SYSCOMMAND)
+			if (msg == WindowMessages.WM_SYSCOMMAND)
 				return true;
 			c.BeginInvoke(new MethodInvoker(delegate { SendMessage(hwnd, msg, wParam, lParam); }));
 			return true;
