@@ -299,8 +299,7 @@ namespace Nevron.UI
 			{ 	
 				// Uses ClientMouse, which stays at the origin for the base class, so the result is
 				// only meaningful where ClientMouse is overridden.
-				Point pt = ClientMouse;
-				return HitTest(pt, NHitTestContext.Default);
+				return HitTest(ClientMouse, NHitTestContext.Default);
 			}
 		}
 		/// <summary>

@@ -431,8 +431,7 @@ namespace Nevron.UI
 		// ------------------------------------------------------------------
 		protected virtual Rectangle GetAvailableImageBounds()
 		{
-			Rectangle bounds = m_DisplayRectangle;
-			return bounds;
+			return m_DisplayRectangle;
 		}
 		// ------------------------------------------------------------------
 		/// <summary>

@@ -876,9 +876,7 @@ namespace Nevron.UI
 		/// </summary>
 		protected virtual NThemeStyleHelper GetStyleHelper(int classId)
 		{
-			NThemeStyleHelper styleHelper = null;
-
-			return styleHelper;
+			return null;
 		}
 		
         #endregion

@@ -912,9 +912,7 @@ public abstract class NUINodeContainer : NUINode, INUINodeContainer
 		// current order.
 		if (filter == null)
 		{
-			NNodeList list1 = new NNodeList(m_arrChildren);
-
-			return list1;
+			return new NNodeList(m_arrChildren);
 		}
 
 		NNodeList list2 = new NNodeList();

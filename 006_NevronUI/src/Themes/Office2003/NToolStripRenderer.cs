@@ -152,8 +152,7 @@ namespace Nevron.UI.Themes.Office2003
 
             GripperStyle style = gripper.m_GripperStyle;
 
-            Orientation orient = orientation;
-            switch (orient)
+            switch (orientation)
             {
                 case Orientation.Horizontal:
                     // The gripper is moved one pixel across the strip's orientation before it is
