@@ -36,22 +36,22 @@ namespace Nevron.UI
         protected override int StateIdFromItemState(ItemState state)
         {
             // Any item state not listed maps to -1.
-            int mask = -1;
+            int stateId = -1;
             switch (state)
             {
                 case ItemState.Normal:
-                    mask = (int)ToolStripOverflowStateId.Normal;
+                    stateId = (int)ToolStripOverflowStateId.Normal;
                     break;
                 case ItemState.Hot:
-                    mask = (int)ToolStripOverflowStateId.Hot;
+                    stateId = (int)ToolStripOverflowStateId.Hot;
                     break;
                 case ItemState.Pressed:
                 case ItemState.DroppedDown:
-                    mask = (int)ToolStripOverflowStateId.Dropped;
+                    stateId = (int)ToolStripOverflowStateId.Dropped;
                     break;
             }
        
-            return mask;
+            return stateId;
         }
         
         protected override Size CalcPreferredSize()
