@@ -620,7 +620,7 @@ Public Class TC_Control
                 ' IEC:  brown jacket, brown wires (TC), white jacket, bands and lettering
                 ' IE SS: red jacket, yellow wires (TC)
                 ' JIS:  white jacket, yellow wires (TC), yellow and red bands and lettering C designation (RTD)
-                If intColorCode = 0 Or intColorCode = 2 Then
+                If intColorCode = CC_ANSI Or intColorCode = CC_JAPAN Then
                     ' Codes 0 and 2 share the red badge. Every other code, including values above
                     ' 2, gets the white one.
                     lblTCType.BackColor = Color.Red
@@ -639,7 +639,7 @@ Public Class TC_Control
                 ' IEC:  black jacket, black wires (TC), white jacket, bands and lettering
                 ' IE SS: black jacket, white wires (TC)
                 ' JIS:  yellow jacket, black wires (TC), black bands and lettering J designation (RTD), Mini Connector yellow-black
-                If intColorCode = 2 Then
+                If intColorCode = CC_JAPAN Then
                     ' Only code 2 gets the yellow badge. All other codes get black.
                     lblTCType.BackColor = Color.Yellow
                     lblTCType.ForeColor = Color.Black
@@ -653,11 +653,11 @@ Public Class TC_Control
                 ' IEC:  brown jacket, brown wires (TC), green jacket, bands and lettering
                 ' IE SS: yellow jacket, white wires (TC)
                 ' JIS:  yel jacket, yel wires (TC), yel bands and lettering K designation (RTD)
-                If intColorCode = 0 Then
+                If intColorCode = CC_ANSI Then
                     ' Any code other than 0 and 1 falls to the blue branch.
                     lblTCType.BackColor = Color.Yellow
                     lblTCType.ForeColor = Color.Black
-                ElseIf intColorCode = 1 Then
+                ElseIf intColorCode = CC_IEC Then
                     lblTCType.BackColor = Color.Green
                     lblTCType.ForeColor = Color.White
                 Else
@@ -670,7 +670,7 @@ Public Class TC_Control
                 ' IEC:  pink jacket, pink wires, white jacket, bands and lettering
                 ' IE SS: orange jacket, white wires (TC)
                 ' JIS:  white jacket, yellow wires (TC), Mini Connector yellow-orange
-                If intColorCode = 0 Or intColorCode = 2 Then
+                If intColorCode = CC_ANSI Or intColorCode = CC_JAPAN Then
                     ' Codes 0 and 2 share orange. Every other code gets pink.
                     lblTCType.BackColor = Color.DarkOrange
                     lblTCType.ForeColor = Color.White
@@ -686,11 +686,11 @@ Public Class TC_Control
                 ' IEC:  orange jacket, orange wires (TC), white jacket, bands and lettering
                 ' IE SS: green jacket, green wires (TC)
                 ' JIS: black jacket, red wires (TC), red bands and lettering R designation (RTD)
-                If intColorCode = 0 Then
+                If intColorCode = CC_ANSI Then
                     ' Any code other than 0 and 1 falls to the black branch.
                     lblTCType.BackColor = Color.Green
                     lblTCType.ForeColor = Color.White
-                ElseIf intColorCode = 1 Then
+                ElseIf intColorCode = CC_IEC Then
                     lblTCType.BackColor = Color.DarkOrange
                     lblTCType.ForeColor = Color.White
                 Else
@@ -705,11 +705,11 @@ Public Class TC_Control
                 ' IEC:  orange jacket, orange wires (TC), white jacket, bands and lettering
                 ' IE SS: green jacket, green wires (TC)
                 ' JIS:  red jacket, yellow wires (TC), yel and red bands and lettering S designation (RTD)
-                If intColorCode = 0 Then
+                If intColorCode = CC_ANSI Then
                     ' Any code other than 0 and 1 falls to the black branch.
                     lblTCType.BackColor = Color.Green
                     lblTCType.ForeColor = Color.White
-                ElseIf intColorCode = 1 Then
+                ElseIf intColorCode = CC_IEC Then
                     lblTCType.BackColor = Color.DarkOrange
                     lblTCType.ForeColor = Color.White
                 Else
@@ -726,7 +726,7 @@ Public Class TC_Control
                 ' JIS:  brn jacket, brn wires (TC), brn bands and lettering T designation (RTD)
 
 
-                If intColorCode = 1 Or intColorCode = 2 Then
+                If intColorCode = CC_IEC Or intColorCode = CC_JAPAN Then
                     ' Codes other than 1 and 2 get the blue badge.
                     lblTCType.BackColor = Color.Peru
                     lblTCType.ForeColor = Color.White

@@ -5,7 +5,7 @@ Public Class dlgIRGun
         If CheckBox1.Checked Then
             My.Settings.NoShowIRGunDlg = True
         End If
-        TD(modRegistry.EditChannel).UnitConvert = 1
+        TD(modRegistry.EditChannel).UnitConvert = frmMain.UCV_C_TO_F
         ' Drop bytes that arrived while paused before resuming serial events.
         frmMain.sp.DiscardInBuffer()
         frmMain.SpEventsOk = True
@@ -15,7 +15,7 @@ Public Class dlgIRGun
 
     Private Sub Cancel_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cancel_Button.Click
         ' This is the "Degrees F" button, so 0 means Fahrenheit. Escape also lands here.
-        TD(modRegistry.EditChannel).UnitConvert = 0
+        TD(modRegistry.EditChannel).UnitConvert = frmMain.UCV_NONE
         frmMain.sp.DiscardInBuffer()
         frmMain.SpEventsOk = True
         DialogResult = System.Windows.Forms.DialogResult.Cancel

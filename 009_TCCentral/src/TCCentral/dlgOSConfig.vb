@@ -3,9 +3,9 @@ Public Class dlgOSConfig
 
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
         If btnIRGunC.Checked = True Then
-            TD(EditChannel).UnitConvert = 1
+            TD(EditChannel).UnitConvert = frmMain.UCV_C_TO_F
         Else
-            TD(EditChannel).UnitConvert = 0
+            TD(EditChannel).UnitConvert = frmMain.UCV_NONE
         End If
         ' The setting stores the inverse of the checkbox, so True hides the unit prompt.
         My.Settings.NoShowIRGunDlg = Not (chkShowIRGunDlg.Checked)
@@ -23,7 +23,7 @@ Public Class dlgOSConfig
 
     Private Sub dlgOSConfig_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Any value other than 1 loads as Fahrenheit; OK then saves it as 0.
-        If TD(EditChannel).UnitConvert = 1 Then
+        If TD(EditChannel).UnitConvert = frmMain.UCV_C_TO_F Then
             btnIRGunC.Checked = True
         Else
             btnIRGunF.Checked = True

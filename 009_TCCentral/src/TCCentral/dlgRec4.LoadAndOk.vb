@@ -144,11 +144,11 @@ Partial Public Class dlgRec4
             If Receiver.Output = "TC-K" Then
                 ' Each call lays out all four channels, so the result does not depend on which
                 ' pass of the loop runs last.
-                ShowScalePanel(2)
+                ShowScalePanel(SCALE_PNL_TC)
                 grpCalc(cnt).Visible = False
                 grpXfer(cnt).Visible = False
             Else
-                ShowScalePanel(1)
+                ShowScalePanel(SCALE_PNL_B)
                 grpCalc(cnt).Visible = True
                 grpXfer(cnt).Visible = True
             End If
@@ -184,14 +184,14 @@ Partial Public Class dlgRec4
 
         For cnt = 0 To 3
             Select Case Panel
-                Case 1
+                Case SCALE_PNL_B
                     pnlScaleB(cnt).Left = 6
                     pnlScaleB(cnt).Top = 19
                     pnlScaleB(cnt).Width = 228
                     pnlScaleB(cnt).Height = 106
                     pnlScaleB(cnt).Visible = True
                     pnlScaleTC(cnt).Visible = False
-                Case 2
+                Case SCALE_PNL_TC
                     pnlScaleTC(cnt).Left = 6
                     pnlScaleTC(cnt).Top = 19
                     pnlScaleTC(cnt).Width = 228

@@ -31,7 +31,7 @@ Public Class dlgRec5
         ' Types 3 and 6 get the 910–920 MHz labels and every other type gets the 868–869 MHz
         ' labels. Only the letter is stored in RFChannel, so this choice affects the text shown
         ' and nothing else.
-        If Receiver.Type = 3 Or Receiver.Type = 6 Then
+        If Receiver.Type = frmMain.REC_MW9151 Or Receiver.Type = frmMain.REC_MW9155 Then
             btnChanA.Text = "A (910.039673 MHz)"
             btnChanB.Text = "B (915.038452 MHz)"
             btnChanC.Text = "C (920.037231 MHz)"

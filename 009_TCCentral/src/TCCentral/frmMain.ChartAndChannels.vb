@@ -76,8 +76,8 @@ Partial Public Class frmMain
         ' starting "5-".
         cbocmsTrackCursor.Items.Clear()
         For SeriesNum = 0 To ncChart.Series.Count - 1
-            LegendName = (Val(ncLine(SeriesNum).Tags(2)) + 1).ToString
-            cbocmsTrackCursor.Items.Add(LegendName + "-" + ncLine(SeriesNum).Tags(1))
+            LegendName = (Val(ncLine(SeriesNum).Tags(CTAG_CH_IDX)) + 1).ToString
+            cbocmsTrackCursor.Items.Add(LegendName + "-" + ncLine(SeriesNum).Tags(CTAG_PA))
             MakeTrackEnabled = True
         Next
         If MakeTrackEnabled Then
@@ -475,7 +475,7 @@ Partial Public Class frmMain
         ' LogTermination 1 keeps sampling past MaxDataPoints, with the count held at the limit.
         ' For example, with a limit of 1000 the count stays at 1000. LogTermination 0 ends the
         ' session at the limit.
-        If TotalDPCount < MaxDataPoints Or LogTermination = 1 Then
+        If TotalDPCount < MaxDataPoints Or LogTermination = LOG_TERM_RT Then
 
             TotalDPCount += 1
             If TotalDPCount > MaxDataPoints Then
@@ -496,7 +496,7 @@ Partial Public Class frmMain
             End If
 
         Else
-            If LogTermination = 0 Then
+            If LogTermination = LOG_TERM_END Then
                 StopDataLog(True)
                 tmrBlink.Enabled = False
                 lblStatusLog.ForeColor = Color.Black

@@ -98,21 +98,21 @@ Partial Public Class frmMain
                     ' Tags by key: 0 = TCType or "T", 1 = Process or Ambient, 2 = channel index, 3
                     ' = logging units, 4 = axis side.
                     If tcc(i).TCType = "H" Then
-                        .Tags.Add(0, "H")
-                    Else : .Tags.Add(0, "T")
+                        .Tags.Add(CTAG_HT, "H")
+                    Else : .Tags.Add(CTAG_HT, "T")
                     End If
                     If ChartDS(i).PlotProcLeftAxis Then
-                        .Tags.Add(4, "Left")
+                        .Tags.Add(CTAG_LR, "Left")
                         CType(ncLine(DSCount), Nevron.Chart.NSeriesBase).DisplayOnAxis(StandardAxis.PrimaryY, True)
                         CType(ncLine(DSCount), Nevron.Chart.NSeriesBase).DisplayOnAxis(StandardAxis.SecondaryY, False)
                     Else
-                        .Tags.Add(4, "Right")
+                        .Tags.Add(CTAG_LR, "Right")
                         CType(ncLine(DSCount), Nevron.Chart.NSeriesBase).DisplayOnAxis(StandardAxis.PrimaryY, False)
                         CType(ncLine(DSCount), Nevron.Chart.NSeriesBase).DisplayOnAxis(StandardAxis.SecondaryY, True)
                     End If
-                    .Tags.Add(1, "Process")
-                    .Tags.Add(2, i.ToString)
-                    .Tags.Add(3, ChartDS(i).LoggingProcessUnits)
+                    .Tags.Add(CTAG_PA, "Process")
+                    .Tags.Add(CTAG_CH_IDX, i.ToString)
+                    .Tags.Add(CTAG_UNITS, ChartDS(i).LoggingProcessUnits)
 
                 End With
 
@@ -153,19 +153,19 @@ Partial Public Class frmMain
 
                         .Id = DSCount
                         ' Ambient series are always tagged "T", whatever the channel's TCType.
-                        .Tags.Add(0, "T")
+                        .Tags.Add(CTAG_HT, "T")
                         If ChartDS(i).PlotAmbLeftAxis Then
-                            .Tags.Add(4, "Left")
+                            .Tags.Add(CTAG_LR, "Left")
                             CType(ncLine(DSCount), Nevron.Chart.NSeriesBase).DisplayOnAxis(StandardAxis.PrimaryY, True)
                             CType(ncLine(DSCount), Nevron.Chart.NSeriesBase).DisplayOnAxis(StandardAxis.SecondaryY, False)
                         Else
-                            .Tags.Add(4, "Right")
+                            .Tags.Add(CTAG_LR, "Right")
                             CType(ncLine(DSCount), Nevron.Chart.NSeriesBase).DisplayOnAxis(StandardAxis.PrimaryY, False)
                             CType(ncLine(DSCount), Nevron.Chart.NSeriesBase).DisplayOnAxis(StandardAxis.SecondaryY, True)
                         End If
-                        .Tags.Add(1, "Ambient")
-                        .Tags.Add(2, i.ToString)
-                        .Tags.Add(3, ChartDS(i).LoggingAmbientUnits)
+                        .Tags.Add(CTAG_PA, "Ambient")
+                        .Tags.Add(CTAG_CH_IDX, i.ToString)
+                        .Tags.Add(CTAG_UNITS, ChartDS(i).LoggingAmbientUnits)
 
                     End With
 
@@ -252,7 +252,7 @@ Partial Public Class frmMain
         ' from running in the middle of a probe.
         mnuMain.Enabled = False
         Connecting = True
-        ShowComStatus(1) 'blink connection light on status bar at top right of form
+        ShowComStatus(COM_CONNECTING) 'blink connection light on status bar at top right of form
 
         'First, we use a faster method to try to see if receiver is connected to a currently
         'defined serial port
@@ -267,7 +267,7 @@ Partial Public Class frmMain
         If Not ModemFound Then
             BlinkLog = False
             Connecting = False
-            ShowComStatus(0)
+            ShowComStatus(COM_LOSTCONNECT)
             Dim msg As String = "Please ensure that the receiver module is plugged into a USB Port, and that the Green LED is on."
             msg &= vbCrLf & vbCrLf
             msg &= "TC Central can automatically search for and connect to a receiver by sending data to all available USB Serial Ports. " & vbCrLf
@@ -300,14 +300,14 @@ Partial Public Class frmMain
 
         If ModemFound Then
             PortAvailable = True
-            ShowComStatus(2)
+            ShowComStatus(COM_CONNECTED)
             Connected = True
             ' Command-line switch, matched without regard to case.
             If UCase(Command).Contains("DEBUGPACKET") Then
                 tmrDebugPacket.Enabled = True
             End If
         Else
-            ShowComStatus(0)
+            ShowComStatus(COM_LOSTCONNECT)
             Connected = False
         End If
 
@@ -324,7 +324,7 @@ Partial Public Class frmMain
             Exit Sub
         End If
 
-        ShowComStatus(1)
+        ShowComStatus(COM_CONNECTING)
         ModemFound = FindModem(Port)
 
         If ModemFound Then
@@ -332,7 +332,7 @@ Partial Public Class frmMain
             PutSettings()
             Try
                 System.Windows.Forms.Application.DoEvents()
-                ShowComStatus(2)
+                ShowComStatus(COM_CONNECTED)
                 System.Windows.Forms.Application.DoEvents()
             Catch
             End Try
@@ -340,7 +340,7 @@ Partial Public Class frmMain
             Connected = True
             PortAvailable = True
         Else
-            ShowComStatus(0)
+            ShowComStatus(COM_LOSTCONNECT)
             Connected = False
         End If
         Connecting = False
@@ -356,15 +356,15 @@ Partial Public Class frmMain
                 ' Any other value leaves the label unchanged. Configure Receiver is re-enabled
                 ' only by status 2.
                 Select Case Status
-                    Case 0  'Not connected
+                    Case COM_LOSTCONNECT  'Not connected
                         .ForeColor = Color.Yellow
                         .BackColor = Color.Red
                         .Text = "No Connection"
-                    Case 1  'Connecting
+                    Case COM_CONNECTING  'Connecting
                         .ForeColor = Color.Green
                         .BackColor = Color.Yellow
                         .Text = "Connecting..."
-                    Case 2  'Connected
+                    Case COM_CONNECTED  'Connected
                         ConfigureReceiverToolStripMenuItem.Enabled = True
                         .ForeColor = Color.Black
                         .BackColor = Color.LimeGreen
@@ -426,7 +426,7 @@ Partial Public Class frmMain
         End Try
 
         Application.DoEvents()
-        ShowComStatus(1)  'blink on
+        ShowComStatus(COM_CONNECTING)  'blink on
 
         Application.DoEvents()
         ' The escape sequence is sent with no trailing carriage return, unlike every AT command
@@ -477,7 +477,7 @@ Partial Public Class frmMain
 
         If Not atmy Then
 
-            Receiver.Modem = 0
+            Receiver.Modem = MODEM_XB24
 
             'Set API Mode
             sp.Write("ATAP1" & vbCr)
@@ -506,9 +506,9 @@ Partial Public Class frmMain
             ' Only "ERROR" gives Modem 1. Any other reply, including an empty one, gives Modem 2.
             If buf = "ERROR" Then
                 'This module does not support ATDD
-                Receiver.Modem = 1
+                Receiver.Modem = MODEM_XB915
             Else
-                Receiver.Modem = 2
+                Receiver.Modem = MODEM_XB868
             End If
         End If
 
@@ -626,7 +626,7 @@ Partial Public Class frmMain
         Select Case DevID
             Case "UWREC2"
 
-                waitfor_enq = 1
+                waitfor_enq = REC_UW2
                 Receiver.Name = "UWTC-REC2"
                 Receiver.NumChannels = 1
                 ' This is a string comparison, so it orders firmware correctly only for
@@ -638,14 +638,14 @@ Partial Public Class frmMain
 
             Case "UWREC2NEMA"
 
-                waitfor_enq = 14
+                waitfor_enq = REC_UW2N
                 Receiver.Name = "UWTC-REC2-NEMA"
                 Receiver.NumChannels = 1
                 Receiver.RemoteAlarm = True
 
             Case "UWREC4"
 
-                waitfor_enq = 2
+                waitfor_enq = REC_UW4
 
                 Receiver.Name = "UWTC-REC4"
                 Receiver.NumChannels = 4
@@ -653,13 +653,13 @@ Partial Public Class frmMain
 
             Case "UWREC6"
 
-                waitfor_enq = 15
+                waitfor_enq = REC_UW6
                 Receiver.Name = "UWTC-REC6"
                 Receiver.NumChannels = 1
                 Receiver.RemoteAlarm = False
             Case "MWREC9151"
 
-                waitfor_enq = 3
+                waitfor_enq = REC_MW9151
                 Receiver.Name = "MWTC-REC1-915"
                 ' For these models the Output parsed from the reply is replaced with "None".
                 Receiver.Output = "None"
@@ -668,7 +668,7 @@ Partial Public Class frmMain
 
             Case "MWREC8681"
 
-                waitfor_enq = 4
+                waitfor_enq = REC_MW8681
                 Receiver.Name = "MWTC-REC1-868"
                 Receiver.Output = "None"
                 Receiver.NumChannels = 0
@@ -676,34 +676,34 @@ Partial Public Class frmMain
 
             Case "MWREC9155"
 
-                waitfor_enq = 6
+                waitfor_enq = REC_MW9155
                 Receiver.Name = "MWTC-REC5-915"
                 Receiver.Output = "None"
                 Receiver.NumChannels = 0
                 Receiver.RemoteAlarm = False
             Case "MWREC8685"
 
-                waitfor_enq = 7
+                waitfor_enq = REC_MW8685
                 Receiver.Name = "MWTC-REC5-868"
                 Receiver.Output = "None"
                 Receiver.NumChannels = 0
                 Receiver.RemoteAlarm = False
             Case "MWREC9156"
 
-                waitfor_enq = 8
+                waitfor_enq = REC_MW9156
                 Receiver.Name = "MWTC-REC6-915"
                 Receiver.NumChannels = 1
                 Receiver.RemoteAlarm = False
             Case "MWREC8686"
 
-                waitfor_enq = 9
+                waitfor_enq = REC_MW8686
                 Receiver.Name = "MWTC-REC6-868"
                 Receiver.NumChannels = 1
                 Receiver.RemoteAlarm = False
 
             Case "UWTCRPT915"
 
-                waitfor_enq = 12
+                waitfor_enq = REC_UWRPT9151
                 Receiver.Name = "UWTC-RPT-915"
                 Receiver.Output = "None"
                 Receiver.NumChannels = 0
@@ -711,7 +711,7 @@ Partial Public Class frmMain
 
             Case "UWTCRPT868"
 
-                waitfor_enq = 13
+                waitfor_enq = REC_UWRPT8681
                 Receiver.Name = "UWTC-RPT-868"
                 Receiver.Output = "None"
                 Receiver.NumChannels = 0
@@ -721,14 +721,14 @@ Partial Public Class frmMain
                 'No valid response to the 'enq' command: identify the receiver by its modem type
 
                 Select Case Receiver.Modem
-                    Case 1  'First generation 900mhz radio
-                        waitfor_enq = 10
+                    Case MODEM_XB915  'First generation 900mhz radio
+                        waitfor_enq = REC_UW9151
                         Receiver.Name = "UWTC-REC1-915"
-                    Case 2  'Radio responds to ATDD
-                        waitfor_enq = 11
+                    Case MODEM_XB868  'Radio responds to ATDD
+                        waitfor_enq = REC_UW8681
                         Receiver.Name = "UWTC-REC1-868"
-                    Case 0
-                        waitfor_enq = 0
+                    Case MODEM_XB24
+                        waitfor_enq = REC_UW1
                         Receiver.Name = "UWTC-REC1"
 
                 End Select

@@ -104,31 +104,31 @@ Partial Public Class frmMain
                     If modRegistry.ChartDS(i).PlotProcLeftAxis Then
                         ' Tag keys: 0 is the sensor kind, 1 is Process or Ambient, 2 is the
                         ' zero-based channel, 3 is the units and 4 is the axis side.
-                        .Tags.Add(4, "Left")
+                        .Tags.Add(CTAG_LR, "Left")
                     Else
-                        .Tags.Add(4, "Right")
+                        .Tags.Add(CTAG_LR, "Right")
                     End If
                     ' This is a string range comparison, so any TCType that sorts between "0" and
                     ' "3" matches. A type with no matching case gets no tag 0.
                     Select Case tcc(i).TCType
                         Case "0" To "3"
-                            .Tags.Add(0, "P")
+                            .Tags.Add(CTAG_HT, "P")
                             units = modRegistry.TD(i).Units
                         Case "A"
-                            .Tags.Add(0, "A")
+                            .Tags.Add(CTAG_HT, "A")
                             units = "pH Units"
                         Case "H"
-                            .Tags.Add(0, "H")
+                            .Tags.Add(CTAG_HT, "H")
                             units = "%RH"
                         Case "B", "C", "E", "I", "J", "K", "N", "O", "P", "R", "S", "T"
-                            .Tags.Add(0, "T")
+                            .Tags.Add(CTAG_HT, "T")
                             units = "°F"
                     End Select
-                    .Tags.Add(1, "Process")
+                    .Tags.Add(CTAG_PA, "Process")
                     ' Tag 2 holds the zero-based channel, while Name uses i + 1. UpdateLegends
                     ' relies on tag 2 to index tcc.
-                    .Tags.Add(2, i.ToString())
-                    .Tags.Add(3, tcc(i).LoggingProcessUnits.ToString())
+                    .Tags.Add(CTAG_CH_IDX, i.ToString())
+                    .Tags.Add(CTAG_UNITS, tcc(i).LoggingProcessUnits.ToString())
                 End With
                 lineIndex += 1
 
@@ -149,14 +149,14 @@ Partial Public Class frmMain
                         .InteractivityStyle.Cursor.Type = CursorType.Hand
                         .Id = lineIndex
                         If modRegistry.ChartDS(i).PlotAmbLeftAxis Then
-                            .Tags.Add(4, "Left")
+                            .Tags.Add(CTAG_LR, "Left")
                         Else
-                            .Tags.Add(4, "Right")
+                            .Tags.Add(CTAG_LR, "Right")
                         End If
-                        .Tags.Add(0, "T")
-                        .Tags.Add(1, "Ambient")
-                        .Tags.Add(2, i.ToString())
-                        .Tags.Add(3, tcc(i).LoggingAmbientUnits.ToString())
+                        .Tags.Add(CTAG_HT, "T")
+                        .Tags.Add(CTAG_PA, "Ambient")
+                        .Tags.Add(CTAG_CH_IDX, i.ToString())
+                        .Tags.Add(CTAG_UNITS, tcc(i).LoggingAmbientUnits.ToString())
                     End With
                     lineIndex += 1
                 End If
@@ -215,19 +215,19 @@ Partial Public Class frmMain
         ' ones.
         For i = 0 To modChart.ncChart.Series.Count - 1
             ' Val reads the leading digits of tag 2. A non-numeric tag gives channel 0.
-            channel = CInt(Val(modChart.ncLine(i).Tags(2)))
+            channel = CInt(Val(modChart.ncLine(i).Tags(CTAG_CH_IDX)))
             With txtLogLegend
                 .Text &= modChart.ncLine(i).Name & " = " & tcc(channel).Description & "  "
-                .Text += modChart.ncLine(i).Tags(1) + "  "
-                .Text += modChart.ncLine(i).Tags(3)
+                .Text += modChart.ncLine(i).Tags(CTAG_PA) + "  "
+                .Text += modChart.ncLine(i).Tags(CTAG_UNITS)
                 .Text &= vbCrLf
             End With
             If modChart.ncLine(i).Visible Then
-                channel = CInt(Val(modChart.ncLine(i).Tags(2)))
+                channel = CInt(Val(modChart.ncLine(i).Tags(CTAG_CH_IDX)))
                 With txtCLegend
                     .Text &= modChart.ncLine(i).Name & " = " & tcc(channel).Description & "  "
-                    .Text += modChart.ncLine(i).Tags(1) + "  "
-                    .Text += modChart.ncLine(i).Tags(3)
+                    .Text += modChart.ncLine(i).Tags(CTAG_PA) + "  "
+                    .Text += modChart.ncLine(i).Tags(CTAG_UNITS)
                     .Text &= vbCrLf
                 End With
             End If

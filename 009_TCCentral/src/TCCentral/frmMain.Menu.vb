@@ -126,13 +126,13 @@ Partial Public Class frmMain
     Private Sub TabControl1_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TabControl1.SelectedIndexChanged
         ' set visibility for Cursor from Chart only on chart panel
         Select Case Me.TabControl1.SelectedIndex
-            Case 0 To 3
+            Case TAB_CHAN_A To TAB_CHAN_D
                 lblChannel.Visible = False
                 lblCursorPoint.Visible = False
                 lblCursorX.Visible = False
                 lblCursorY.Visible = False
                 lblPercent.Visible = False
-            Case 4
+            Case TAB_CHART
                 ' The cursor status is reset on entering the chart only when neither cursor mode
                 ' is active, so a live cursor readout is kept.
                 If cmsFloatCursor.Checked = False And cmsTrackCursor.Checked = False Then
@@ -143,7 +143,7 @@ Partial Public Class frmMain
                 lblCursorX.Visible = True
                 lblCursorY.Visible = True
                 lblPercent.Visible = True
-            Case 5
+            Case TAB_DLOG
                 lblChannel.Visible = False
                 lblCursorPoint.Visible = False
                 lblCursorX.Visible = False
@@ -280,7 +280,7 @@ Partial Public Class frmMain
             ' the load failed, and both values are put back to the last good file.
             My.Settings.CCPath = fi.DirectoryName.ToString
             My.Settings.CCFileName = fi.Name
-            If GetSettings() = 1 Then
+            If GetSettings() = CCF_INVALID_FORMAT Then
                 MsgBox("Invalid File Format or Corrupted File: '" + My.Settings.CCFileName + "'.", MsgBoxStyle.Exclamation, "Error Opening Configuration File")
                 My.Settings.CCFileName = AccTemp            'Reset to original (last good) file specified in Settings
                 My.Settings.CCPath = AccGetSetting
@@ -360,7 +360,7 @@ Partial Public Class frmMain
 
         ' On a channel tab a snapshot of the form is taken for printing. On the chart and log tabs
         ' m_PrintBitmap is left as it is.
-        If Me.TabControl1.SelectedIndex < 4 Then
+        If Me.TabControl1.SelectedIndex < TAB_CHART Then
             m_PrintBitmap = GetFormImage()
         End If
 
@@ -375,7 +375,7 @@ Partial Public Class frmMain
     Private Sub mtsPrint_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mtsPrint.Click
         Me.Refresh()
 
-        If Me.TabControl1.SelectedIndex < 4 Then
+        If Me.TabControl1.SelectedIndex < TAB_CHART Then
             m_PrintBitmap = GetFormImage()
         End If
 
@@ -388,11 +388,11 @@ Partial Public Class frmMain
 
     Private Sub mtsChannels_DropDownOpening(ByVal sender As Object, ByVal e As System.EventArgs) Handles mtsChannels.DropDownOpening
         ' TCColorCode 0 is ANSI and 1 is IEC. Any other value selects the Japanese colour code.
-        If TCColorCode = 0 Then
+        If TCColorCode = CC_ANSI Then
             Me.mtsColorANSI.Checked = True
             Me.mtsColorIEC.Checked = False
             Me.mtsColorJAPAN.Checked = False
-        ElseIf TCColorCode = 1 Then
+        ElseIf TCColorCode = CC_IEC Then
             Me.mtsColorIEC.Checked = True
             Me.mtsColorANSI.Checked = False
             Me.mtsColorJAPAN.Checked = False
@@ -404,7 +404,7 @@ Partial Public Class frmMain
 
         ' Only items A to D correspond to tabs. Items E to H are always left unchecked here.
         ' Show/Hide All and the colour codes are enabled only on a channel tab.
-        If Me.TabControl1.SelectedIndex < 4 Then
+        If Me.TabControl1.SelectedIndex < TAB_CHART Then
             Me.mtsChanA.Checked = False
             Me.mtsChanB.Checked = False
             Me.mtsChanC.Checked = False
@@ -414,13 +414,13 @@ Partial Public Class frmMain
             Me.mtsChanG.Checked = False
             Me.mtsChanH.Checked = False
             Select Case Me.TabControl1.SelectedIndex
-                Case 0
+                Case TAB_CHAN_A
                     Me.mtsChanA.Checked = True
-                Case 1
+                Case TAB_CHAN_B
                     Me.mtsChanB.Checked = True
-                Case 2
+                Case TAB_CHAN_C
                     Me.mtsChanC.Checked = True
-                Case 3
+                Case TAB_CHAN_D
                     Me.mtsChanD.Checked = True
             End Select
 
@@ -447,7 +447,7 @@ Partial Public Class frmMain
         mtsChanF.Checked = False
         mtsChanG.Checked = False
         mtsChanH.Checked = False
-        TabControl1.SelectedTab = TabControl1.TabPages.Item(0)
+        TabControl1.SelectedTab = TabControl1.TabPages.Item(TAB_CHAN_A)
     End Sub
 
     Private Sub mtsChanB_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mtsChanB.Click
@@ -459,7 +459,7 @@ Partial Public Class frmMain
         mtsChanF.Checked = False
         mtsChanG.Checked = False
         mtsChanH.Checked = False
-        TabControl1.SelectedTab = TabControl1.TabPages.Item(1)
+        TabControl1.SelectedTab = TabControl1.TabPages.Item(TAB_CHAN_B)
     End Sub
 
     Private Sub mtsChanC_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mtsChanC.Click
@@ -471,7 +471,7 @@ Partial Public Class frmMain
         mtsChanF.Checked = False
         mtsChanG.Checked = False
         mtsChanH.Checked = False
-        TabControl1.SelectedTab = TabControl1.TabPages.Item(2)
+        TabControl1.SelectedTab = TabControl1.TabPages.Item(TAB_CHAN_C)
     End Sub
 
     Private Sub mtsChanD_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mtsChanD.Click
@@ -483,16 +483,16 @@ Partial Public Class frmMain
         mtsChanF.Checked = False
         mtsChanG.Checked = False
         mtsChanH.Checked = False
-        TabControl1.SelectedTab = TabControl1.TabPages.Item(3)
+        TabControl1.SelectedTab = TabControl1.TabPages.Item(TAB_CHAN_D)
     End Sub
 
     Private Sub mtsShowAll_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mtsShowAll.Click
-        TabControl1.SelectedTab = TabControl1.TabPages.Item(0)
+        TabControl1.SelectedTab = TabControl1.TabPages.Item(TAB_CHAN_A)
         ShowAllChannels()
     End Sub
 
     Private Sub mtsHideAll_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mtsHideAll.Click
-        TabControl1.SelectedTab = TabControl1.TabPages.Item(0)
+        TabControl1.SelectedTab = TabControl1.TabPages.Item(TAB_CHAN_A)
         HideInactiveChannels()
     End Sub
 
@@ -504,7 +504,7 @@ Partial Public Class frmMain
         Me.mtsColorANSI.Checked = True
         Me.mtsColorIEC.Checked = False
         Me.mtsColorJAPAN.Checked = False
-        TCColorCode = 0
+        TCColorCode = CC_ANSI
         PutSettings()
 
         For ch = 0 To 47
@@ -517,7 +517,7 @@ Partial Public Class frmMain
         Me.mtsColorIEC.Checked = True
         Me.mtsColorANSI.Checked = False
         Me.mtsColorJAPAN.Checked = False
-        TCColorCode = 1
+        TCColorCode = CC_IEC
         PutSettings()
 
         For ch = 0 To 47
@@ -530,7 +530,7 @@ Partial Public Class frmMain
         Me.mtsColorJAPAN.Checked = True
         Me.mtsColorANSI.Checked = False
         Me.mtsColorIEC.Checked = False
-        TCColorCode = 2
+        TCColorCode = CC_JAPAN
         PutSettings()
 
         For ch = 0 To 47
@@ -548,14 +548,14 @@ Partial Public Class frmMain
         End If
         ' Tags(2) holds the channel index and is shown one-based. Tags(1) is appended as the label
         ' text.
-        ch = (Val(ncLine(LineIndex).Tags(2)) + 1).ToString
+        ch = (Val(ncLine(LineIndex).Tags(CTAG_CH_IDX)) + 1).ToString
         If mtsTrackCursor.Checked Then
-            lblChannel.Text = ch + "-" + ncLine(LineIndex).Tags(1)
+            lblChannel.Text = ch + "-" + ncLine(LineIndex).Tags(CTAG_PA)
         End If
     End Sub
 
     Private Sub mtsChart_DropDownOpening(ByVal sender As Object, ByVal e As System.EventArgs) Handles mtsChart.DropDownOpening
-        If TabControl1.SelectedIndex = 4 Then
+        If TabControl1.SelectedIndex = TAB_CHART Then
             Me.mtsGoToChart.Enabled = False
             Me.mtsZoomIn.Enabled = True
             Me.mtsZoomOut.Enabled = True
@@ -589,8 +589,8 @@ Partial Public Class frmMain
         ' previous selection.
         cbomtsTrackCursor.Items.Clear()
         For i = 0 To ncChart.Series.Count - 1
-            ch = (Val(ncLine(i).Tags(2)) + 1).ToString
-            cbomtsTrackCursor.Items.Add(ch + "-" + ncLine(i).Tags(1))
+            ch = (Val(ncLine(i).Tags(CTAG_CH_IDX)) + 1).ToString
+            cbomtsTrackCursor.Items.Add(ch + "-" + ncLine(i).Tags(CTAG_PA))
             ActiveChart = True
         Next
 
@@ -604,7 +604,7 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub mtsGoToChart_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mtsGoToChart.Click
-        TabControl1.SelectedTab = TabControl1.TabPages.Item(4)
+        TabControl1.SelectedTab = TabControl1.TabPages.Item(TAB_CHART)
     End Sub
 
     Private Sub mtsZoomIn_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mtsZoomIn.Click, cmsZoomIn.Click
@@ -753,7 +753,7 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub mtsDataLog_DropDownOpening(ByVal sender As Object, ByVal e As System.EventArgs) Handles mtsDataLog.DropDownOpening
-        If TabControl1.SelectedIndex = 5 Then
+        If TabControl1.SelectedIndex = TAB_DLOG Then
             Me.mtsGoToDataLog.Enabled = False
             Me.mtsAutoScroll.Enabled = True
             Me.mtsAdjustColumns.Enabled = True
@@ -766,7 +766,7 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub mtsGoToDataLog_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mtsGoToDataLog.Click
-        TabControl1.SelectedTab = TabControl1.TabPages.Item(5)
+        TabControl1.SelectedTab = TabControl1.TabPages.Item(TAB_DLOG)
     End Sub
 
     Private Sub mtsAutoScroll_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mtsAutoScroll.Click

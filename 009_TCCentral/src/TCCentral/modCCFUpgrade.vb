@@ -26,7 +26,7 @@ Module modCCFUpgrade
             ' The input file is closed on both paths, so the caller's file number is always
             ' released.
             FileClose(FileNumIn)
-            Return 1
+            Return CCF_INVALID_FORMAT
         End Try
 
         BackFile = My.Settings.CCFileName
@@ -94,7 +94,7 @@ Module modCCFUpgrade
         FillDefaultDS(48, 95)
         SaveCCFile()
 
-        Return 0
+        Return CCF_NO_ERROR
 
     End Function
 
@@ -115,7 +115,7 @@ Module modCCFUpgrade
             FileClose(FileNumIn)
         Catch ex As Exception
             FileClose(FileNumIn)
-            Return 1
+            Return CCF_INVALID_FORMAT
         End Try
 
         BackFile = My.Settings.CCFileName
@@ -176,7 +176,7 @@ Module modCCFUpgrade
         FillDefaultDS(48, 95)
         SaveCCFile()
 
-        Return 0
+        Return CCF_NO_ERROR
 
     End Function
 
@@ -197,7 +197,7 @@ Module modCCFUpgrade
             FileClose(FileNumIn)
         Catch ex As Exception
             FileClose(FileNumIn)
-            Return 1
+            Return CCF_INVALID_FORMAT
         End Try
 
         BackFile = My.Settings.CCFileName
@@ -256,7 +256,7 @@ Module modCCFUpgrade
 
         SaveCCFile()
 
-        Return 0
+        Return CCF_NO_ERROR
 
     End Function
 

@@ -468,7 +468,7 @@ Module modRegistry
                     FileClose({ThisFileIdx})
                 Catch ex As Exception
                     FileClose({ThisFileIdx})
-                    Return 1
+                    Return CCF_INVALID_FORMAT
                 End Try
                 'Convert to the correct structure
                 For X As Int32 = 0 To MAX_ARRAYSIZE - 1
@@ -524,7 +524,7 @@ Module modRegistry
             TD(i).Offset.AmbValue = 0D
             TD(i).Offset.Units = "°F"
             TD(i).dto = 60
-            TD(i).UnitConvert = 0
+            TD(i).UnitConvert = frmMain.UCV_NONE
             TD(i).cboSourceIdx = 0
             TD(i).SigSource = "V0 (0-1V)"
             TD(i).cboUnitIndex = 0

@@ -40,9 +40,9 @@ Public Class dlgStartLog
         ' Set whether to terminate the log or primeout with a shif register stack memory (continuous plot)
         If btnStop.Checked Then
             ' 0 stops after the chosen number of points, and 1 keeps scrolling.
-            LogTermination = 0
+            LogTermination = LOG_TERM_END
         Else
-            LogTermination = 1
+            LogTermination = LOG_TERM_RT
         End If
 
         AutoSave.Enabled = chkAutoSave.Checked
