@@ -78,7 +78,7 @@ Class ExportFile
                 MwtcdSerial.ChangeBaudRate(_port, MwtcdSerial.DownloadBaudRate)
 
                 '' Send the initiate serial download characters
-                _port.Write(New Byte() {6}, 0, 1)
+                _port.Write(New Byte() {MwtcdSerial.ACK}, 0, 1)
 
                 Dim dataPacket() As Byte
                 Dim i As Integer
@@ -92,7 +92,7 @@ Class ExportFile
                     Else
                         If (dataPacket(0) = 21) Then
                             Exit While
-                        ElseIf (dataPacket(0) <> 2) Then
+                        ElseIf (dataPacket(0) <> MwtcdSerial.STX) Then
                             Throw New IO.IOException("Invalid packet starting " _
                                 & "character: " & dataPacket(0))
                         Else
@@ -122,18 +122,18 @@ Class ExportFile
                         validCommand = IIf(checksum = 255, True, False)
                         If (validCommand) Then
                             '' correct checksum so send that data was correct
-                            _port.Write(New Byte() {6}, 0, 1)
+                            _port.Write(New Byte() {MwtcdSerial.ACK}, 0, 1)
                         Else
                             '' incorrect so ask for the data again
                             If (tryCount <= 3) Then
-                                _port.Write(New Byte() {21}, 0, 1)
+                                _port.Write(New Byte() {MwtcdSerial.NAK}, 0, 1)
 
                                 '' read the data again
                                 If (MwtcdSerial.ReadBytesHelper(_port, dataPacket, 0, 36) = False) Then
                                     Throw New System.IO.IOException("Failed to read packet.")
                                 End If
                             Else
-                                _port.Write(New Byte() {24}, 0, 1)
+                                _port.Write(New Byte() {MwtcdSerial.CAN}, 0, 1)
                                 If (MwtcdSerial.ReadBytesHelper(_port, dataPacket, 0, 1) = False) Then
                                     Throw New System.IO.IOException("Failed to abort transfer.")
                                 Else

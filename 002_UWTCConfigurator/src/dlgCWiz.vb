@@ -2694,13 +2694,13 @@ Public Class dlgCWiz
     ''' </summary>
     Private Sub cboSigSource_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboSigSource.SelectedIndexChanged
         Select Case cboSigSource.SelectedIndex
-            Case 0
+            Case PCV_V0
                 Connector.Input = PCS_V0
-            Case 1
+            Case PCV_V1
                 Connector.Input = PCS_V1
-            Case 2
+            Case PCV_V2
                 Connector.Input = PCS_V2
-            Case 3
+            Case PCV_MA
                 Connector.Input = PCS_MA
         End Select
     End Sub

@@ -91,7 +91,7 @@ Partial Class FileHeader
             MwtcdSerial.ChangeBaudRate(port, MwtcdSerial.DownloadBaudRate)
 
             '' Send the start of transmission control code
-            port.Write(New Byte() {6}, 0, 1)
+            port.Write(New Byte() {MwtcdSerial.ACK}, 0, 1)
 
             '' Get the entire response
             Dim response(35) As Byte
@@ -116,13 +116,13 @@ Partial Class FileHeader
                     validCommand = True
                 Else
                     validCommand = False
-                    If (tryCount < 3) Then port.Write(New Byte() {21}, 0, 1)
+                    If (tryCount < 3) Then port.Write(New Byte() {MwtcdSerial.NAK}, 0, 1)
                 End If
             End While
 
             If (validCommand) Then
                 '' Acknowledge correct data receipt
-                port.Write(New Byte() {6}, 0, 1)
+                port.Write(New Byte() {MwtcdSerial.ACK}, 0, 1)
                 Dim dataBuffer(0) As Byte
                 If (MwtcdSerial.ReadBytesHelper(port, dataBuffer, 0, 1) = False) Then
                     Throw New System.IO.IOException("No end of transmission byte.")
