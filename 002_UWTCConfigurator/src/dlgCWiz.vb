@@ -2675,7 +2675,7 @@ Public Class dlgCWiz
     End Sub
 
     Private Sub updnRFChannelT_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles updnRFChannelT.ValueChanged
-        Connector.RfXscChannel = CType(Hex(Val(updnRFChannelT.Value)), String)
+        Connector.RfXscChannel = Hex(Val(updnRFChannelT.Value))
     End Sub
 
     Private Sub updnRFPanIdT_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles updnRFPanIdT.ValueChanged
