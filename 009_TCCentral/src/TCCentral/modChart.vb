@@ -420,7 +420,7 @@ Module modChart
             ChartLeftTitleEmOs = CSng(.TextStyle.FontStyle.EmSize.Value * 7 / 10)
             ' Worked example for EmSize 10 and a longest label "1000" (4 characters): 10*0.7 = 7,
             ' then 7*4*-1-1 = -29. A negative value moves the title further left.
-            ChartLeftTitleEmOs = CSng(ChartLeftTitleEmOs * maxlen * -1 - 1)
+            ChartLeftTitleEmOs = ChartLeftTitleEmOs * maxlen * -1 - 1
             FixAxisTitles()
 
         End With
@@ -466,7 +466,7 @@ Module modChart
             ChartRightTitleEmOs = CSng(.TextStyle.FontStyle.EmSize.Value * 7 / 10)
             ' This mirrors the left side with the sign positive. For EmSize 10 and 4 characters
             ' the result is +29, moving the title right.
-            ChartRightTitleEmOs = CSng(ChartRightTitleEmOs * maxlen * 1 + 1)
+            ChartRightTitleEmOs = ChartRightTitleEmOs * maxlen * 1 + 1
 
             FixAxisTitles()
 
@@ -705,7 +705,7 @@ Module modChart
                 ncLine(jj).AddDataPoint(DataPoint)
                 ' ProcColor holds an ARGB integer, and it is reapplied on every point so colour
                 ' changes take effect on the next reading.
-                ncLine(jj).BorderStyle.Color = Color.FromArgb(CInt(ChartDS(i).ProcColor))
+                ncLine(jj).BorderStyle.Color = Color.FromArgb(ChartDS(i).ProcColor)
                 jj = jj + 1
                 If ChartDS(i).Ambient Then
                     If Device IsNot Nothing Then
@@ -718,7 +718,7 @@ Module modChart
                     End If
 
                     ncLine(jj).AddDataPoint(DataPoint)
-                    ncLine(jj).BorderStyle.Color = Color.FromArgb(CInt(ChartDS(i).AmbColor))
+                    ncLine(jj).BorderStyle.Color = Color.FromArgb(ChartDS(i).AmbColor)
                     jj = jj + 1
                 End If
             End If
