@@ -87,7 +87,7 @@ Public Class ReceiverTests
         f.sp_DataReceived(f.sp, Nothing)
     End Sub
 
-    'Job 1: Auto Connect probes the saved port and names the receiver from its enq reply;
+    'Auto Connect probes the saved port and names the receiver from its enq reply;
     'Manual Connect to another port identifies an 868 MHz receiver by its modem and ID.
     <Fact>
     Public Sub AutoAndManualConnectIdentifyTheReceiver()
@@ -116,7 +116,7 @@ Public Class ReceiverTests
                      End Sub)
     End Sub
 
-    'Job 1, failing: a port where nothing answers, and a receiver that does not answer OK to ATAP1.
+    'Connect, failing: a port where nothing answers, and a receiver that does not answer OK to ATAP1.
     <Fact>
     Public Sub ConnectFailsWithoutAReceiverOrOnANotOkReply()
         UiRunner.Run(Sub()
@@ -139,7 +139,7 @@ Public Class ReceiverTests
                      End Sub)
     End Sub
 
-    'Job 2: frames from the receiver reach the tiles of their addresses with the channel's offset,
+    'Frames from the receiver reach the tiles of their addresses with the channel's offset,
     'signal and battery; a high alarm on a master channel blinks and turns the receiver's remote alarm
     'on; an IR gun's channel asks for its units (°C here) and shows the reading in °F.
     <Fact>
@@ -227,7 +227,7 @@ Public Class ReceiverTests
                      End Sub)
     End Sub
 
-    'Job 3: Find End Devices lists the transmitters the receive path heard, known address or not.
+    'Find End Devices lists the transmitters the receive path heard, known address or not.
     <Fact>
     Public Sub FindEndDevicesListsTheTransmittersHeard()
         UiRunner.Run(Sub()
@@ -249,7 +249,7 @@ Public Class ReceiverTests
                      End Sub)
     End Sub
 
-    'Job 4: the debug packet timer feeds its frame for channel 1 through the receive path.
+    'The debug packet timer feeds its frame for channel 1 through the receive path.
     <Fact>
     Public Sub DebugPacketTickShowsOnChannelOne()
         UiRunner.Run(Sub()
@@ -266,7 +266,7 @@ Public Class ReceiverTests
                      End Sub)
     End Sub
 
-    'Job 5: the receiver's port going away marks it lost; coming back connects it again.
+    'The receiver's port going away marks it lost; coming back connects it again.
     <Fact>
     Public Sub PortRemovalAndArrivalLoseAndFindTheReceiver()
         UiRunner.Run(Sub()
