@@ -238,7 +238,7 @@ namespace Nevron.Editors.Tests
 			{
 				NListBox types = Field<NListBox>(form, "AvailableTypesListBox");
 				for (int i = 0; i < types.Items.Count; i++)
-					if ((Type)((NListBoxItem)types.Items[i]).Tag == type)
+					if ((Type)types.Items[i].Tag == type)
 						types.SelectedIndex = i;
 				Dialogs.Click(form, "OKButton");
 			};
@@ -298,7 +298,7 @@ namespace Nevron.Editors.Tests
 				style.InteractivityAttributes.Add(new NUrlLinkAttribute());
 				editor.Style = style;
 				NListBox list = Field<NListBox>(editor, "InteractivityAttributesListBox");
-				Assert.Equal("Tooltip", ((NListBoxItem)list.Items[0]).Text);
+				Assert.Equal("Tooltip", list.Items[0].Text);
 				Assert.False(Field<NCommand>(editor, "m_UpCommand").Enabled);
 
 				list.SelectedIndex = 1;
@@ -307,7 +307,7 @@ namespace Nevron.Editors.Tests
 				Assert.IsType<NUrlLinkAttribute>(moved[0]);
 				Assert.Equal("a", ((NTooltipAttribute)moved[1]).Text);
 				Assert.NotSame(tooltip, moved[1]);
-				Assert.Equal("Url link", ((NListBoxItem)list.Items[0]).Text);
+				Assert.Equal("Url link", list.Items[0].Text);
 				Assert.Equal(0, list.SelectedIndex);
 
 				Field<NCommand>(editor, "m_RemoveCommand").PerformClick();

@@ -16,8 +16,8 @@ namespace Nevron.Editors.Tests
 			m_Dialogs.On<NLengthEditor>(editor =>
 			{
 				NLengthEditorUC control = Dialogs.Field<NLengthEditorUC>(editor, "m_LengthEditorUC");
-				Assert.Equal(4m, ((NumericUpDown)control.LengthValueNumericUpDown).Value);
-				((NumericUpDown)control.LengthValueNumericUpDown).Value = 12.5m;
+				Assert.Equal(4m, control.LengthValueNumericUpDown.Value);
+				control.LengthValueNumericUpDown.Value = 12.5m;
 				Dialogs.Click(editor, "m_OKButton");
 			});
 			NLength result = (NLength)new NLengthTypeEditor().EditValue(null, null, new NLength(4, NGraphicsUnit.Point));

@@ -246,7 +246,7 @@ namespace Nevron.Editors
 
 		private void NMaterialStyleEditor_Load(object sender, System.EventArgs e)
 		{
-			NUIManager.ApplyPalette((Control)this);
+			NUIManager.ApplyPalette(this);
 			// Escape triggers Cancel, which closes with the default DialogResult rather than OK.
 			this.CancelButton = this.CloseButton;		
 		}

@@ -175,9 +175,9 @@ namespace Nevron.Editors
 				// The (int) cast drops any fraction of the control value, so 12.7 is stored as
 				// 12.0. Y and intensity are truncated the same way, while the angle keeps its
 				// fraction.
-				point.X         = (float)(int)this.PointXNumericUpDown.Value; 
-				point.Y         = (float)(int)this.PointYNumericUpDown.Value; 
-				point.Intensity = (float)(int)this.IntensityNumericUpDown.Value; 
+				point.X         = (int)this.PointXNumericUpDown.Value; 
+				point.Y         = (int)this.PointYNumericUpDown.Value; 
+				point.Intensity = (int)this.IntensityNumericUpDown.Value; 
 			} 
 			else  // from struct
 			{				
@@ -303,7 +303,7 @@ namespace Nevron.Editors
 			// ActivePoint must be non-null here, but the control is disabled when there is no
 			// active point.
 			if( !this.m_bUpdating )
-				this.nAGEditorUC.ActivePoint.Intensity = (float)(int)this.IntensityNumericUpDown.Value;
+				this.nAGEditorUC.ActivePoint.Intensity = (int)this.IntensityNumericUpDown.Value;
 			this.UpdatePreview();
 		}
 		/// <summary>

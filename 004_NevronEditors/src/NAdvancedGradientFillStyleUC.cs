@@ -57,7 +57,7 @@ namespace Nevron.Editors
 		public override void SaveRegistryInformation()
 		{
 			// Save the user defined advanced gradients
-			((NAdvancedGradientSelector)m_ImageSelector).SaveCustomGradients();
+			m_ImageSelector.SaveCustomGradients();
 
 			// Call on the base class
 			base.SaveRegistryInformation();
@@ -264,7 +264,7 @@ namespace Nevron.Editors
 		private void OnAGAliasLabelChanged(object sender, EventArgs e)
 		{
 			// Get the selected panel		
-			NAdvancedGradientImageItem selectedPanel = (NAdvancedGradientImageItem)((NAdvancedGradientSelector)m_ImageSelector).SelectedPanel;
+			NAdvancedGradientImageItem selectedPanel = (NAdvancedGradientImageItem)m_ImageSelector.SelectedPanel;
 
 			if (selectedPanel != null)
 				selectedPanel.Alias = m_AGAliasLabel.Text;
@@ -284,13 +284,13 @@ namespace Nevron.Editors
 			// Delete
 			if (e.Command == m_Command_Delete)
 			{
-				int selectedPanelIndex = ((NAdvancedGradientSelector)m_ImageSelector).SelectedPanelIndex;
+				int selectedPanelIndex = m_ImageSelector.SelectedPanelIndex;
 
 				// -1 means no panel is selected.
 				if (selectedPanelIndex != -1)
 				{
-					((NAdvancedGradientSelector)m_ImageSelector).DeletePanel(selectedPanelIndex);
-					((NAdvancedGradientSelector)m_ImageSelector).CustomAdvancedGradients.RemoveAt(selectedPanelIndex);
+					m_ImageSelector.DeletePanel(selectedPanelIndex);
+					m_ImageSelector.CustomAdvancedGradients.RemoveAt(selectedPanelIndex);
 				}
 			}
 			// New
@@ -299,16 +299,16 @@ namespace Nevron.Editors
 				// a predefined scheme is selected: add a copy of the selected gradient to the custom ones
 				if (m_PredefinedAGComboBox.SelectedIndex != 0)
 				{
-					NAdvancedGradientImageItem selectedPanel =  (NAdvancedGradientImageItem)((NAdvancedGradientSelector)m_ImageSelector).SelectedPanel;
+					NAdvancedGradientImageItem selectedPanel =  (NAdvancedGradientImageItem)m_ImageSelector.SelectedPanel;
 
 					if (selectedPanel != null)
 					{
 						// While a predefined scheme is shown, the copy goes only into the custom
 						// list and not into the visible panels. It appears once the custom list is
 						// loaded again.
-						NAdvancedGradientImageItem custom = new NAdvancedGradientImageItem((NAdvancedGradientSelector)m_ImageSelector,4,(NAdvancedGradientFillStyle)selectedPanel.AdvancedGradientDescription);
+						NAdvancedGradientImageItem custom = new NAdvancedGradientImageItem(m_ImageSelector,4,selectedPanel.AdvancedGradientDescription);
 						custom.StoreInGallery = true;
-						((NAdvancedGradientSelector)m_ImageSelector).CustomAdvancedGradients.Add(custom);
+						m_ImageSelector.CustomAdvancedGradients.Add(custom);
 					}
 				}
 				// add a new default gradient to the custom ones and select it
@@ -316,15 +316,15 @@ namespace Nevron.Editors
 				{
 					// The new panel must be in Panels and arranged before its index is selected,
 					// because the index given is Panels.Count - 1.
-					NAdvancedGradientImageItem selectedPanel = new NAdvancedGradientImageItem((NAdvancedGradientSelector)m_ImageSelector,4,new NAdvancedGradientFillStyle());
+					NAdvancedGradientImageItem selectedPanel = new NAdvancedGradientImageItem(m_ImageSelector,4,new NAdvancedGradientFillStyle());
 					selectedPanel.StoreInGallery = true;
-					((NAdvancedGradientSelector)m_ImageSelector).CustomAdvancedGradients.Add(selectedPanel);
-					((NAdvancedGradientSelector)m_ImageSelector).Panels.Add(selectedPanel);
-					((NAdvancedGradientSelector)m_ImageSelector).RearrangePanels();
-					((NAdvancedGradientSelector)m_ImageSelector).SelectedPanelIndex = ((NAdvancedGradientSelector)m_ImageSelector).Panels.Count - 1;
+					m_ImageSelector.CustomAdvancedGradients.Add(selectedPanel);
+					m_ImageSelector.Panels.Add(selectedPanel);
+					m_ImageSelector.RearrangePanels();
+					m_ImageSelector.SelectedPanelIndex = m_ImageSelector.Panels.Count - 1;
 					// Refreshes the alias box and raises the style change for the new selection.
 					OnChangeAdvancedGradient(null,null);
-					((NAdvancedGradientSelector)m_ImageSelector).SmartInvalidate();
+					m_ImageSelector.SmartInvalidate();
 				}
 			}
 
@@ -335,7 +335,7 @@ namespace Nevron.Editors
 				NAdvancedGradientEditor dlge = new NAdvancedGradientEditor();
 
 				// Get the selected panel
-				NAdvancedGradientImageItem selectedPanel =  (NAdvancedGradientImageItem)((NAdvancedGradientSelector)m_ImageSelector).SelectedPanel;
+				NAdvancedGradientImageItem selectedPanel =  (NAdvancedGradientImageItem)m_ImageSelector.SelectedPanel;
 				// The dialog works on a clone, so the panel keeps its gradient unless the dialog
 				// ends with OK.
 				dlge.AdvancedGradientDescription = (NAdvancedGradientFillStyle)selectedPanel.AdvancedGradientDescription.Clone();
@@ -355,7 +355,7 @@ namespace Nevron.Editors
 					m_AGAliasLabel.Text = dlge.Alias;
 					// Update the panels
 					OnChangeAdvancedGradient(null, null);
-					((NAdvancedGradientSelector)m_ImageSelector).SmartInvalidate();
+					m_ImageSelector.SmartInvalidate();
 				}
 			}
 
@@ -371,7 +371,7 @@ namespace Nevron.Editors
 		private void UpdateCommandsState()
 		{
 			// This boolean holds whether a selected panel exists
-			bool selectedState = (((NAdvancedGradientSelector)m_ImageSelector).SelectedPanel != null);
+			bool selectedState = (m_ImageSelector.SelectedPanel != null);
 
 			// Enable or disable the edit button, depends on the selected index
 			m_Command_Edit.Enabled = selectedState && m_PredefinedAGComboBox.SelectedIndex == 0;
@@ -404,7 +404,7 @@ namespace Nevron.Editors
 		private void OnChangeAdvancedGradient(object sender, EventArgs e)
 		{
 			// Get the selected panel
-			NAdvancedGradientImageItem selectedPanel = (NAdvancedGradientImageItem)((NAdvancedGradientSelector)m_ImageSelector).SelectedPanel;
+			NAdvancedGradientImageItem selectedPanel = (NAdvancedGradientImageItem)m_ImageSelector.SelectedPanel;
 
 			if(selectedPanel != null)
 			{
@@ -428,7 +428,7 @@ namespace Nevron.Editors
 		{
 			// The old selection position is read before the reload, so the same slot can be
 			// selected again in the newly loaded set.
-			int index =  ((NAdvancedGradientSelector)m_ImageSelector).SelectedPanelIndex;
+			int index =  m_ImageSelector.SelectedPanelIndex;
 
 			int selectedIndex = m_PredefinedAGComboBox.SelectedIndex;
 					
@@ -437,26 +437,26 @@ namespace Nevron.Editors
 			// must keep the enum's order.
 			if (selectedIndex == 0)
 			{
-				((NAdvancedGradientSelector)m_ImageSelector).LoadGradientsInSelector(true, (AdvancedGradientScheme)0);
+				m_ImageSelector.LoadGradientsInSelector(true, (AdvancedGradientScheme)0);
 				m_Command_New.Properties.TooltipText = "New";
 			}					
 			else
 			{
-				((NAdvancedGradientSelector)m_ImageSelector).LoadGradientsInSelector(false, (AdvancedGradientScheme)(selectedIndex - 1));
+				m_ImageSelector.LoadGradientsInSelector(false, (AdvancedGradientScheme)(selectedIndex - 1));
 				m_Command_New.Properties.TooltipText = "Add to Custom";
 			}
 					
 			// the current scheme has fewer gradients than the previous one
-			if (index >=((NAdvancedGradientSelector)m_ImageSelector).Panels.Count)
-				index = ((NAdvancedGradientSelector)m_ImageSelector).Panels.Count - 1;
+			if (index >=m_ImageSelector.Panels.Count)
+				index = m_ImageSelector.Panels.Count - 1;
 
 			// select the last one, that's it
 			if (index >= 0)
-				((NAdvancedGradientSelector)m_ImageSelector).SelectedPanelIndex = index;
+				m_ImageSelector.SelectedPanelIndex = index;
 
 			UpdateCommandsState();
 
-			((NAdvancedGradientSelector)m_ImageSelector).Invalidate(); 
+			m_ImageSelector.Invalidate(); 
 			// Called after the reload so the alias box and the style change notification follow
 			// the new selection.
 			OnChangeAdvancedGradient(null,null);

@@ -208,15 +208,15 @@ namespace Nevron.Editors
 
 			if (this.m_nButtonImageType != default(ButtonImageType))
 			{
-				rect	= new Rectangle(	(int)client.Left + m_nBorderDistance, 
-					(int)client.Top + m_nBorderDistance, 
+				rect	= new Rectangle(	client.Left + m_nBorderDistance, 
+					client.Top + m_nBorderDistance, 
 					client.Width  - m_nBorderDistance - m_nArrowWidth - 1, 
 					client.Height - m_nBorderDistance * 2 - 1);
 			}
 			else
 			{
-				rect	= new Rectangle(	(int)client.Left + m_nBorderDistance, 
-					(int)client.Top + m_nBorderDistance, 
+				rect	= new Rectangle(	client.Left + m_nBorderDistance, 
+					client.Top + m_nBorderDistance, 
 					client.Width - m_nBorderDistance * 2 - 1, 
 					client.Height - m_nBorderDistance * 2 - 1);
 			}

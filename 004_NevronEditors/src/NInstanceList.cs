@@ -47,9 +47,9 @@ namespace Nevron.Editors
 
             // Selects the first item only when something was added; an empty list is left with no
             // selection.
-            if (((System.Windows.Forms.ListBox.ObjectCollection)listBox.Items).Count > 0)
+            if (listBox.Items.Count > 0)
             {
-                ((System.Windows.Forms.ListControl)listBox).SelectedIndex = 0;
+                listBox.SelectedIndex = 0;
             }
         }
 		public void Add(NTypeNamePair info)

@@ -42,7 +42,7 @@ namespace Nevron.Editors
 			m_TypeComboBox.Items.Add(new NListBoxItem("Linear blur"));
 			m_TypeComboBox.Items.Add(new NListBoxItem("Radial blur"));
 			m_TypeComboBox.Items.Add(new NListBoxItem("Gaussian blur"));
-			((System.Windows.Forms.NumericUpDown)m_FadeLengthEditorUC.LengthValueNumericUpDown).Minimum = new decimal(0);
+			m_FadeLengthEditorUC.LengthValueNumericUpDown.Minimum = new decimal(0);
 
 			this.Style = new NShadowStyle();
 		}
@@ -57,7 +57,7 @@ namespace Nevron.Editors
 				return new NShadowStyle((ShadowType)m_TypeComboBox.SelectedIndex, 
 					                    m_ColorButton.Color,
 										m_OffsetPointEditorUC.Point,
-										(float)((System.Windows.Forms.NumericUpDown)m_ScalePercentNumericUpDown).Value / 100f,
+										(float)m_ScalePercentNumericUpDown.Value / 100f,
 										m_FadeLengthEditorUC.Length);
 			}
 			set 

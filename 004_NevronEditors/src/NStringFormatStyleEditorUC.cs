@@ -76,7 +76,7 @@ namespace Nevron.Editors
 				}
 				else
 				{
-                    lStyle = (NStringFormatStyle)((NStringFormatStyle)value);
+                    lStyle = (NStringFormatStyle)value;
 				}
 
 				m_HorzAlignCombo.SelectedIndex       = (int)lStyle.HorzAlign;

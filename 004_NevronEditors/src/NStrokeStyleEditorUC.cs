@@ -84,7 +84,7 @@ namespace Nevron.Editors
 						Pen myTestPen = style.CreatePen(m_LengthConverter);
 						if(myTestPen != null)
 						    myTestPen.Dispose();
-						m_LastValidStyle = (NStrokeStyle)style;
+						m_LastValidStyle = style;
 					}
 					catch
 					{
