@@ -690,8 +690,8 @@ namespace Nevron.Grid
 
 			// Do the internal structures
 			MergedCells = new MergeCellCollection ();
-			ColumnDimensions = new IndexedSizeTable((float)DefaultColWidth, DefaultAutoSizeColumns);
-			RowDimensions = new IndexedSizeTable((float)DefaultRowHeight, DefaultAutoSizeRows);
+			ColumnDimensions = new IndexedSizeTable(DefaultColWidth, DefaultAutoSizeColumns);
+			RowDimensions = new IndexedSizeTable(DefaultRowHeight, DefaultAutoSizeRows);
 
             // Grid lines options
 			ScaleGridLinesEnabled = false;

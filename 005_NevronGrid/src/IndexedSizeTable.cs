@@ -98,7 +98,7 @@ namespace Nevron.Grid
 			int nIndex = m_IndexValues.IndexOfKey(index);
 
 			if(nIndex == -1)
-				return (float)m_DefaultValue * m_fScale;
+				return m_DefaultValue * m_fScale;
 			else
 				return (float)m_IndexValues.GetByIndex(nIndex) * m_fScale;
 		}
