@@ -89,15 +89,15 @@ namespace Nevron.UI.WinForm.Controls
 			// The button shows the color fully opaque, and the alpha is edited on its own. For
 			// example, a stored (128, 0, 0, 0) shows as opaque black with 128 in the alpha box.
 			shadowColorButton.Color = Color.FromArgb(255, m_Properties.m_clrShadow);
-			shadowAlphaUpDown.Value = (decimal)m_Properties.m_clrShadow.A;
+			shadowAlphaUpDown.Value = m_Properties.m_clrShadow.A;
 
-			animationLengthUpDown.Value = (decimal)m_Properties.m_nAnimationLength;
+			animationLengthUpDown.Value = m_Properties.m_nAnimationLength;
 
 			AnimationTypeCombo.SelectedIndex = (int)m_Properties.m_eAnimation;
 
-			shadowOffsetUpDown.Value = (decimal)m_Properties.m_nShadowOffset;
+			shadowOffsetUpDown.Value = m_Properties.m_nShadowOffset;
 
-			dropDownDelayUpDown.Value = (decimal)m_Properties.m_nDropDownDelay;
+			dropDownDelayUpDown.Value = m_Properties.m_nDropDownDelay;
 
 			shadowOffsetUpDown.Enabled = shadowColorButton.Enabled = shadowAlphaUpDown.Enabled = m_Properties.m_bShowShadow;
 

@@ -298,7 +298,7 @@ namespace Nevron.UI.WinForm.Controls
 		[Category("Nevron.Band")]
 		[Description("Gets or sets the description for a NBand object. The description will appear " +
 			"as a tooltip as the user moves the mouse over the caption of the band.")]
-		[DefaultValue((string)null)]
+		[DefaultValue(null)]
 		public string Description
 		{
 			get

@@ -77,7 +77,7 @@ namespace Nevron.UI.WinForm.Controls
 			// The button's own Image wins over the image list; an out of range index yields null
 			// instead of throwing.
 			if(m_Parent.Image != null)
-				return (Image)m_Parent.Image;
+				return m_Parent.Image;
 
 			ImageList imageList = m_Parent.ImageList;
 			

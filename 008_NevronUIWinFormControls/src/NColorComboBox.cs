@@ -51,7 +51,7 @@ namespace Nevron.UI.WinForm.Controls
 			{
 				Color color = Color.FromKnownColor(knownColor);
 
-				NListBoxItem item = new NListBoxItem((object)color);
+				NListBoxItem item = new NListBoxItem(color);
 
 				item.Text = color.Name;
 
@@ -73,7 +73,7 @@ namespace Nevron.UI.WinForm.Controls
 				if(!color.IsSystemColor)
 					continue;
 
-				NListBoxItem item = new NListBoxItem((object)color);
+				NListBoxItem item = new NListBoxItem(color);
 
 				item.Text = color.Name;
 
@@ -93,7 +93,7 @@ namespace Nevron.UI.WinForm.Controls
 				if(color.IsSystemColor)
 					continue;
 
-				NListBoxItem item = new NListBoxItem((object)color);
+				NListBoxItem item = new NListBoxItem(color);
 
 				item.Text = color.Name;
 

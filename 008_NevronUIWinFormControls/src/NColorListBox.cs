@@ -123,7 +123,7 @@ namespace Nevron.UI.WinForm.Controls
 				// select the first item with the same color
 				for(int i = 0; i < this.Items.Count; i ++)
 				{
-					NListBoxItem item = this.Items[i] as NListBoxItem;
+					NListBoxItem item = this.Items[i];
 					if(item.m_Tag is Color)
 					{
 						Color itemColor = (Color)item.m_Tag;

@@ -818,7 +818,7 @@ namespace Nevron.UI.WinForm.Controls
 		/// <summary>
 		/// Gets or sets the ImageList for the NComboBox object.
 		/// </summary>
-		[Category("Nevron.ComboBox"), Description("Gets or sets the ImageList for the NComboBox object."), DefaultValue((string)null)]
+		[Category("Nevron.ComboBox"), Description("Gets or sets the ImageList for the NComboBox object."), DefaultValue(null)]
 		[TypeConverter(typeof(ReferenceConverter))]
 		public ImageList ImageList
 		{
@@ -1628,7 +1628,7 @@ namespace Nevron.UI.WinForm.Controls
 		/// </summary>
 		[NRunTimeBrowsable(true)]
 		[Category("Nevron.ComboBox")]
-		[DefaultValue((bool)false)]
+		[DefaultValue(false)]
 		[Description("Gets or sets a value whether the control will have an edit portion.")]
 
 		public bool Editable
@@ -1673,7 +1673,7 @@ namespace Nevron.UI.WinForm.Controls
 		/// </summary>
 		[NRunTimeBrowsable(true)]
 		[Category("Nevron.ComboBox")]
-		[DefaultValue((bool)false)]
+		[DefaultValue(false)]
 		[Description("Gets or sets a value whether a border around the NComboBox will be drawn in default state or only when hovered or pressed.")]
 		public bool InteractiveBorder
 		{
@@ -1737,7 +1737,7 @@ namespace Nevron.UI.WinForm.Controls
 		/// </summary>
 		[NRunTimeBrowsable(true)]
 		[Category("Nevron.ComboBox")]
-		[DefaultValue((string)"")]
+		[DefaultValue("")]
 		[Description("Gets or sets the text in the editable portion of the control.")]
 		public override string Text
 		{
@@ -1816,7 +1816,7 @@ namespace Nevron.UI.WinForm.Controls
 		/// <summary>
 		/// Gets or sets the preffered width of the drop-down part. By default it is the width of the ComboBox.
 		/// </summary>
-		[DefaultValue((int)0)]
+		[DefaultValue(0)]
 		[Category("Nevron.ComboBox")]
 		[Description("Gets or sets the preffered width of the drop-down part. By default it is the width of the ComboBox.")]
 
@@ -1898,7 +1898,7 @@ namespace Nevron.UI.WinForm.Controls
 		/// If this flag is false the text change will be only accepted when the user hits
 		/// the <c>Return</c> key.
 		/// </summary>
-		[DefaultValue((bool)false)]
+		[DefaultValue(false)]
 		[Description("Gets or sets a value indicating how a text change will be treated. If this flag is false the text change will be only accepted when the user hits the \"Return\" key.")]
 		public bool AcceptTextChangeOnReturnOnly
 		{

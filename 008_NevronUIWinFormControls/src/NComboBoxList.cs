@@ -76,7 +76,7 @@ namespace Nevron.UI.WinForm.Controls
 			// if the check box itself has been clicked, return
 			if(this.CheckBoxes)
 			{
-				NListBoxItem item = (NListBoxItem)this.Items[itemIndex]; 
+				NListBoxItem item = this.Items[itemIndex]; 
 				// A click on an item's check box only toggles it and keeps the list open.
 				if(this.GetCheckRect(item).Contains(pt))
 					return; 

@@ -56,7 +56,7 @@ namespace Nevron.UI.WinForm.Controls
 		protected internal virtual void DrawText (Graphics g)
 		{
 			NComboBox cmb = ((NComboBoxList)m_Parent).m_Parent;
-			Rectangle r = (Rectangle)cmb.GetItemRect();
+			Rectangle r = cmb.GetItemRect();
 			if (cmb.m_SelectedItem == null)
 			{
 				if (!cmb.ContainsFocus)

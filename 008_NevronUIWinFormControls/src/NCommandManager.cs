@@ -58,7 +58,7 @@ namespace Nevron.UI.WinForm.Controls
 			int count = m_arrContexts.Count;
 			for( int i = 0; i < count; i++ )
 			{
-				obj = m_arrContexts[i] as NCommandContext;
+				obj = m_arrContexts[i];
 				if ( obj.m_nRangeID != rangeID )
 					continue;
 				// Adds the context when it passes the browsable check or when non-browsable ones
@@ -76,7 +76,7 @@ namespace Nevron.UI.WinForm.Controls
 			int count = m_arrContexts.Count;
 			for( int i = 0; i < count; i++ )
 			{
-				obj = m_arrContexts[i] as NCommandContext;
+				obj = m_arrContexts[i];
 				if ( !obj.m_fEditorBrowsable )
 					continue;
 				// A range id of -1 stands for no range, so such contexts need only their own

@@ -302,10 +302,10 @@ namespace Nevron.UI.WinForm.Controls
 				this.ParentBar.ClearActiveCommands();
 			else
 			{
-				NCommand dropped = (NCommand)this.m_Commands[CommandState.DroppedDown];
+				NCommand dropped = this.m_Commands[CommandState.DroppedDown];
 				if(dropped != null)
 					this.ClearDropped(dropped);
-				NCommand hovered = (NCommand)this.m_Commands[CommandState.Hovered];
+				NCommand hovered = this.m_Commands[CommandState.Hovered];
 				if(hovered != null)
 					this.ClearHovered(hovered);
 			}

@@ -86,7 +86,7 @@ namespace Nevron.UI.WinForm.Controls
 		/// </summary>
 		public void Copy(NControlBorder border)
 		{
-			NUISystem.CopyFields(border, (object)this);
+			NUISystem.CopyFields(border, this);
 
 			// Update
 			Update();

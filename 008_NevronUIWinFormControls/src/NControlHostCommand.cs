@@ -228,13 +228,13 @@ namespace Nevron.UI.WinForm.Controls
 		protected internal virtual void OnDesigningMouseDown(Point pt)
 		{
 			MouseEventArgs args = new MouseEventArgs(MouseButtons.Left, 1,
-				(int)pt.X, (int)pt.Y,0);
+				pt.X, pt.Y,0);
 			m_Parent.m_DesignHandler.OnMouseDown(args);
 		}
 		protected internal virtual void OnDesigningMouseMove(Point pt)
 		{
 			MouseEventArgs args = new MouseEventArgs(MouseButtons.Left, 1,
-				(int)pt.X, (int)pt.Y,0);
+				pt.X, pt.Y,0);
 			m_Parent.m_DesignHandler.OnMouseMove(args);
 		}
 		/// <summary>
@@ -445,7 +445,7 @@ namespace Nevron.UI.WinForm.Controls
 			// command.
 			if (m_Control.Parent != m_Parent)
 			{
-				m_Control.Parent = (Control)m_Parent;
+				m_Control.Parent = m_Parent;
 			}
 
 			int x;
@@ -454,14 +454,14 @@ namespace Nevron.UI.WinForm.Controls
 			{
 				// Inside a menu the control is right-aligned within the command bounds. For
 				// example, x 10, bounds width 150 and control width 120 give x = 40.
-				x = (int)(pt.X + m_State.m_Bounds.Width - m_Control.Width);
+				x = pt.X + m_State.m_Bounds.Width - m_Control.Width;
 			}
 			else
 			{
-				x = (int)pt.X;
+				x = pt.X;
 			}
 
-			int y = (int)pt.Y;
+			int y = pt.Y;
 
 			m_Control.Location = new Point(x,y);
 			m_State.m_Bounds.Location = pt;

@@ -27,7 +27,7 @@ namespace Nevron.UI.WinForm.Controls
 				return;
 
 			//----- Check visibility
-			Rectangle r = (Rectangle)item.m_Bounds;
+			Rectangle r = item.m_Bounds;
 			if(r.Width <= 0)
 				return;
 

@@ -215,9 +215,9 @@ namespace Nevron.UI.WinForm.Controls
 			Size szButton = this.ButtonSize;
 
 			double Width = rect.Width - (double)(szButton.Width * 2);
-			float fRange = (float)this.m_Maximum;
-			float fMinimum = (float)this.m_Minimum;
-			float fLines = (float)this.m_LargeChange;
+			float fRange = this.m_Maximum;
+			float fMinimum = this.m_Minimum;
+			float fLines = this.m_LargeChange;
 
 			// Range divided by large change is the number of pages; the track width divided by
 			// that gives the thumb length, e.g. a 100 px track with range 0..100 and large change
@@ -242,7 +242,7 @@ namespace Nevron.UI.WinForm.Controls
 		protected internal override int GetThumbPixelPosition()
 		{
 			SizeF szButton = (SizeF)this.ButtonSize;
-			float fRealWidth = (float)ClientRectangle.Width - (szButton.Width * 2f);
+			float fRealWidth = ClientRectangle.Width - (szButton.Width * 2f);
 			float fRange = (float)this.m_Maximum - 
 							(float)this.m_Minimum;
 			float fPos = (float)this.m_Value - 

@@ -67,7 +67,7 @@ namespace Nevron.UI.WinForm.Controls
 			}
 
 			// ----- Check visibility
-			Rectangle r = (Rectangle)item.m_Bounds;
+			Rectangle r = item.m_Bounds;
 			// Items with no width, such as those scrolled out or not yet laid out, draw nothing.
 			if (r.Width <= 0)
 				return;
@@ -129,7 +129,7 @@ namespace Nevron.UI.WinForm.Controls
 		public virtual void DrawItemDisabled(Graphics g, NListBoxItem item)
 		{
 			// ----- Check visibility
-			Rectangle r = (Rectangle)item.m_Bounds;
+			Rectangle r = item.m_Bounds;
 			if (r.Width <= 0)
 				return;
 
@@ -197,7 +197,7 @@ namespace Nevron.UI.WinForm.Controls
 		#region Updating
 		protected internal virtual void UpdateRects(Graphics g, NListBoxItem item)
 		{
-			Rectangle r = (Rectangle)item.m_Bounds;
+			Rectangle r = item.m_Bounds;
 			// Example: with ItemHeight 16 and a left column, the column is 22 px wide; check marks
 			// add an 18 px slot ahead of it.
 			int iHeight = m_List.ItemHeight, iLeftWidth = m_bUseColumnOnLeft ? iHeight + 6 : 0, iCheckWidth = 0;

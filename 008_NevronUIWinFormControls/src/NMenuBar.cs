@@ -163,7 +163,7 @@ namespace Nevron.UI.WinForm.Controls
 				
 			for(int i = 0; i < cnt; i++)
 			{
-				comm = m_CommandCollection[i] as NCommand;
+				comm = m_CommandCollection[i];
 				// If no command matches, comm keeps the last element, so the found flag and not
 				// comm decides success.
 				if( Control.IsMnemonic(ch, comm.m_Properties.m_sText))
@@ -910,7 +910,7 @@ namespace Nevron.UI.WinForm.Controls
         {
             for(int i=m_HiddenCommands.m_CommandCollection.Count-1;i>=0;i--)
             {
-                NCommand comm=(NCommand)m_HiddenCommands.m_CommandCollection[i]; 
+                NCommand comm=m_HiddenCommands.m_CommandCollection[i]; 
                 comm.Dispose();
             }
             m_HiddenCommands.m_CommandCollection.Clear();

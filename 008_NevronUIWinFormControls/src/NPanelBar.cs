@@ -122,7 +122,7 @@ namespace Nevron.UI.WinForm.Controls
 			get { return m_Bands; }
 		}
 
-		[DefaultValue((string)null)]
+		[DefaultValue(null)]
 		public ImageList ImageList
 		{
 			get { return m_ImageList; }

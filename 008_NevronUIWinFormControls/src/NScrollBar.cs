@@ -1071,11 +1071,11 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			Rectangle rc = ClientRectangle;
 			Size szArrowBox = this.ButtonSize;
-			float iResult = (float)(rc.Height - szArrowBox.Height * 2);
+			float iResult = rc.Height - szArrowBox.Height * 2;
 
-			float iMax = (float)this.m_Maximum;
-			float iMin = (float)this.m_Minimum;
-			float iLarge = (float)m_LargeChange;
+			float iMax = this.m_Maximum;
+			float iMin = this.m_Minimum;
+			float iLarge = m_LargeChange;
 
 			float fPages = (iMax - iMin)/iLarge;
 			int iSize = (int)Math.Round((double)iResult / (double)fPages);
@@ -1112,10 +1112,10 @@ namespace Nevron.UI.WinForm.Controls
 		protected internal override float GetThumbLogicalPosition(float pixelPos)
 		{
 			Size szArrowBox = this.ButtonSize;
-			float iMax = (float)this.m_Maximum;
-			float iMin = (float)this.m_Minimum;
+			float iMax = this.m_Maximum;
+			float iMin = this.m_Minimum;
 
-			float iResult = (float)(ClientRectangle.Height - szArrowBox.Height * 2);
+			float iResult = ClientRectangle.Height - szArrowBox.Height * 2;
 
 			float fScale = iMax - iMin;
 

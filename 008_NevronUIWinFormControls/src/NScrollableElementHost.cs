@@ -72,7 +72,7 @@ namespace Nevron.UI.WinForm.Controls
 				return false;
 
 			NMouseEventArgs e = new NMouseEventArgs(new MouseEventArgs(MouseButtons.Left, 1, pt.X, pt.Y, 0));
-			INMouseInputElement input = (INMouseInputElement)bar;
+			INMouseInputElement input = bar;
 			if (m.Msg == WM_NCLBUTTONDOWN)
 				input.OnMouseDown(e);
 			else if (m.Msg == WM_NCLBUTTONUP)

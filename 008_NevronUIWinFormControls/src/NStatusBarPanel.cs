@@ -146,7 +146,7 @@ namespace Nevron.UI.WinForm.Controls
 				return null;
 
 			// Return the image
-			return (Image)imageList.Images[m_iImageIndex];
+			return imageList.Images[m_iImageIndex];
 		}
 		/// <summary>
 		/// Updates the control rect

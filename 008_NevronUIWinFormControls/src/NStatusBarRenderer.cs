@@ -172,7 +172,7 @@ namespace Nevron.UI.WinForm.Controls
 			// One pixel narrower so the right border line falls inside the panel bounds.
 			r.Width -= 1;
 			
-			NStatusBar statusBar = ((NStatusBar)(Control)m_Parent);
+			NStatusBar statusBar = ((NStatusBar)m_Parent);
 			if (!statusBar.Separators)
 			{
 				NUIRenderer.DrawBorder3D(g, r,

@@ -124,8 +124,8 @@ namespace Nevron.UI.WinForm.Controls
 		/// <param name="context"></param>
 		public void GetObjectData(System.Runtime.Serialization.SerializationInfo info, System.Runtime.Serialization.StreamingContext context)
 		{
-			info.AddValue("text",(object)this.m_sText);
-			info.AddValue("tooltip",(object)this.m_sTooltipText);
+			info.AddValue("text",this.m_sText);
+			info.AddValue("tooltip",this.m_sTooltipText);
 			info.AddValue("imageIndex",this.m_iImageIndex);
 		}
 

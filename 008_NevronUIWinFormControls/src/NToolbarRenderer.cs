@@ -141,8 +141,8 @@ namespace Nevron.UI.WinForm.Controls
 			{
 				Rectangle arrowRec = rArrow;
 				arrowRec.Inflate( -2, 0);
-				float w = (float)arrowRec.Width;
-				float h = (float)arrowRec.Height;
+				float w = arrowRec.Width;
+				float h = arrowRec.Height;
 				// Example: a 10×20 arrow area gives s = 6, offsets of 2 and 4, and an arrow of
 				// 6×12. An odd size is reduced by one to stay even.
 				float s = 3f * w / 5f;

@@ -752,7 +752,7 @@ namespace Nevron.UI.WinForm.Controls
 					// sees WM_NCPAINT only under Mono, whose window keeps a non-client expose
 					// pending (and queues no further paint, nor the host's invalidation) until its
 					// own handling sees it.
-					m_UIHost.m_Border.PaintWindowBorder((Control)this, this.Palette, m);
+					m_UIHost.m_Border.PaintWindowBorder(this, this.Palette, m);
 					if(NUIManager.m_bMono)
 						base.WndProc(ref m);
 					m_UIHost.OnInvalidateRequested();

@@ -72,7 +72,7 @@ namespace Nevron.UI.WinForm.Controls
 				if(band != null)
 				{
 					// Create a list box item
-					NListBoxItem item = new NListBoxItem((object)band);
+					NListBoxItem item = new NListBoxItem(band);
 					item.Text = band.Text;
 					item.Checked = band.m_ButtonItem.Visible;
 

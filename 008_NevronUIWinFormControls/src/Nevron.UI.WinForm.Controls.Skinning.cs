@@ -1193,10 +1193,10 @@ namespace Nevron.UI.WinForm.Controls
 			{
 				for(int x=0;x<wb;x++)
 				{
-					*(byte *)(pscan0)=*(byte *)(pbmp_bits); pscan0++;pbmp_bits++;
-					*(byte *)(pscan0)=*(byte *)(pbmp_bits); pscan0++;pbmp_bits++;
-					*(byte *)(pscan0)=*(byte *)(pbmp_bits); pscan0++;pbmp_bits++;
-					*(byte *)(pscan0)=*(byte *)(pbmp_bits); pscan0++;pbmp_bits++;
+					*pscan0=*pbmp_bits; pscan0++;pbmp_bits++;
+					*pscan0=*pbmp_bits; pscan0++;pbmp_bits++;
+					*pscan0=*pbmp_bits; pscan0++;pbmp_bits++;
+					*pscan0=*pbmp_bits; pscan0++;pbmp_bits++;
 				}
 				// Writing one row moved the pointer forward by wb*4, so subtracting wb*2*4 lands
 				// on the start of the previous row. In the 10x3 example, the pointer reaches 120

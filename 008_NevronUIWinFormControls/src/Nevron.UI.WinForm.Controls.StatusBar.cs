@@ -396,7 +396,7 @@ namespace Nevron.UI.WinForm.Controls
 			NForm pForm = FindForm() as NForm;
 			if (pForm == null)
 				return;
-			NUser32.SendMessage(pForm.Handle, (int)WM_SYSCOMMAND, (IntPtr)SC_SIZE_BR, IntPtr.Zero);
+			NUser32.SendMessage(pForm.Handle, WM_SYSCOMMAND, (IntPtr)SC_SIZE_BR, IntPtr.Zero);
         }
 		/// <summary>
 		/// The hit area is the rightmost 12 pixels at full height, narrower than the 16 pixels

@@ -32,10 +32,10 @@ namespace Nevron.UI.WinForm.Controls
 			this.m_Window.SetFlag(NPopupNotifyWindow.ShowSecondButton, true);
 
 			this.m_Window.GapSize = 12;
-			((NUIElement)this.m_Window.m_Element.m_CaptionItem).Padding.Top = 2;
-			((NUIElement)this.m_Window.m_Element.m_CaptionItem).Padding.Left = 2;
-			((NUIElement)this.m_Window.m_Element.m_CaptionItem).Padding.Right = 2;
-			((NUIElement)this.m_Window.m_Element.m_CaptionItem).Padding.Bottom = 0;
+			this.m_Window.m_Element.m_CaptionItem.Padding.Top = 2;
+			this.m_Window.m_Element.m_CaptionItem.Padding.Left = 2;
+			this.m_Window.m_Element.m_CaptionItem.Padding.Right = 2;
+			this.m_Window.m_Element.m_CaptionItem.Padding.Bottom = 0;
 			this.m_Window.m_Element.m_Content.ImageAlign = System.Drawing.ContentAlignment.TopLeft;
 			this.m_Window.m_Element.m_Content.TreatAsOneEntity = false;
 			this.m_Window.m_Element.m_Content.TextAlign = System.Drawing.ContentAlignment.TopLeft;
@@ -89,7 +89,7 @@ namespace Nevron.UI.WinForm.Controls
 
 		internal override Rectangle GetContentBounds()
 		{
-			Rectangle r = ((NBoundableElement)this.m_Window.m_Element).Bounds;
+			Rectangle r = this.m_Window.m_Element.Bounds;
 			Rectangle rb = this.m_Window.m_Element.m_CaptionItem.GetButtonsRect();
 
 			// The content width excludes the buttons area. For example, bounds 280 wide with a

@@ -39,7 +39,7 @@ namespace Nevron.UI.WinForm.Controls
 			// whose Manager is an NCommandBarsManager.
 			if (objectInstance is INCommandBarsObject)
 			{
-				NCommandBarsManager manager = ((INCommandBarsObject)objectInstance).Manager as NCommandBarsManager;
+				NCommandBarsManager manager = ((INCommandBarsObject)objectInstance).Manager;
 				if (manager != null)
 					pp.shortcutProviders = manager.GetShortcutProviders();
 			}

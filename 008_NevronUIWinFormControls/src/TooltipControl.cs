@@ -117,7 +117,7 @@ namespace Nevron.UI.WinForm.Controls
 				createParams.Caption = string.Empty;
 				// A zero parent makes this a top-level window rather than a child of a form.
 				createParams.Parent = new IntPtr();
-				createParams.Style |= (int)int.MinValue; 
+				createParams.Style |= int.MinValue; 
 				createParams.ExStyle |= 0x00000008 | 0x00000080;
 				if(NUISystem.IsWinXpOrLater)
 					createParams.ClassStyle |= 131072;
