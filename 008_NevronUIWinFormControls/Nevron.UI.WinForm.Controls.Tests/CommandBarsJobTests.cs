@@ -7,9 +7,8 @@ using Xunit;
 
 namespace Nevron.UI.WinForm.Controls.Tests
 {
-	// Issue 11's jobs: MDI, expander and explorer bar, the customize editor, the context menu;
-	// issue 16's: menus on screen where they are asked for, submenus, the menu bar; issue 22's: a toolbar
-	// docked left, a layout loaded.
+	// MDI, expander and explorer bar, the customize editor, the context menu; menus on screen where
+	// they are asked for, submenus, the menu bar; a toolbar docked left, a layout loaded.
 	public partial class CommandBarsJobTests
 	{
 		static void Pump(int ms)
@@ -80,7 +79,7 @@ namespace Nevron.UI.WinForm.Controls.Tests
 			}
 		}
 
-		// Issue 16: a host on a shown form with the documents Doc1, Doc2, Doc3 (Doc3 in front).
+		// A host on a shown form with the documents Doc1, Doc2, Doc3 (Doc3 in front).
 		static NMdiChildHost ShowMdiHost(Form form)
 		{
 			NMdiChildHost host = new NMdiChildHost();
@@ -155,7 +154,7 @@ namespace Nevron.UI.WinForm.Controls.Tests
 				Rectangle bounds = child.Bounds;
 
 				// The caption buttons set WindowState, or close the form. With no menu bar, the
-				// maximized child keeps its caption and the restore box on it (issue 26 item 1).
+				// maximized child keeps its caption and the restore box on it.
 				child.WindowState = FormWindowState.Maximized;
 				Assert.Same(child, host.m_DocumentContainer.MaximizedChild);
 				Assert.Equal(host.m_DocumentContainer.ClientSize, child.Size);
@@ -184,7 +183,6 @@ namespace Nevron.UI.WinForm.Controls.Tests
 			return menu;
 		}
 
-		// Issue 22 item 8.
 		[Fact]
 		public void MaximizedChildPutsItsSystemCommandsOnTheMenuBarAndRestoreTakesThemBack()
 		{
@@ -226,7 +224,6 @@ namespace Nevron.UI.WinForm.Controls.Tests
 			}
 		}
 
-		// Issue 26 item 2.
 		[Fact]
 		public void ClosingAMaximizedChildFromTheBarLeavesTheNextMaximizedWithItsDocumentOnTheBar()
 		{
@@ -249,7 +246,6 @@ namespace Nevron.UI.WinForm.Controls.Tests
 			}
 		}
 
-		// Issue 26 item 3.
 		[Fact]
 		public void IconOfAMaximizedChildOnTheMenuBarOpensTheSystemMenuBelowItAndItsMinimizeActs()
 		{
