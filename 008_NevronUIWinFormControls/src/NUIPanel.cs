@@ -839,7 +839,7 @@ namespace Nevron.UI.WinForm.Controls
 
 			int scrollAmount;
 			int hscAmount, vscAmount;
-			bool horizontal = ((int)si.m_Orientation == 0);
+			bool horizontal = (si.m_Orientation == Orientation.Horizontal);
 
 			if(horizontal)
 			{
@@ -1173,8 +1173,7 @@ namespace Nevron.UI.WinForm.Controls
 			// Get the appropriate scroll bar and post value change request
 			NScrollBarElement scrollBar;
 
-			// Orientation 0 is horizontal, as in OnWmScroll.
-			if((int)si.m_Orientation == 0)
+			if(si.m_Orientation == Orientation.Horizontal)
 				scrollBar = m_UIHost.m_HScrollBar;
 			else
 				scrollBar = m_UIHost.m_VScrollBar;
