@@ -707,8 +707,7 @@ namespace Nevron.Grid
 
 		public object Clone ()
 		{
-			GridControl clone = (GridControl)NReflector.DeepClone(this, CloneOptions.All, CloneOptions.Default);
-			return clone;
+			return (GridControl)NReflector.DeepClone(this, CloneOptions.All, CloneOptions.Default);
 		}
         #endregion
 

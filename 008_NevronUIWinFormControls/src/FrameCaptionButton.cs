@@ -33,8 +33,7 @@ namespace Nevron.UI.WinForm.Controls
 
 		protected override Size CalcPreferredSize()
 		{
-			Size preferredSize = this.m_Size == Size.Empty ? base.CalcPreferredSize() : this.m_Size;
-			return preferredSize;
+			return this.m_Size == Size.Empty ? base.CalcPreferredSize() : this.m_Size;
 		}
 		#endregion
 

@@ -121,8 +121,7 @@ namespace Nevron.UI.WinForm.Controls
 				if(!(this.m_SelectedItem.Tag is Color))
 					return Color.Empty;
 
-				Color selectedColor = (Color)this.m_SelectedItem.Tag;
-				return selectedColor;
+				return (Color)this.m_SelectedItem.Tag;
 			}
 			set
 			{ 

@@ -41,8 +41,7 @@ namespace Nevron.UI.WinForm.Controls
 
 		protected override ListBox.ObjectCollection CreateItemCollection()
 		{
-			NListBoxItemCollection collection = base.CreateItemCollection() as NListBoxItemCollection; 
-			return collection;
+			return base.CreateItemCollection() as NListBoxItemCollection;
 		}
 
 		protected override void OnMouseMove(MouseEventArgs e)

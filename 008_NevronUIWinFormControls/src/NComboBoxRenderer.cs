@@ -273,8 +273,7 @@ namespace Nevron.UI.WinForm.Controls
 				default :
 					// At rest a combo that draws its button blends its border into its own back
 					// colour.
-					Color col = cmb.m_bDrawButton ? cmb.BackColor : m_Palette.m_ColorTable.BtnCoolShadow.Color;
-					return col; 
+					return cmb.m_bDrawButton ? cmb.BackColor : m_Palette.m_ColorTable.BtnCoolShadow.Color;
 			}
 		}
 

@@ -210,8 +210,7 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			get
 			{
-				NCommandManagerPropertyPage page = new NCommandManagerPropertyPage( this );
-				return page;
+				return new NCommandManagerPropertyPage( this );
 			}
 		}
 				#endregion

@@ -248,8 +248,7 @@ namespace Nevron.UI.WinForm.Controls
 			float fElementsPerCol = this.m_nElementsPerStart;
 
 			// That's it.
-			int nRows = (int)Math.Ceiling(fCount/fElementsPerCol);
-			return nRows;
+			return (int)Math.Ceiling(fCount/fElementsPerCol);
 		}
 		#endregion
 

@@ -186,8 +186,7 @@ namespace Nevron.UI.WinForm.Controls
     
 		protected override System.Drawing.Size GetPreferredSize(System.Drawing.Graphics G, object Value)
 		{
-			Size size = new Size(10, 10);
-			return size;
+			return new Size(10, 10);
 		}    
     
 		protected override void SetDataGridInColumn(DataGrid Value)

@@ -249,8 +249,7 @@ namespace Nevron.UI.WinForm.Controls
 
         protected override Size GetPreferredSize(Graphics g, object Value)
         {
-            Size prefSize = new Size (10,10);
-            return prefSize;
+            return new Size (10,10);
         }
  
 	    protected override void SetDataGridInColumn(DataGrid Value)

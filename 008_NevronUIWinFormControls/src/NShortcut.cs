@@ -102,8 +102,7 @@ namespace Nevron.UI.WinForm.Controls
 			get
 			{
 				// Each read builds a new page bound to this instance.
-				NShortcutPropertyPage pg = new NShortcutPropertyPage(this);
-				return pg;
+				return new NShortcutPropertyPage(this);
 			}
 		}
 		#endregion

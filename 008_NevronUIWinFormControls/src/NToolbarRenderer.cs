@@ -106,8 +106,7 @@ namespace Nevron.UI.WinForm.Controls
 			int yp = comm.m_State.m_HitRect.Top + y;
 			// The rectangle always has the parent's image size. Only its position depends on the
 			// layout.
-			Rectangle r = new Rectangle(new Point(xp,yp),orfToret);
-			return r;
+			return new Rectangle(new Point(xp,yp),orfToret);
 		}
 		public override void DrawArrow(NCommand comm, Graphics g)
 		{

@@ -405,8 +405,7 @@ namespace Nevron.UI.WinForm.Controls
 		protected virtual Rectangle GetGripperRect()
 		{
 			Rectangle rc = ClientRectangle;
-			Rectangle rcGripper = new Rectangle(rc.Width-12, 0, 12, rc.Height);
-			return rcGripper;
+			return new Rectangle(rc.Width-12, 0, 12, rc.Height);
 		}
         protected internal virtual void OnPanelAdded(NStatusBarPanel panel)
         {
