@@ -1,6 +1,5 @@
 using Nevron.UI.WinForm.Controls;
 using System;
-using ns0 = System.ComponentModel;
 using System.Drawing;
 using System.Collections;
 using System.ComponentModel;
@@ -11,7 +10,7 @@ using Nevron.GraphicsCore;
 using Nevron.Utility;
 namespace Nevron.Editors
 {
-	[ns0.EditorBrowsable(EditorBrowsableState.Never)]
+	[EditorBrowsable(EditorBrowsableState.Never)]
 	public class NImageFiltersStyleEditorUC : NStyleEditorUC
 	{
 		private ListView m_FiltersListView;
@@ -25,7 +24,7 @@ namespace Nevron.Editors
 		private System.Windows.Forms.Panel m_PropertyGridPanel;
 		private NStudioBase m_ImageListBuilder;
 		private System.ComponentModel.Container components;
-		[ns0.DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)]
+		[DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)]
 		public override Nevron.Dom.INAttribute Style
 		{
 			get

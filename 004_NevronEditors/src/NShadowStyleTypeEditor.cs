@@ -1,9 +1,6 @@
 using Nevron.Editors;
-using syst = System.Drawing;
-using gray = Nevron.GraphicsCore;
+using Nevron.GraphicsCore;
 using Nevron.UI;
-using nsdt = System.Windows.Forms;
-using sssyssssert = System.Diagnostics.Debug;
 
 namespace Nevron.Editors
 {
@@ -12,7 +9,7 @@ namespace Nevron.Editors
 	/// </summary>
 	public class NShadowStyleTypeEditor : NAppearanceStyleTypeEditor
 	{
-		public NShadowStyleTypeEditor():base(typeof(gray.NShadowStyle))
+		public NShadowStyleTypeEditor():base(typeof(NShadowStyle))
 		{
 		}
 		/// <summary>
@@ -20,7 +17,7 @@ namespace Nevron.Editors
 		/// </summary>
 		public override void PaintValue(System.Drawing.Design.PaintValueEventArgs e)
 		{
-			gray.NShadowStyle shadowStyle = e.Value as gray.NShadowStyle;
+			NShadowStyle shadowStyle = e.Value as NShadowStyle;
 
 			if(shadowStyle == null || e.Bounds.Width == 0 || e.Bounds.Height == 0)
 			{
@@ -30,16 +27,16 @@ namespace Nevron.Editors
 
 			// The checkerboard shows through a translucent colour; with no shadow it is the only
 			// thing drawn.
-			if(shadowStyle.Color.A != 255 || shadowStyle.Type == gray.ShadowType.None)
+			if(shadowStyle.Color.A != 255 || shadowStyle.Type == ShadowType.None)
 			{
-				syst.Drawing2D.HatchBrush hb = new System.Drawing.Drawing2D.HatchBrush(System.Drawing.Drawing2D.HatchStyle.LargeCheckerBoard, System.Drawing.Color.Gray, System.Drawing.Color.White);
+				System.Drawing.Drawing2D.HatchBrush hb = new System.Drawing.Drawing2D.HatchBrush(System.Drawing.Drawing2D.HatchStyle.LargeCheckerBoard, System.Drawing.Color.Gray, System.Drawing.Color.White);
 				e.Graphics.FillRectangle(hb, e.Bounds);
 				hb.Dispose();
 			}
 
 			// The shadow colour is drawn over the checkerboard, so with alpha below 255 the two
 			// blend.
-			if(shadowStyle.Type != gray.ShadowType.None)
+			if(shadowStyle.Type != ShadowType.None)
 			{
 				System.Drawing.SolidBrush b = new System.Drawing.SolidBrush(shadowStyle.Color);
 				e.Graphics.FillRectangle(b, e.Bounds);
@@ -51,13 +48,13 @@ namespace Nevron.Editors
 		/// Returns the flag from NAttributeTypeEditor.Edit; the edited style comes back through
 		/// shadowStyleResult. This overload passes false ahead of the style.
 		/// </summary>
-		public static bool Edit(gray.NShadowStyle shadowStyle, out gray.NShadowStyle shadowStyleResult)
+		public static bool Edit(NShadowStyle shadowStyle, out NShadowStyle shadowStyleResult)
 		{
 			object result = null;
 
-			bool bDialogResult = NAttributeTypeEditor.Edit(typeof(NStylePreviewEditor), typeof(gray.NShadowStyle), false, shadowStyle, out result);
+			bool bDialogResult = NAttributeTypeEditor.Edit(typeof(NStylePreviewEditor), typeof(NShadowStyle), false, shadowStyle, out result);
 
-			shadowStyleResult = (gray.NShadowStyle)result;
+			shadowStyleResult = (NShadowStyle)result;
 
 			return bDialogResult;
 		}
@@ -66,13 +63,13 @@ namespace Nevron.Editors
 		/// Same as above, but the caller decides whether automatic styles are offered; note the
 		/// bool follows the style here.
 		/// </summary>
-		public static bool Edit(gray.NShadowStyle shadowStyle, bool automaticStyle, out gray.NShadowStyle shadowStyleResult)
+		public static bool Edit(NShadowStyle shadowStyle, bool automaticStyle, out NShadowStyle shadowStyleResult)
 		{
 			object result = null;
 
-			bool bDialogResult = NAttributeTypeEditor.Edit(typeof(NStylePreviewEditor), typeof(gray.NShadowStyle), shadowStyle, automaticStyle, out result);
+			bool bDialogResult = NAttributeTypeEditor.Edit(typeof(NStylePreviewEditor), typeof(NShadowStyle), shadowStyle, automaticStyle, out result);
 
-			shadowStyleResult = (gray.NShadowStyle)result;
+			shadowStyleResult = (NShadowStyle)result;
 
 			return bDialogResult;
 		}

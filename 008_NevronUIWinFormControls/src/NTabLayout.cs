@@ -5,9 +5,6 @@ using System.Windows.Forms;
 using Nevron.UI;
 using Nevron.GraphicsCore;
 
-// WinForms namespaces
-using WDRectangle = System.Drawing.Rectangle;
-
 namespace Nevron.UI.WinForm.Controls
 {
 	/// <summary>
@@ -244,7 +241,7 @@ namespace Nevron.UI.WinForm.Controls
 				selectedHeight  = Math.Max(this.m_iMaxTabHeight, selectedHeight);
 				// SourceRect keeps the measured, unshrunk size. Shrinking only changes Rect and
 				// never lets it grow past SourceRect.
-				tab.SourceRect = new WDRectangle(0, 0, this.m_iMaxTabWidth, this.m_iMaxTabHeight);
+				tab.SourceRect = new Rectangle(0, 0, this.m_iMaxTabWidth, this.m_iMaxTabHeight);
 				tab.Rect = tab.SourceRect;
 			}
 			// Replaces the last tab's size with the largest size across all measured tabs.
@@ -289,7 +286,7 @@ namespace Nevron.UI.WinForm.Controls
 			int width  = 0;
 			int height = 0;
 			int count = m_Tabs.Count;
-			WDRectangle tabRect;
+			Rectangle tabRect;
 			TabAlign align	= this.m_TabInfo.MenuAlignment;
 			switch(align)
 			{
@@ -335,7 +332,7 @@ namespace Nevron.UI.WinForm.Controls
 			// MultiDocument adds no gap because its tabs touch.
 			int maxWidth = 0, maxHeight = 0;
 			int cnt = this.m_Tabs.Count;
-			WDRectangle tabSourceRect;
+			Rectangle tabSourceRect;
 			for(int i=0;i<cnt;i++)
 			{
 				tabSourceRect = this.m_Tabs[i].SourceRect;
@@ -689,18 +686,18 @@ namespace Nevron.UI.WinForm.Controls
 		/// </summary>
 		/// <param name="tab">Tab whose image position will be determined.</param>
 		/// <returns>Image position.</returns>
-		protected internal virtual WDRectangle GetTabImageRect(NTab tab)
+		protected internal virtual Rectangle GetTabImageRect(NTab tab)
 		{
 			if (tab.GetImage() == null)
 			{
-				return WDRectangle.Empty;
+				return Rectangle.Empty;
 			}
 
 			int tabImageY  = 0;
 			int tabImageX  = 0;
 
 			Size ImageSize = this.m_TabInfo.ImageSize;
-			WDRectangle tabRect = tab.Rect;
+			Rectangle tabRect = tab.Rect;
 
 			// Only the Standard style moves a selected tab's image by SelectedTabOffset.
 			bool Selected = (this.m_TabInfo.Style == TabStyle.Standard) && tab.Selected;      
@@ -721,7 +718,7 @@ namespace Nevron.UI.WinForm.Controls
 						case TextOrientation.Horizontal:
 							// Tabs narrower than 22 pixels along the text direction show no image.
 							if(tabRect.Width < 22)
-								return WDRectangle.Empty;
+								return Rectangle.Empty;
 							
 							tabImageX = tabRect.Left + tabPadding;			
 							// Adding the remainder rounds the centering offset up. For a 21 pixel
@@ -737,7 +734,7 @@ namespace Nevron.UI.WinForm.Controls
 						case TextOrientation.Vertical90:
 						case TextOrientation.Vertical270:
 							if(tabRect.Height < 22)
-								return WDRectangle.Empty;
+								return Rectangle.Empty;
 
 							tabImageX = tabRect.Left + (tabRect.Width - ImageSize.Width)/2 +
 								( (tabRect.Width - ImageSize.Width) % 2 );
@@ -770,7 +767,7 @@ namespace Nevron.UI.WinForm.Controls
 						case TextOrientation.Vertical90:
 						case TextOrientation.Vertical270:
 							if(tabRect.Height < 22)
-								return WDRectangle.Empty;
+								return Rectangle.Empty;
 							
 							tabImageX = tabRect.Left + (tabRect.Width - ImageSize.Width)/2 +
 								( (tabRect.Width - ImageSize.Width) % 2 );
@@ -796,7 +793,7 @@ namespace Nevron.UI.WinForm.Controls
 							break;
 						case TextOrientation.Horizontal:
 							if(tabRect.Width < 22)
-								return WDRectangle.Empty;
+								return Rectangle.Empty;
 
 							tabImageY = tabRect.Top + (tabRect.Height - ImageSize.Height)/2 +
 								( (tabRect.Height - ImageSize.Height) % 2 );
@@ -820,19 +817,19 @@ namespace Nevron.UI.WinForm.Controls
 					}
 					break;
 			}
-			return new WDRectangle(tabImageX, tabImageY, ImageSize.Width, ImageSize.Height);
+			return new Rectangle(tabImageX, tabImageY, ImageSize.Width, ImageSize.Height);
 		}
 		/// <summary>
 		/// Called by the layout object in order to determine the position of a tab's text.
 		/// </summary>
 		/// <param name="tab">Tab whose text position will be determined.</param>
 		/// <returns>Text position.</returns>
-		protected internal virtual WDRectangle	GetTabTextRect(NTab tab)
+		protected internal virtual Rectangle	GetTabTextRect(NTab tab)
 		{
 			// Text placement depends on the palette's theme flag, so no palette gives an empty
 			// rectangle.
 			if(m_TabInfo.Palette == null)
-				return WDRectangle.Empty;
+				return Rectangle.Empty;
 
 			int	tabTextY = 0;
 			int	tabTextX = 0;
@@ -840,7 +837,7 @@ namespace Nevron.UI.WinForm.Controls
 			int	tabTextHeight = 0;
  
 			Size TextSize = tab.m_TextSize;
-			WDRectangle tabRect = tab.Rect;
+			Rectangle tabRect = tab.Rect;
 
 			bool isXPThemeEnabled = this.m_TabInfo.Palette.IsXPThemeEnabled;
 			int Space		= this.m_TabInfo.Parent.m_iHPadding;
@@ -848,7 +845,7 @@ namespace Nevron.UI.WinForm.Controls
 			int imageSpace = 0;
 			// Image presence is read from tab.m_ImageRect, not from GetImage. The image rectangle
 			// must already be set so a hidden image leaves no gap for it.
-			bool ImageExists = (tab.m_ImageRect != WDRectangle.Empty);
+			bool ImageExists = (tab.m_ImageRect != Rectangle.Empty);
 			bool Selected = (this.m_TabInfo.Style == TabStyle.Standard) && tab.Selected;
 			Size ImageSize	= (ImageExists) ? this.m_TabInfo.ImageSize : Size.Empty;
 			imageSpace = (ImageExists) ? NTabStrip.ms_iImageTextSpace : 0;
@@ -961,7 +958,7 @@ namespace Nevron.UI.WinForm.Controls
 					}
 					break;
 			}
-			return new WDRectangle(tabTextX, tabTextY, tabTextWidth, tabTextHeight);
+			return new Rectangle(tabTextX, tabTextY, tabTextWidth, tabTextHeight);
 		}
 		#endregion 
 	}
