@@ -10,7 +10,7 @@ using Xunit;
 
 namespace Nevron.Editors.Tests
 {
-	// Job 1, the advanced-gradient fill: chosen in the fill dialog's advanced gradient editor, from the predefined
+	// The advanced-gradient fill: chosen in the fill dialog's advanced gradient editor, from the predefined
 	// schemes or the user's own gradients, which its toolbar edits.
 	public class AdvancedGradientFillTests
 	{

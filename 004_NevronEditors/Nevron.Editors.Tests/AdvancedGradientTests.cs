@@ -8,7 +8,7 @@ using Xunit;
 
 namespace Nevron.Editors.Tests
 {
-	// Job 1, the advanced-gradient fill and its material: the gradient-point dialog, the point canvas and the
+	// The advanced-gradient fill and its material: the gradient-point dialog, the point canvas and the
 	// material dialog.
 	public class AdvancedGradientTests
 	{

@@ -76,7 +76,7 @@ namespace Nevron.Editors.Tests
 	{
 		readonly Dialogs m_Dialogs = new Dialogs();
 
-		// Job 4: the node editor host with the list-view editor; the new, move-down and delete commands
+		// The node editor host with the list-view editor; the new, move-down and delete commands
 		// change the model and the list alike, and each is offered only where it can run.
 		[Fact]
 		public void ListViewCommandsEditTheModelAndTheList()

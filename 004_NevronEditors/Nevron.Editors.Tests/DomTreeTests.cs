@@ -14,7 +14,7 @@ namespace Nevron.Editors.Tests
 			return new TElement("root", new TElement("a", new TElement("a1")), new TElement("b"), new TElement("c"));
 		}
 
-		// Job 4: a DOM shown in a tree; the delete and move-down commands change the model and the tree alike.
+		// A DOM shown in a tree; the delete and move-down commands change the model and the tree alike.
 		[Fact]
 		public void TreeCommandsEditTheModelAndTheTree()
 		{

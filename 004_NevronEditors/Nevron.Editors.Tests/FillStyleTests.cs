@@ -42,7 +42,7 @@ namespace Nevron.Editors.Tests
 			}
 		}
 
-		// Job 1 (fill): a fill of each kind is made in the preview dialog from a color fill.
+		// A fill of each kind is made in the preview dialog from a color fill.
 		[Fact]
 		public void FillOfEachKindIsEditedInThePreviewDialog()
 		{
@@ -91,7 +91,7 @@ namespace Nevron.Editors.Tests
 			Assert.Equal(Color.Blue.ToArgb(), hatch.ForegroundColor.ToArgb());
 		}
 
-		// Job 3 (fill): a click on the fill button edits its fill and raises FillStyleChanged on OK.
+		// A click on the fill button edits its fill and raises FillStyleChanged on OK.
 		[Fact]
 		public void FillButtonClickEditsTheFillAndRaisesTheEventOnOK()
 		{

@@ -10,7 +10,7 @@ namespace Nevron.Editors.Tests
 	{
 		readonly Dialogs m_Dialogs = new Dialogs();
 
-		// Job 3: a click opens the editor; an accepted edit changes the style, the image and raises the event.
+		// A click opens the editor; an accepted edit changes the style, the image and raises the event.
 		[Fact]
 		public void ClickEditsTheStyleAndRaisesTheEventOnOK()
 		{

@@ -32,7 +32,7 @@ namespace Nevron.Editors.Tests
 			Dialogs.Click(editor, button);
 		}
 
-		// Job 1: the shadow editor opens on a style, its control is set, OK gives a new style.
+		// The shadow editor opens on a style, its control is set, OK gives a new style.
 		[Fact]
 		public void ShadowStyleIsEditedInThePreviewDialog()
 		{

@@ -36,7 +36,7 @@ namespace Nevron.Editors.Tests
 			Field<TextBox>(formatterEditor, "FormatSpecifierTextBox").Text = format;
 		}
 
-		// Job 2: the value formatter editor (a dialog without preview) edits a numeric formatter's culture and format.
+		// The value formatter editor (a dialog without preview) edits a numeric formatter's culture and format.
 		[Fact]
 		public void NumericFormatterIsEditedWithACultureInItsDialog()
 		{
@@ -124,7 +124,7 @@ namespace Nevron.Editors.Tests
 			}
 		}
 
-		// Job 2: the line pattern of a stroke is edited in the stroke editor: a custom pattern cell by cell,
+		// The line pattern of a stroke is edited in the stroke editor: a custom pattern cell by cell,
 		// with a factor; the pen draws it dashed.
 		[Fact]
 		public void StrokePatternIsEditedInTheStrokeDialog()
@@ -184,7 +184,7 @@ namespace Nevron.Editors.Tests
 			}
 		}
 
-		// Job 2: the line style type editor edits a copy of the value in its property grid dialog; Cancel keeps it.
+		// The line style type editor edits a copy of the value in its property grid dialog; Cancel keeps it.
 		[Fact]
 		public void LineStyleIsEditedInItsPropertyGridDialog()
 		{
@@ -258,7 +258,7 @@ namespace Nevron.Editors.Tests
 				.Invoke(bar, new object[] { new ToolBarButtonClickEventArgs(Field<ToolBarButton>(control, button)) });
 		}
 
-		// Job 1: a tooltip attribute is added to an interactivity style in its dialog and set in the property grid.
+		// A tooltip attribute is added to an interactivity style in its dialog and set in the property grid.
 		[Fact]
 		public void TooltipIsAddedToAnInteractivityStyleInItsDialog()
 		{
@@ -330,7 +330,7 @@ namespace Nevron.Editors.Tests
 			}
 		}
 
-		// Job 1: an image filter is added to an image filters style in its dialog and moved before the first.
+		// An image filter is added to an image filters style in its dialog and moved before the first.
 		[Fact]
 		public void ImageFilterIsAddedInTheImageFiltersDialog()
 		{

@@ -9,7 +9,7 @@ namespace Nevron.Editors.Tests
 	{
 		readonly Dialogs m_Dialogs = new Dialogs();
 
-		// Job 2: a length property edited in its dialog keeps its unit and takes the new value on OK.
+		// A length property edited in its dialog keeps its unit and takes the new value on OK.
 		[Fact]
 		public void LengthIsEditedInItsDialog()
 		{

@@ -18,7 +18,7 @@ namespace Nevron.Grid.Tests
 			return grid;
 		}
 
-		// Job 5: lay out data with a style and a merge, draw it into a bitmap and find cells by point.
+		// Lay out data with a style and a merge, draw it into a bitmap and find cells by point.
 		[Fact]
 		public void GridDrawsStyledCellsAndFindsTheCellAtAPoint()
 		{
