@@ -40,6 +40,7 @@ Class ExportFile
             writer = New System.IO.StreamWriter(_path, False)
         Catch
             RaiseEvent StatusUpdate("Error: Can't create output file.")
+            RaiseEvent Done()
             Return
         End Try
 
