@@ -138,7 +138,9 @@ Friend Class DataLogOptions
 		If success Then
 
 			success = SerialCommands.PSoC_command_get(port, "LOGA", response, errorText)
-			options.ActivationMode = ActivationMode.LookupByParameter(response)
+			If success Then
+				options.ActivationMode = ActivationMode.LookupByParameter(response)
+			End If
 
 		End If
 
@@ -207,14 +209,18 @@ Friend Class DataLogOptions
 
 			success = SerialCommands.PSoC_command_get(port, "LOGL", response, errorText)
 			' Throws if the reply is not a known record style parameter.
-			options.RecordStyle = RecordStyle.LookupByParameter(response)
+			If success Then
+				options.RecordStyle = RecordStyle.LookupByParameter(response)
+			End If
 
 		End If
 
 		If success Then
 
 			success = SerialCommands.PSoC_command_get(port, "LOGU", response, errorText)
-			options.LoggingUnits = Units.LookupByParameter(CChar(response))
+			If success Then
+				options.LoggingUnits = Units.LookupByParameter(CChar(response))
+			End If
 
 		End If
 
@@ -225,7 +231,9 @@ Friend Class DataLogOptions
 			success = SerialCommands.PSoC_command_get(port, "FILES", response, errorText)
 			' Only the first comma-separated token, the file count, is used.
 			Dim filesTokens = response.Split(","c)
-			fileCount = Integer.Parse(filesTokens(0))
+			If success Then
+				fileCount = Integer.Parse(filesTokens(0))
+			End If
 		End If
 
 		Dim i As Integer
@@ -263,10 +271,10 @@ Friend Class DataLogOptions
 		Dim LOGDparam, LOGTparam, DATEparam, TIMEparam As String
 
 		' LOGD is written space-separated as "M D YY", not in the slash form it is read back in.
-		' Substring(2, 2) takes the last two digits of a four-digit year.
+		' The year is sent as its last two digits, zero padded.
 		If success Then
 			'Create parameter string
-			LOGDparam = ActivationDateTime.Month.ToString() & " " & ActivationDateTime.Day.ToString() & " " & ActivationDateTime.Year.ToString().Substring(2, 2)
+			LOGDparam = ActivationDateTime.Month.ToString() & " " & ActivationDateTime.Day.ToString() & " " & (ActivationDateTime.Year Mod 100).ToString("00")
 
 			success = SerialCommands.PSoC_command_set(port, "LOGD", LOGDparam, errorText)
 		End If
