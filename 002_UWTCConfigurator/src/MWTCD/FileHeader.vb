@@ -99,7 +99,7 @@ Partial Class FileHeader
             Dim validCommand As Boolean = False
             Dim tryCount As Integer = 0
             Dim checksum As Integer
-            While (validCommand = False)
+            While (validCommand = False AndAlso tryCount < 3)
                 tryCount += 1
 
                 If (MwtcdSerial.ReadBytesHelper(port, response, 0, 36) = False) Then
