@@ -128,7 +128,7 @@ Module SerialCommands
             Response = sp_response.Substring(sp_response.IndexOf("=") + 2).Trim()
         ElseIf sp_response.Contains("SET") Then
             ' Keeps the text before the first space, so "SET OK" gives "SET".
-            Response = sp_response.Substring(0).Remove(sp_response.IndexOf(" "))
+            Response = If(sp_response.Contains(" "), sp_response.Substring(0).Remove(sp_response.IndexOf(" ")), sp_response)
         Else
             Response = sp_response
             RecError = "End device failed to respond to " + Cmd + "."
