@@ -1981,7 +1981,7 @@ Public Class dlgCWiz
             Case "UWPH2JNEMA"
                 Connector.Name = "UWPH-2-J-NEMA"
                 Connector.Usage = "Transmitter"
-                ConnectorType = CON_UWPH2NU
+                ConnectorType = CON_UWPH2JN
             Case "UWPH2NEMAUSCA"
                 Connector.Name = "UWPH-2-NEMA-USCA"
                 Connector.Usage = "Transmitter"
@@ -2246,14 +2246,14 @@ Public Class dlgCWiz
             Select Case Connector.Type
 
                 ' The NB9 and MWTCD types are not sent a TCTYPE.
-                Case CON_TC1, CON_TC2, CON_TC1J, CON_TC2J, CON_TC2N,
+                Case CON_TC1, CON_TC2, CON_TC1J, CON_TC2J, CON_TC2N, CON_TC2JN,
                     CON_MWTC915, CON_MWTC868, CON_MWTC868S,
                     CON_TC2U, CON_TC2NU, CON_UWXL24TC
                     Success = PSoC_command_set(sp, "TCTYPE", Connector.TcType, RecError)
 
 
                 ' Sends RTDType ("0" or "1"), not the alpha text.
-                Case CON_RT1, CON_RT2, CON_RT1J, CON_RT2J, CON_RT2N, CON_MWRT915, CON_MWRT868, CON_RT2U, CON_RT2NU, CON_UWXL24RTD, CON_MWRT868S
+                Case CON_RT1, CON_RT2, CON_RT1J, CON_RT2J, CON_RT2N, CON_RT2JN, CON_MWRT915, CON_MWRT868, CON_RT2U, CON_RT2NU, CON_UWXL24RTD, CON_MWRT868S
                     Success = PSoC_command_set(sp, "RTDTYPE", Connector.RTDType, RecError)
 
             End Select
@@ -2265,7 +2265,7 @@ Public Class dlgCWiz
             ProgressBar1.Value += StepAmount
             Select Case Connector.Type
 
-                Case CON_RT1, CON_RT2, CON_RT1J, CON_RT2J, CON_RT2N, CON_MWRT915, CON_MWRT868, CON_RT2U, CON_RT2NU, CON_UWXL24RTD, CON_MWRT868S
+                Case CON_RT1, CON_RT2, CON_RT1J, CON_RT2J, CON_RT2N, CON_RT2JN, CON_MWRT915, CON_MWRT868, CON_RT2U, CON_RT2NU, CON_UWXL24RTD, CON_MWRT868S
                     Success = PSoC_command_set(sp, "WIRE", Connector.Wire, RecError)
             End Select
         End If
