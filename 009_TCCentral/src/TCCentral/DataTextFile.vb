@@ -220,7 +220,7 @@ Public Class DataTextFile
 
         Dim fileDelimitor As String = _delimiter.Separator
 
-        Dim writer As StreamWriter
+        Dim writer As StreamWriter = Nothing
 
         Try
             writer = New StreamWriter(file, True)
@@ -229,7 +229,7 @@ Public Class DataTextFile
             Dim sb = New System.Text.StringBuilder
 
 
-            For Each strValue As String In row.ItemArray
+            For Each strValue As Object In row.ItemArray
                 sb.Append(delimiter).Append(strValue)
                 delimiter = fileDelimitor
             Next
@@ -239,6 +239,7 @@ Public Class DataTextFile
             writer.Close()
 
         Catch ex As Exception
+            If writer IsNot Nothing Then writer.Close()
             MsgBox("Error appending data.")
             Return False
         End Try
