@@ -251,8 +251,7 @@ Public Class TC_Control
                 Select Case value
                     Case 9997
                         lblProcess.Text = TXT_NO_CAL
-                    Case 9998
-                    Case 9999
+                    Case 9998, 9999
                         lblProcess.Text = TXT_OPEN_SENSOR
                 End Select
             End If
