@@ -3,6 +3,8 @@ Imports TCCentral.Wireless
 Namespace TCCentral
 Public Class dlgConfigure
 
+    Private mUnitsChannel As Integer
+
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
 
         ValidateSpinBoxes(Me)
@@ -18,7 +20,9 @@ Public Class dlgConfigure
         TD(EditChannel).Alarm.Lo.Enable = chkLoAlarm.Checked
         TD(EditChannel).Alarm.Master = chkMasterAlarm.Checked
         TD(EditChannel).dto = updnDTO.Value
-        ' The channel units saved on Load become the units recorded for the alarms and offsets.
+        ' The units of the channel whose address was picked, if one was, become the units recorded
+        ' for the alarms and offsets.
+        If mUnitsChannel <> EditChannel Then TD(EditChannel).Units = frmMain.tcc(mUnitsChannel).Units
         TD(EditChannel).Alarm.Units = TD(EditChannel).Units   'copy non-alarm control units to alarm units as default
         TD(EditChannel).Offset.Units = TD(EditChannel).Units  ' and offset units
 
@@ -85,6 +89,8 @@ Public Class dlgConfigure
         ' When this changes the Value, updnAddress_ValueChanged runs and rewrites the other
         ' controls, so the fields set after this line are set again from this channel.
         updnAddress.Value = TD(EditChannel).Addr
+        txtDescr.Text = TD(EditChannel).Descr
+        mUnitsChannel = EditChannel
 
         chkHide.Checked = TD(EditChannel).Hide
 
@@ -231,7 +237,7 @@ Public Class dlgConfigure
             chkLoAlarm.Checked = TD(i).Alarm.Lo.Enable
             ' The units are taken from the matched channel, and OK copies them to the alarm and
             ' offset units.
-            TD(EditChannel).Units = frmMain.tcc(i).Units  'save before SIF - assume NextTX unit is still the same
+            mUnitsChannel = i  'save before SIF - assume NextTX unit is still the same
             updnDTO.Value = TD(i).dto
             updnHiAlarm.Value = TD(i).Alarm.Hi.Value
             updnLoAlarm.Value = TD(i).Alarm.Lo.Value
@@ -248,6 +254,12 @@ Public Class dlgConfigure
             ' The unit boxes are refilled from the matched channel's device.
             FillUnitBoxes(i)
 
+            If Not device Is Nothing Then
+                updnHiAlarm.Value = device.ConvertDefaultProcessUnits(TD(i).Alarm.Hi.Value, CType(cboProcessUnits.SelectedItem, Units))
+                updnLoAlarm.Value = device.ConvertDefaultProcessUnits(TD(i).Alarm.Lo.Value, CType(cboProcessUnits.SelectedItem, Units))
+                updnProcOffset.Value = device.ConvertProcessOffset(TD(i).Offset.ProcValue, device.DefaultProcessUnits, CType(cboProcessUnits.SelectedItem, Units))
+                updnAmbOffset.Value = device.ConvertAmbientOffset(TD(i).Offset.AmbValue, device.DefaultAmbientUnits, CType(cboAmbientUnits.SelectedItem, Units))
+            End If
 
         End If
 
@@ -268,6 +280,8 @@ Public Class dlgConfigure
         If dlgUWPCConfig.DialogResult = Windows.Forms.DialogResult.OK Then
             ' Fill additional boxes
             FillGroupBoxControls()
+            ' The units set there stand over those of an address picked before.
+            mUnitsChannel = EditChannel
         End If
     End Sub
 
