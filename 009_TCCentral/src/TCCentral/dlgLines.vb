@@ -114,9 +114,10 @@ Public Class dlgLines
         txtColor.BackColor = ProcColor(I)
         txtAmb.BackColor = AmbColor(I)
         lblChannel.Text = CType(lstChannel.SelectedItem, String)
-        ' Setting Checked raises chkVisible_CheckedChanged, which writes the same value back and
-        ' sets the colour group's state.
+        ' Setting Checked raises chkVisible_CheckedChanged only when the value changes, so the
+        ' colour group's state is also set here.
         chkVisible.Checked = ChannelVisible(I)
+        GroupBox4.Enabled = chkVisible.Checked
         chkAmb.Checked = ChannelAmbient(I)
     End Sub
 
