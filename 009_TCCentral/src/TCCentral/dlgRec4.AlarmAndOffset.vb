@@ -81,9 +81,9 @@ Partial Public Class dlgRec4
     ''' </summary>
     Private Sub rbFTc1_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rbFTc1.CheckedChanged
         If rbFTc1.Checked = True Then
-            ' The product must stay within the control's Minimum and Maximum, or setting Value
-            ' throws.
-            updnTCOS1.Value = updnTCOS1.Value * CDec(1.8)
+            ' The product is held within the control's Minimum and Maximum, since setting Value
+            ' outside them throws.
+            updnTCOS1.Value = Math.Max(updnTCOS1.Minimum, Math.Min(updnTCOS1.Maximum, updnTCOS1.Value * CDec(1.8)))
         End If
     End Sub
 
@@ -99,7 +99,7 @@ Partial Public Class dlgRec4
 
     Private Sub rbFTc2_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rbFTc2.CheckedChanged
         If rbFTc2.Checked = True Then
-            updnTCOS2.Value = updnTCOS2.Value * CDec(1.8)
+            updnTCOS2.Value = Math.Max(updnTCOS2.Minimum, Math.Min(updnTCOS2.Maximum, updnTCOS2.Value * CDec(1.8)))
         End If
     End Sub
 
@@ -111,7 +111,7 @@ Partial Public Class dlgRec4
 
     Private Sub rbFTc3_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rbFTc3.CheckedChanged
         If rbFTc3.Checked = True Then
-            updnTCOS3.Value = updnTCOS3.Value * CDec(1.8)
+            updnTCOS3.Value = Math.Max(updnTCOS3.Minimum, Math.Min(updnTCOS3.Maximum, updnTCOS3.Value * CDec(1.8)))
         End If
     End Sub
 
@@ -123,7 +123,7 @@ Partial Public Class dlgRec4
 
     Private Sub rbFTc4_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rbFTc4.CheckedChanged
         If rbFTc4.Checked = True Then
-            updnTCOS4.Value = updnTCOS4.Value * CDec(1.8)
+            updnTCOS4.Value = Math.Max(updnTCOS4.Minimum, Math.Min(updnTCOS4.Maximum, updnTCOS4.Value * CDec(1.8)))
         End If
     End Sub
 
