@@ -49,19 +49,19 @@ Public Class dlgRec5
 
     Private Sub btnCopy_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCopy.Click
         Dim s As String = ""
+        Dim ch As String = Receiver.RFChannel
 
-        ' This writes the channel back to Receiver before OK is pressed, so a later Cancel does
-        ' not undo it.
-        If btnChanA.Checked = True Then Receiver.RFChannel = "A"
-        If btnChanB.Checked = True Then Receiver.RFChannel = "B"
-        If btnChanC.Checked = True Then Receiver.RFChannel = "C"
+        ' This reads the selected channel without writing it back to Receiver; only OK stores it.
+        If btnChanA.Checked = True Then ch = "A"
+        If btnChanB.Checked = True Then ch = "B"
+        If btnChanC.Checked = True Then ch = "C"
 
         s = "Model Number:        " & Receiver.Name & vbCrLf
         s &= "Firmware Version:    " & Receiver.Firmware & vbCrLf
         s &= "Hardware Revision:   A" & vbCrLf
         s &= "Analog Output:       No" & vbCrLf
         s &= "Remote Alarm:        No" & vbCrLf
-        s &= "RF Channel:          " & Receiver.RFChannel & vbCrLf
+        s &= "RF Channel:          " & ch & vbCrLf
 
         ' Revision is padded to four digits here but to two in lblVersion, so revision 5 shows
         ' "0005" here and "05" there.
