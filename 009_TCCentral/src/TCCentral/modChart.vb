@@ -750,7 +750,8 @@ Module modChart
                 ChartXStartTime = DataDateTime.AddSeconds(CDbl(-MaxDataPoints * LogInterval))
                 .Labels.Item(0) = ChartXStartTime.ToLongTimeString & ControlChars.NewLine & ChartXStartTime.ToShortDateString
                 For i = 1 To max_cht_lbls - 1
-                    .Labels.Item(i) = ChartXStartTime.AddSeconds(CDbl(DataPointsBetweenXTicks * i * LogInterval)).ToLongTimeString & ControlChars.NewLine & ChartXStartTime.ToShortDateString
+                    my_dt = ChartXStartTime.AddSeconds(CDbl(DataPointsBetweenXTicks * i * LogInterval))
+                    .Labels.Item(i) = my_dt.ToLongTimeString & ControlChars.NewLine & my_dt.ToShortDateString
                 Next i
             End With
         End If
@@ -885,6 +886,7 @@ Module modChart
         With ncControl.Charts(0)
             .Axis(StandardAxis.PrimaryX).Ruler.PagingMode = RulerPagingMode.ClassicMode
             .Axis(StandardAxis.PrimaryY).Ruler.PagingMode = RulerPagingMode.ClassicMode
+            .Axis(StandardAxis.SecondaryY).Ruler.PagingMode = RulerPagingMode.ClassicMode
             .Axis(StandardAxis.Depth).Ruler.PagingMode = RulerPagingMode.ClassicMode
         End With
 
