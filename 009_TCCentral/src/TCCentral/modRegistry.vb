@@ -455,7 +455,12 @@ Module modRegistry
             ' Preloaded with the current header before the read fills it. The result is compared
             ' with the current header next.
             ccf_validation = modRegistry.CCF_VALIDATION
-            FileGet(ThisFileIdx, ccf_validation, , False) 'open the CCF_VALIDATION string
+            Try
+                FileGet(ThisFileIdx, ccf_validation, , False) 'open the CCF_VALIDATION string
+            Catch ex As Exception
+                FileClose({ThisFileIdx})
+                Return CCF_INVALID_FORMAT
+            End Try
             If ccf_validation = modRegistry.CCF_VALIDATION Then ' The file is the current version, get the data starting after the validation string.
                 Dim otd(MAX_ARRAYSIZE - 1) As TCdata_1_7
                 Dim newds(MAX_ARRAYSIZE - 1) As ChartData
@@ -480,7 +485,9 @@ Module modRegistry
             Else 'Not the current version in 1.8, find out what version it is.
                 ' The version is the last ten characters of the header. For example, a header
                 ' ending in 0909220002 selects the 1.6 upgrade.
-                ccf_version = ccf_validation.Substring(ccf_validation.Length - 10)
+                If ccf_validation IsNot Nothing AndAlso ccf_validation.Length >= 10 Then
+                    ccf_version = ccf_validation.Substring(ccf_validation.Length - 10)
+                End If
 
                 Select Case ccf_version
                     Case CCF_VERSION_1_5
