@@ -49,8 +49,8 @@ Public Class dlgConfigure
         chkLoAlarm.Checked = TD(EditChannel).Alarm.Lo.Enable
         TD(EditChannel).units = My.Forms.frmMain.tcc(EditChannel).Units
 
-        ' Stored timeouts outside 1 to 120 fall back to 60.
-        If TD(EditChannel).dto > 120 Or TD(EditChannel).dto < 1 Then TD(EditChannel).dto = 60
+        ' Stored timeouts below 1 or above the control's maximum fall back to 60.
+        If TD(EditChannel).dto > updnDTO.Maximum Or TD(EditChannel).dto < 1 Then TD(EditChannel).dto = 60
         updnDTO.Value = TD(EditChannel).dto
 
         If TD(EditChannel).Alarm.Units = "C" Then
