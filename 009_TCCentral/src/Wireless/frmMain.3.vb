@@ -304,7 +304,7 @@ Partial Public Class frmMain
         If dlgOpen.ShowDialog = Windows.Forms.DialogResult.OK Then
             Dim fi As New IO.FileInfo(dlgOpen.FileName)
 
-            CSV2DataTable(dlgOpen.FileName, ",")
+            CSV2DataTable(dlgOpen.FileName, If(dlgOpen.FilterIndex = 2 OrElse String.Equals(fi.Extension, ".tab", StringComparison.OrdinalIgnoreCase), vbTab, ","))
 
             HeaderFileName = fi.Name
             Me.Text = "TC Central - Example Instruments, Inc. [" & HeaderFileName & "]"
@@ -321,7 +321,7 @@ Partial Public Class frmMain
         dlgSave.DefaultExt = "csv"
 
         If dlgSave.ShowDialog = Windows.Forms.DialogResult.OK Then
-            DataTable2CSV(dlgSave.FileName, ",")
+            DataTable2CSV(dlgSave.FileName, If(dlgSave.FilterIndex = 2 OrElse String.Equals(IO.Path.GetExtension(dlgSave.FileName), ".tab", StringComparison.OrdinalIgnoreCase), vbTab, ","))
 
             Dim fi As New IO.FileInfo(dlgSave.FileName)
 
