@@ -35,9 +35,9 @@ Partial Public Class frmMain
 
 
     Private Sub mtsChart_DropDownClosed(ByVal sender As Object, ByVal e As EventArgs) Handles mtsChart.DropDownClosed
-        ' The channel number is taken from the last character of the item text, and the index is
+        ' The channel number is taken from the item text after "Channel ", and the index is
         ' one less; "Channel 3" gives 2.
-        LineIndex = Val(Microsoft.VisualBasic.Right(cbomtsTrackCursor.SelectedItem, 1)) - 1
+        LineIndex = Val(Microsoft.VisualBasic.Mid(cbomtsTrackCursor.SelectedItem, 9)) - 1
         If mtsTrackCursor.Checked = True Then
             lblChannel.Text = cbomtsTrackCursor.SelectedItem
         End If
@@ -435,9 +435,9 @@ Partial Public Class frmMain
 
     'Chart Context Menu
     Private Sub cmsChart_Closed(ByVal sender As Object, ByVal e As ToolStripDropDownClosedEventArgs) Handles cmsChart.Closed
-        ' The channel number is taken from the last character of the item text, and the index is
+        ' The channel number is taken from the item text after "Channel ", and the index is
         ' one less; "Channel 3" gives 2.
-        LineIndex = Val(Microsoft.VisualBasic.Right(cbocmsTrackCursor.SelectedItem, 1)) - 1
+        LineIndex = Val(Microsoft.VisualBasic.Mid(cbocmsTrackCursor.SelectedItem, 9)) - 1
         If cmsTrackCursor.Checked = True Then
             lblChannel.Text = cbocmsTrackCursor.SelectedItem
         End If
