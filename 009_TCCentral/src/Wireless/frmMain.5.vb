@@ -284,6 +284,7 @@ Partial Public Class frmMain
         Me.Cursor = Cursors.WaitCursor
 
         If tblData(0).Rows.Count < 2 And ControlsLoaded = False Then
+            Me.Cursor = Cursors.Default
             Exit Sub
         End If
 
@@ -462,6 +463,8 @@ Partial Public Class frmMain
             ReceiverPort = Port
             Call PutHKeys()
             ShowComStatus(2)
+        Else
+            ShowComStatus(0)
         End If
 
         Connecting = False
@@ -522,13 +525,13 @@ Partial Public Class frmMain
 
         ' A reply containing any of these strings means the port is not taken as the receiver.
         sp.Write("enq" & vbCr)
-        If waitfor_response("UWTC", 500) Then Exit Function
+        If waitfor_response("UWTC", 500) Then sp.Close() : Exit Function
 
         sp.Write("enq" & vbCr)
-        If waitfor_response("UWRTD", 500) Then Exit Function
+        If waitfor_response("UWRTD", 500) Then sp.Close() : Exit Function
 
         sp.Write("enq" & vbCr)
-        If waitfor_response("UWRH", 500) Then Exit Function
+        If waitfor_response("UWRH", 500) Then sp.Close() : Exit Function
 
         tmrRsp.Interval = 1000
         tmrRsp.Enabled = True
@@ -539,7 +542,7 @@ Partial Public Class frmMain
 
         sp.Write("+++")
         ' Only the OK to "+++" decides success. Replies to the later commands are not checked.
-        If waitfor_response("OK", 2000) = False Then Exit Function
+        If waitfor_response("OK", 2000) = False Then sp.Close() : Exit Function
 
         FindModem = True
         sp.Write("ATAP1" & vbCr)
@@ -616,7 +619,7 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub get_tcc_serial()
-        Dim accum(13) As Integer
+        Static accum(13) As Integer
         Dim Addr As Integer
         Dim Ch1 As Integer
         Dim TAmb As Integer
