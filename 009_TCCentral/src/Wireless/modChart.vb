@@ -386,15 +386,15 @@ Module modChart
         If OldDegF > MaxDegF Then OldDegF = MaxDegF
 
         If frmMain.optChartC.Checked Then
-            FormattedTemp = Format((OldDegF - 32) * 5 / 9, "####") & " °C"
+            FormattedTemp = Format((OldDegF - 32) * 5 / 9, "###0") & " °C"
         Else
             FormattedTemp = Format(OldDegF, "###0") & " °F"
         End If
 
         '-Sets the RH % values to match temperature values
         Percent = CInt(CSng((OldDegF - MinDegF) / (MaxDegF - MinDegF) * 100))
-        If Percent < MinDegF Then Percent = MinDegF
-        If Percent > MaxDegF Then Percent = MaxDegF
+        If Percent < 0 Then Percent = 0
+        If Percent > 100 Then Percent = 100
         FormattedRH = Format(Percent, "") & "%"
 
         ' In tracking mode only the selected channel's quantity is shown: RH for type "H",
@@ -492,7 +492,7 @@ Module modChart
                 For X = 1 To DPCount - 1
                     ' Label X sits 200 × X points after the start. With 5 s logging, label 2 is
                     ' 2000 s later.
-                    .Labels(X) = ChartXStartTime.AddSeconds(DataPointsBetweenXTicks * X * LogInterval).ToLongTimeString & vbNewLine & ChartXStartTime.ToShortDateString
+                    .Labels(X) = ChartXStartTime.AddSeconds(DataPointsBetweenXTicks * X * LogInterval).ToLongTimeString & vbNewLine & ChartXStartTime.AddSeconds(DataPointsBetweenXTicks * X * LogInterval).ToShortDateString
 
                 Next
             End With
