@@ -26,6 +26,18 @@ Public Class DataLogging
         WizardRun.WaitFor(Function() options._uxDownloadFileButton.Enabled)
     End Sub
 
+    ''' <summary>Downloads the listed file from the window, closes it and returns the status it showed.</summary>
+    Friend Shared Function DownloadStatus(ByVal run As WizardRun, ByVal file As String) As String
+        Dim status As String = ""
+        OpenDataLoggingOptions(run,
+            Sub(options)
+                Download(options, file)
+                status = options._uxDownloadFileStatus.Text
+                options._uxCloseButton.PerformClick()
+            End Sub)
+        Return status
+    End Function
+
     <Fact>
     Public Sub EditsOptionsListsDownloadsAndDeletesFiles()
         Dim csv = Path.Combine(Path.GetTempPath(), "uwtc-" & Guid.NewGuid().ToString("N") & ".csv")

@@ -43,6 +43,16 @@ Public Class Faults
     End Sub
 
     <Fact>
+    Public Sub ALoggerThatDoesNotAnswerLOGAIsStillRead()
+        Using device As New StandIn("MWTCD868", "--mute LOGA"), run As New WizardRun(device.Port)
+            run.ToOptions()
+            Assert.Empty(run.Boxes)
+            Assert.StartsWith("Choose address and sample rate", run.Description)
+            Assert.True(run.Wizard.btnNext.Enabled)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub AnHHF1000ValueOutOfRangeFallsBackToThePreset()
         Using device As New StandIn("HHF1000-PT", "--firmware 1.0.2.5 --set MY=3E8"), run As New WizardRun(device.Port)
             run.ToOptions()
@@ -65,22 +75,34 @@ Public Class Faults
     End Sub
 
     <Fact>
+    Public Sub AHeaderPacketBadThreeTimesEndsTheRead()
+        Using device As New StandIn("MWTCD868", "--corrupt HEADER=3", DataLogging.TwoFiles), run As New WizardRun(device.Port)
+            run.NextStep(3)
+            Dim e = Assert.Throws(Of IOException)(Sub() run.NextStep())
+            Assert.Equal("Invalid packet checksum.", e.Message)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ADownloadIsCancelledAfterThreeBadChecksums()
         Dim csv = Path.Combine(Path.GetTempPath(), "uwtc-" & Guid.NewGuid().ToString("N") & ".csv")
         Using device As New StandIn("MWTCD915", "--corrupt DLOAD=4", DataLogging.TwoFiles), run As New WizardRun(device.Port)
             run.ToOptions()
-            Dim status As String = ""
-            DataLogging.OpenDataLoggingOptions(run,
-                Sub(options)
-                    DataLogging.Download(options, csv)
-                    status = options._uxDownloadFileStatus.Text
-                    options._uxCloseButton.PerformClick()
-                End Sub)
-            Assert.Equal("Invalid checksum", status)
+            Assert.Equal("Invalid checksum", DataLogging.DownloadStatus(run, csv))
             Assert.Equal(10, File.ReadAllLines(csv).Length)
             Assert.Contains("<18>", device.Log())
         End Using
         File.Delete(csv)
+    End Sub
+
+    <Fact>
+    Public Sub ADownloadToAFileThatCannotBeCreatedEnds()
+        Dim csv = Path.Combine(Path.GetTempPath(), "uwtc-" & Guid.NewGuid().ToString("N"), "file.csv")
+        Using device As New StandIn("MWTCD915", "", DataLogging.TwoFiles), run As New WizardRun(device.Port)
+            run.ToOptions()
+            ' The download's wait for its button to be enabled again is part of the check.
+            Assert.Equal("Error: Can't create output file.", DataLogging.DownloadStatus(run, csv))
+        End Using
     End Sub
 
     ''' <summary>The logger's 26-byte file header, multi-byte fields big-endian.</summary>
