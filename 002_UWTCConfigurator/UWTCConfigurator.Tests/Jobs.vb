@@ -50,6 +50,9 @@ Public Class Jobs
     <Theory>
     <InlineData("UWRTD2", "WIRE", "2")>
     <InlineData("UWRTD2", "RTDTYPE", "1")>
+    <InlineData("UWRTD2JNEMA", "WIRE", "2")>
+    <InlineData("UWRTD2JNEMA", "RTDTYPE", "1")>
+    <InlineData("UWTC2JNEMA", "TCTYPE", "T")>
     <InlineData("UWIR2NEMA", "E", "0.8")>
     <InlineData("UWPC2NEMA", "RANGE", "3")>
     <InlineData("MWTC915", "CHANNEL", "C")>
@@ -60,6 +63,7 @@ Public Class Jobs
             Select Case setting
                 Case "WIRE" : w.rb2Wire.Checked = True
                 Case "RTDTYPE" : w.rb392.Checked = True
+                Case "TCTYPE" : w.cboTC.SelectedItem = "T"
                 Case "E" : w.updnEmissivity.Value = 0.8D
                 Case "RANGE" : w.cboSigSource.SelectedIndex = 3
                 Case "CHANNEL" : w.btnChanC.Checked = True
