@@ -19,6 +19,22 @@ Public Class ReceiverConfigTests
         If f.sp.IsOpen Then f.sp.Close()
     End Sub
 
+    'Runs body on the main window connected to a stand-in started with args; returns the stand-in's
+    'log.
+    Private Shared Function WithReceiver(ByVal args As String, ByVal body As Action(Of frmMain)) As String
+        Using rec As New StandInReceiver(args)
+            UiRunner.Run(Sub()
+                             Dim f = ConnectedWindow(rec)
+                             Try
+                                 body(f)
+                             Finally
+                                 Done(f)
+                             End Try
+                         End Sub)
+            Return rec.LogText()
+        End Using
+    End Function
+
     'Runs the menu item's handler; the receiver dialog goes to act, the message box's text is returned.
     Private Shared Function Configure(Of T As Form)(ByVal f As frmMain, ByVal act As Action(Of T)) As List(Of String)
         Dim msgs As New List(Of String)
@@ -36,81 +52,69 @@ Public Class ReceiverConfigTests
 
     <Fact>
     Public Sub Rec4SettingsAreReadChangedWrittenAndReadBack()
-        Using rec As New StandInReceiver("--type UWREC4 --firmware 110607 --output 4-20mA")
-            UiRunner.Run(Sub()
-                             Dim f = ConnectedWindow(rec)
-                             Try
-                                 Assert.Equal(frmMain.REC_UW4, Receiver.Type)
-                                 Dim shown As String = ""
-                                 Dim msgs = Configure(Of dlgRec4)(f, Sub(d)
-                                                                         shown = String.Join("|", d.updnChannel.Value, d.updnAddress2.Value, d.cboUnits1.SelectedItem, d.lblSHL1.Text)
-                                                                         d.updnAddress1.Value = 21
-                                                                         d.cboUnits2.SelectedItem = "PSI"
-                                                                         d.updnDecPlaces3.Value = 1
-                                                                         d.updnSL3.Value = -12.5D
-                                                                         d.updnSH3.Value = 250
-                                                                         d.cboActivationMode4.SelectedIndex = 2
-                                                                         d.cboOutput1.SelectedIndex = 1
-                                                                         d.updnChannel.Value = 20
-                                                                         d.updnRFAddress.Value = 4660
-                                                                         d.OK_Button.PerformClick()
-                                                                     End Sub)
-                                 Assert.Equal("12|2|°F|20mA =", shown)      'the stand-in's settings ("F" is °F)
-                                 Assert.Equal({"Receiver settings were written successfully."}, msgs)
+        Dim log = WithReceiver("--type UWREC4 --firmware 110607 --output 4-20mA",
+                               Sub(f)
+                                   Assert.Equal(frmMain.REC_UW4, Receiver.Type)
+                                   Dim shown As String = ""
+                                   Dim msgs = Configure(Of dlgRec4)(f, Sub(d)
+                                                                           shown = String.Join("|", d.updnChannel.Value, d.updnAddress2.Value, d.cboUnits1.SelectedItem, d.lblSHL1.Text)
+                                                                           d.updnAddress1.Value = 21
+                                                                           d.cboUnits2.SelectedItem = "PSI"
+                                                                           d.updnDecPlaces3.Value = 1
+                                                                           d.updnSL3.Value = -12.5D
+                                                                           d.updnSH3.Value = 250
+                                                                           d.cboActivationMode4.SelectedIndex = 2
+                                                                           d.cboOutput1.SelectedIndex = 1
+                                                                           d.updnChannel.Value = 20
+                                                                           d.updnRFAddress.Value = 4660
+                                                                           d.OK_Button.PerformClick()
+                                                                       End Sub)
+                                   Assert.Equal("12|2|°F|20mA =", shown)      'the stand-in's settings ("F" is °F)
+                                   Assert.Equal({"Receiver settings were written successfully."}, msgs)
 
-                                 Rec4Chan = New RecChannelProperties(4) {}
-                                 Receiver.RFChannel = ""
-                                 Dim copied As String = ""
-                                 msgs = Configure(Of dlgRec4)(f, Sub(d)
-                                                                     shown = String.Join("|", d.updnAddress1.Value, d.cboUnits2.SelectedItem, d.updnSL3.Value, d.cboActivationMode4.SelectedItem, d.cboOutput1.SelectedIndex, d.updnChannel.Value)
-                                                                     d.btnCopy.PerformClick()
-                                                                     copied = Clipboard.GetText()
-                                                                     d.Cancel_Button.PerformClick()
-                                                                 End Sub)
-                                 Assert.Equal("21|PSI|-12.5|Disabled|1|20", shown)
-                                 Assert.Equal(copied & vbCrLf & "Has been copied to the clipboard.", msgs.Single())     'Cancel writes nothing
-                                 Assert.Contains("Receiver Address:    4660", copied)
-                                 Assert.Contains("Scale Low:           4mA =-12.5°F", copied)
-                             Finally
-                                 Done(f)
-                             End Try
-                         End Sub)
-            Assert.Contains("<- ADDR1 21 [receiver]", rec.LogText())
-        End Using
+                                   Rec4Chan = New RecChannelProperties(4) {}
+                                   Receiver.RFChannel = ""
+                                   Dim copied As String = ""
+                                   msgs = Configure(Of dlgRec4)(f, Sub(d)
+                                                                       shown = String.Join("|", d.updnAddress1.Value, d.cboUnits2.SelectedItem, d.updnSL3.Value, d.cboActivationMode4.SelectedItem, d.cboOutput1.SelectedIndex, d.updnChannel.Value)
+                                                                       d.btnCopy.PerformClick()
+                                                                       copied = Clipboard.GetText()
+                                                                       d.Cancel_Button.PerformClick()
+                                                                   End Sub)
+                                   Assert.Equal("21|PSI|-12.5|Disabled|1|20", shown)
+                                   Assert.Equal(copied & vbCrLf & "Has been copied to the clipboard.", msgs.Single())     'Cancel writes nothing
+                                   Assert.Contains("Receiver Address:    4660", copied)
+                                   Assert.Contains("Scale Low:           4mA =-12.5°F", copied)
+                               End Sub)
+        Assert.Contains("<- ADDR1 21 [receiver]", log)
     End Sub
 
     <Fact>
     Public Sub Rec5ChannelIsReadChangedWrittenAndReadBack()
-        Using rec As New StandInReceiver("--type MWREC9151 --modem 1 --firmware 100101 --output None")
-            UiRunner.Run(Sub()
-                             Dim f = ConnectedWindow(rec)
-                             Try
-                                 Assert.Equal(frmMain.REC_MW9151, Receiver.Type)
-                                 Dim shown As Boolean
-                                 Dim msgs = Configure(Of dlgRec5)(f, Sub(d)
-                                                                         shown = d.btnChanB.Checked
-                                                                         d.btnChanC.Checked = True
-                                                                         d.OK_Button.PerformClick()
-                                                                     End Sub)
-                                 Assert.True(shown)
-                                 Assert.Equal({"Receiver settings were written successfully."}, msgs)
+        WithReceiver("--type MWREC9151 --modem 1 --firmware 100101 --output None",
+                     Sub(f)
+                         Assert.Equal(frmMain.REC_MW9151, Receiver.Type)
+                         Dim shown As Boolean
+                         Dim msgs = Configure(Of dlgRec5)(f, Sub(d)
+                                                                 shown = d.btnChanB.Checked
+                                                                 d.btnChanC.Checked = True
+                                                                 d.OK_Button.PerformClick()
+                                                             End Sub)
+                         Assert.True(shown)
+                         Assert.Equal({"Receiver settings were written successfully."}, msgs)
 
-                                 Receiver.RFChannel = ""
-                                 Dim copied As String = ""
-                                 msgs = Configure(Of dlgRec5)(f, Sub(d)
-                                                              shown = d.btnChanC.Checked
-                                                              d.btnCopy.PerformClick()
-                                                              copied = Clipboard.GetText()
-                                                              d.Cancel_Button.PerformClick()
-                                                          End Sub)
-                                 Assert.True(shown)
-                                 Assert.Contains("RF Channel:          C", copied)
-                                 Assert.Equal(copied & vbCrLf & "Has been copied to the clipboard.", msgs.Single())
-                             Finally
-                                 Done(f)
-                             End Try
-                         End Sub)
-        End Using
+                         Receiver.RFChannel = ""
+                         Dim copied As String = ""
+                         msgs = Configure(Of dlgRec5)(f, Sub(d)
+                                                      shown = d.btnChanC.Checked
+                                                      d.btnCopy.PerformClick()
+                                                      copied = Clipboard.GetText()
+                                                      d.Cancel_Button.PerformClick()
+                                                  End Sub)
+                         Assert.True(shown)
+                         Assert.Contains("RF Channel:          C", copied)
+                         Assert.Equal(copied & vbCrLf & "Has been copied to the clipboard.", msgs.Single())
+                     End Sub)
     End Sub
 
     <Fact>
