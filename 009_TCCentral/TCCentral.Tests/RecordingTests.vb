@@ -114,7 +114,14 @@ Friend Module UiRunner
                                     If f.Visible AndAlso match(f) Then
                                         tm.Stop()
                                         tm.Dispose()
-                                        act(f)
+                                        Try
+                                            act(f)
+                                        Catch ex As Exception
+                                            'kept for Run to throw; an error let out of a modal loop
+                                            'stops the UI thread on Mono, so the form is closed instead
+                                            _uiError = If(_uiError, ex)
+                                            f.Close()
+                                        End Try
                                         Exit For
                                     End If
                                 Next
