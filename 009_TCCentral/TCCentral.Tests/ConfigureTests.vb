@@ -54,6 +54,59 @@ Public Class ConfigureTests
                      End Sub)
     End Sub
 
+    'A channel whose address an earlier channel also holds opens with its own description, and OK
+    'keeps it.
+    <Fact>
+    Public Sub SharedAddressKeepsTheChannelsDescription()
+        UiRunner.Run(Sub()
+                         Dim dir As String = Nothing
+                         Dim f = UiRunner.NewMainWindow(dir)
+                         TD(2).Descr = "Kiln"
+                         TD(3).Descr = "Oven"
+                         TD(3).Addr = TD(2).Addr
+                         Dim shown As String = ""
+                         UiRunner.OnDialog(Of dlgConfigure)(Sub(d)
+                                                               shown = d.txtDescr.Text
+                                                               d.OK_Button.PerformClick()
+                                                           End Sub)
+                         f.Configure_TCC(3)
+                         Assert.Equal("Oven", shown)
+                         Assert.Equal("Oven", TD(3).Descr)
+                         f.Dispose()
+                     End Sub)
+    End Sub
+
+    'Picking the address of a channel shown in °C: Cancel leaves the edited channel's units as they
+    'were; OK shows that channel's alarm in °C (its stored 212 °F is 100 °C) and stores 212 °F.
+    <Fact>
+    Public Sub PickedAddressBringsTheAlarmInThatChannelsUnits()
+        UiRunner.Run(Sub()
+                         Dim dir As String = Nothing
+                         Dim f = UiRunner.NewMainWindow(dir)
+                         UiRunner.Reading(f, 0, 75D, 70D)
+                         UiRunner.Reading(f, 1, 75D, 70D)
+                         f.tcc(0).ProcessUnits = Wireless.Units.Celsius
+                         f.tcc(0).Units = "°C"
+                         TD(0).Alarm.Hi.Value = 212
+                         UiRunner.OnDialog(Of dlgConfigure)(Sub(d)
+                                                               d.updnAddress.Value = TD(0).Addr
+                                                               d.Cancel_Button.PerformClick()
+                                                           End Sub)
+                         f.Configure_TCC(1)
+                         Assert.Equal("°F", TD(1).Units)
+                         Dim shown As Decimal
+                         UiRunner.OnDialog(Of dlgConfigure)(Sub(d)
+                                                               d.updnAddress.Value = TD(0).Addr
+                                                               shown = d.updnHiAlarm.Value
+                                                               d.OK_Button.PerformClick()
+                                                           End Sub)
+                         f.Configure_TCC(1)
+                         Assert.Equal(100D, shown)
+                         Assert.Equal(212D, TD(1).Alarm.Hi.Value)
+                         f.Dispose()
+                     End Sub)
+    End Sub
+
     'For a process input the UWPC dialog turns source and scale into slope and offset, which the
     'tile then uses; the IR dialog sets the channel's unit conversion.
     <Fact>

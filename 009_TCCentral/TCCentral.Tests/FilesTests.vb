@@ -109,6 +109,23 @@ Public Class FilesTests
                      End Sub)
     End Sub
 
+    'An empty channel configuration file is refused with the program's message.
+    <Fact>
+    Public Sub EmptyChannelConfigurationIsRefused()
+        UiRunner.Run(Sub()
+                         Dim dir As String = Nothing
+                         Dim f = UiRunner.NewMainWindow(dir)
+                         Dim file = Path.Combine(dir, "empty.ccf")
+                         IO.File.WriteAllText(file, "")
+                         Dim shown As New List(Of String)
+                         UiRunner.OnFileDialog("Open Channel Configuration", file, 1)
+                         UiRunner.OnMessage("OK", shown)
+                         UiRunner.Click(f, "mtsOpenCCF")
+                         Assert.Equal({"Invalid File Format or Corrupted File: 'empty.ccf'."}, shown)
+                         f.Dispose()
+                     End Sub)
+    End Sub
+
     'Channel configuration files of versions 1.5, 1.6 and 1.7 are converted when opened: the
     'channels come across, a backup of the old file is kept, and the file is rewritten as current.
     <Theory>

@@ -89,6 +89,23 @@ Public Class ReceiverConfigTests
         Assert.Contains("<- ADDR1 21 [receiver]", log)
     End Sub
 
+    'An offset of 6 °C switched to °F would be 10.8, past the box's maximum of 10: it stops at 10.
+    <Fact>
+    Public Sub Rec4OffsetSwitchedToFahrenheitStopsAtTheMaximum()
+        WithReceiver("--type UWREC4 --firmware 110607 --output 4-20mA",
+                     Sub(f)
+                         Dim shown As Decimal
+                         Configure(Of dlgRec4)(f, Sub(d)
+                                                      d.rbCTc1.Checked = True
+                                                      d.updnTCOS1.Value = 6
+                                                      d.rbFTc1.Checked = True
+                                                      shown = d.updnTCOS1.Value
+                                                      d.Cancel_Button.PerformClick()
+                                                  End Sub)
+                         Assert.Equal(10D, shown)
+                     End Sub)
+    End Sub
+
     <Fact>
     Public Sub Rec5ChannelIsReadChangedWrittenAndReadBack()
         WithReceiver("--type MWREC9151 --modem 1 --firmware 100101 --output None",
@@ -114,6 +131,21 @@ Public Class ReceiverConfigTests
                          Assert.True(shown)
                          Assert.Contains("RF Channel:          C", copied)
                          Assert.Equal(copied & vbCrLf & "Has been copied to the clipboard.", msgs.Single())
+                     End Sub)
+    End Sub
+
+    'Copy after picking another channel, then Cancel: the receiver's channel stays the one read.
+    <Fact>
+    Public Sub Rec5CopyThenCancelKeepsTheChannel()
+        WithReceiver("--type MWREC9151 --modem 1 --firmware 100101 --output None",
+                     Sub(f)
+                         Dim msgs = Configure(Of dlgRec5)(f, Sub(d)
+                                                                 d.btnChanA.Checked = True
+                                                                 d.btnCopy.PerformClick()
+                                                                 d.Cancel_Button.PerformClick()
+                                                             End Sub)
+                         Assert.Contains("RF Channel:          A", msgs.Single())
+                         Assert.Equal("B", Receiver.RFChannel)
                      End Sub)
     End Sub
 
