@@ -88,7 +88,7 @@ Partial Public Class frmMain
                 sp.Close()
             Catch ex As Exception
             End Try
-            ShowComStatus(0)
+            ShowComStatus(COM_LOSTCONNECT)
         End If
         USBThreadOpen = False
     End Sub

@@ -54,17 +54,17 @@ Module modPrint
         ' Only the data-log tab (5) supports page ranges, selection and current page, because only
         ' pd_PrintDataLog handles them.
         Select Case frmMain.TabControl1.SelectedIndex
-            Case 0, 1, 2, 3
+            Case frmMain.TAB_CHAN_A To frmMain.TAB_CHAN_D
                 pd.AllowCurrentPage = False
                 pd.AllowPrintToFile = False
                 pd.AllowSomePages = False
                 pd.AllowSelection = False
-            Case 4
+            Case frmMain.TAB_CHART
                 pd.AllowCurrentPage = False
                 pd.AllowPrintToFile = False
                 pd.AllowSomePages = False
                 pd.AllowSelection = False
-            Case 5
+            Case frmMain.TAB_DLOG
                 pd.AllowCurrentPage = True
                 pd.AllowPrintToFile = False
                 pd.AllowSomePages = True
@@ -108,7 +108,7 @@ Module modPrint
         Dim printed As PrintPageEventArgs = e
         Dim page As Bitmap = Nothing
         If Type.GetType("Mono.Runtime") IsNot Nothing AndAlso Not PrintDoc.PrintController.IsPreview _
-            AndAlso frmMain.TabControl1.SelectedIndex >= 4 Then
+            AndAlso frmMain.TabControl1.SelectedIndex >= frmMain.TAB_CHART Then
             Dim bounds As New Rectangle(0, 0, e.MarginBounds.Right + e.MarginBounds.Left, e.MarginBounds.Bottom + e.MarginBounds.Top)
             page = New Bitmap(bounds.Width * 3, bounds.Height * 3)
             page.SetResolution(100, 100)
@@ -118,11 +118,11 @@ Module modPrint
         End If
 
         Select Case frmMain.TabControl1.SelectedIndex
-            Case 0, 1, 2, 3
+            Case frmMain.TAB_CHAN_A To frmMain.TAB_CHAN_D
                 pd_PrintChannels(e)
-            Case 4
+            Case frmMain.TAB_CHART
                 pd_PrintChart(e)
-            Case 5
+            Case frmMain.TAB_DLOG
                 pd_PrintDataLog(e)
         End Select
 
@@ -223,7 +223,7 @@ Module modPrint
     ''' </summary>
     Private Sub DataLog_BeginPrint(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintEventArgs) _
     Handles PrintDoc.BeginPrint
-        If frmMain.TabControl1.SelectedIndex <> 5 Then Exit Sub
+        If frmMain.TabControl1.SelectedIndex <> frmMain.TAB_DLOG Then Exit Sub
         oStringFormat.Alignment = StringAlignment.Near
         oStringFormat.LineAlignment = StringAlignment.Center
         oStringFormat.Trimming = StringTrimming.EllipsisCharacter
