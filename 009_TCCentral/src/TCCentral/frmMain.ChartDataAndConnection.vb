@@ -27,7 +27,7 @@ Partial Public Class frmMain
         DataPointsBetweenXTicks = CInt(MaxDataPoints / MaxChartXLabels)
 
 
-        Dim xAxisScale As NAxisScaleDimension = CType(ncChart, NChart).Axis(StandardAxis.PrimaryX).DimensionScale
+        Dim xAxisScale As NAxisScaleDimension = ncChart.Axis(StandardAxis.PrimaryX).DimensionScale
         xAxisScale.AutoLabels = False
         xAxisScale.NumberOfDataPointsBetweenLabels = DataPointsBetweenXTicks
         xAxisScale.NumberOfDataPointsBetweenTicks = DataPointsBetweenXTicks
@@ -72,14 +72,12 @@ Partial Public Class frmMain
             'Just count enabled datasets
             If ChartDS(i).Enabled = True Then
                 CombinedDS(DSCount) = New Nevron.Chart.NDataSeriesCollection
-                ncLine(DSCount) = CType(CType(ncChart, Nevron.Chart.NChart).Series.Add(Nevron.Chart.SeriesType.Line), Nevron.Chart.NLineSeries)
+                ncLine(DSCount) = CType(ncChart.Series.Add(Nevron.Chart.SeriesType.Line), Nevron.Chart.NLineSeries)
 
                 'Configure Process Line
                 With ncLine(DSCount)
-                    With CType(ncLine(DSCount), Nevron.Chart.NXYZScatterSeries)
-                        .ClearDataPoints()
-                    End With
-                    CType(ncLine(DSCount), Nevron.Chart.NSeriesBase).Visible = ChartDS(i).Visible
+                    .ClearDataPoints()
+                    .Visible = ChartDS(i).Visible
                     .Name = Format(i + 1) & "-P"
                     .MultiLineMode = MultiLineMode.Series
                     .DataLabelStyle.Visible = False
@@ -91,7 +89,7 @@ Partial Public Class frmMain
                     'This code renders the line's interior
                     .FillStyle = New Nevron.GraphicsCore.NColorFillStyle(System.Drawing.Color.FromArgb(ChartDS(i).ProcColor))
 
-                    CType(ncLine(DSCount), Nevron.Chart.NSeriesBase).InteractivityStyle.Cursor.Type = Nevron.GraphicsCore.CursorType.Hand
+                    .InteractivityStyle.Cursor.Type = Nevron.GraphicsCore.CursorType.Hand
 
                     ' Id is the series position. Tag 2 is the only link back to the channel index.
                     .Id = DSCount
@@ -103,12 +101,12 @@ Partial Public Class frmMain
                     End If
                     If ChartDS(i).PlotProcLeftAxis Then
                         .Tags.Add(CTAG_LR, "Left")
-                        CType(ncLine(DSCount), Nevron.Chart.NSeriesBase).DisplayOnAxis(StandardAxis.PrimaryY, True)
-                        CType(ncLine(DSCount), Nevron.Chart.NSeriesBase).DisplayOnAxis(StandardAxis.SecondaryY, False)
+                        .DisplayOnAxis(StandardAxis.PrimaryY, True)
+                        .DisplayOnAxis(StandardAxis.SecondaryY, False)
                     Else
                         .Tags.Add(CTAG_LR, "Right")
-                        CType(ncLine(DSCount), Nevron.Chart.NSeriesBase).DisplayOnAxis(StandardAxis.PrimaryY, False)
-                        CType(ncLine(DSCount), Nevron.Chart.NSeriesBase).DisplayOnAxis(StandardAxis.SecondaryY, True)
+                        .DisplayOnAxis(StandardAxis.PrimaryY, False)
+                        .DisplayOnAxis(StandardAxis.SecondaryY, True)
                     End If
                     .Tags.Add(CTAG_PA, "Process")
                     .Tags.Add(CTAG_CH_IDX, i.ToString)
@@ -116,8 +114,8 @@ Partial Public Class frmMain
 
                 End With
 
-                CombinedDS(DSCount).Add(CType(ncLine(DSCount), Nevron.Chart.NXYScatterSeries).XValues, Nevron.Chart.DataSeriesMask.DataPoint)
-                CombinedDS(DSCount).Add(CType(ncLine(DSCount), Nevron.Chart.NSeries).Values, Nevron.Chart.DataSeriesMask.Value)
+                CombinedDS(DSCount).Add(ncLine(DSCount).XValues, Nevron.Chart.DataSeriesMask.DataPoint)
+                CombinedDS(DSCount).Add(ncLine(DSCount).Values, Nevron.Chart.DataSeriesMask.Value)
 
                 ' The column index follows DSCount, not the channel: after the three leading
                 ' columns, data columns must be in the order series are added here, each process
@@ -125,19 +123,17 @@ Partial Public Class frmMain
                 ' process and ambient blocks misaligns every later column.
                 TagFields(1) = tblData.Columns(DSCount + 3).ToString
                 CombinedDS(DSCount).FillFromDataTable(tblData, TagFields)
-                CType(ncLine(DSCount), Nevron.Chart.NSeriesBase).Visible = ChartDS(i).Visible
+                ncLine(DSCount).Visible = ChartDS(i).Visible
 
                 DSCount += 1
 
                 'Configure Ambient Line
                 If ChartDS(i).Ambient Then
                     CombinedDS(DSCount) = New Nevron.Chart.NDataSeriesCollection
-                    ncLine(DSCount) = CType(CType(ncChart, Nevron.Chart.NChart).Series.Add(Nevron.Chart.SeriesType.Line), Nevron.Chart.NLineSeries)
+                    ncLine(DSCount) = CType(ncChart.Series.Add(Nevron.Chart.SeriesType.Line), Nevron.Chart.NLineSeries)
                     With ncLine(DSCount)
-                        With CType(ncLine(DSCount), Nevron.Chart.NXYZScatterSeries)
-                            .ClearDataPoints()
-                        End With
-                        CType(ncLine(DSCount), Nevron.Chart.NSeriesBase).Visible = ChartDS(i).Visible
+                        .ClearDataPoints()
+                        .Visible = ChartDS(i).Visible
                         .Name = Format(i + 1) & "-A"
                         .MultiLineMode = MultiLineMode.Series
                         .DataLabelStyle.Visible = False
@@ -149,19 +145,19 @@ Partial Public Class frmMain
                         'This code renders the line's interior
                         .FillStyle = New Nevron.GraphicsCore.NColorFillStyle(System.Drawing.Color.FromArgb(ChartDS(i).AmbColor))
 
-                        CType(ncLine(DSCount), Nevron.Chart.NSeriesBase).InteractivityStyle.Cursor.Type = Nevron.GraphicsCore.CursorType.Hand
+                        .InteractivityStyle.Cursor.Type = Nevron.GraphicsCore.CursorType.Hand
 
                         .Id = DSCount
                         ' Ambient series are always tagged "T", whatever the channel's TCType.
                         .Tags.Add(CTAG_HT, "T")
                         If ChartDS(i).PlotAmbLeftAxis Then
                             .Tags.Add(CTAG_LR, "Left")
-                            CType(ncLine(DSCount), Nevron.Chart.NSeriesBase).DisplayOnAxis(StandardAxis.PrimaryY, True)
-                            CType(ncLine(DSCount), Nevron.Chart.NSeriesBase).DisplayOnAxis(StandardAxis.SecondaryY, False)
+                            .DisplayOnAxis(StandardAxis.PrimaryY, True)
+                            .DisplayOnAxis(StandardAxis.SecondaryY, False)
                         Else
                             .Tags.Add(CTAG_LR, "Right")
-                            CType(ncLine(DSCount), Nevron.Chart.NSeriesBase).DisplayOnAxis(StandardAxis.PrimaryY, False)
-                            CType(ncLine(DSCount), Nevron.Chart.NSeriesBase).DisplayOnAxis(StandardAxis.SecondaryY, True)
+                            .DisplayOnAxis(StandardAxis.PrimaryY, False)
+                            .DisplayOnAxis(StandardAxis.SecondaryY, True)
                         End If
                         .Tags.Add(CTAG_PA, "Ambient")
                         .Tags.Add(CTAG_CH_IDX, i.ToString)
@@ -169,12 +165,12 @@ Partial Public Class frmMain
 
                     End With
 
-                    CombinedDS(DSCount).Add(CType(ncLine(DSCount), Nevron.Chart.NXYScatterSeries).XValues, Nevron.Chart.DataSeriesMask.DataPoint)
-                    CombinedDS(DSCount).Add(CType(ncLine(DSCount), Nevron.Chart.NSeries).Values, Nevron.Chart.DataSeriesMask.Value)
+                    CombinedDS(DSCount).Add(ncLine(DSCount).XValues, Nevron.Chart.DataSeriesMask.DataPoint)
+                    CombinedDS(DSCount).Add(ncLine(DSCount).Values, Nevron.Chart.DataSeriesMask.Value)
 
                     TagFields(1) = tblData.Columns(DSCount + 3).ToString
                     CombinedDS(DSCount).FillFromDataTable(tblData, TagFields)
-                    CType(ncLine(DSCount), Nevron.Chart.NSeriesBase).Visible = ChartDS(i).Visible
+                    ncLine(DSCount).Visible = ChartDS(i).Visible
 
                     DSCount += 1
                 End If
@@ -192,12 +188,12 @@ Partial Public Class frmMain
                 XLabelDPCount = 0
             Else : XLabelDPCount = (i + 1) Mod DataPointsBetweenXTicks
             End If
-            labCount = CType(ncChart, Nevron.Chart.NChart).Axis(StandardAxis.PrimaryX).Labels.Count
+            labCount = ncChart.Axis(StandardAxis.PrimaryX).Labels.Count
 
             If (labCount < MaxLabels) AndAlso (XLabelDPCount = 0) Then
                 ' Every index below TotalDPCount must be a valid row of tblData.
                 TimeVal = "#" + tblData.Rows(i).Item(1) + " " + tblData.Rows(i).Item(2) + "#"
-                CType(ncChart, Nevron.Chart.NChart).Axis(StandardAxis.PrimaryX).Labels.Add(TimeVal.ToLongTimeString & vbCrLf & TimeVal.ToShortDateString)
+                ncChart.Axis(StandardAxis.PrimaryX).Labels.Add(TimeVal.ToLongTimeString & vbCrLf & TimeVal.ToShortDateString)
             End If
         Next i
 

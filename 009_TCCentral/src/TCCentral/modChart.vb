@@ -417,7 +417,7 @@ Module modChart
 
             ' Find number of em spaces over to move Y axis (dist = maxlen * .emsize * -.7 + -1)
 
-            ChartLeftTitleEmOs = CSng(.TextStyle.FontStyle.EmSize.Value * 7 / 10)
+            ChartLeftTitleEmOs = .TextStyle.FontStyle.EmSize.Value * 7 / 10
             ' Worked example for EmSize 10 and a longest label "1000" (4 characters): 10*0.7 = 7,
             ' then 7*4*-1-1 = -29. A negative value moves the title further left.
             ChartLeftTitleEmOs = ChartLeftTitleEmOs * maxlen * -1 - 1
@@ -463,7 +463,7 @@ Module modChart
             'at the lengths of the strings on the right axis labels; if "1000" it will
             'move it over more than if the values were "100".
 
-            ChartRightTitleEmOs = CSng(.TextStyle.FontStyle.EmSize.Value * 7 / 10)
+            ChartRightTitleEmOs = .TextStyle.FontStyle.EmSize.Value * 7 / 10
             ' This mirrors the left side with the sign positive. For EmSize 10 and 4 characters
             ' the result is +29, moving the title right.
             ChartRightTitleEmOs = ChartRightTitleEmOs * maxlen * 1 + 1

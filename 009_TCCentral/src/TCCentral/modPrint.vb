@@ -162,7 +162,7 @@ Module modPrint
             oChartView.Print(chartRect)
         Finally
             'dispose of the chartview when you are done
-            CType(oChartView, IDisposable).Dispose()
+            oChartView.Dispose()
         End Try
         ' dispose of the fonts..
         headerFont.Dispose()
