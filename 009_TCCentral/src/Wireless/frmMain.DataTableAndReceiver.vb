@@ -50,18 +50,18 @@ Partial Public Class frmMain
         ' rewritten 1..n.
         If TotalDPCount >= MaxDataPoints Then
             'remove the first row
-            tblData(0).Rows.RemoveAt(0)
-            tblData(1).Rows.RemoveAt(0)
+            tblData(TBL_F).Rows.RemoveAt(0)
+            tblData(TBL_C).Rows.RemoveAt(0)
             'renumber the rows
-            For col = 0 To tblData(0).Rows.Count - 1
-                tblData(0).Rows.Item(col)(0) = col + 1
-                tblData(1).Rows.Item(col)(0) = col + 1
+            For col = 0 To tblData(TBL_F).Rows.Count - 1
+                tblData(TBL_F).Rows.Item(col)(0) = col + 1
+                tblData(TBL_C).Rows.Item(col)(0) = col + 1
             Next
         End If
 
-        row = tblData(0).Rows.Add
+        row = tblData(TBL_F).Rows.Add
         row.ItemArray = rowArr
-        row = tblData(1).Rows.Add
+        row = tblData(TBL_C).Rows.Add
         row.ItemArray = rowArr2
 
         'update the datagrids
@@ -184,8 +184,8 @@ Partial Public Class frmMain
 
         Dim boolFalse As Boolean
 
-        tblData(0).Rows.Clear()
-        tblData(1).Rows.Clear()
+        tblData(TBL_F).Rows.Clear()
+        tblData(TBL_C).Rows.Clear()
 
         'populate the table with data from the CSV file
         Using MyReader As New Microsoft.VisualBasic.FileIO.TextFieldParser(FileName)
@@ -220,10 +220,10 @@ Partial Public Class frmMain
                         'put each data point into the specified data table
                         If units = "F" Then
                             TotalDPCount += 1
-                            tblData(0).Rows.Add(CurrentRow)
+                            tblData(TBL_F).Rows.Add(CurrentRow)
                         End If
                         If units = "C" Then
-                            tblData(1).Rows.Add(CurrentRow)
+                            tblData(TBL_C).Rows.Add(CurrentRow)
                         End If
                     End If
                 Catch
@@ -243,7 +243,7 @@ Partial Public Class frmMain
         If LogInterval < 1 Or LogInterval > 3600000 Then boolFalse = True
 
         'if there are no rows, it must be invalid
-        If tblData(0).Rows.Count < 1 Or tblData(1).Rows.Count < 1 Then boolFalse = True
+        If tblData(TBL_F).Rows.Count < 1 Or tblData(TBL_C).Rows.Count < 1 Then boolFalse = True
 
         'if it's an invalid file, display an error message
         If boolFalse Then
@@ -259,9 +259,9 @@ Partial Public Class frmMain
         ' The grid follows FileUnits rather than the units read from the file. The chart always
         ' uses the Fahrenheit table.
         If FileUnits = "F" Then
-            DataGridView1.DataSource = tblData(0)
+            DataGridView1.DataSource = tblData(TBL_F)
         Else
-            DataGridView1.DataSource = tblData(1)
+            DataGridView1.DataSource = tblData(TBL_C)
         End If
 
         TabControl1.SelectedIndex = 2
@@ -283,7 +283,7 @@ Partial Public Class frmMain
         maxLabelstoShow = (MaxDataPoints / DataPointsBetweenXTicks) + 1
         Me.Cursor = Cursors.WaitCursor
 
-        If tblData(0).Rows.Count < 2 And ControlsLoaded = False Then
+        If tblData(TBL_F).Rows.Count < 2 And ControlsLoaded = False Then
             Me.Cursor = Cursors.Default
             Exit Sub
         End If
@@ -291,13 +291,13 @@ Partial Public Class frmMain
         Call ClearChart()
 
         'establish start time in case actual rows are removed
-        ChartXStartTime = "#" + tblData(0).Rows(0).Item(1) + " " + tblData(0).Rows(0).Item(2) + "#"
+        ChartXStartTime = "#" + tblData(TBL_F).Rows(0).Item(1) + " " + tblData(TBL_F).Rows(0).Item(2) + "#"
 
         'use the last row (only one row is automatic right now) and check it for which sensors are activated
         For x = 0 To 11
             ' This only turns channels on. A channel that is already enabled stays enabled even if
             ' its last value is empty.
-            If IsNumeric(tblData(0).Rows(tblData(0).Rows.Count - 1).Item(x + 3)) = True Then
+            If IsNumeric(tblData(TBL_F).Rows(tblData(TBL_F).Rows.Count - 1).Item(x + 3)) = True Then
                 'this sensor was activated, so turn it on for display at least
                 ChartDS(x).Enabled = True
             End If
@@ -312,8 +312,8 @@ Partial Public Class frmMain
             If ChartDS(x).Enabled Then
                 ChartDS(x).Visible = True
                 ncLine(x).Visible = True
-                ' Requires columns named exactly "DataPoint" and "Ch n" in tblData(0).
-                seriesArr(x).FillFromDataTable(tblData(0), columns)
+                ' Requires columns named exactly "DataPoint" and "Ch n" in tblData(TBL_F).
+                seriesArr(x).FillFromDataTable(tblData(TBL_F), columns)
             End If
         Next
 
@@ -333,7 +333,7 @@ Partial Public Class frmMain
             If CurID < maxLabelstoShow AndAlso XLabelDPCount = 0 Then
 
                 'show the label
-                CurLabelTime = "#" + tblData(0).Rows(x).Item(1) + " " + tblData(0).Rows(x).Item(2) + "#"
+                CurLabelTime = "#" + tblData(TBL_F).Rows(x).Item(1) + " " + tblData(TBL_F).Rows(x).Item(2) + "#"
                 ncChart.Axis(Nevron.Chart.StandardAxis.PrimaryX).Labels.Add(CurLabelTime.ToLongTimeString & vbCrLf & CurLabelTime.ToShortDateString)
 
             End If
@@ -409,7 +409,7 @@ Partial Public Class frmMain
         If Not ModemFound Then
             BlinkLog = False
             Connecting = False
-            ShowComStatus(0)
+            ShowComStatus(COM_LOSTCONNECT)
             TempString = "Please ensure that the receiver module is plugged into a USB Port, and that the Green LED is on." & vbCrLf & vbCrLf
             TempString += "TC Central can automatically search for and connect to a receiver by sending data to all available Serial Ports. " & vbCrLf
             TempString += "If this will interfere with other devices connected to one or more of your serial ports, click 'NO', and perform "
@@ -434,9 +434,9 @@ Partial Public Class frmMain
         End If
 
         If ModemFound Then
-            ShowComStatus(2)
+            ShowComStatus(COM_CONNECTED)
         Else
-            ShowComStatus(0)
+            ShowComStatus(COM_LOSTCONNECT)
         End If
         tmrSP.Enabled = True
         Connecting = False
@@ -462,9 +462,9 @@ Partial Public Class frmMain
         If ModemFound Then
             ReceiverPort = Port
             Call PutHKeys()
-            ShowComStatus(2)
+            ShowComStatus(COM_CONNECTED)
         Else
-            ShowComStatus(0)
+            ShowComStatus(COM_LOSTCONNECT)
         End If
 
         Connecting = False
@@ -479,15 +479,15 @@ Partial Public Class frmMain
     Public Sub ShowComStatus(ByVal Status As Integer)
         With lblStatus
             Select Case Status
-                Case 0
+                Case COM_LOSTCONNECT
                     .ForeColor = Color.Yellow
                     .BackColor = Color.Red
                     .Text = "No Connection"
-                Case 1
+                Case COM_CONNECTING
                     .ForeColor = Color.Yellow
                     .BackColor = Color.Green
                     .Text = "Connecting..."
-                Case 2
+                Case COM_CONNECTED
                     .ForeColor = Color.Black
                     .BackColor = Color.LimeGreen
                     .Text = ReceiverPort
@@ -521,7 +521,7 @@ Partial Public Class frmMain
             Exit Function
         End Try
 
-        ShowComStatus(1)
+        ShowComStatus(COM_CONNECTING)
 
         ' A reply containing any of these strings means the port is not taken as the receiver.
         sp.Write("enq" & vbCr)
@@ -606,7 +606,7 @@ Partial Public Class frmMain
         Catch
             ' A read failure marks the receiver as lost, so the block below retries the same port
             ' on this tick.
-            Call ShowComStatus(0)
+            Call ShowComStatus(COM_LOSTCONNECT)
             ModemFound = False
         End Try
 

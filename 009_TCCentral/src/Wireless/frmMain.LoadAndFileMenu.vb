@@ -67,8 +67,8 @@ Partial Public Class frmMain
 
         ' Index 0 holds the °F table and index 1 the °C table, as bound by SetVisualUnits. Both
         ' must exist before the grid is set up.
-        tblData(0) = New DataTable
-        tblData(1) = New DataTable
+        tblData(TBL_F) = New DataTable
+        tblData(TBL_C) = New DataTable
 
         'hides the control tables
         'must set to visible false in desiner because it loads all the data grids
@@ -226,13 +226,13 @@ Partial Public Class frmMain
     Private Sub SetVisualUnits(ByVal cf As Integer)
         If (cf = 1) Then    'C
             ' SetYAxisUnits takes the opposite index to this method: 0 for C, 1 for F.
-            SetYAxisUnits(0)
+            SetYAxisUnits(YAXIS_C)
             FileUnits = "C"
-            DataGridView1.DataSource = tblData(1)
+            DataGridView1.DataSource = tblData(TBL_C)
         Else                'F
-            SetYAxisUnits(1)
+            SetYAxisUnits(YAXIS_F)
             FileUnits = "F"
-            DataGridView1.DataSource = tblData(0)
+            DataGridView1.DataSource = tblData(TBL_F)
         End If
     End Sub
 

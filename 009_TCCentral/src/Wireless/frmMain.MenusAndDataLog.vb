@@ -513,8 +513,8 @@ Partial Public Class frmMain
             End Select
         End If
         ClearChart()
-        tblData(0).Rows.Clear()
-        tblData(1).Rows.Clear()
+        tblData(TBL_F).Rows.Clear()
+        tblData(TBL_C).Rows.Clear()
         NoDataPoints = True
         ChangesMade = False
     End Sub
@@ -815,8 +815,8 @@ Partial Public Class frmMain
         lblStatusLog.Text = "Recording Data"
 
 
-        tblData(0).Rows.Clear()
-        tblData(1).Rows.Clear()
+        tblData(TBL_F).Rows.Clear()
+        tblData(TBL_C).Rows.Clear()
 
 
         For N = 0 To 11
@@ -964,9 +964,9 @@ Partial Public Class frmMain
         With DataGridView1
 
             If FileUnits = "F" Then
-                .DataSource = tblData(0)
+                .DataSource = tblData(TBL_F)
             Else
-                .DataSource = tblData(1)
+                .DataSource = tblData(TBL_C)
             End If
 
             For M = 0 To .Columns.Count - 1

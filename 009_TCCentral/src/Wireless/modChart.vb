@@ -304,7 +304,7 @@ Module modChart
 
             With .Labels
                 .Clear()
-                If CF = 1 Then
+                If CF = YAXIS_F Then
                     For iLoop = 0 To 10
                         .Add(X.ToString)
                         X += increment
