@@ -151,8 +151,8 @@ namespace Nevron.Editors
 		}
 		private void UpdateButtons()
 		{
-			int num = this.GetSelectedIndex();
-			if (num == -1)
+			int selectedIndex = this.GetSelectedIndex();
+			if (selectedIndex == -1)
 			{
 				this.m_DeleteButton.Enabled = false;
 				this.m_MoveDownButton.Enabled = false;
@@ -162,16 +162,16 @@ namespace Nevron.Editors
 			this.m_DeleteButton.Enabled = true;
 			// Move down is off on the last item and move up is off on the first, so the swap
 			// indices stay in range.
-			this.m_MoveDownButton.Enabled = (num != this.m_FiltersListView.Items.Count - 1);
-			this.m_MoveUpButton.Enabled = (num != 0);
+			this.m_MoveDownButton.Enabled = (selectedIndex != this.m_FiltersListView.Items.Count - 1);
+			this.m_MoveUpButton.Enabled = (selectedIndex != 0);
 		}
 		private void SwapItems(int nIndex, int otherIndex)
 		{
 			// Both items are cloned before being put back, because a ListViewItem that is already
 			// in the list cannot be assigned to another slot.
-			object expr_07 = this.m_FiltersListView.Items[otherIndex].Clone();
+			object otherItem = this.m_FiltersListView.Items[otherIndex].Clone();
 			this.m_FiltersListView.Items[otherIndex] = (ListViewItem)this.m_FiltersListView.Items[nIndex].Clone();
-			this.m_FiltersListView.Items[nIndex] = (ListViewItem)expr_07;
+			this.m_FiltersListView.Items[nIndex] = (ListViewItem)otherItem;
 		}
 		private int GetSelectedIndex()
 		{
@@ -214,14 +214,14 @@ namespace Nevron.Editors
 		}
 		private void OnFiltersListViewSelectedIndexChanged(object sender, System.EventArgs e)
 		{
-			int num = this.GetSelectedIndex();
-			if (num == -1)
+			int selectedIndex = this.GetSelectedIndex();
+			if (selectedIndex == -1)
 			{
 				this.PropertyGrid.SelectedObject = null;
 			}
 			else
 			{
-				this.PropertyGrid.SelectedObject = this.m_FiltersListView.Items[num].Tag;
+				this.PropertyGrid.SelectedObject = this.m_FiltersListView.Items[selectedIndex].Tag;
 			}
 			this.UpdateButtons();
 		}
@@ -251,34 +251,34 @@ namespace Nevron.Editors
 			{
 				if (e.Button == this.m_DeleteButton)
 				{
-					int num = this.GetSelectedIndex();
-					this.m_FiltersListView.Items.RemoveAt(num);
-					num--;
-					if (num < 0)
+					int selectedIndex = this.GetSelectedIndex();
+					this.m_FiltersListView.Items.RemoveAt(selectedIndex);
+					selectedIndex--;
+					if (selectedIndex < 0)
 					{
 						// If the first item was deleted, this gives 0 when items remain and -1
 						// when the list is now empty. For example, deleting index 0 of 3 selects
 						// the new index 0, and deleting the only item selects nothing.
-						num = Math.Min(0, this.m_FiltersListView.Items.Count - 1);
+						selectedIndex = Math.Min(0, this.m_FiltersListView.Items.Count - 1);
 					}
-					if (num != -1)
+					if (selectedIndex != -1)
 					{
-						this.m_FiltersListView.Items[num].Selected = true;
+						this.m_FiltersListView.Items[selectedIndex].Selected = true;
 					}
 				}
 				else
 				{
 					if (e.Button == this.m_MoveUpButton)
 					{
-						int num2 = this.GetSelectedIndex();
+						int selectedIndex = this.GetSelectedIndex();
 						// Index 0 is never moved up, because UpdateButtons disables this button
 						// there.
-						int otherIndex = num2 - 1;
-						this.SwapItems(num2, otherIndex);
-						num2--;
+						int otherIndex = selectedIndex - 1;
+						this.SwapItems(selectedIndex, otherIndex);
+						selectedIndex--;
 						// The swap replaces the item objects, so the selection is set again on the
 						// moved item.
-						this.m_FiltersListView.Items[num2].Selected = true;
+						this.m_FiltersListView.Items[selectedIndex].Selected = true;
 					}
 					else
 					{
@@ -286,10 +286,10 @@ namespace Nevron.Editors
 						{
 							// Swaps the selected item with the one below it. With 1 selected,
 							// items 2 and 1 are swapped and index 2 is selected.
-							int num3 = this.GetSelectedIndex() + 1;
-							int otherIndex2 = num3 - 1;
-							this.SwapItems(num3, otherIndex2);
-							this.m_FiltersListView.Items[num3].Selected = true;
+							int belowIndex = this.GetSelectedIndex() + 1;
+							int selectedIndex = belowIndex - 1;
+							this.SwapItems(belowIndex, selectedIndex);
+							this.m_FiltersListView.Items[belowIndex].Selected = true;
 						}
 					}
 				}
