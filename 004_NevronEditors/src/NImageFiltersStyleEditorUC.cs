@@ -308,16 +308,16 @@ namespace Nevron.Editors
 		}
 		public static bool Edit(Nevron.GraphicsCore.NImageFrameStyle imageFrameStyle, out Nevron.GraphicsCore.NImageFrameStyle imageFrameStyleResult)
 		{
-			object obj = null;
-			bool result = NAttributeTypeEditor.Edit(typeof(NStylePreviewEditor), typeof(Nevron.GraphicsCore.NImageFrameStyle), false, imageFrameStyle, out obj);
-			imageFrameStyleResult = (Nevron.GraphicsCore.NImageFrameStyle)obj;
+			object styleResult = null;
+			bool result = NAttributeTypeEditor.Edit(typeof(NStylePreviewEditor), typeof(Nevron.GraphicsCore.NImageFrameStyle), false, imageFrameStyle, out styleResult);
+			imageFrameStyleResult = (Nevron.GraphicsCore.NImageFrameStyle)styleResult;
 			return result;
 		}
 		public static bool Edit(Nevron.GraphicsCore.NImageFrameStyle imageFrameStyle, bool automaticStyle, out Nevron.GraphicsCore.NImageFrameStyle imageFrameStyleResult)
 		{
-			object obj = null;
-			bool result = NAttributeTypeEditor.Edit(typeof(NStylePreviewEditor), typeof(Nevron.GraphicsCore.NImageFrameStyle), imageFrameStyle, automaticStyle, out obj);
-			imageFrameStyleResult = (Nevron.GraphicsCore.NImageFrameStyle)obj;
+			object styleResult = null;
+			bool result = NAttributeTypeEditor.Edit(typeof(NStylePreviewEditor), typeof(Nevron.GraphicsCore.NImageFrameStyle), imageFrameStyle, automaticStyle, out styleResult);
+			imageFrameStyleResult = (Nevron.GraphicsCore.NImageFrameStyle)styleResult;
 			return result;
 		}
 	}

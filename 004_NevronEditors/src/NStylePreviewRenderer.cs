@@ -538,7 +538,7 @@ namespace Nevron.Editors
 		/// <returns>Returns true if the edited style is the same as the passed one.</returns>
 		public static bool Edit(Nevron.GraphicsCore.NStandardFrameStyle standardFrameStyle, out Nevron.GraphicsCore.NStandardFrameStyle standardFrameStyleResult)
 		{
-			object obj = null;
+			object styleResult = null;
 			// The result is cast from the object returned by the shared editor, so a value that is
 			// not an NStandardFrameStyle throws InvalidCastException.
 			bool retval =  NAttributeTypeEditor.Edit(
@@ -546,8 +546,8 @@ namespace Nevron.Editors
 				typeof(Nevron.GraphicsCore.NStandardFrameStyle),
 				false,
 				standardFrameStyle,
-				out obj);
-			standardFrameStyleResult = ((Nevron.GraphicsCore.NStandardFrameStyle)obj);
+				out styleResult);
+			standardFrameStyleResult = ((Nevron.GraphicsCore.NStandardFrameStyle)styleResult);
 			return retval;
 		}
 		/// <summary>
@@ -559,14 +559,14 @@ namespace Nevron.Editors
 		/// <returns>Returns true if the edited style is the same as the passed one.</returns>
 		public static bool Edit(Nevron.GraphicsCore.NStandardFrameStyle standardFrameStyle, bool automaticStyle, out Nevron.GraphicsCore.NStandardFrameStyle standardFrameStyleResult)
 		{
-			object obj = null;
+			object styleResult = null;
 			bool retval =  NAttributeTypeEditor.Edit(
 				typeof(NStylePreviewEditor),
 				typeof(Nevron.GraphicsCore.NStandardFrameStyle), 
 				standardFrameStyle,
 				automaticStyle,
-				out obj);
-			standardFrameStyleResult = ((Nevron.GraphicsCore.NStandardFrameStyle)obj);
+				out styleResult);
+			standardFrameStyleResult = ((Nevron.GraphicsCore.NStandardFrameStyle)styleResult);
 			return retval;
 		}
 		#endregion
@@ -874,7 +874,7 @@ namespace Nevron.Editors
 		/// <returns>Returns true if the edited style is the same as the passed one.</returns>
 		public static bool Edit(NBackplaneStyle backplaneStyle, out NBackplaneStyle backplaneStyleResult)
 		{
-			object obj = null;
+			object styleResult = null;
 
 			// The result is cast from the object returned by the shared editor, so a value that is
 			// not an NBackplaneStyle throws InvalidCastException.
@@ -883,9 +883,9 @@ namespace Nevron.Editors
 				typeof(NBackplaneStyle),
 				false,
 				backplaneStyle,
-				out obj);
+				out styleResult);
 
-			backplaneStyleResult = ((NBackplaneStyle)obj);
+			backplaneStyleResult = ((NBackplaneStyle)styleResult);
 
 			return retval;
 		}
@@ -898,16 +898,16 @@ namespace Nevron.Editors
 		/// <returns>Returns true if the edited style is the same as the passed one.</returns>
 		public static bool Edit(NBackplaneStyle backplaneStyle, bool automaticStyle, out NBackplaneStyle backplaneStyleResult)
 		{
-			object obj = null;
+			object styleResult = null;
 
 			bool retval =  NAttributeTypeEditor.Edit(
 				typeof(NStylePreviewEditor),
 				typeof(NBackplaneStyle), 
 				backplaneStyle,
 				automaticStyle,
-				out obj);
+				out styleResult);
 
-			backplaneStyleResult = ((NBackplaneStyle)obj);
+			backplaneStyleResult = ((NBackplaneStyle)styleResult);
 
 			return retval;
 		}
