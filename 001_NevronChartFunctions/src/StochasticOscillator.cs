@@ -52,13 +52,13 @@ namespace Nevron.Chart.Functions
 			{
 				return DBNull.Value;
 			}
-			double num = (double)o2 - (double)o3;
+			double range = (double)o2 - (double)o3;
 			// A flat window gives no result instead of dividing by zero.
-			if(num == 0)
+			if(range == 0)
 			{
 				return DBNull.Value;
 			}
-			return 100 * (((double)o1 - (double)o3) / num);
+			return 100 * (((double)o1 - (double)o3) / range);
 		}
 	}
 }
