@@ -16,7 +16,7 @@ namespace Nevron.UI.Tests
 	// One test per job, through the libraries as a caller uses them.
 	public class JobTests
 	{
-		// J1: the element tree adds children, finds one by point and lets go of a removed one.
+		// The element tree adds children, finds one by point and lets go of a removed one.
 		[Fact]
 		public void ElementTreeAddsFindsAndRemoves()
 		{
@@ -35,7 +35,7 @@ namespace Nevron.UI.Tests
 			Assert.Equal(1, root.ChildrenCount(null));
 		}
 
-		// J2: a scroll bar keeps its value inside the range less one page.
+		// A scroll bar keeps its value inside the range less one page.
 		[Fact]
 		public void ScrollBarClampsValueToRangeLessPage()
 		{
@@ -48,7 +48,7 @@ namespace Nevron.UI.Tests
 			Assert.Equal(0, bar.Value);
 		}
 
-		// J3: the stack layout places the children one after another.
+		// The stack layout places the children one after another.
 		[Fact]
 		public void StackLayoutPlacesChildrenSideBySide()
 		{
@@ -66,7 +66,7 @@ namespace Nevron.UI.Tests
 			Assert.Equal(first.Bounds.Top, second.Bounds.Top);
 		}
 
-		// J4: the Office 2003 theme is the current one; it renders tool strips with its own renderer and
+		// The Office 2003 theme is the current one; it renders tool strips with its own renderer and
 		// gives the strip part its two-pixel rounded shape. The system theme has its own tool strip renderer.
 		[Fact]
 		public void ThemesProvideRenderersAndPartShapes()
@@ -108,7 +108,7 @@ namespace Nevron.UI.Tests
 			}
 		}
 
-		// J5: colour helpers blend and interpolate channel by channel.
+		// Colour helpers blend and interpolate channel by channel.
 		[Fact]
 		public void ColorHelperBlendsAndInterpolates()
 		{
@@ -116,7 +116,7 @@ namespace Nevron.UI.Tests
 			Assert.Equal(Color.FromArgb(100, 150, 200), NColorHelper.InterpolateColors(Color.FromArgb(0, 100, 200), Color.FromArgb(200, 200, 200), 0.5f));
 		}
 
-		// J5: a predefined shape paints through the device with the device's fill.
+		// A predefined shape paints through the device with the device's fill.
 		[Fact]
 		public void PredefinedRectangleShapeFillsItsBounds()
 		{
@@ -151,7 +151,7 @@ namespace Nevron.UI.Tests
 			}
 		}
 
-		// J6: the image animator steps a fading image on its timer and ends the animation.
+		// The image animator steps a fading image on its timer and ends the animation.
 		[Fact]
 		public void ImageAnimatorStepsAndEnds()
 		{
@@ -177,7 +177,7 @@ namespace Nevron.UI.Tests
 			}
 		}
 
-		// J7: a WinForms host passes a mouse click to the element under it.
+		// A WinForms host passes a mouse click to the element under it.
 		[Fact]
 		public void HostRoutesClickToElement()
 		{
@@ -203,7 +203,7 @@ namespace Nevron.UI.Tests
 			}
 		}
 
-		// J7: a window moved near another one snaps its edge onto that window's edge.
+		// A window moved near another one snaps its edge onto that window's edge.
 		[Fact]
 		public void StickyManagerSnapsMovedRectangleToNeighbour()
 		{
@@ -217,7 +217,7 @@ namespace Nevron.UI.Tests
 			Assert.Equal(new Rectangle(100, 0, 50, 50), snapped);
 		}
 
-		// J8: the licence query goes to the stand-in licence service, which refuses.
+		// The licence query goes to the stand-in licence service, which refuses.
 		[Fact]
 		public void LicenceQueryIsRefused()
 		{
