@@ -83,10 +83,10 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			Rectangle thumb_bounds = cache.m_ThumbBounds;
 
-			Color color1 = SystemColors.ControlLight;
-			Color color2 = SystemColors.ControlLightLight;
-			Color color3 = SystemColors.ControlDark;
-			Color color4 = SystemColors.ControlDarkDark;
+			Color controlLight = SystemColors.ControlLight;
+			Color controlLightLight = SystemColors.ControlLightLight;
+			Color controlDark = SystemColors.ControlDark;
+			Color controlDarkDark = SystemColors.ControlDarkDark;
 
 			int left = thumb_bounds.Left;
 			int middle = thumb_bounds.Left + (thumb_bounds.Width/2);
@@ -98,7 +98,7 @@ namespace Nevron.UI.WinForm.Controls
 			int bottom = thumb_bounds.Bottom;
 			int topTick = thumb_bounds.Top + thumb_bounds.Height / 4;
 
-			Pen pen = new Pen(color2);
+			Pen pen = new Pen(controlLightLight);
 
 			// Only the two single-sided tick styles reach here; None and Both are drawn as a plain
 			// raised border before this call.
@@ -113,20 +113,20 @@ namespace Nevron.UI.WinForm.Controls
 					g.DrawLine(pen, left + 1, lowTick, middle - 1, bottom - 2);	// 2
 					g.DrawLine(pen, left, top, right - 1, top);	// 3
 
-					pen.Color = color1;
+					pen.Color = controlLight;
 
 					g.DrawLine(pen, left + 1, top + 1, left + 1, lowTick - 1);
 					g.DrawLine(pen, left + 2, lowTick, middle - 1, bottom - 3);
 					g.DrawLine(pen, left + 1, top + 1, right - 2, top + 1);
 
-					pen.Color = color3;
+					pen.Color = controlDark;
 
 					// Dark edges start at middle while light edges stop at middle - 1, so the two
 					// colours never overwrite the arrow tip.
 					g.DrawLine(pen, middle, bottom - 2, right - 2, lowTick - 1);
 					g.DrawLine(pen, right - 2, lowTick - 1, right - 2, top + 1);
 
-					pen.Color = color4;
+					pen.Color = controlDarkDark;
 
 					// Right and Bottom are exclusive, hence the outermost dark lines sit at right
 					// - 1 and bottom - 1.
@@ -139,18 +139,18 @@ namespace Nevron.UI.WinForm.Controls
 					g.DrawLine(pen, left + 1, topTick - 1, middle - 1, top + 1);	// 1
 					g.DrawLine(pen, left, topTick, left, bottom - 2);	// 2
 
-					pen.Color = color1;
+					pen.Color = controlLight;
 
 					g.DrawLine(pen, left + 2, topTick - 1, middle - 1, top + 2);
 					g.DrawLine(pen, left + 1, topTick, left + 1, bottom - 3);
 
-					pen.Color = color3;
+					pen.Color = controlDark;
 
 					g.DrawLine(pen, left + 1, bottom - 2, right - 2, bottom - 2);
 					g.DrawLine(pen, right - 2, bottom - 2, right - 2, topTick + 1);
 					g.DrawLine(pen, right - 2, topTick, middle, top + 1);
 
-					pen.Color = color4;
+					pen.Color = controlDarkDark;
 
 					g.DrawLine(pen, left, bottom - 1, right - 1, bottom - 1);
 					g.DrawLine(pen, right - 1, bottom - 1, right - 1, topTick);
@@ -163,10 +163,10 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			Rectangle thumb_bounds = cache.m_ThumbBounds;
 
-			Color color1 = SystemColors.ControlLight;
-			Color color2 = SystemColors.ControlLightLight;
-			Color color3 = SystemColors.ControlDark;
-			Color color4 = SystemColors.ControlDarkDark;
+			Color controlLight = SystemColors.ControlLight;
+			Color controlLightLight = SystemColors.ControlLightLight;
+			Color controlDark = SystemColors.ControlDark;
+			Color controlDarkDark = SystemColors.ControlDarkDark;
 
 			int left = thumb_bounds.Left;
 			// Quarter of the knob width marks where the arrow's slanted edges start; e.g. Left=0,
@@ -178,7 +178,7 @@ namespace Nevron.UI.WinForm.Controls
 			int middle = thumb_bounds.Top + (thumb_bounds.Height/2);
 			int bottom = thumb_bounds.Bottom;
 
-			Pen pen = new Pen(color2);
+			Pen pen = new Pen(controlLightLight);
 
 			switch (cache.m_TickStyle)
 			{
@@ -188,19 +188,19 @@ namespace Nevron.UI.WinForm.Controls
 					g.DrawLine(pen, left + 1, top, rightTick - 1, top); // 3
 					g.DrawLine(pen, rightTick, top, right - 1, middle - 1); // 1
 
-					pen.Color = color1;
+					pen.Color = controlLight;
 
 					
 					g.DrawLine(pen, left + 1, top + 1, left + 1, bottom - 3); 
 					g.DrawLine(pen, left + 2, top + 1, rightTick, top + 1); 
 					g.DrawLine(pen, rightTick, top + 1, right - 1, middle); 
 
-					pen.Color = color3;
+					pen.Color = controlDark;
 
 					g.DrawLine(pen, left + 1, bottom - 2, rightTick, bottom - 2); // 6
 					g.DrawLine(pen, rightTick, bottom - 2, right - 1, middle); // 5
 
-					pen.Color = color4;
+					pen.Color = controlDarkDark;
 
 					g.DrawLine(pen, left, bottom - 1, rightTick, bottom - 1);
 					// This diagonal ends at right rather than right - 1, reaching one pixel past
@@ -214,19 +214,19 @@ namespace Nevron.UI.WinForm.Controls
 					g.DrawLine(pen, left + 1, middle - 1, leftTick, top);	// 1
 					g.DrawLine(pen, leftTick + 1, top, right - 2, top);	// 3
 
-					pen.Color = color1;
+					pen.Color = controlLight;
 
 					g.DrawLine(pen, left + 2, middle - 1, leftTick, top + 1);
 					g.DrawLine(pen, leftTick + 1, top + 1, right - 3, top + 1);
 
-					pen.Color = color3;
+					pen.Color = controlDark;
 
 					g.DrawLine(pen, left + 1, middle, leftTick, bottom - 2);
 					g.DrawLine(pen, leftTick + 1, bottom - 2, right - 2, bottom - 2);
 					g.DrawLine(pen, right - 2, bottom - 3, right - 2, top + 1);
 
 
-					pen.Color = color4;
+					pen.Color = controlDarkDark;
 
 					g.DrawLine(pen, left, middle, leftTick, bottom - 1);
 					g.DrawLine(pen, leftTick + 1, bottom - 1, right - 1, bottom - 1);
