@@ -225,8 +225,8 @@ namespace Nevron.UI.WinForm.Controls
 			bool bChecked = item.Checked;
 
 			// determine the colors of the item
-			Color item1 = Color.Empty;
-			Color item2 = Color.Empty;
+			Color topColor = Color.Empty;
+			Color bottomColor = Color.Empty;
 
 			// A checked item uses the pressed colours in the default state and the push-hover
 			// colours when hovered; Pushed ignores the checked state.
@@ -235,38 +235,38 @@ namespace Nevron.UI.WinForm.Controls
 				case ItemState.Hot:
 					if(bChecked)
 					{
-						item1 = m_Palette.m_ColorTable.m_menuPushHover.Color;
-						item2 = m_Palette.m_ColorTable.m_menuPushFill.Color;
+						topColor = m_Palette.m_ColorTable.m_menuPushHover.Color;
+						bottomColor = m_Palette.m_ColorTable.m_menuPushFill.Color;
 					}
 					else
 					{
-						item1 = m_Palette.m_ColorTable.m_menuHover.Color;
-						item2 = m_Palette.m_ColorTable.m_menuFill.Color;
+						topColor = m_Palette.m_ColorTable.m_menuHover.Color;
+						bottomColor = m_Palette.m_ColorTable.m_menuFill.Color;
 					}
 
 					break;
 
 				case ItemState.Pressed:
-					item1 = m_Palette.m_ColorTable.m_menuPushHover.Color;
-					item2 = m_Palette.m_ColorTable.m_menuPushFill.Color;
+					topColor = m_Palette.m_ColorTable.m_menuPushHover.Color;
+					bottomColor = m_Palette.m_ColorTable.m_menuPushFill.Color;
 					break;
 
 				default:
 					if(bChecked)
 					{
-						item1 = m_Palette.m_ColorTable.m_menuPress.Color;
-						item2 = m_Palette.m_ColorTable.m_menuSelectedPressFill.Color;
+						topColor = m_Palette.m_ColorTable.m_menuPress.Color;
+						bottomColor = m_Palette.m_ColorTable.m_menuSelectedPressFill.Color;
 					}
 					else
 					{
-						item1 = m_Palette.m_ColorTable.m_frontLight.Color;
-						item2 = m_Palette.m_ColorTable.m_frontSharp.Color;
+						topColor = m_Palette.m_ColorTable.m_frontLight.Color;
+						bottomColor = m_Palette.m_ColorTable.m_frontSharp.Color;
 					}
 					break;
 			}
 
 			// draw the item background
-			LinearGradientBrush brush = new LinearGradientBrush(rBackFill, item1, item2, 90);
+			LinearGradientBrush brush = new LinearGradientBrush(rBackFill, topColor, bottomColor, 90);
 			NBrushHelper.ApplyBlend(brush, m_Palette.BlendStyle);
 
 			g.FillRectangle(brush, rItem);
