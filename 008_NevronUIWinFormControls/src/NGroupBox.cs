@@ -177,14 +177,14 @@ namespace Nevron.UI.WinForm.Controls
 			rect.Y += height;
 			rect.Width -= 1;
 			rect.Height -= height + 1;
-			Color color1 = m_Palette.m_ColorTable.m_Control.Color;
-			Color color2 = m_Palette.m_ColorTable.m_ControlBorder.Color;
+			Color controlColor = m_Palette.m_ColorTable.m_Control.Color;
+			Color borderColor = m_Palette.m_ColorTable.m_ControlBorder.Color;
 
 
 			if (m_Palette.m_Scheme == ColorScheme.WindowsDefault)
 			{
 				if (!m_Palette.IsXPThemeEnabled)
-					NUIRenderer.DrawBorder3D(g, rect, Nevron.UI.BorderStyle3D.OuterSingleFlat, color1, color2);
+					NUIRenderer.DrawBorder3D(g, rect, Nevron.UI.BorderStyle3D.OuterSingleFlat, controlColor, borderColor);
 				else
 				{
                     int partID = (int)BUTTON_PARTS.BP_GROUPBOX;
@@ -201,11 +201,11 @@ namespace Nevron.UI.WinForm.Controls
 				{
 					case GroupBoxStyle.Default:
                         Nevron.UI.BorderStyle3D outer = Nevron.UI.BorderStyle3D.Flat;
-                        NUIRenderer.DrawBorder3D(g, rect, outer, color1, color2);
+                        NUIRenderer.DrawBorder3D(g, rect, outer, controlColor, borderColor);
 						break;
 					case GroupBoxStyle.LineAtTop:
                         
-                        Pen p = new Pen(color2);
+                        Pen p = new Pen(borderColor);
 
                         int x = borderRect.Right;
                         int right = this.Width;
