@@ -135,9 +135,6 @@ Public Class dlgConfigure
     End Sub
 
     Private Sub FormatAlarmOffsetControls(ByVal AmbEnable As Boolean, ByVal ProcUnits As String)
-        Dim device As Wireless.IDevice
-        Dim fromUnits, toUnits As TCCentral.Wireless.Units
-
         'set some properties based on index
         updnProcOffset.DecimalPlaces = frmMain.tcc(EditChannel).DPlaces
         updnAmbOffset.DecimalPlaces = 1
@@ -155,24 +152,36 @@ Public Class dlgConfigure
         lblAmbOffsetL.Enabled = AmbEnable
 
 
+        ShowAlarmsAndOffsets(EditChannel)
+
+    End Sub
+
+    ''' <summary>
+    ''' Shows the channel's stored alarms and offsets, held in its device's default units, in the
+    ''' units selected in the unit boxes.
+    ''' </summary>
+    Private Sub ShowAlarmsAndOffsets(ByVal channel As Integer)
+        Dim device As Wireless.IDevice
+        Dim fromUnits, toUnits As TCCentral.Wireless.Units
+
         'convert from nv units to UI units
-        device = frmMain.tcc(EditChannel).DeviceType
+        device = frmMain.tcc(channel).DeviceType
         If Not device Is Nothing Then
 
             ' process units conversion
             toUnits = CType(cboProcessUnits.SelectedItem, Units)
-            updnLoAlarm.Value = device.ConvertDefaultProcessUnits(TD(EditChannel).Alarm.Lo.Value, toUnits)
-            updnHiAlarm.Value = device.ConvertDefaultProcessUnits(TD(EditChannel).Alarm.Hi.Value, toUnits)
+            updnLoAlarm.Value = device.ConvertDefaultProcessUnits(TD(channel).Alarm.Lo.Value, toUnits)
+            updnHiAlarm.Value = device.ConvertDefaultProcessUnits(TD(channel).Alarm.Hi.Value, toUnits)
 
             fromUnits = device.DefaultProcessUnits
             ' Offsets go through their own conversion method, separate from the absolute alarm
             ' values.
-            updnProcOffset.Value = device.ConvertProcessOffset(TD(EditChannel).Offset.ProcValue, fromUnits, toUnits)
+            updnProcOffset.Value = device.ConvertProcessOffset(TD(channel).Offset.ProcValue, fromUnits, toUnits)
 
             'ambient offset
             toUnits = CType(cboAmbientUnits.SelectedItem, Units)
             fromUnits = device.DefaultAmbientUnits
-            updnAmbOffset.Value = device.ConvertAmbientOffset(TD(EditChannel).Offset.AmbValue, fromUnits, toUnits)
+            updnAmbOffset.Value = device.ConvertAmbientOffset(TD(channel).Offset.AmbValue, fromUnits, toUnits)
 
         End If
 
@@ -254,12 +263,7 @@ Public Class dlgConfigure
             ' The unit boxes are refilled from the matched channel's device.
             FillUnitBoxes(i)
 
-            If Not device Is Nothing Then
-                updnHiAlarm.Value = device.ConvertDefaultProcessUnits(TD(i).Alarm.Hi.Value, CType(cboProcessUnits.SelectedItem, Units))
-                updnLoAlarm.Value = device.ConvertDefaultProcessUnits(TD(i).Alarm.Lo.Value, CType(cboProcessUnits.SelectedItem, Units))
-                updnProcOffset.Value = device.ConvertProcessOffset(TD(i).Offset.ProcValue, device.DefaultProcessUnits, CType(cboProcessUnits.SelectedItem, Units))
-                updnAmbOffset.Value = device.ConvertAmbientOffset(TD(i).Offset.AmbValue, device.DefaultAmbientUnits, CType(cboAmbientUnits.SelectedItem, Units))
-            End If
+            ShowAlarmsAndOffsets(i)
 
         End If
 
