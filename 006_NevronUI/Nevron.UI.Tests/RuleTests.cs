@@ -98,6 +98,23 @@ namespace Nevron.UI.Tests
 			bar.Value = 40;
 			Assert.Equal(0, bar.Value);
 		}
+
+		// A docked child paints from its parent's origin: the paint rectangle starts at the child's negated offset.
+		[Fact]
+		public void DockPaintRectStartsAtTheChildsNegatedOffset()
+		{
+			using (System.Windows.Forms.Form form = new System.Windows.Forms.Form())
+			{
+				System.Windows.Forms.Panel panel = new System.Windows.Forms.Panel();
+				panel.Bounds = new Rectangle(30, 20, 50, 40);
+				form.Controls.Add(panel);
+				form.Show();
+				System.Windows.Forms.Application.DoEvents();
+				Rectangle r = NControlHelper.GetDockPaintRect(form, panel);
+				Assert.Equal(new Point(-30, -20), r.Location);
+				Assert.Equal(NThemeManager.Instance.VirtualScreen.Size, r.Size);
+			}
+		}
 	}
 }
 

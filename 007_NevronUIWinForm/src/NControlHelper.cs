@@ -80,13 +80,12 @@ namespace Nevron.UI.WinForm
          Rectangle rScreen = new Rectangle(0, 0, c.Width, c.Height);
          rScreen = c.RectangleToScreen(rScreen);
          Rectangle rClient = parent.RectangleToClient(rScreen);
-         // The returned value is the virtual screen rectangle; rClient is adjusted below but is
-         // not what the method returns.
+         // The returned rectangle starts at the negated offset and has the virtual screen's size.
          Rectangle r = NThemeManager.Instance.VirtualScreen;
          rClient.X = -rClient.X;
          rClient.Y = -rClient.Y;
          rClient.Size = r.Size;
-         return r;
+         return rClient;
       }
       public static void LayoutDockedControls(Control container)
       {
