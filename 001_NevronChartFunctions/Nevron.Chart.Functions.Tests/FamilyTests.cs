@@ -55,7 +55,8 @@ namespace Nevron.Chart.Functions.Tests
 			// EMA and MMA start from the simple average of the first n values, then weigh in 2/(n+1) or 1/n.
 			Check("EMA(a;3)", new double?[] { null, null, 2, 3, 4 }, a);
 			Check("MMA(a;3)", new double?[] { null, null, 2, 8 / 3.0, 31 / 9.0 }, a);
-			Check("EXPAVG(a;0.5)", new double?[] { 1, 1.5, 2.5, 3.5, 4.5 }, a);
+			// EXPAVG blends each value with the previous result: 1, 0.5*2 + 0.5*1, 0.5*3 + 0.5*1.5, ...
+			Check("EXPAVG(a;0.5)", new double?[] { 1, 1.5, 2.25, 3.125, 4.0625 }, a);
 		}
 
 		[Fact]

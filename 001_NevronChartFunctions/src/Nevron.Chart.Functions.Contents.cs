@@ -268,8 +268,7 @@ namespace Nevron.Chart.Functions
 			object value = base.Arguments[1].GetAt(0);
 			if (value == DBNull.Value)
 			{
-				// A missing factor becomes 0, which makes each output equal to the previous raw
-				// input.
+				// A missing factor becomes 0, which keeps each output at the first input.
 				this.smoothingFactor = 0.0;
 				return;
 			}
@@ -287,8 +286,7 @@ namespace Nevron.Chart.Functions
 		{
 			object previous = this.previousValue;
 			object obj = base.Arguments[0].GetAt(index);
-			// Stores the raw input, not the smoothed result, so each output blends the current
-			// input with the previous raw input, not a true recursive EMA.
+			// An empty input restarts the smoothing at the next value.
 			this.previousValue = obj;
 			if (obj == DBNull.Value)
 			{
@@ -300,7 +298,7 @@ namespace Nevron.Chart.Functions
 			}
 			double current = (double)obj;
 			double last = (double)previous;
-			return this.smoothingFactor * current + (1.0 - this.smoothingFactor) * last;
+			return this.previousValue = this.smoothingFactor * current + (1.0 - this.smoothingFactor) * last;
 		}
 		public override void ValidateArguments()
 		{
