@@ -31,6 +31,15 @@ namespace Nevron.Editors.Tests
 			Assert.Equal(4f, result.Value);
 		}
 
+		// The length dialog shows the units of the measurement system manager it is given.
+		[Fact]
+		public void LengthDialogUsesTheGivenManager()
+		{
+			NMeasurementSystemManager manager = new NMeasurementSystemManager();
+			using (NLengthEditor editor = new NLengthEditor(manager))
+				Assert.Same(manager, Dialogs.Field<NLengthEditorUC>(editor, "m_LengthEditorUC").m_MeasurementSystemManager);
+		}
+
 		// The margins dialog gives back each side as its own length.
 		[Fact]
 		public void MarginsKeepTheirSides()

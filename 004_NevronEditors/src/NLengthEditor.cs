@@ -38,6 +38,8 @@ namespace Nevron.Editors
 			this.MaximizeBox = false;
 			this.MinimizeBox = false;
 			this.ShowCaptionImage = false;
+			// the embedded editor shows the units of the given manager
+			m_LengthEditorUC.m_MeasurementSystemManager = measurementSystemManager;
 		}
 		/// <summary>
 		/// Reads and writes pass straight through to the embedded length editor, so the dialog
