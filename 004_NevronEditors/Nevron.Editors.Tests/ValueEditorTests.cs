@@ -40,6 +40,19 @@ namespace Nevron.Editors.Tests
 				Assert.Same(manager, Dialogs.Field<NLengthEditorUC>(editor, "m_LengthEditorUC").m_MeasurementSystemManager);
 		}
 
+		// Both length editors of the size dialog take the manager the dialog is given.
+		[Fact]
+		public void SizeDialogUsesTheGivenManager()
+		{
+			NMeasurementSystemManager manager = new NMeasurementSystemManager();
+			using (NSizeEditor editor = new NSizeEditor(manager))
+			{
+				NSizeEditorUC control = Dialogs.Field<NSizeEditorUC>(editor, "sizeEditorUC");
+				Assert.Same(manager, Dialogs.Field<NLengthEditorUC>(control, "WidthEditorUC").m_MeasurementSystemManager);
+				Assert.Same(manager, Dialogs.Field<NLengthEditorUC>(control, "HeightEditorUC").m_MeasurementSystemManager);
+			}
+		}
+
 		// The margins dialog gives back each side as its own length.
 		[Fact]
 		public void MarginsKeepTheirSides()

@@ -21,8 +21,8 @@ namespace Nevron.Editors
 
 		private System.ComponentModel.Container components = null;
 		/// <summary>
-		/// The measurement system manager argument is not used; designer setup runs first so the
-		/// Cancel button exists before it is assigned.
+		/// The length editors take the given measurement system manager; designer setup runs first so
+		/// the Cancel button exists before it is assigned.
 		/// </summary>
 		public NSizeEditor(NMeasurementSystemManager measurementSystemManager)
 		{
@@ -41,6 +41,9 @@ namespace Nevron.Editors
 
 			// Hide the image
 			ShowCaptionImage = false;
+
+			// Both length editors take the manager before a size is set
+			sizeEditorUC.SetMeasurementSystemManager(measurementSystemManager);
 		}
 
 		/// <summary>
