@@ -31,25 +31,25 @@ namespace Nevron.Editors.Tests
 			Assert.Equal(4f, result.Value);
 		}
 
-		// The length dialog shows the units of the measurement system manager it is given.
+		// The length, size and point dialogs hand the measurement system manager they are given to
+		// their length editors, whose units follow it.
 		[Fact]
-		public void LengthDialogUsesTheGivenManager()
+		public void DialogsUseTheGivenManager()
 		{
 			NMeasurementSystemManager manager = new NMeasurementSystemManager();
 			using (NLengthEditor editor = new NLengthEditor(manager))
 				Assert.Same(manager, Dialogs.Field<NLengthEditorUC>(editor, "m_LengthEditorUC").m_MeasurementSystemManager);
-		}
-
-		// Both length editors of the size dialog take the manager the dialog is given.
-		[Fact]
-		public void SizeDialogUsesTheGivenManager()
-		{
-			NMeasurementSystemManager manager = new NMeasurementSystemManager();
 			using (NSizeEditor editor = new NSizeEditor(manager))
 			{
 				NSizeEditorUC control = Dialogs.Field<NSizeEditorUC>(editor, "sizeEditorUC");
 				Assert.Same(manager, Dialogs.Field<NLengthEditorUC>(control, "WidthEditorUC").m_MeasurementSystemManager);
 				Assert.Same(manager, Dialogs.Field<NLengthEditorUC>(control, "HeightEditorUC").m_MeasurementSystemManager);
+			}
+			using (NPointEditor editor = new NPointEditor(manager))
+			{
+				NPointEditorUC control = Dialogs.Field<NPointEditorUC>(editor, "m_PointEditorUC");
+				Assert.Same(manager, Dialogs.Field<NLengthEditorUC>(control, "m_XEditor").m_MeasurementSystemManager);
+				Assert.Same(manager, Dialogs.Field<NLengthEditorUC>(control, "m_YEditor").m_MeasurementSystemManager);
 			}
 		}
 

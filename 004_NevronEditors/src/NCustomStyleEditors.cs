@@ -33,7 +33,7 @@ namespace Nevron.Editors
 		#endregion
 		#region Constructors
 		/// <summary>
-		/// The measurement system manager argument is not used here.
+		/// The length editors take the given measurement system manager.
 		/// </summary>
 		public NPointEditor( NMeasurementSystemManager measurementSystemManager )
 		{
@@ -49,6 +49,9 @@ namespace Nevron.Editors
 			this.MaximizeBox	= false;
 			this.MinimizeBox	= false;
 			this.ShowCaptionImage = false;
+
+			// Both length editors take the manager before a point is set
+			m_PointEditorUC.InitializeEdtitor(measurementSystemManager);
 		}
 		#endregion
 		#region Properties

@@ -71,7 +71,7 @@ namespace Nevron.Editors
 		#endregion
 		
 		#region Initialization
-        private void InitializeEdtitor(NMeasurementSystemManager measurementSystemManager)
+        internal void InitializeEdtitor(NMeasurementSystemManager measurementSystemManager)
         {
             m_XEditor.m_MeasurementSystemManager = measurementSystemManager ;
             m_YEditor.m_MeasurementSystemManager = measurementSystemManager ;
