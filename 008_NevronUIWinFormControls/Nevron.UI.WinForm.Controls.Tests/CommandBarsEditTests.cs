@@ -1,6 +1,9 @@
+using System;
 using System.Drawing;
 using System.IO;
 using System.Linq;
+using System.Runtime.Serialization;
+using System.Runtime.Serialization.Formatters.Binary;
 using System.Windows.Forms;
 using Nevron.UI.WinForm.Controls;
 using Xunit;
@@ -78,6 +81,52 @@ namespace Nevron.UI.WinForm.Controls.Tests
 				stream.Position = 0;
 				Assert.True(state.Read(stream));
 				Assert.Equal(new[] { "Standard" }, manager.Toolbars.Cast<NDockingToolbar>().Select(t => t.Text));
+			}
+		}
+
+		[Serializable]
+		class NotPartOfAState
+		{
+			internal static bool Built;
+			[OnDeserialized]
+			void OnBuilt(StreamingContext context) { Built = true; }
+		}
+
+		[Fact]
+		public void WholeStateIsReadBackAndATypeItDoesNotHoldIsNotBuilt()
+		{
+			using (new ModalCloser())
+			using (Form form = new Form())
+			{
+				// (Mono cannot write an image list's image stream, so the state here has none.)
+				NCommandBarsManager manager = new NCommandBarsManager(form);
+				manager.Ranges.Add(new NRange());
+				manager.Contexts.Add(new NCommandContext());
+				NComboBoxCommand combo = new NComboBoxCommand();
+				combo.Items.Add("Red");
+				NCommand pictured = Command("A");
+				pictured.Properties.ImageInfo.Image = new Bitmap(8, 8);
+				AddToolbar(manager, "Standard", pictured, combo);
+				form.Show();
+				Application.DoEvents();
+
+				NCommandBarsState state = new NCommandBarsState(manager);
+				MemoryStream stream = new MemoryStream();
+				Assert.True(state.Write(stream));
+				stream.Position = 0;
+				Assert.True(state.Read(stream));
+				Assert.Equal("Standard", manager.Toolbars[0].Text);
+
+				// A stream or file that names another type fails to load before that type is built.
+				stream = new MemoryStream();
+				new BinaryFormatter().Serialize(stream, new NotPartOfAState());
+				stream.Position = 0;
+				Assert.False(state.Read(stream));
+				string path = Path.GetTempFileName();
+				File.WriteAllBytes(path, stream.ToArray());
+				Assert.False(state.Load(path, NCommandBarsState.Flags.All));
+				File.Delete(path);
+				Assert.False(NotPartOfAState.Built);
 			}
 		}
 

@@ -1,7 +1,10 @@
 using System;
+using System.Collections;
+using System.Drawing;
 using System.IO;
 using System.Windows.Forms;
 
+using System.Runtime.Serialization;
 using System.Runtime.Serialization.Formatters.Binary;
 
 namespace Nevron.UI.WinForm.Controls
@@ -166,6 +169,7 @@ namespace Nevron.UI.WinForm.Controls
 				#region Binary formatter
 				// Create the binary formatter.
 				BinaryFormatter		formatter	= new BinaryFormatter();
+				formatter.Binder = new NCommandBarsStateBinder();
 				// Deserialize the binary stream into a NCommandBarsManagerData structure.
                 object obj = formatter.Deserialize(strm);
 
@@ -200,6 +204,7 @@ namespace Nevron.UI.WinForm.Controls
             try
             {
                 BinaryFormatter formatter = new BinaryFormatter();
+                formatter.Binder = new NCommandBarsStateBinder();
                 m_CmdBarsManagerData = (NCommandBarsManagerData)formatter.Deserialize(stream);
                 m_CmdBarsManagerData.m_Manager = m_Manager;
                 // Restore the properties of the command bars manager, contexts, ranges, toolbars, etc.
@@ -292,5 +297,44 @@ namespace Nevron.UI.WinForm.Controls
         internal Flags m_Flags;
         #endregion
     }
+	#endregion
+
+	#region Class NCommandBarsStateBinder
+	/// <summary>
+	/// Lets the binary formatter build only the types a saved command bars state holds: the data of
+	/// the manager, its toolbars, commands, contexts, ranges, image lists and palette, the enums of
+	/// this library and the framework types and enums that data keeps. Any other type named in a
+	/// state file or stream is refused before it is built, so the load fails.
+	/// </summary>
+	internal sealed class NCommandBarsStateBinder : SerializationBinder
+	{
+		static readonly Type[] s_HeldTypes = {
+			typeof(NCommandBarsManagerData), typeof(NDockingToolbarData), typeof(NDockedStateBehavior),
+			typeof(NCommandData), typeof(NSimpleCommandData), typeof(NControlHostCommandData),
+			typeof(NComboBoxCommandData), typeof(NComboBoxData), typeof(NListBoxProperties),
+			typeof(NListBoxItem), typeof(NFontListBoxItem), typeof(NFontInfo),
+			typeof(NCommandContextData), typeof(ComboBoxContextData), typeof(NCommandProperties),
+			typeof(NCommandEventPermissions), typeof(NDrawImageInfo), typeof(NMenuOptions),
+			typeof(NShortcut), typeof(NRange), typeof(NImageListData), typeof(NUIPalette),
+			typeof(NColorTable), typeof(NColorInfo), typeof(Nevron.UI.BlendStyle), typeof(Nevron.UI.CommonGlyphs),
+			// A Type field (the saved object's class) is written as the framework's holder of a type.
+			typeof(ArrayList), Type.GetType("System.UnitySerializationHolder"), typeof(Color), typeof(Point),
+			typeof(Size), typeof(FontStyle), typeof(Bitmap), typeof(ImageListStreamer), typeof(ColorDepth),
+			typeof(DockStyle), typeof(Keys)
+		};
+
+		public override Type BindToType(string assemblyName, string typeName)
+		{
+			foreach(Type type in s_HeldTypes)
+				if(type.FullName == typeName)
+					return type;
+
+			Type held = typeof(NCommandBarsStateBinder).Assembly.GetType(typeName);
+			if(held != null && held.IsEnum)
+				return held;
+
+			throw new SerializationException("A command bars state holds no " + typeName + ".");
+		}
+	}
 	#endregion
 }
