@@ -131,6 +131,17 @@ namespace Nevron.UI.WinForm.Controls.Tests
 		}
 
 		[Fact]
+		public void ToolbarDockWithoutAManagerIsDisposed()
+		{
+			using (new ModalCloser())
+			{
+				NToolbarDock dock = new NToolbarDock();
+				dock.Dispose();
+				Assert.True(dock.IsDisposed);
+			}
+		}
+
+		[Fact]
 		public void ManagerImageListGoesToTheContextsThatSetNoneOfTheirOwn()
 		{
 			using (new ModalCloser())

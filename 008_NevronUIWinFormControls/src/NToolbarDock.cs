@@ -46,8 +46,8 @@ namespace Nevron.UI.WinForm.Controls
 		protected override void Dispose(bool disposing)
 		{
 			// Unless the manager's flag is set, only the child controls are cleared; timer and
-			// rows stay undisposed.
-			if( !m_Manager.m_bDisposing )
+			// rows stay undisposed. A dock with no manager disposes them itself.
+			if( m_Manager != null && !m_Manager.m_bDisposing )
 			{
 				Controls.Clear();
 				base.Dispose( disposing );
