@@ -116,6 +116,18 @@ namespace Nevron.UI.WinForm.Controls.Tests
 		}
 
 		[Fact]
+		public void ListBoxItemIsFoundByItsTextAndAnUnknownTextGivesNone()
+		{
+			using (new ModalCloser())
+			using (NListBox list = new NListBox())
+			{
+				list.Items.Add("Red");
+				Assert.Same(list.Items[0], list.Items["Red"]);
+				Assert.Null(list.Items["Blue"]);
+			}
+		}
+
+		[Fact]
 		public void ListBoxPropertiesCarryTheCheckStyleAndDefaultImageToAnotherList()
 		{
 			using (new ModalCloser())

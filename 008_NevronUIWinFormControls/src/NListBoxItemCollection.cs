@@ -156,10 +156,9 @@ namespace Nevron.UI.WinForm.Controls
 		{
 			get
 			{
-				// A text that is not found gives -1 from FindStringExact, which is then used as
-				// the index here.
+				// A text that is not found gives -1 from FindStringExact, and so no item.
 				int index = m_List.FindStringExact(text);
-				return this[index];
+				return index < 0 ? null : this[index];
 			}
 		}
 		
