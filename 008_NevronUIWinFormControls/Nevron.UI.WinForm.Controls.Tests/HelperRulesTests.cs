@@ -55,6 +55,20 @@ namespace Nevron.UI.WinForm.Controls.Tests
 		}
 
 		[Fact]
+		public void ColorTableResetGivesItsEntriesTheSystemColors()
+		{
+			NColorTable table = new NColorTable();
+			table.SetDefault(false);
+			table.Control = table.ControlBorder = table.Highlight = table.HighlightText = Color.Red;
+			table.MenuText = table.Window = table.WindowText = Color.Red;
+			table.Reset();
+			Assert.Equal(new[] { SystemColors.Control, SystemColors.ControlDark, SystemColors.Highlight,
+				SystemColors.HighlightText, SystemColors.MenuText, SystemColors.Window, SystemColors.WindowText },
+				new[] { table.Control, table.ControlBorder, table.Highlight, table.HighlightText,
+				table.MenuText, table.Window, table.WindowText });
+		}
+
+		[Fact]
 		public void ColorPoolPicksHueAndSaturationAndKeepsLuminance()
 		{
 			// HLS to RGB agrees with the framework's RGB to HLS on a few colours

@@ -763,7 +763,7 @@ namespace Nevron.UI.WinForm.Controls
 			m_Border.CustomColor = SystemColors.ControlDarkDark;
 			m_SelectedBorder.CustomColor = ControlPaint.Dark(SystemColors.Highlight);
 			m_ControlText.CustomColor = SystemColors.ControlText;
-			m_HighlightText.CustomColor = SystemColors.ControlText;
+			m_HighlightText.CustomColor = SystemColors.HighlightText;
 			m_Caption.CustomColor = SystemColors.ControlDarkDark;
 			m_CaptionText.CustomColor = SystemColors.ControlLightLight;
 			m_ControlLight.CustomColor = ControlPaint.LightLight(SystemColors.Control);
@@ -780,6 +780,12 @@ namespace Nevron.UI.WinForm.Controls
 			m_CheckedDark.CustomColor = m_PressedDark.CustomColor;
 			m_CheckedLight.CustomColor = m_PressedLight.CustomColor;
 			m_Menu.CustomColor = SystemColors.Window;
+			m_Control.CustomColor = SystemColors.Control;
+			m_ControlBorder.CustomColor = SystemColors.ControlDark;
+			m_Highlight.CustomColor = SystemColors.Highlight;
+			m_MenuText.CustomColor = SystemColors.MenuText;
+			m_Window.CustomColor = SystemColors.Window;
+			m_WindowText.CustomColor = SystemColors.WindowText;
 		}
 
 		/// <summary>
