@@ -440,7 +440,7 @@ namespace Nevron.UI.WinForm.Controls.Tests
 		}
 
 		[Fact]
-		public void PopupNotifyStaysWhileHoveredAndClosesOnceLeft()
+		public void PopupNotifyStaysWhileHoveredAndClosesOnceLeftUnlessAutoHideIsOff()
 		{
 			using (new ModalCloser())
 			using (NPopupNotify popup = new NPopupNotify())
@@ -460,6 +460,14 @@ namespace Nevron.UI.WinForm.Controls.Tests
 				Cursor.Position = Point.Empty;
 				Pump(800);
 				Assert.True(closed);
+
+				// Shown again with auto-hide off, it stays with the mouse away.
+				closed = false;
+				popup.AutoHide = false;
+				popup.Show();
+				Pump(800);
+				Assert.False(closed);
+				Assert.True(popup.Window.Visible);
 			}
 		}
 

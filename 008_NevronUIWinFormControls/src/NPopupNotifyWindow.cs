@@ -460,10 +460,11 @@ namespace Nevron.UI.WinForm.Controls
 					if(StateFlags[m_iStateAnimating])
 					{
 						// Dragging ends any show or hide at its current bounds and opacity, and
-						// the full display time restarts.
+						// the full display time restarts when the popup hides by itself.
 						NTimerManager.Instance.StopAll(this);
 						EndAnimation();
-						NTimerManager.Instance.StartTimer(this, DisplayDuration, (int)PopupTimerCode.VisibleSpan);
+						if(StateFlags[AutoHideEnabled])
+							NTimerManager.Instance.StartTimer(this, DisplayDuration, (int)PopupTimerCode.VisibleSpan);
 					}
 					base.WndProc(ref m);
 					break;
@@ -1078,7 +1079,8 @@ namespace Nevron.UI.WinForm.Controls
 			if(AnimationStyle == PopupAnimation.None)
 			{
 				Bounds = screenBounds;
-				NTimerManager.Instance.StartTimer(this, DisplayDuration, (int)PopupTimerCode.VisibleSpan);
+				if(StateFlags[AutoHideEnabled])
+					NTimerManager.Instance.StartTimer(this, DisplayDuration, (int)PopupTimerCode.VisibleSpan);
 				OnDisplayed(EventArgs.Empty);
 
 			}
