@@ -471,6 +471,33 @@ namespace Nevron.UI.WinForm.Controls.Tests
 			}
 		}
 
+		[Theory]
+		[InlineData(Nevron.Utility.NShell32.ABE_BOTTOM)]
+		[InlineData(Nevron.Utility.NShell32.ABE_TOP)]
+		[InlineData(Nevron.Utility.NShell32.ABE_LEFT)]
+		[InlineData(Nevron.Utility.NShell32.ABE_RIGHT)]
+		public void PopupNotifyHoveredWhileSlidingAwayGrowsBackToItsFullBounds(int taskBarEdge)
+		{
+			using (new ModalCloser())
+			using (NPopupNotify popup = new NPopupNotify())
+			{
+				NPopupNotifyWindow window = popup.Window;
+				popup.Animation = PopupAnimation.Slide;
+				popup.AutoHide = false; // no timer left running after the test
+				window.TaskBarData.uEdge = taskBarEdge;
+				Rectangle full = new Rectangle(300, 200, 200, 100);
+				window.Bounds = window.TargetBounds = full;
+				Cursor.Position = Point.Empty;
+				window.StartHideAnimation();
+				for (int i = 0; i < 5; i++)
+					window.StepHideAnimation();
+				window.ReverseHideToShow();
+				while (window.AnimationStepsLeft > 0)
+					window.StepShowAnimation();
+				Assert.Equal(full, window.Bounds);
+			}
+		}
+
 		[Fact]
 		public void ApplyPaletteRestylesTheControlsOfAForm()
 		{

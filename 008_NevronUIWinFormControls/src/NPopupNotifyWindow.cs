@@ -1002,7 +1002,8 @@ namespace Nevron.UI.WinForm.Controls
 			if(StateFlags[FadesOnHover])
 				CurrentOpacity = 255;
 
-			DockStyle TrayLocation = NShell32.GetTaskBarDockEdge();
+			// The same edge as the show and hide steps, which grow and shrink the window from it.
+			DockStyle TrayLocation = NShell32.GetTaskBarDockEdge(TaskBarData.uEdge);
 			Rectangle currentBounds = Bounds;
 
 			switch (TrayLocation)
@@ -1014,6 +1015,17 @@ namespace Nevron.UI.WinForm.Controls
 						AnimationStartBounds =  new Rectangle(currentBounds.Left, currentBounds.Bottom - TargetBounds.Height, 
 							TargetBounds.Width, TargetBounds.Height);
 					}
+					break;
+				case DockStyle.Top:
+				case DockStyle.Left:
+					// Anchored to its current top left corner, it grows back down or right.
+					AnimationStartBounds =  new Rectangle(currentBounds.Left, currentBounds.Top, 
+						TargetBounds.Width, TargetBounds.Height);
+					break;
+				case DockStyle.Right:
+					// Anchored to its current right edge, it grows back to the left.
+					AnimationStartBounds =  new Rectangle(currentBounds.Right - TargetBounds.Width, currentBounds.Top, 
+						TargetBounds.Width, TargetBounds.Height);
 					break;
 			}
 
