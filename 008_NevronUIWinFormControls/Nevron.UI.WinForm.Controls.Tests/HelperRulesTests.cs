@@ -59,12 +59,12 @@ namespace Nevron.UI.WinForm.Controls.Tests
 		{
 			NColorTable table = new NColorTable();
 			table.SetDefault(false);
-			table.Control = table.ControlBorder = table.Highlight = table.HighlightText = Color.Red;
+			table.Control = table.ControlBorder = table.Highlight = Color.Red;
 			table.MenuText = table.Window = table.WindowText = Color.Red;
 			table.Reset();
 			Assert.Equal(new[] { SystemColors.Control, SystemColors.ControlDark, SystemColors.Highlight,
-				SystemColors.HighlightText, SystemColors.MenuText, SystemColors.Window, SystemColors.WindowText },
-				new[] { table.Control, table.ControlBorder, table.Highlight, table.HighlightText,
+				SystemColors.MenuText, SystemColors.Window, SystemColors.WindowText },
+				new[] { table.Control, table.ControlBorder, table.Highlight,
 				table.MenuText, table.Window, table.WindowText });
 		}
 

@@ -763,7 +763,7 @@ namespace Nevron.UI.WinForm.Controls
 			m_Border.CustomColor = SystemColors.ControlDarkDark;
 			m_SelectedBorder.CustomColor = ControlPaint.Dark(SystemColors.Highlight);
 			m_ControlText.CustomColor = SystemColors.ControlText;
-			m_HighlightText.CustomColor = SystemColors.HighlightText;
+			m_HighlightText.CustomColor = SystemColors.ControlText;
 			m_Caption.CustomColor = SystemColors.ControlDarkDark;
 			m_CaptionText.CustomColor = SystemColors.ControlLightLight;
 			m_ControlLight.CustomColor = ControlPaint.LightLight(SystemColors.Control);
