@@ -94,4 +94,25 @@ Public Class DataLogging
         File.Delete(csv)
     End Sub
 
+    <Fact>
+    Public Sub ADeleteInProgressAllowsNoSecondDeleteNorDownload()
+        Using device As New StandIn("MWTCD915", "--mute ERASE", TwoFiles), run As New WizardRun(device.Port)
+            run.ToOptions()
+            Dim downloadWhileDeleting = True, enabledAfterError = False
+            OpenDataLoggingOptions(run,
+                Sub(options)
+                    options._uxDeleteFilesButton.PerformClick()
+                    options._uxDeleteFilesButton.PerformClick()
+                    downloadWhileDeleting = options._uxDownloadFileButton.Enabled
+                    WizardRun.WaitFor(Function() options._uxDeleteFilesStatus.Text = "Error.")
+                    enabledAfterError = options._uxDeleteFilesButton.Enabled AndAlso options._uxDownloadFileButton.Enabled
+                    options._uxCloseButton.PerformClick()
+                End Sub)
+
+            Assert.Single(device.Log().Split({vbLf}, StringSplitOptions.None), "ERASE")
+            Assert.False(downloadWhileDeleting)
+            Assert.True(enabledAfterError)
+        End Using
+    End Sub
+
 End Class

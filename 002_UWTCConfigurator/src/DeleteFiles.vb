@@ -6,12 +6,14 @@ Friend Class DeleteFiles
 
 	Friend Event Complete()
 
+	Friend Event Done()
+
 	Friend Sub New(ByVal port As IO.Ports.SerialPort)
 		_port = port
 	End Sub
 
 	''' <summary>
-	''' This runs on a worker thread, so StatusUpdate and Complete are raised off the UI thread.
+	''' This runs on a worker thread, so StatusUpdate, Complete and Done are raised off the UI thread.
 	''' Handlers that touch controls must marshal their calls.
 	''' </summary>
 	Private Sub DeleteThread()
@@ -46,6 +48,7 @@ Friend Class DeleteFiles
 			' Complete is not raised when the wait times out.
 			RaiseEvent StatusUpdate("Error.")
 		End If
+		RaiseEvent Done()
 
 	End Sub
 

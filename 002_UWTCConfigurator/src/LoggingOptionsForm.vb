@@ -134,6 +134,11 @@ Partial Public Class LoggingOptionsForm
         Dim deleter As New DeleteFiles(_port)
         AddHandler deleter.StatusUpdate, AddressOf DeleteStatusUpdateHandler
         AddHandler deleter.Complete, AddressOf DeleteCompleteHandler
+        ' Both buttons stay disabled until DownloadDoneHandler runs, so neither a second delete
+        ' nor an export can start on the same port while the delete is in progress.
+        _uxDeleteFilesButton.Enabled = False
+        _uxDownloadFileButton.Enabled = False
+        AddHandler deleter.Done, AddressOf DownloadDoneHandler
         deleter.StartDelete()
 
     End Sub
@@ -180,9 +185,10 @@ Partial Public Class LoggingOptionsForm
 
         Dim exporter As New ExportFile(header, filename, selectedDelimiter)
         AddHandler exporter.StatusUpdate, AddressOf DownloadStatusUpdateHandler
-        ' The button stays disabled until DownloadDoneHandler runs, so a second export cannot
-        ' start on the same port while one is still in progress.
+        ' Both buttons stay disabled until DownloadDoneHandler runs, so neither a second export
+        ' nor a delete can start on the same port while one is still in progress.
         _uxDownloadFileButton.Enabled = False
+        _uxDeleteFilesButton.Enabled = False
         AddHandler exporter.Done, AddressOf DownloadDoneHandler
         exporter.StartExport(_port)
 
@@ -209,6 +215,7 @@ Partial Public Class LoggingOptionsForm
             _uxDownloadFileButton.Invoke(d)
         Else
             _uxDownloadFileButton.Enabled = True
+            _uxDeleteFilesButton.Enabled = True
         End If
 
     End Sub
