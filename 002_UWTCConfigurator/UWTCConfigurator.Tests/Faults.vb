@@ -43,12 +43,12 @@ Public Class Faults
     End Sub
 
     <Fact>
-    Public Sub ALoggerThatDoesNotAnswerLOGAIsStillRead()
+    Public Sub ALoggerThatDoesNotAnswerLOGAStopsTheRead()
         Using device As New StandIn("MWTCD868", "--mute LOGA"), run As New WizardRun(device.Port)
             run.ToOptions()
-            Assert.Empty(run.Boxes)
-            Assert.StartsWith("Choose address and sample rate", run.Description)
-            Assert.True(run.Wizard.btnNext.Enabled)
+            Assert.StartsWith("Unable to read settings from end device.", run.Description)
+            Assert.False(run.Wizard.btnNext.Enabled)
+            Assert.Contains("Error reading settings from device: End device failed to respond to LOGA.", String.Join("|", run.Boxes))
         End Using
     End Sub
 
@@ -77,9 +77,9 @@ Public Class Faults
     <Fact>
     Public Sub AHeaderPacketBadThreeTimesEndsTheRead()
         Using device As New StandIn("MWTCD868", "--corrupt HEADER=3", DataLogging.TwoFiles), run As New WizardRun(device.Port)
-            run.NextStep(3)
-            Dim e = Assert.Throws(Of IOException)(Sub() run.NextStep())
-            Assert.Equal("Invalid packet checksum.", e.Message)
+            run.ToOptions()
+            Assert.StartsWith("Unable to read settings from end device.", run.Description)
+            Assert.Contains("Invalid packet checksum.", String.Join("|", run.Boxes))
         End Using
     End Sub
 

@@ -1466,7 +1466,12 @@ Public Class dlgCWiz
             Select Case Connector.Type
                 Case CON_MWTCD915, CON_MWTCD868, CON_MWTCD868S
                     ' Read after ATCN; the result replaces the object created in waitfor_enq.
-                    Connector.DataLogOptions = MWTCD.DataLogOptions.ReadFromDevice(sp)
+                    Try
+                        Connector.DataLogOptions = MWTCD.DataLogOptions.ReadFromDevice(sp)
+                    Catch ioex As IO.IOException
+                        Success = False
+                        RecError = ioex.Message
+                    End Try
 
             End Select
 

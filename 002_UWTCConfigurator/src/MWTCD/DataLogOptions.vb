@@ -244,8 +244,10 @@ Friend Class DataLogOptions
 			options.Files.Add(FileHeader.ReadHeader(port, i))
 		Next
 
-		' A failed command does not raise here, unlike WriteToDevice. Fields after the failure
-		' keep their defaults.
+		If Not success Then
+			Throw New IOException("Error reading settings from device: " & errorText)
+		End If
+
 		Return options
 
 	End Function
