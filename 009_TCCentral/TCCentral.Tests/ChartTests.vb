@@ -71,7 +71,8 @@ Public Class ChartTests
                      End Sub)
     End Sub
 
-    'Configure Axes applies the limits and titles; Line Options recolours and hides a line.
+    'Configure Axes applies the limits and titles, reading a limit left empty or not a number as 0;
+    'Line Options recolours and hides a line.
     <Fact>
     Public Sub ConfigureAxesAndLineOptions()
         UiRunner.Run(Sub()
@@ -92,6 +93,14 @@ Public Class ChartTests
                          End With
                          Assert.Equal("Kiln run", ncControl.Labels(0).Text)
                          Assert.Equal(250, Global.My.MySettings.Default.LeftAxisMax)
+                         UiRunner.OnDialog(Of dlgConfigureChart)(Sub(d)
+                                                                    d.txtLeftAxisMin.Text = ""
+                                                                    d.txtRightAxisMax.Text = "abc"
+                                                                    d.OK_Button.PerformClick()
+                                                                End Sub)
+                         UiRunner.Click(f, "btnChartAxes")
+                         Assert.Equal(0.0, CDbl(ncChart.Axis(StandardAxis.PrimaryY).DimensionScale.CustomMin))
+                         Assert.Equal(0.0, CDbl(ncChart.Axis(StandardAxis.SecondaryY).DimensionScale.CustomMax))
 
                          UiRunner.OnDialog(Of dlgLines)(Sub(d)
                                                            d.lstChannel.SelectedIndex = 0

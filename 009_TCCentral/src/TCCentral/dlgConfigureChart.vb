@@ -3,18 +3,17 @@ Public Class dlgConfigureChart
     Public FormLoaded As Boolean = False
 
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK_Button.Click
-        ' CInt throws on empty or non-numeric text and rounds fractions to the nearest even
-        ' integer ("2.5" gives 2). Each setting is written as soon as its box parses, so a failure
-        ' on a later box leaves the earlier settings already changed.
-        LeftAxis.Max = CInt(txtLeftAxisMax.Text)
-        LeftAxis.Min = CInt(txtLeftAxisMin.Text)
+        ' Val reads an empty or non-numeric box as 0 and a number followed by text as its number;
+        ' CInt rounds fractions to the nearest even integer ("2.5" gives 2).
+        LeftAxis.Max = CInt(Val(txtLeftAxisMax.Text))
+        LeftAxis.Min = CInt(Val(txtLeftAxisMin.Text))
         ' If Min exceeds Max, Max becomes Min + 1 (Min 25, Max 10 gives Max 26); equal values are
         ' kept as entered.
         If LeftAxis.Min > LeftAxis.Max Then LeftAxis.Max = LeftAxis.Min + 1
         LeftAxis.Title = txtLeftAxisTitle.Text
 
-        RightAxis.Max = CInt(txtRightAxisMax.Text)
-        RightAxis.Min = CInt(txtRightAxisMin.Text)
+        RightAxis.Max = CInt(Val(txtRightAxisMax.Text))
+        RightAxis.Min = CInt(Val(txtRightAxisMin.Text))
         If RightAxis.Min > RightAxis.Max Then RightAxis.Max = RightAxis.Min + 1
         RightAxis.Title = txtRightAxisTitle.Text
 
