@@ -109,6 +109,21 @@ Public Class FilesTests
                      End Sub)
     End Sub
 
+    'A channel configuration file that has gone keeps the preferences and the file's name; the
+    'channels take their defaults.
+    <Fact>
+    Public Sub MissingChannelConfigurationKeepsThePreferencesAndItsName()
+        Dim dir = Path.Combine(Path.GetTempPath(), "tcc_gone")
+        TD(0).Descr = "Kiln"
+        Global.My.MySettings.Default.CCPath = dir
+        Global.My.MySettings.Default.CCFileName = "moved.ccf"
+        Global.My.MySettings.Default.YAxisLimit_Max = 500
+        Assert.Equal(0, CInt(GetSettings()))
+        Assert.Equal(500, YAxisLimit.Max)
+        Assert.Equal(Path.Combine(dir, "moved.ccf"), Path.Combine(Global.My.MySettings.Default.CCPath, Global.My.MySettings.Default.CCFileName))
+        Assert.Equal("Untitled 1", TD(0).Descr)
+    End Sub
+
     'An empty channel configuration file is refused with the program's message.
     <Fact>
     Public Sub EmptyChannelConfigurationIsRefused()

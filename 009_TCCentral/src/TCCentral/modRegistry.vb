@@ -404,7 +404,8 @@ Module modRegistry
 
     ''' <summary>
     ''' Returns CCF_NO_ERROR or CCF_INVALID_FORMAT, or the upgrade routine's code for older files. A
-    ''' missing file is created with defaults and counts as no error.
+    ''' missing file counts as no error: on first start it is created with defaults; a configured file
+    ''' that is missing leaves the channels at their defaults and the preferences as loaded.
     ''' </summary>
     Public Function OpenCCFile()
         'This function returns 0 if the file is ok and 1 for any error messages
@@ -431,6 +432,7 @@ Module modRegistry
             ChartDS_backup(X) = ChartDS(X)
         Next
 
+        Dim firstStart As Boolean = (My.Settings.CCFileName = "")
         ' Empty settings fall back to My Documents\Untitled.ccf, the same path SettingBuilderPut
         ' uses.
         If My.Settings.CCPath = "" Then
@@ -446,9 +448,10 @@ Module modRegistry
         f = System.IO.Path.Combine(My.Settings.CCPath, My.Settings.CCFileName)
 
         ' On first start there is no file. SettingBuilderPut creates one and leaves the defaults
-        ' in TD and ChartDS.
+        ' in TD and ChartDS. A configured file that is missing keeps its name, the preferences and
+        ' the default file; the channels take their defaults until the next save writes the file.
         If FileIO.FileSystem.FileExists(f) = False Then
-            SettingBuilderPut()
+            If firstStart Then SettingBuilderPut() Else FillDefaultDS(0, 47)
         Else
             FileOpen(ThisFileIdx, f, OpenMode.Binary, OpenAccess.Read, OpenShare.LockWrite)
 
