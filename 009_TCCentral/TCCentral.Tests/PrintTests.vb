@@ -9,7 +9,7 @@ Public Class PrintTests
     'On a channel tab, the chart tab and the data log tab, Print Preview previews and Print prints
     'to the PDF printer, each with its own controller whatever the last dialog left; the printed
     'page holds the tab: the channel tiles (tile 1 is a yellow type K), the data log's heading
-    'line, first cell and footer (the grid's last row is left out, so two rows are logged). Page Setup keeps the landscape page. (Needs CUPS with the
+    'line, first cell, last row (two rows are logged) and footer. Page Setup keeps the landscape page. (Needs CUPS with the
     'cups-pdf queue as default printer, and its pdftoppm.)
     <Fact>
     Public Sub PreviewPrintAndPageSetupOnEachTab()
@@ -57,6 +57,7 @@ Public Class PrintTests
                                  If tb = 5 Then
                                      Assert.True(ink(margins.Left, margins.Top - 30, 300, 25, dark) > 0, "no heading line")
                                      Assert.True(ink(margins.Left + 2, margins.Top + 30, 30, 14, dark) > 0, "no first cell")
+                                     Assert.True(ink(margins.Left + 2, margins.Top + 54, 30, 14, dark) > 0, "no last row")
                                      Assert.True(ink(margins.Left, margins.Bottom + 5, margins.Width, 50, dark) > 0, "no footer")
                                  End If
                              Next

@@ -301,12 +301,11 @@ Module modPrint
 
 
 
-        ' nRowsPerPage is really the end index for the whole job, not a per-page figure. With all
-        ' rows selected, the last grid row is left out.
+        ' nRowsPerPage is really the end index for the whole job, not a per-page figure.
         If PrintDoc.PrinterSettings.PrintRange = PrintRange.Selection Then
             nRowsPerPage = frmMain.DataGridView1.SelectedRows.Count
         Else
-            nRowsPerPage = frmMain.DataGridView1.Rows.Count - 1
+            nRowsPerPage = frmMain.DataGridView1.Rows.Count
         End If
 
         ' nRowPos is module-level, so each call continues from the row where the previous page
@@ -432,18 +431,18 @@ Module modPrint
         With PrintDoc.PrinterSettings
 
             ' The total is computed once per job, from the rows that fit on the first footer's
-            ' page. For example, 101 grid rows at 25 per page gives Ceiling(100/25) = 4.
+            ' page. For example, 100 grid rows at 25 per page gives Ceiling(100/25) = 4.
             If Not blnGotNumPages Then
                 blnGotNumPages = True
                 Select Case .PrintRange
                     Case PrintRange.Selection
-                        strNumOfPages = Math.Ceiling(CDbl(frmMain.DataGridView1.SelectedRows.Count - 1) / CDbl(RowsPerPage)).ToString
+                        strNumOfPages = Math.Ceiling(CDbl(frmMain.DataGridView1.SelectedRows.Count) / CDbl(RowsPerPage)).ToString
                     Case PrintRange.AllPages
-                        strNumOfPages = Math.Ceiling(CDbl(frmMain.DataGridView1.Rows.Count - 1) / CDbl(RowsPerPage)).ToString
+                        strNumOfPages = Math.Ceiling(CDbl(frmMain.DataGridView1.Rows.Count) / CDbl(RowsPerPage)).ToString
                     Case PrintRange.CurrentPage
-                        strNumOfPages = Math.Ceiling(CDbl(frmMain.DataGridView1.Rows.Count - 1) / CDbl(RowsPerPage)).ToString
+                        strNumOfPages = Math.Ceiling(CDbl(frmMain.DataGridView1.Rows.Count) / CDbl(RowsPerPage)).ToString
                     Case PrintRange.SomePages
-                        strNumOfPages = Math.Ceiling(CDbl(frmMain.DataGridView1.Rows.Count - 1) / CDbl(RowsPerPage)).ToString
+                        strNumOfPages = Math.Ceiling(CDbl(frmMain.DataGridView1.Rows.Count) / CDbl(RowsPerPage)).ToString
                 End Select
             End If
 
